@@ -1,0 +1,8 @@
+Partial Class frmDeviceEagle3
+    Inherits System.Windows.Forms.Form
+
+#Region " Windows Form Designer generated code "
+
+#End Region
+
+End Class

@@ -1,0 +1,53 @@
+Partial Class frmDeviceGW3
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents nudBumpInterval As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents txtUserID As System.Windows.Forms.TextBox
+    Friend WithEvents txtStationID As System.Windows.Forms.TextBox
+    Friend WithEvents cmbSensor As System.Windows.Forms.ComboBox
+    Friend WithEvents User1 As System.Windows.Forms.TabPage
+    Friend WithEvents tpgStationUser As System.Windows.Forms.TabPage
+    Friend WithEvents dgvStation As System.Windows.Forms.DataGridView
+    Friend WithEvents btnUserImport As System.Windows.Forms.Button
+    Friend WithEvents btnStationImport As System.Windows.Forms.Button
+    Friend WithEvents btnUserExport As System.Windows.Forms.Button
+    Friend WithEvents btnStationExport As System.Windows.Forms.Button
+    Friend WithEvents dgvUser As System.Windows.Forms.DataGridView
+    Friend WithEvents cmbUserID As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbStationID As System.Windows.Forms.ComboBox
+    Friend WithEvents Mainte As System.Windows.Forms.TabPage
+    Friend WithEvents Factory As System.Windows.Forms.TabPage
+    Friend WithEvents DispMode As System.Windows.Forms.TabPage
+    Friend WithEvents pnlUserMode As System.Windows.Forms.Panel
+    Friend WithEvents pnlMaintenanceMode As System.Windows.Forms.Panel
+    Friend WithEvents pnlFactoryMode As System.Windows.Forms.Panel
+    Friend WithEvents pnlDispMode As System.Windows.Forms.Panel
+    Friend WithEvents chkCalLimitDisp As System.Windows.Forms.CheckBox
+    Friend WithEvents pnlCalLimit As System.Windows.Forms.Panel
+    Friend WithEvents rdoCalLimitTypeDisable As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoCalLimitTypeEnable As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoCalLimitTypeNone As System.Windows.Forms.RadioButton
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents chkPasswordProtection As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAlarmLatching As System.Windows.Forms.CheckBox
+    Friend WithEvents chkDemanZero As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAutoZero As System.Windows.Forms.CheckBox
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents chkIDDisp As System.Windows.Forms.CheckBox
+    Friend WithEvents chkLunchBreak As System.Windows.Forms.CheckBox
+    Friend WithEvents cmbBeep As System.Windows.Forms.ComboBox
+    Friend WithEvents nudBeepTime As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents nudBacklight As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents txtUserPassword As System.Windows.Forms.TextBox
+    Friend WithEvents chkUserPassword As System.Windows.Forms.CheckBox
+    Friend WithEvents txtMaintePassword As System.Windows.Forms.TextBox
+    Friend WithEvents chkMaintePassword As System.Windows.Forms.CheckBox
+    Friend WithEvents chkDModeSetting As System.Windows.Forms.CheckBox
+    Friend WithEvents chkKeyTone As System.Windows.Forms.CheckBox
+    Friend WithEvents btnRestore As System.Windows.Forms.Button
+    Friend WithEvents chkDispFollower As System.Windows.Forms.CheckBox
+End Class

@@ -1,0 +1,89 @@
+Partial Class frmDeviceGX6100
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents btnSetDate As System.Windows.Forms.Button
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents nudCalAfterBump As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents chkCalAfterBump As System.Windows.Forms.CheckBox
+    Friend WithEvents nudBumpThreshold As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents nudBumpTime As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents chkBumpRemainder As System.Windows.Forms.CheckBox
+    Friend WithEvents nudBumpInterval As System.Windows.Forms.NumericUpDown
+    Friend WithEvents rdoBumpLimitTypeDisable As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoBumpLimitTypeEnable As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoBumpLimitTypeNone As System.Windows.Forms.RadioButton
+    Friend WithEvents lblBumpInterval As System.Windows.Forms.Label
+    Friend WithEvents pnlBump As System.Windows.Forms.Panel
+    Friend WithEvents chkChinese As System.Windows.Forms.CheckBox
+    Friend WithEvents btnClearLog As System.Windows.Forms.Button
+    Friend WithEvents btnDefault As System.Windows.Forms.Button
+    Friend WithEvents btnFalshCheck As System.Windows.Forms.Button
+    Friend WithEvents btnClearPower As System.Windows.Forms.Button
+    Friend WithEvents btnFRAM As System.Windows.Forms.Button
+    Friend WithEvents btnFlash As System.Windows.Forms.Button
+    Friend WithEvents lblHN As System.Windows.Forms.Label
+    Friend WithEvents txtHN As System.Windows.Forms.TextBox
+
+    '測試用區域 START
+    Friend WithEvents grpPump As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents rdoPumpOn As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoPumpOff As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents rdoPump1 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoPump0 As System.Windows.Forms.RadioButton
+    Friend WithEvents btnUpdatePump As System.Windows.Forms.Button
+    '測試用區域 END
+
+    Friend WithEvents tpgSensorState As System.Windows.Forms.TabPage
+    Friend WithEvents lvwBodyStatus As System.Windows.Forms.ListView
+    Friend WithEvents lvwCH1 As System.Windows.Forms.ListView
+    Friend WithEvents btnH2Adjust As System.Windows.Forms.Button
+    Friend WithEvents btnCO2Zero As System.Windows.Forms.Button
+    Friend WithEvents btnSpan As System.Windows.Forms.Button
+    Friend WithEvents btnAir As System.Windows.Forms.Button
+    Friend WithEvents CH1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvwCH6 As System.Windows.Forms.ListView
+    Friend WithEvents CH6 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvwCH5 As System.Windows.Forms.ListView
+    Friend WithEvents CH5 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvwCH4 As System.Windows.Forms.ListView
+    Friend WithEvents CH4 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvwCH3 As System.Windows.Forms.ListView
+    Friend WithEvents CH3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvwCH2 As System.Windows.Forms.ListView
+    Friend WithEvents CH2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents lvwBumpReminder As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader15 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents lvwCalReminder As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader14 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents rdoNoticeLimitTypeDisable As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoNoticeLimitTypeEnable As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoNoticeLimitTypeNone As System.Windows.Forms.RadioButton
+    Friend WithEvents lvwNotice As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader16 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents nudNoticeInterval As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents chkNCI As System.Windows.Forms.CheckBox
+    Friend WithEvents No As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Station As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents tabInstrument As System.Windows.Forms.TabControl
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents lblCalInterval As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents tpgSensorSetting As System.Windows.Forms.TabPage
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,55 @@
+Partial Class frmDeviceWelretro
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtUserPassword As System.Windows.Forms.TextBox
+    Friend WithEvents chkUserPassword As System.Windows.Forms.CheckBox
+    Friend WithEvents txtMaintePassword As System.Windows.Forms.TextBox
+    Friend WithEvents chkMaintePassword As System.Windows.Forms.CheckBox
+    Friend WithEvents chkDModeSetting As System.Windows.Forms.CheckBox
+    Friend WithEvents chkKeyTone As System.Windows.Forms.CheckBox
+    Friend WithEvents btnRestore As System.Windows.Forms.Button
+    Friend WithEvents chkDispFollower As System.Windows.Forms.CheckBox
+    Friend WithEvents chkDispSuppress As System.Windows.Forms.CheckBox
+    Friend WithEvents chkNotice As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents rdoNoticeLimitTypeDisable As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoNoticeLimitTypeEnable As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoNoticeLimitTypeNone As System.Windows.Forms.RadioButton
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents nudNoticeInterval As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents grpTWA As System.Windows.Forms.GroupBox
+    Friend WithEvents rdoA1H As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoTWA As System.Windows.Forms.RadioButton
+    Friend WithEvents pnlHidden As System.Windows.Forms.Panel
+    Friend WithEvents txtSPENo As System.Windows.Forms.TextBox
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents chkAlarmFunction As System.Windows.Forms.CheckBox
+    Friend WithEvents chkIrDAAnytime As System.Windows.Forms.CheckBox
+    Friend WithEvents grpBuzzer As System.Windows.Forms.GroupBox
+    Friend WithEvents rdoBuzzerHigh As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoBuzzerLow As System.Windows.Forms.RadioButton
+    Friend WithEvents GasSelect As System.Windows.Forms.TabPage
+    Friend WithEvents pnlGasSelectMode As System.Windows.Forms.Panel
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkVibration As System.Windows.Forms.CheckBox
+    Friend WithEvents chkStealth As System.Windows.Forms.CheckBox
+    Friend WithEvents chkDispCalMax As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSaveDefault As System.Windows.Forms.CheckBox
+    Friend WithEvents pnlNotice As System.Windows.Forms.Panel
+    Friend WithEvents pnlCalRemainder As System.Windows.Forms.Panel
+    Friend WithEvents pnlCalInterval As System.Windows.Forms.Panel
+    Friend WithEvents chkAsAlarmDefault As System.Windows.Forms.CheckBox
+    Friend WithEvents dgvSensor As System.Windows.Forms.DataGridView
+    Friend WithEvents btnReadUser As System.Windows.Forms.Button
+    Friend WithEvents btnReadStation As System.Windows.Forms.Button
+    Friend WithEvents btnResetAlarm As System.Windows.Forms.Button
+    Friend WithEvents cmbSensorOnOff As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbCalGrp As System.Windows.Forms.ComboBox
+    Friend WithEvents No As DataGridViewTextBoxColumn
+    Friend WithEvents Station As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn1 As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As DataGridViewTextBoxColumn
+    Friend WithEvents chkLogOverwirte As CheckBox
+    Friend WithEvents chkCalInitialGo As CheckBox
+End Class

@@ -1,0 +1,57 @@
+Partial Class frmSDMConfig
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents tmrSave As System.Windows.Forms.Timer
+    Friend WithEvents cmbAutomatic As System.Windows.Forms.ComboBox
+    Friend WithEvents Column1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Enable As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents Year As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Month As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Day As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents txtIP As System.Windows.Forms.TextBox
+    Friend WithEvents txtDGateway As System.Windows.Forms.TextBox
+    Friend WithEvents txtSubnet As System.Windows.Forms.TextBox
+    Friend WithEvents pnlDownloadInterval As System.Windows.Forms.Panel
+    Friend WithEvents chkAutoBump As System.Windows.Forms.CheckBox
+    Friend WithEvents chkFastBump As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtPassword As System.Windows.Forms.TextBox
+    Friend WithEvents chkPassword As System.Windows.Forms.CheckBox
+    Friend WithEvents rdoOff As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoON As System.Windows.Forms.RadioButton
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents chkManualCal As System.Windows.Forms.CheckBox
+    Friend WithEvents btnMail As System.Windows.Forms.Button
+    Friend WithEvents chkAutoCalPast As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAutoBumpPast As System.Windows.Forms.CheckBox
+    Friend WithEvents chkDuplicate As System.Windows.Forms.CheckBox
+    Friend WithEvents btnNetTime As System.Windows.Forms.Button
+    Friend WithEvents chkAutoCalibration As System.Windows.Forms.CheckBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmbLanguage As System.Windows.Forms.ComboBox
+    Friend WithEvents chkCA As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPage5 As System.Windows.Forms.TabPage
+    Friend WithEvents dgvCylinder As System.Windows.Forms.DataGridView
+    Friend WithEvents dgvGas As System.Windows.Forms.DataGridView
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents cmbUnit As System.Windows.Forms.ComboBox
+    Friend WithEvents Column4 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column6 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column7 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column8 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents cmbCO2Zero As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbCylinder As System.Windows.Forms.ComboBox
+    Friend WithEvents dtpick As System.Windows.Forms.DateTimePicker
+    Friend WithEvents nudUL As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkIW3 As System.Windows.Forms.CheckBox
+    Friend WithEvents nudIW3 As System.Windows.Forms.NumericUpDown
+End Class
