@@ -1,4 +1,5 @@
 Imports DockingE2.General
+Imports Cradle = DockingE2.BaseCradle
 
 Public MustInherit Class BaseCradle
     Inherits BaseCommunication
@@ -35,6 +36,8 @@ Public MustInherit Class BaseCradle
     Public Enum EnumErrString As Integer
         DuplicateSerialNo = -1
         Standby = &H0
+        none = &H1
+        Connection_Closed = &H2
     End Enum
     Public Enum EnumChargeState
         Off = 0

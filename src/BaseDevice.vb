@@ -102,7 +102,7 @@ Public MustInherit Class BaseDevice
 
     ''' <summary>
     ''' Members are declared out of numeric order. A variable of this type holds the number, not
-    ''' the position, so keep existing values when adding members. Every value from 0 to 25 is
+    ''' the position, so keep existing values when adding members. Every value from 0 to 60 is
     ''' already taken.
     ''' </summary>
     Public Enum EnumStatus
@@ -132,6 +132,41 @@ Public MustInherit Class BaseDevice
         AlarmCheckSuccess = 23  ' Alarm check Sucess (LED green)
         Reload = 24
         Load = 25
+        None_status = 26
+        Connection_Establishing = 27
+        Connection_Recover = 28
+        Connected_Standby = 29
+        Connection_Error = 30
+        Reset = 31
+        Shut_Down = 32
+        Download_Error = 33
+        Upload = 34
+        Upload_Error = 35
+        Calibration_Completed_NG = 36
+        Standby_COMMError = 37
+        Completed = 38
+        Zeroing = 39
+        Get_Serial_No = 40
+        Test_Download = 41
+        Test_Upload = 42
+        Bump_Completed = 43
+        HardwareError = 44
+        InitialThreshold = 45
+        InitialDensityValue = 46
+        ZeroCalibrationError = 47
+        FullCalibrationError = 48
+        ZeroCalibration = 49
+        CubeChannelInitialized = 50
+        DECON_BaseLine = 51
+        DECON_Bump = 52
+        DECON_ZeroCalibration = 53
+        Pause = 54
+        GasTest = 55
+        CalibrationStart = 56
+        BumpStart = 57
+        CalibrationStable = 58
+        CheckTurnOn = 59
+        PreCal = 60
     End Enum
 
 #End Region

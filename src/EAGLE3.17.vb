@@ -256,13 +256,6 @@ Partial Public Class EAGLE3
         End Try
     End Function
 
-    ''' <summary>
-    ''' Doubles single quotes so text can sit inside a quoted SQL literal, e.g. it's becomes it''s.
-    ''' </summary>
-    Private Shared Function SqlText(ByVal value As Object) As String
-        Return Replace(CStr(value), "'", "''")
-    End Function
-
     Public Function SetPowerData(ByVal vData As Byte()) As Boolean
 
         ' Writes at slot mDataCount and then advances it. The caller resets the count after

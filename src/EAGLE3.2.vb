@@ -229,7 +229,7 @@ Partial Public Class EAGLE3
                 System.Windows.Forms.Application.DoEvents()
             Loop
             ' The reply buffer is IRDA_GETN + 19 bytes, and the block data starts at offset 15.
-            ret = SendStrReceiveBin(pTxt, pRxt, Msg, ControlChars.Eot, readata, IRDA_GETN + 19)
+            ret = SendStrReceiveBin(pTxt, pRxt, Msg, Chr(4), readata, IRDA_GETN + 19)
             If ret <> 0 Then
                 Call debugCommanIn("ret= " & ret)
                 ret = Cradle.DeviceConnectionConfirmRead()
@@ -323,7 +323,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
 
             If Ret <> 0 Then RomNumberRead = Ret : Exit Function
 
@@ -358,14 +358,14 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
             If Ret <> ERR_CODE_Success Then
                 SUMValueRead = Ret
                 Exit Function
             End If
             ' An ACK in the payload position means no checksum was returned, so "----" is stored
             ' instead.
-            If GetData.Substring(10, 1) <> ControlChars.Ack Then
+            If GetData.Substring(10, 1) <> Chr(6) Then
                 m_SUMValue.Read = GetData.Substring(10, 4)
             Else
                 m_SUMValue.Read = "----"
@@ -400,7 +400,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
 
             If Ret <> 0 Then BLERomNumberRead = Ret : Exit Function
 
@@ -438,7 +438,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
             If Ret <> ERR_CODE_Success Then
                 SUBSUMValueRead = Ret
                 Exit Function
@@ -478,7 +478,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
 
             If Ret <> 0 Then SUBRomNumberRead = Ret : Exit Function
 
@@ -524,7 +524,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
 
             If Ret <> ERR_CODE_Success Then
                 NowDensityValueRead = Ret
@@ -532,7 +532,7 @@ Partial Public Class EAGLE3
             End If
 
             ' On an ACK reply, m_DN is left unchanged and still holds the previous reading.
-            If GetData.Substring(10, 1) <> ControlChars.Ack Then
+            If GetData.Substring(10, 1) <> Chr(6) Then
 
                 GetData = Mid(GetData, 1, Len(GetData) - 4)
                 Data = Split(GetData, ",")
@@ -579,7 +579,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
 
             If Ret <> 0 Then BuzzerRead = Ret : Exit Function
             m_buzzer = GetData.Substring(10, 1)
@@ -611,7 +611,7 @@ Partial Public Class EAGLE3
             ' 1, so up to MaxRetry + 1 sends are made (for example, 4 when MaxRetry is 3) before
             ' -5 is returned.
             Do
-                Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, sData, 10, "02")
+                Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), sData, 10, "02")
 
                 If Ret <> ERR_CODE_Success Then
                     BuzzerWrite = Ret
@@ -659,7 +659,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
 
             If Ret <> 0 Then KeySoundRead = Ret : Exit Function
 
@@ -691,7 +691,7 @@ Partial Public Class EAGLE3
             Cnt = 1
 
             Do
-                Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, sData, 10, "02")
+                Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), sData, 10, "02")
 
                 If Ret <> ERR_CODE_Success Then
                     KeySoundWrite = Ret
@@ -732,7 +732,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
 
             If Ret <> 0 Then LCDBacklightTimeRead = Ret : Exit Function
 
@@ -770,7 +770,7 @@ Partial Public Class EAGLE3
             Cnt = 1
 
             Do
-                Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, sData, 10, "02")
+                Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), sData, 10, "02")
 
                 If Ret <> ERR_CODE_Success Then
                     LCDBacklightTimeWrite = Ret
@@ -811,7 +811,7 @@ Partial Public Class EAGLE3
 
             ' There is no echo check here. Success means only that the command exchange itself
             ' returned success.
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, sData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), sData, 10, "02")
 
             If Ret <> ERR_CODE_Success Then
                 EEPROMWrite = Ret
@@ -851,7 +851,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, ControlChars.Eot, GetData, 10, "01")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "01")
 
             If Ret <> 0 Then BalvePompRead = Ret : Exit Function
 

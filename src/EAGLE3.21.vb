@@ -146,7 +146,7 @@ Partial Public Class EAGLE3
 
             ' Depends on ADValueRead above. If that read failed but the sequence went on, this
             ' converts whatever ADValue.Read holds at that point.
-            m_BaseFlowSingle = Hex2Single(ADValue.Read.Ch(Eagle.V3.EAGLE3.EnumEagleAdValue.BaseFlow))
+            m_BaseFlowSingle = Hex2Single(ADValue.Read.Ch(EnumEagleAdValue.BaseFlow))
             '=====TIME ZERO=========
             errRet = ZeroCalibrationRead()
             If errRet <> RTN_OK Then
@@ -183,9 +183,9 @@ Partial Public Class EAGLE3
             ' ignored.
             For intTmp As Integer = 0 To SensorCount - 1
                 If AllGasData.Read.GasName(intTmp) <> "" Then
-                    set_Sensor(intTmp, AllGasData.Read.GasName(intTmp) & "(" & AllGasData.Read.Unit(intTmp) & ")")
+                    Sensor(intTmp) = AllGasData.Read.GasName(intTmp) & "(" & AllGasData.Read.Unit(intTmp) & ")"
                 Else
-                    set_Sensor(intTmp, "")
+                    Sensor(intTmp) = ""
                 End If
             Next
 

@@ -13,14 +13,6 @@ Partial Public Class EAGLE3
 #Region "Helper Functions"
 
     ''' <summary>
-    ''' Doubles each single quote so the value can sit inside a '...' SQL literal. CStr fails on
-    ''' values that cannot convert to text.
-    ''' </summary>
-    Private Function SqlText(ByVal value As Object) As String
-        Return Replace(CStr(value), "'", "''")
-    End Function
-
-    ''' <summary>
     ''' Writes a Log_Head row and then a SnapShot row linked to it. Both are skipped when
     ''' CheckDuplicate finds an existing header.
     ''' </summary>

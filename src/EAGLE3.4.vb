@@ -230,7 +230,7 @@ Partial Public Class EAGLE3
         End Set
     End Property
 
-    Public Function GasNameRead(ByVal typ As Integer) As Integer
+    Public Overloads Function GasNameRead(ByVal typ As Integer) As Integer
         Try
             Dim d() As String
             Dim ret As Integer

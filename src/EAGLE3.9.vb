@@ -23,7 +23,7 @@ Partial Public Class EAGLE3
 #Region "  Communication"
 
     '20090420 ADD BEGIN
-    Public Function StationIDWrite(ByVal Station As String) As Integer
+    Public Overloads Function StationIDWrite(ByVal Station As String) As Integer
         Dim cmdX As String
         Dim dataX As String
         Dim ret As Integer

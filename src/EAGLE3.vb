@@ -21,99 +21,6 @@ Partial Public Class EAGLE3
     Private Const enumGasEventNODATAStr As String = "********"
 
 
-    Structure GasIntervalBaseInfoType
-
-        Dim DeviceName As String
-        Dim ManufacturedDate As System.DateTime
-        Dim SamplingMode As Integer
-        Dim SamplingIntervalYY As Integer
-        Dim SamplingIntervalMM As Integer
-        Dim SamplingIntervalDD As Integer
-        Dim SamplingIntervalHH As Integer
-        Dim SamplingIntervalMI As Integer
-        Dim SamplingIntervalSE As Integer
-        Dim StartTiming As Integer
-
-    End Structure
-
-
-    Structure GasIntervalListDataType
-
-        Dim GasName As String
-        Dim GasName3 As String
-        Dim UnitName As String
-        Dim Point As Integer
-        Dim DigitUnit As Single
-        Dim Type As String
-        Dim USL As Single
-        Dim LSL As Single
-        Dim LAL As Single
-        Dim HAL As Single
-    End Structure
-
-
-    Structure GasIntervalEventType
-
-        Dim EventDate As System.DateTime
-        Dim GasValue() As Single
-        Dim GasValueFlag() As Integer
-        Dim BatteryVoltage As Integer
-        Dim AmbientTemprature As Integer
-    End Structure
-
-
-    Structure GasAlarmValuesType
-
-        Dim EventDate As System.DateTime
-        Dim GasValue() As Single
-    End Structure
-
-
-    Structure ChangeSettingType
-
-        Dim EventDate As System.DateTime
-        Dim Comment As String
-        Dim [Operator] As String
-        Dim ValueChanged As Integer
-    End Structure
-
-
-    Structure LIType
-        '--2011/8/3 Change: change format
-        Dim Name3 As String
-        Dim Name As String
-        Dim FullScale As Single
-        Dim Digit As Single
-        Dim Point As Integer
-        Dim Unit As String
-
-        '2008.02.14存ｾ==================================
-        Dim Warn As Single
-        Dim Alarm As Single
-        Dim AlarmH As Single
-        Dim Stel As Single
-        Dim Twa As Single
-        Dim AutoCal As Single
-        Dim AlarmLoLimit As Single
-        Dim AlarmHiLimit As Single
-        Dim StelLoLimit As Single
-        Dim StelHiLimit As Single
-        Dim TWALoLimit As Single
-        Dim TWAHiLimit As Single
-        Dim CalLoLimit As Single
-        Dim CalHiLimit As Single
-        '================================================
-
-    End Structure
-
-    Public Structure LastIDType
-        Dim DeviceName As String
-        Dim UserID As String
-        Dim StationID As String
-        Dim SerialNo As String
-        Dim LastConnection As Date
-    End Structure
-
     '@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@
 
     Private GasBase As GasIntervalBaseInfoType
@@ -145,10 +52,6 @@ Partial Public Class EAGLE3
 
     Private m_lastinterval As LastIDType
 
-    Structure SnapValuesType
-        Dim GasValue As Single
-        Dim GasValueFlag As Integer
-    End Structure
     Private GasDatasSnap(6) As SnapValuesType
 
     Protected m_HB As BaseCommunication.StructureCommandResponse4

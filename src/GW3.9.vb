@@ -14,7 +14,6 @@ Partial Public Class GW3
 #Region "History File Read"
 #Region "TREND SECTOR"
 
-    Private Const LOGA_POINTER As Int64 = &H1EF50
 
     ''' <summary>
     ''' Loads the calibration sector from the dump, then records the calibration history under the

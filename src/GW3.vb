@@ -12,19 +12,6 @@ Partial Public Class GW3
     Dim LastOperator As String = ""
     Friend mBinDumpPath As String
 
-    Structure GasIntervalBaseInfoType
-        Dim op_mode As Integer                      ' 運転モード[0/1/2]=通常/節電/簡単設定
-        Dim IntervalTime As Integer                 ' 記録間隔時間[min]
-        Dim OperatorName() As Byte                  ' オペレータ
-        Dim Comment() As Byte                       ' コメント
-        Dim interval_rec_num As Integer
-    End Structure
-
-
-    Structure GasIntervalListDataType
-        Dim GasDateTime As Date
-        Dim op_mode As Integer                      ' 運転モード[0/1/2]=通常/節電/簡単設定
-    End Structure
 
     Private GasBase As GasIntervalBaseInfoType
     Private tmpGasBase As GasIntervalBaseInfoType
@@ -52,9 +39,6 @@ Partial Public Class GW3
     '********************************************************************************
     '* パラメータ設定 ログ用                                                        *
     '********************************************************************************
-    Structure ChangeSettingType
-        Dim setup_rec As SettingRecType             ' パラメータ名称記録
-    End Structure
     Private SettingDatas(0 To 512) As ChangeSettingType
     Private mSettingCnt As Long
 
@@ -67,11 +51,6 @@ Partial Public Class GW3
     Protected m_TableNo(2 - 1) As Integer       ' 登録されているガス表組
 
     ' read-only 2. LS (ガス機能登録状況)
-    Structure LSType
-        Dim utiliy As Integer
-        Dim sensor As Integer
-        Dim connect As Integer
-    End Structure
     Friend LSData As LSType
 
     ' change 2. 変わる設定
@@ -81,15 +60,8 @@ Partial Public Class GW3
     'この設定（イソブタン組成番号の設定読み込み）を行ったあとに LI が必要
     'ならば LI を続けなければならない。必要に応じて実行。
     ' write 3. B4 (用途登録)
-    Structure B4Type
-        Dim utiliy As Integer
-    End Structure
     Friend B4data As B4Type
 
-    Structure GLType
-        Dim Index As Integer
-        Dim Gas() As Integer       'CH1, CH2, ch3, CH4
-    End Structure
     Friend GLdata(0 To 10) As GLType
 
     Private m_lastinterval As LastIDType
@@ -154,14 +126,6 @@ Partial Public Class GW3
     Protected m_Onetouch As Integer         ' ワンタッチな位置 
     Private m_ErrorOccured As Boolean
 
-
-    ' all data read-write property 
-    Structure GasAlarmValuesType
-        'Format time >= #2006/4/1 0:0:0#
-        Dim GasDateTime As Date                     ' ガス記録日時        
-        Dim AllGasValue() As Integer                ' ガス値
-        Dim DataStatus As Integer                   ' データ状態[bit0警報,1Trouble]
-    End Structure
 
 
     ' offLineとonlineでメソッドの共通部

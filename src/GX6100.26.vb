@@ -559,9 +559,9 @@ Partial Public Class GX6100
   End Function
 #End Region
 
-  Public Overrides Function ThermistorAlarmRead() As Integer
+  Public Function ThermistorAlarmRead() As Integer
   End Function
-  Public Overrides Function ThermistorAlarmWrite(ByVal sensorValue() As Single) As Integer
+  Public Function ThermistorAlarmWrite(ByVal sensorValue() As Single) As Integer
   End Function
 
   Public Overrides Function CATAlarmWrite(ByVal sensorValue() As Single) As Integer

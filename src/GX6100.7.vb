@@ -2,7 +2,7 @@ Imports DockingE2.General
 
 
 Partial Public Class GX6100
-    Inherits DockingE2.General.BaseDevice
+    Inherits BaseDevice
 
 #Region " Commands "
 
@@ -426,7 +426,7 @@ Partial Public Class GX6100
             m_IG(typ, idx) = Value
         End Set
     End Property
-    Public Function GasNameRead(ByVal typ As Integer) As Integer
+    Public Overloads Function GasNameRead(ByVal typ As Integer) As Integer
         Try
             Dim ret As Integer
             Dim cmd As String

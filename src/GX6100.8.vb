@@ -8,7 +8,7 @@ Partial Public Class GX6100
     ' 内容：使用するガス成分毎に呼び変える濃度校正テーブルの内容を読み書きします。
     'Return　0: 正常　－9:その他例外 -5:エラー
     '-------------------------------------------------------------------------------
-    Public Function AutoCALDensityWrite(ByVal gas As Integer, ByVal dat As ResponseSA) As Integer
+    Public Overloads Function AutoCALDensityWrite(ByVal gas As Integer, ByVal dat As ResponseSA) As Integer
         ' Writes one calibration table entry and refreshes the matching m_SA entry from the
         ' device's echo. dat itself is not updated.
         Dim strSplit As String()

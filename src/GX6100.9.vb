@@ -548,24 +548,6 @@ Partial Public Class GX6100
     '		MR   Zero gain Reminder
     '
     '           Command Structure
-    Public Structure ResponseMR
-        ''' <summary>
-        ''' Holds the last MR reply, or the last confirmed MR write.
-        ''' </summary>
-        Public R As Resdata                             'Response
-
-        Public Structure Resdata
-            ''' <summary>
-            ''' Sent and read as four hex digits.
-            ''' </summary>
-            Public Days As UShort                          'Regchanel # of Days(0 - 999
-            Public Disp As Byte                            '0:Display Information
-            '1:No
-            Public PastDueAct As Byte                      '0:Invalid
-            '1:Mode Activated
-            Public OnOff As range_on_off_fourChannel      'Regchanel Summaly SICU 0 if off, 1 if on 
-        End Structure
-    End Structure
     Public Property cmdMR() As ResponseMR
         Get
             Return m_MR

@@ -7,7 +7,7 @@ Partial Public Class GX6100
     Inherits BaseDevice
 
     'downloading Logs
-    Friend Function DownloadLogs(ByVal filename As String) As Integer
+    Friend Overloads Function DownloadLogs(ByVal filename As String) As Integer
         ' Downloads the dump, then parses it into the database. Returns the dump read's code when
         ' that fails, otherwise always 0 whatever ReadLog reports.
         Try

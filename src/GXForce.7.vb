@@ -19,7 +19,7 @@ Partial Public Class GXForce
             Dim waitnak As Integer = 10
             Dim stx As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 ReadGasTableVer = ret
                 Exit Function
@@ -51,7 +51,7 @@ Partial Public Class GXForce
             Dim waitnak As Integer = 10
             Dim stx As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 SUMValueRead = ret
                 Exit Function
@@ -59,7 +59,7 @@ Partial Public Class GXForce
 
             ' An ACK in the payload position means no sum was returned, and this is shown as
             ' "----".
-            If retData.Substring(10, 1) <> Chr(ACK) Then
+            If retData.Substring(10, 1) <> ACK Then
                 m_SUMValue.Read = retData.Substring(10, 4)
             Else
                 m_SUMValue.Read = "----"
@@ -97,13 +97,13 @@ Partial Public Class GXForce
             Dim waitnak As Integer = 10
             Dim stx As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 SUBSUMValueRead = ret
                 Exit Function
             End If
 
-            If retData.Substring(10, 1) <> Chr(ACK) Then
+            If retData.Substring(10, 1) <> ACK Then
                 m_SUBSUMValue.Read = retData.Substring(10, 4)
             Else
                 m_SUBSUMValue.Read = "----"
@@ -142,7 +142,7 @@ Partial Public Class GXForce
             Dim waitnak As Integer = 10
             Dim stx As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 ReadGasTableSUM = ret
                 Exit Function
@@ -172,7 +172,7 @@ Partial Public Class GXForce
             Dim waitnak As Integer = 10
             Dim stx As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 EEPROMWrite = ret
                 Exit Function
@@ -433,7 +433,7 @@ Partial Public Class GXForce
                 Application.DoEvents()
             Loop
 
-            ret = SendStrReceiveBin(cmd, status, ptr, "" & Chr(EOT) & "", GetBinData, IRDA_GETN + 19)
+            ret = SendStrReceiveBin(cmd, status, ptr, "" & EOT & "", GetBinData, IRDA_GETN + 19)
             If ret <> 0 Then
                 debugCommanIn("ret= " & CStr(ret))
                 ' A failed transfer checks the cradle connection and returns False. The caller
@@ -531,7 +531,7 @@ Partial Public Class GXForce
             Dim waitnak As Integer = 10
             Dim stx As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 DataLogClearExec = ret
                 Exit Function
@@ -539,7 +539,7 @@ Partial Public Class GXForce
 
             ' A reply that is not an ACK still returns 0. Callers must check
             ' m_DataLogClear.Complete to know whether the log was cleared.
-            If retData.Substring(10, 1) = Chr(ACK) Then
+            If retData.Substring(10, 1) = ACK Then
                 m_DataLogClear.Complete = True
             End If
 
@@ -569,7 +569,7 @@ Partial Public Class GXForce
             Dim waitnak As Integer = 10
             Dim stx As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 RecoveryFactorySettings = ret
                 Exit Function
@@ -594,7 +594,7 @@ Partial Public Class GXForce
             Dim waitnak As Integer = 10
             Dim stx As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 SaveFactorySettings = ret
                 Exit Function
@@ -625,7 +625,7 @@ Partial Public Class GXForce
             Dim waitnak As Integer = 10
             Dim stx As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 RecoveryAlarmSettings = ret
                 Exit Function
@@ -650,7 +650,7 @@ Partial Public Class GXForce
             Dim waitnak As Integer = 10
             Dim stx As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 SaveAlarmSettings = ret
                 Exit Function
@@ -685,7 +685,7 @@ Partial Public Class GXForce
             Dim waitnak As Integer = 10
             Dim stx As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 ENRead = ret
                 Exit Function
@@ -718,7 +718,7 @@ Partial Public Class GXForce
             Dim waitnak As Integer = 10
             Dim stx As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 ENWrite = ret
                 Exit Function
@@ -753,14 +753,14 @@ Partial Public Class GXForce
             Dim waitnak As Integer = 10
             Dim stx As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 PowerOffWrite = ret
                 Exit Function
             End If
 
             ' 電源OFF機能不具合項目を判定する
-            If retData.Substring(10, 1) = Chr(ACK) Then
+            If retData.Substring(10, 1) = ACK Then
                 ' 正常終了の場合
                 m_PowerOff.Write = True
             Else
@@ -831,7 +831,7 @@ Partial Public Class GXForce
             Next
             sendData = sendData & comma & sendGasStr
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & Chr(EOT) & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
             If ret <> 0 Then
                 BumpExec = ret
                 Exit Function

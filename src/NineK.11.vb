@@ -275,14 +275,6 @@ Partial Public Class NineK
         End Try
     End Function
 
-    Public Structure ResponseM9
-        Dim R As Res
-        Structure Res
-            Dim NC_TE As Byte
-            Dim SH_SM1 As Byte
-            Dim SH_SM2 As Byte
-        End Structure
-    End Structure
     Property cmdM9() As ResponseM9
         Get
             Return m_M9
@@ -419,13 +411,6 @@ Partial Public Class NineK
         End Try
     End Function
 
-    Public Structure ResponseDN
-        Dim R As Resdata
-        Structure Resdata
-            Dim Ch() As BaseCommunication.Range_DispData
-            Dim CP As String
-        End Structure
-    End Structure
     Property cmdDN() As ResponseDN
         Get
             Return m_DN

@@ -24,7 +24,7 @@ Partial Public Class NineK
     ''' <param name="filename"></param>
     ''' <returns></returns>
     ''' <remarks>None</remarks>
-    Friend Function DownloadLogs(ByVal filename As String) As Integer
+    Friend Overloads Function DownloadLogs(ByVal filename As String) As Integer
         DownloadLogs = 0
         Dim errMsg As String
         Dim errnum As Integer

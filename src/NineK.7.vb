@@ -494,7 +494,7 @@ Partial Public Class NineK
     ''' The row written is chosen by the type in reply field 2, not by typ. m_IG must already be
     ''' sized for that type and for 7 names.
     ''' </summary>
-    Public Function GasNameRead(ByVal typ As Integer) As Integer
+    Public Overloads Function GasNameRead(ByVal typ As Integer) As Integer
         Try
             m_LeakDispType = 0
 

@@ -8,7 +8,7 @@ Partial Public Class NineK
     ''' 0 on success, the send routine's code on a transport error, -5 when the echo never matches,
     ''' and -9 on any exception.
     ''' </summary>
-    Public Function AutoCALDensityWrite(ByVal gas As Integer, ByVal dat As ResponseSA) As Integer
+    Public Overloads Function AutoCALDensityWrite(ByVal gas As Integer, ByVal dat As ResponseSA) As Integer
         Try
             Dim receiveData() As String
             Dim cmd As String

@@ -148,7 +148,7 @@ Partial Public Class NineK
             End If
 
             ' If the data starts with ACK, no value is present and Read keeps the 0 set on entry.
-            If mRead.Substring(10, 1) <> ControlChars.Ack Then
+            If mRead.Substring(10, 1) <> Chr(6) Then
                 m_BumpInterval.Read = CInt("&H" & mRead.Substring(10, 4))
             End If
             Return 0
@@ -233,7 +233,7 @@ Partial Public Class NineK
                 Exit Function
             End If
 
-            If mRead.Substring(10, 1) <> ControlChars.Ack Then
+            If mRead.Substring(10, 1) <> Chr(6) Then
                 m_BumpReminder.Read = CInt(mRead.Substring(10, 1))
             End If
 
@@ -315,7 +315,7 @@ Partial Public Class NineK
                 Exit Function
             End If
 
-            If mRead.Substring(10, 1) <> ControlChars.Ack Then
+            If mRead.Substring(10, 1) <> Chr(6) Then
                 m_BumpPeriodCheckMethod.Read = CInt(mRead.Substring(10, 1).Trim)
             End If
 
@@ -500,43 +500,6 @@ Partial Public Class NineK
             Return -9
         End Try
     End Function
-
-    ''' <summary>
-    ''' MR data structure
-    ''' </summary>
-    Structure ResponseMR
-        ''' <summary>
-        ''' Holds the MR reply: remaining days, display mode, past-due action and one switch per
-        ''' channel.
-        ''' </summary>
-        Dim R As Resdata
-        Structure Resdata
-            ''' <summary>
-            ''' 0000～7530;unit is day
-            ''' </summary>
-            Dim Days As UInt16
-            ''' <summary>
-            ''' Value=0;day     Value=1;hours and day
-            ''' </summary>
-            Dim Disp As Byte
-            ''' <summary>
-            ''' the value=0; stop the alarm output	 Value=1; continue the alarm output	 
-            ''' </summary>
-            Dim PastDueAct As Byte
-            '7  Length
-            ''' <summary>
-            ''' Value=0;Disable	 Value=1;enable 
-            ''' </summary>
-            Structure ResponseOnOff
-                ''' <summary>
-                ''' The structure does not allocate this array. NoticeRead sizes it to seven
-                ''' entries.
-                ''' </summary>
-                Dim Ch() As Byte
-            End Structure
-            Dim OnOff As ResponseOnOff
-        End Structure
-    End Structure
 
     ''' <summary>
     ''' MR cmd data

@@ -56,14 +56,6 @@ Partial Public Class SDMBASE
         End Structure
     End Structure
 
-    Private Enum EnumLEDPosition3R
-        POWER = 1
-        COPY = 2
-        ALARM = 3
-        CAL = 4
-        BUMP = 5
-    End Enum
-
     Friend Enum solenoid_sts
         btnPower = 0
         btnCopy = 1

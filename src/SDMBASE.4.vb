@@ -915,7 +915,7 @@ Partial Public Class SDMBASE
     ''         CRADLE_OUT
     ''         OTHER_ERR
     ''================================================================================
-    Friend Function ReGet() As Integer
+    Friend Overrides Function ReGet() As Integer
         Dim ret As Integer
         Dim data As String
         Dim respData As String = ""

@@ -411,11 +411,11 @@ Partial Public Class Welretro
                 strSQL = strSQL & logOleDB.Val2SqlStr(AutoCALDensity.Read.SensorValue(i - 1)) & ","
                 strSQL = strSQL & logOleDB.Val2SqlStr(ZeroFollower.Read.Sensor(i - 1)) & ","
 
-                strSQL = strSQL & logOleDB.Val2SqlStr(Me.get_SDMSno(i - 1)) & ","
-                strSQL = strSQL & logOleDB.Val2SqlStr(Me.get_SDMSnoBump(i - 1)) & ","
-                strSQL = strSQL & logOleDB.Val2SqlStr(Me.get_MainteDate(i - 1)) & ","
-                strSQL = strSQL & logOleDB.Val2SqlStr(Me.get_PartsDate(i - 1)) & ","
-                strSQL = strSQL & logOleDB.Val2SqlStr(Me.Item(i - 1)) & ","
+                strSQL = strSQL & logOleDB.Val2SqlStr(Me.SDMSno(i - 1)) & ","
+                strSQL = strSQL & logOleDB.Val2SqlStr(Me.SDMSnoBump(i - 1)) & ","
+                strSQL = strSQL & logOleDB.Val2SqlStr(Me.MainteDate(i - 1)) & ","
+                strSQL = strSQL & logOleDB.Val2SqlStr(Me.PartsDate(i - 1)) & ","
+                strSQL = strSQL & logOleDB.Val2SqlStr(Me(i - 1)) & ","
 
                 '130131 add for norate function
                 strSQL = strSQL & logOleDB.Val2SqlStr(i) & (IIf(i < SensorCmdCount, ",", ""))
@@ -442,11 +442,11 @@ Partial Public Class Welretro
                 strSQL = strSQL & logOleDB.Val2SqlStr(AutoCALDensity.Read.SensorValue(i - 1)) & ","
                 strSQL = strSQL & logOleDB.Val2SqlStr(ZeroFollower.Read.Sensor(i - 1)) & ","
 
-                strSQL = strSQL & logOleDB.Val2SqlStr(Me.get_SDMSno(i - 1)) & ","
-                strSQL = strSQL & logOleDB.Val2SqlStr(Me.get_SDMSnoBump(i - 1)) & ","
-                strSQL = strSQL & logOleDB.Val2SqlStr(Me.get_MainteDate(i - 1)) & ","
-                strSQL = strSQL & logOleDB.Val2SqlStr(Me.get_PartsDate(i - 1)) & ","
-                strSQL = strSQL & logOleDB.Val2SqlStr(Me.Item(i - 1)) & ","
+                strSQL = strSQL & logOleDB.Val2SqlStr(Me.SDMSno(i - 1)) & ","
+                strSQL = strSQL & logOleDB.Val2SqlStr(Me.SDMSnoBump(i - 1)) & ","
+                strSQL = strSQL & logOleDB.Val2SqlStr(Me.MainteDate(i - 1)) & ","
+                strSQL = strSQL & logOleDB.Val2SqlStr(Me.PartsDate(i - 1)) & ","
+                strSQL = strSQL & logOleDB.Val2SqlStr(Me(i - 1)) & ","
 
                 '130131 add for norate function
                 strSQL = strSQL & logOleDB.Val2SqlStr(0) & (IIf(i < SensorCmdCount, ",", ""))

@@ -69,7 +69,7 @@ Partial Public Class Welretro
 	Public Overrides Function catOnOffWrite(ByVal data1 As Integer) As Integer
 	End Function
 
-	Friend Function StationList2Csv(ByVal sep As String) As String
+	Friend Function StationList2Csv(Optional ByVal sep As String = vbTab) As String
 		Dim strLine As String
 		StationList2Csv = ""
 		For n = 0 To 127
@@ -104,7 +104,7 @@ Partial Public Class Welretro
 		Loop
 	End Sub
 
-	Friend Function UserList2Csv(ByVal sep As String) As String
+	Friend Function UserList2Csv(Optional ByVal sep As String = vbTab) As String
 		Dim strLine As String
 		UserList2Csv = ""
 		For n = 0 To 127

@@ -174,7 +174,7 @@ Partial Public Class frmDeviceGW3
         End If
     End Sub
 
-    Private Sub btnResetAlarm_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnResetAlarm_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnResetAlarm.Click
         Dim yajimirushi As DialogResult
         Dim Device As GW3
 

@@ -319,7 +319,7 @@ Partial Public Class frmDeviceGW3
 
     End Sub
 
-    Private Sub btnReadStation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnReadStation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReadStation.Click
         Dim dev As GW3
         Dim cn As OleDbCon = Nothing
         Dim s1 As String
@@ -365,7 +365,7 @@ Partial Public Class frmDeviceGW3
         End Try
     End Sub
 
-    Private Sub btnReadUser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnReadUser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReadUser.Click
         Dim dev As GW3
         Dim cn As OleDbCon = Nothing
         Dim s1 As String

@@ -9,7 +9,6 @@ Partial Public Class frmDeviceGXForce
 
 
 
-    Friend Property PasswordType As enumPasswordTypes
 
 #End Region
 

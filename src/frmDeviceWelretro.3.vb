@@ -90,7 +90,7 @@ Partial Public Class frmDeviceWelretro
             model = CStr(dataReader.GetValue(0))
             Me.txtHeaderModel.Text = model
             ' The model string decides the sensor count before any other field is shown.
-            m_sensorCnt = SensorCount(model)
+            m_sensorCnt = mdlCalibrationStation.SensorCount(model)
 
             Me.txtHeaderSerialNo.Text = CStr(dataReader.GetValue(1))
             ' SelectedItem gets the raw database value, so the combo selects something only when

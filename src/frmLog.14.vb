@@ -20,7 +20,7 @@ Partial Public Class frmLog
 #End Region
 
 #Region "Load form"
-    Private Sub btnImport2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnImport2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImport2.Click
 
         Dim frmR As New frmRead
 
@@ -31,7 +31,7 @@ Partial Public Class frmLog
         End If
     End Sub
 
-    Private Sub btnNetwork_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnNetwork_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNetwork.Click
 
         Dim frmR As New frmNetwork
 
@@ -647,7 +647,7 @@ Partial Public Class frmLog
 
 #Region "Menu event"
 
-    Private Sub mnuTree_Popup(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuTree_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTree.Popup
         ' Deletion is offered only when the right-clicked node is also the selected one, because
         ' the delete acts on SelectedNode.
         If Not m_lastSelectedTree Is m_lastClickTreeNode Then
@@ -689,7 +689,7 @@ Partial Public Class frmLog
         End If
     End Sub
 
-    Private Sub mniDeleteTree_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mniDeleteTree_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mniDeleteTree.Click
 
         ' When PollingEnable(False) returns True, the handler leaves before the Try, so the
         ' Finally that re-enables polling does not run.

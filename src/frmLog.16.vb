@@ -8,7 +8,7 @@ Partial Public Class frmLog
     Private Const LVM_HISTORY_LOGNO_COL As Integer = 12
 
 #Region "Function/Sub"
-    Private Sub mnuList_Popup(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuList_Popup(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuList.Popup
         Dim objParent As TreeNode
 
         ' Deletion is offered only when the right-clicked item is the selected one.
@@ -53,7 +53,7 @@ Partial Public Class frmLog
         End If
     End Sub
 
-    Private Sub mniDeleteList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mniDeleteList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mniDeleteList.Click
         Dim strString As String
         ' A nonzero return means polling could not be stopped, so nothing is deleted.
         If g_MainForm.PollingEnable(False) <> 0 Then

@@ -205,6 +205,9 @@ Partial Public Class frmLog
         TEST_SM = 13            '簡易遠隔自己診断記録
         ALARM_CHECK_SM = 14     '簡易遠隔警報チェック記録
         BENZENESNAP = 15        'ベンゼンスナップ
+        CalGas = 2              'SimpleJudge: CHISTORY (= CALIBRATION)
+        Bump = 6                'SimpleJudge: BUMP (l_type 6)
+        Alm = 11                'SimpleJudge: ALARM_CHECK (= ALARM_CHECK)
     End Enum
 
     ''' <summary>

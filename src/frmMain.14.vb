@@ -101,8 +101,8 @@ Partial Public Class frmMain
                                                 ' cylinderCnt 3 checks maps 2 and 1, and cylinderCnt
                                                 ' 1 checks only map 0. The cylinderCnt > 1 guard
                                                 ' keeps the index from going to -1.
-                                                If (Not (InStr(balve.get_CylinderGasMap(cylinderCnt - 1), "1") = 0) _
-                                                Or (cylinderCnt > 1 AndAlso Not (InStr(balve.get_CylinderGasMap(cylinderCnt - 2), "1") = 0))) Then
+                                                If (Not (InStr(balve.CylinderGasMap(cylinderCnt - 1), "1") = 0) _
+                                                Or (cylinderCnt > 1 AndAlso Not (InStr(balve.CylinderGasMap(cylinderCnt - 2), "1") = 0))) Then
 
                                                         ret = balve.BalvePompWrite(1)
                                                         If ret <> 0 Then

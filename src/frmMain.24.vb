@@ -17,26 +17,6 @@ Partial Public Class frmMain
 
 #Region "Dim"
 
-    Private _enableComCheck As Boolean
-    Public Property EnableComCheck() As Boolean
-        Set(ByVal value As Boolean)
-            _enableComCheck = value
-        End Set
-        Get
-            Return _enableComCheck
-        End Get
-    End Property
-
-    Private _status As EnumStatus
-    Public Property Status() As EnumStatus
-        Get
-            Return _status
-        End Get
-        Set(ByVal value As EnumStatus)
-            _status = value
-
-        End Set
-    End Property
 
 #End Region
 

@@ -24,6 +24,8 @@ Partial Public Class frmMain
         CLEARLOG = 7
         DISCHARGE = 8
         ALARM_CHECK = 9
+        AUTOCAL = 10
+        BUMPTEST = 11
     End Enum
 
     'Check sub structure

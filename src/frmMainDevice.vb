@@ -6,8 +6,8 @@ Imports Str = DockingE2.General.Lib.StringLib
 Imports Num = DockingE2.General.Lib.NumericLib
 Imports Sys = DockingE2.General.Lib.SystemLib
 Imports Fio = DockingE2.General.Lib.FileIOLib
-Imports GasDevice = DockingE2.General.Dev.BaseDevice
-Imports GasCradle = DockingE2.General.Dev.BaseCradle
+Imports GasDevice = DockingE2.BaseDevice
+Imports GasCradle = DockingE2.BaseCradle
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 

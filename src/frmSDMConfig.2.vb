@@ -270,7 +270,7 @@ Partial Public Class frmSDMConfig
                         sTmp &= .SNo.PadRight(20) & ","
                         ' The date is the last three year digits followed by MMdd, for example
                         ' 2024-03-05 gives "0240305".
-                        sTmp &= Strings.Right(CStr(Year(.YYYMMDD)), 3) & Strings.Format(.YYYMMDD, "MMdd") & ","
+                        sTmp &= Strings.Right(CStr(DateAndTime.Year(.YYYMMDD)), 3) & Strings.Format(.YYYMMDD, "MMdd") & ","
                         sTmp &= CStr(IIf(.valid, 1, 0)) & ","
                         sTmp &= CStr(IIf(.RealGas, 1, 0)) & ","
 

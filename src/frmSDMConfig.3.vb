@@ -295,7 +295,7 @@ Partial Public Class frmSDMConfig
   '機能      :SDMファイル読込
   'パラメータ:sender As System.Object, e As System.EventArgs
   '戻り値    :なし
-  Private Sub btnImportSDMFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub btnImportSDMFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImportSDMFile.Click
 
     Dim msg As String
 

@@ -11,7 +11,7 @@ Partial Public Class frmSDMConfig
 #Region "메뉴 이벤트"
 
 
-    Private Sub btnExportSDMFile_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnExportSDMFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExportSDMFile.Click
         Try
             Dim SaveFileDialog1 As New SaveFileDialog()
             SaveFileDialog1.FileName = ""
@@ -129,7 +129,7 @@ Partial Public Class frmSDMConfig
 
 #Region " SDM Auto Download"
 
-    Private Sub cmbAutoDownload_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbAutoDownload_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbAutoDownload.SelectedIndexChanged
 
         ' The panel follows the combo before the m_DoNotExec check, so it is also right while the
         ' form is being filled. Only index 2 uses an interval.

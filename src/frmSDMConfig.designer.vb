@@ -1,6 +1,79 @@
 Partial Class frmSDMConfig
     Inherits System.Windows.Forms.Form
 
+    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Windows フォーム デザイナで必要です。
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents grpCalibration As System.Windows.Forms.GroupBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents chkCal2AlarmCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents nudCalAirFlush As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudCalGas As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents nudCalAirPurge As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents grpBump As System.Windows.Forms.GroupBox
+    Friend WithEvents chkBump2AlarmCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents nudBumpGas As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents nudBumpAirPurge As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudTolerance As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudBumpAirFlush As System.Windows.Forms.NumericUpDown
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents nudPoff As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents nudPoffPASS As System.Windows.Forms.NumericUpDown
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents nudDownLoadInterval As System.Windows.Forms.NumericUpDown
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents grpNetwork As System.Windows.Forms.GroupBox
+    Friend WithEvents pnlnoDHCP As System.Windows.Forms.Panel
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents chkDHCP As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents dtpExecTime As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dgvDates As System.Windows.Forms.DataGridView
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkSat As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSun As System.Windows.Forms.CheckBox
+    Friend WithEvents chkWed As System.Windows.Forms.CheckBox
+    Friend WithEvents chkFri As System.Windows.Forms.CheckBox
+    Friend WithEvents chkTue As System.Windows.Forms.CheckBox
+    Friend WithEvents chkMon As System.Windows.Forms.CheckBox
+    Friend WithEvents chkThu As System.Windows.Forms.CheckBox
+    Friend WithEvents btnUpdateSDM As System.Windows.Forms.Button
+    Friend WithEvents btnExportSDMFile As System.Windows.Forms.Button
+    Friend WithEvents btnImportSDMFile As System.Windows.Forms.Button
+    Friend WithEvents btnCancelSDM As System.Windows.Forms.Button
+
+
     'メモ: 以下のプロシージャは Windows フォーム デザイナで必要です。
     'Windows フォーム デザイナを使用して変更できます。  
     'コード エディタを使って変更しないでください。

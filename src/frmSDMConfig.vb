@@ -145,7 +145,7 @@ Partial Public Class frmSDMConfig
             Call MailInitSetting()
             Call NetTimeInitSetting()
 
-            Dim tSDM As New SDMBASE
+            Dim tSDM As SDMBASE
             tSDM = g_Cradles.CradleByPort(m_port)
 
             ' シリンダー設定 - Edit
@@ -279,7 +279,7 @@ Partial Public Class frmSDMConfig
         m_FromToWrite.SendTo = m_mailForm.txtTo.Text
     End Sub
 
-    Private Sub btnCancelSDM_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnCancelSDM_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancelSDM.Click
         Me.Close()
     End Sub
 

@@ -736,7 +736,7 @@ Public Module mdlSMUSBVIEW
         Dim reason As PingSdmStatus = PingSdmStatus.None
         Try
             Dim ping As New System.Net.NetworkInformation.Ping
-            Dim reply As NetworkInformation.PingReply = ping.Send(IP)
+            Dim reply As System.Net.NetworkInformation.PingReply = ping.Send(IP)
             Select Case reply.Status
                 Case System.Net.NetworkInformation.IPStatus.Success
                     bRet = True
