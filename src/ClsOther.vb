@@ -396,13 +396,20 @@ Public Class ClsOther
 
 #Region "Forms and controls"
 
-    ''' <summary>Adds an image file (a bitmap or an icon) to an image list.</summary>
+    ''' <summary>
+    ''' Adds an image file (a bitmap or an icon) to an image list. The file is read through a
+    ''' stream, so a "\" path also opens where only the file classes map it (Mono's IOMAP).
+    ''' </summary>
     Public Sub AddBmpToImageList(ByVal imgList As ImageList, ByVal fileName As String)
-        If Path.GetExtension(fileName).ToLower() = ".ico" Then
-            imgList.Images.Add(New Icon(fileName).ToBitmap())
-        Else
-            imgList.Images.Add(Image.FromFile(fileName))
-        End If
+        Using fs As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+            If Path.GetExtension(fileName).ToLower() = ".ico" Then
+                imgList.Images.Add(New Icon(fs).ToBitmap())
+            Else
+                Using img As Image = Image.FromStream(fs)
+                    imgList.Images.Add(New Bitmap(img))
+                End Using
+            End If
+        End Using
     End Sub
 
     ''' <summary>The first form of the given type that the owner owns, or Nothing.</summary>

@@ -25,8 +25,9 @@ Namespace General
         Private m_SubTransactions As New Stack(Of OleDbTransaction)
 
         ''' <summary>
-        ''' Opens the database. A file locked by another user is tried again after waitTime
-        ''' milliseconds, up to retryCount more times; the last failure reaches the caller.
+        ''' Opens the database. A file that cannot be opened (locked by another user) is tried again
+        ''' after waitTime milliseconds, up to retryCount more times; the last failure, or a missing
+        ''' file, reaches the caller.
         ''' </summary>
         Public Sub New(ByVal dbPath As String, Optional ByVal password As String = "", Optional ByVal waitTime As Integer = 1000, Optional ByVal retryCount As Integer = 10)
             m_Connection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dbPath & ";Jet OLEDB:Database Password=" & password)
@@ -35,7 +36,7 @@ Namespace General
                 Try
                     m_Connection.Open()
                     Exit Do
-                Catch ex As Exception When i < retryCount
+                Catch ex As Exception When i < retryCount AndAlso Not TypeOf ex Is FileNotFoundException
                     i += 1
                     Threading.Thread.Sleep(waitTime)
                 End Try
@@ -176,12 +177,14 @@ Namespace General
         End Sub
 
         ''' <summary>
-        ''' Turns a value into a Jet SQL literal: strings quoted with embedded quotes doubled, dates
-        ''' as #yyyy-MM-dd HH:mm:ss#, numbers with a decimal point, Booleans as True/False, Nothing
-        ''' as NULL. Any other value (a structure) is written as its text.
+        ''' Turns a value into a Jet SQL literal: strings quoted with embedded quotes doubled (a
+        ''' string that is Nothing as ''), dates as #yyyy-MM-dd HH:mm:ss#, numbers with a decimal
+        ''' point, Booleans as True/False, DBNull as NULL. Any other value (a structure) is
+        ''' written as its text.
         ''' </summary>
         Public Function Val2SqlStr(ByVal value As Object) As String
-            If value Is Nothing OrElse value Is DBNull.Value Then Return "NULL"
+            If value Is Nothing Then Return "''"
+            If value Is DBNull.Value Then Return "NULL"
             Select Case Type.GetTypeCode(value.GetType())
                 Case TypeCode.DateTime
                     Return "#" & CDate(value).ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture) & "#"

@@ -27,7 +27,7 @@ Partial Public Class frmDeviceGW3
         Me.MinimumSize = FormSize
 
         Me.Font = g_Setting.Font
-        btnViewLogs.Image = New Bitmap(Application.StartupPath + "\bmp\MainLog.gif")
+        btnViewLogs.Image = New Bitmap(IO.File.OpenRead(Application.StartupPath + "\bmp\MainLog.gif"))
 
         ' Clearing and re-adding fixes the tab order as parameters, sensors, station user.
         tabInstrument.TabPages.Clear()

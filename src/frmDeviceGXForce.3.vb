@@ -46,7 +46,7 @@ Partial Public Class frmDeviceGXForce
         '---------------------------------------------------------------------------
         '       Form Control
         '---------------------------------------------------------------------------
-        btnViewLogs.Image = New Bitmap(Application.StartupPath & "\bmp\MainLog.gif")
+        btnViewLogs.Image = New Bitmap(IO.File.OpenRead(Application.StartupPath & "\bmp\MainLog.gif"))
         ' The tab pages are rebuilt so they always appear in this order.
         tabInstrument.TabPages.Clear()
         tabInstrument.TabPages.Add(tpgParameterSetting)

@@ -27,7 +27,7 @@ Partial Public Class frmDeviceWelretro
         Me.MinimumSize = pSize
         Me.Font = g_Setting.Font
 
-        Me.btnViewLogs.Image = New Bitmap(Application.StartupPath & "\bmp\MainLog.gif")
+        Me.btnViewLogs.Image = New Bitmap(IO.File.OpenRead(Application.StartupPath & "\bmp\MainLog.gif"))
 
         ' Fixes the order of the instrument tabs whatever the designer order was.
         tabInstrument.TabPages.Clear()

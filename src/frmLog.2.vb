@@ -535,18 +535,18 @@ Partial Public Class frmLog
         '-------------------------------------------------------------------------------
         '   Print Button img
         '-------------------------------------------------------------------------------
-        Me.btnPrint.Image = New System.Drawing.Bitmap(Application.StartupPath & "\bmp\btnPrint.gif")
-        Me.btnReport.Image = New System.Drawing.Bitmap(Application.StartupPath & "\bmp\btnPrint.gif")
+        Me.btnPrint.Image = New System.Drawing.Bitmap(IO.File.OpenRead(Application.StartupPath & "\bmp\btnPrint.gif"))
+        Me.btnReport.Image = New System.Drawing.Bitmap(IO.File.OpenRead(Application.StartupPath & "\bmp\btnPrint.gif"))
 
         '-------------------------------------------------------------------------------
         '   Save Button
         '-------------------------------------------------------------------------------
-        Me.btnSave.Image = New System.Drawing.Bitmap(Application.StartupPath & "\bmp\btnSave.gif")
+        Me.btnSave.Image = New System.Drawing.Bitmap(IO.File.OpenRead(Application.StartupPath & "\bmp\btnSave.gif"))
 
         '-------------------------------------------------------------------------------
         '   ClipBoardボタン
         '-------------------------------------------------------------------------------
-        Me.btnClipBoard.Image = New System.Drawing.Bitmap(Application.StartupPath & "\bmp\btnClipBoard.gif")
+        Me.btnClipBoard.Image = New System.Drawing.Bitmap(IO.File.OpenRead(Application.StartupPath & "\bmp\btnClipBoard.gif"))
 
         '-------------------------------------------------------------------------------
         '   Open ImageList

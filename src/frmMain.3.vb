@@ -521,13 +521,13 @@ Partial Public Class frmMain
                 Text = "SDM-PC3 Docking Station PC Controller (Ver.08440)"
             End If
             Me.Font = g_Setting.Font
-            Me.btnCylinders.Image = New Bitmap(Application.StartupPath + "\bmp\MainCylinder.gif")
-            Me.btnConfig.Image = New Bitmap(Application.StartupPath + "\bmp\MainConfig.gif")
-            Me.btnViewLogs.Image = New Bitmap(Application.StartupPath + "\bmp\MainLog.gif")
-            Me.btnExit.Image = New Bitmap(Application.StartupPath + "\bmp\MainExit.gif")
-            Me.btnPrint.Image = New Bitmap(Application.StartupPath + "\bmp\btnPrint.gif")
-            Me.btnSave.Image = New Bitmap(Application.StartupPath + "\bmp\btnSave.gif")
-            Me.btnClipBoard.Image = New Bitmap(Application.StartupPath + "\bmp\btnClipBoard.gif")
+            Me.btnCylinders.Image = New Bitmap(IO.File.OpenRead(Application.StartupPath + "\bmp\MainCylinder.gif"))
+            Me.btnConfig.Image = New Bitmap(IO.File.OpenRead(Application.StartupPath + "\bmp\MainConfig.gif"))
+            Me.btnViewLogs.Image = New Bitmap(IO.File.OpenRead(Application.StartupPath + "\bmp\MainLog.gif"))
+            Me.btnExit.Image = New Bitmap(IO.File.OpenRead(Application.StartupPath + "\bmp\MainExit.gif"))
+            Me.btnPrint.Image = New Bitmap(IO.File.OpenRead(Application.StartupPath + "\bmp\btnPrint.gif"))
+            Me.btnSave.Image = New Bitmap(IO.File.OpenRead(Application.StartupPath + "\bmp\btnSave.gif"))
+            Me.btnClipBoard.Image = New Bitmap(IO.File.OpenRead(Application.StartupPath + "\bmp\btnClipBoard.gif"))
 
             Me.rdoLargeIcon.Checked = True
             ' Clearing first makes the images below start at index 0. The order of the calls fixes

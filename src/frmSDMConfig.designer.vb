@@ -275,6 +275,8 @@ Partial Class frmSDMConfig
         Me.TabControl1.Controls.Add(Me.TabPage3)
         Me.TabControl1.Controls.Add(Me.TabPage4)
         Me.TabControl1.Controls.Add(Me.TabPage5)
+        ' Mono's TabPage.ImageKey looks the key up in the TabControl's ImageList and fails when it has none.
+        Me.TabControl1.ImageList = New System.Windows.Forms.ImageList
         Me.TabControl1.Name = "TabControl1"
         Me.TabControl1.SelectedIndex = 0
         '

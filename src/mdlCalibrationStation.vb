@@ -206,32 +206,36 @@ Public Module mdlCalibrationStation
         X = 1
     End Enum
 
+    ''' <summary>Sensor type codes the detectors report; 1 is the oxygen sensor (margin from 20.9 %).</summary>
     Public Enum SensorType
-        ToxicGas_Short = 0
+        ToxicGas_Short = 1
     End Enum
 
+    ''' <summary>The SENSOR_TYPE of a device window's sensor row (row 0 IR, row 1 the oxygen/MBF slot, others EC).</summary>
     Public Enum SensorTypeEnum
-        enumSensorMBF = 0
-        enumSensorEC = 1
-        enumSensorOXY = 2
-        enumSensorIR = 3
+        enumSensorIR = 0
+        enumSensorOXY = 1
+        enumSensorMBF = 1
+        enumSensorEC = 6
     End Enum
 
+    ''' <summary>The judgement of a calibration or bump row: 0 to 2 by gas, else the PROCESS_ERR code (dev.err).</summary>
     Public Enum ResultStatus
-        Pass = 0
-        Fail = 1
+        Fail = 0
+        Pass = 1
         PassFail = 2
-        InsufficientFlow = 3
-        CommError = 4
-        ZeroCalibrationFail = 5
-        N2CalibrationFail = 6
-        SystemError = 7
+        InsufficientFlow = -4
+        CommError = -5
+        ZeroCalibrationFail = -6
+        N2CalibrationFail = -7
+        SystemError = -9
     End Enum
 
+    ''' <summary>The log browser's icons of station results (SDMRESULT rows, the SM images).</summary>
     Public Enum EnumHistoryCalibrationIcon
-        ID_TREE_ANALYSIS = 0
-        ID_TREE_BUMP = 1
-        ID_TREE_CHECK = 2
+        ID_TREE_ANALYSIS = 24
+        ID_TREE_CHECK = 27
+        ID_TREE_BUMP = 30
     End Enum
 
     Public Enum CheckMaxMinBill

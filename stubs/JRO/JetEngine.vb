@@ -21,12 +21,10 @@ Namespace Global.JRO
 
             ' As with Jet, a database that another connection is writing to is not compacted: the
             ' write lock is taken and given back first, which fails after a few seconds of waiting
-            ' while another connection holds it. The write-ahead log is then emptied into the
-            ' file, so that an idle connection still open on the source leaves no log behind for
-            ' the file that replaces it.
-            Using con As New SqliteConnection("Data Source=" & source & ";Version=3;FailIfMissing=True;Journal Mode=WAL;Default Timeout=5")
+            ' while another connection holds it.
+            Using con As New SqliteConnection("Data Source=" & source & ";Version=3;FailIfMissing=True;Journal Mode=Delete;Default Timeout=5")
                 con.Open()
-                Using cmd As New SqliteCommand("BEGIN IMMEDIATE; COMMIT; PRAGMA wal_checkpoint(TRUNCATE);", con)
+                Using cmd As New SqliteCommand("BEGIN IMMEDIATE; COMMIT;", con)
                     cmd.ExecuteNonQuery()
                 End Using
                 Using cmd As New SqliteCommand("VACUUM INTO @destination", con)
@@ -34,12 +32,6 @@ Namespace Global.JRO
                     cmd.ExecuteNonQuery()
                 End Using
             End Using
-
-            Dim wal As New IO.FileInfo(source & "-wal")
-            If wal.Exists AndAlso wal.Length > 0 Then
-                IO.File.Delete(destination)
-                Throw New IO.IOException("The database '" & source & "' is in use.")
-            End If
         End Sub
 
         Private Shared Function DataSource(ByVal connectionString As String) As String
@@ -47,7 +39,7 @@ Namespace Global.JRO
             builder.ConnectionString = connectionString
             Dim value As Object = Nothing
             If Not builder.TryGetValue("Data Source", value) Then Throw New ArgumentException("No Data Source in '" & connectionString & "'.")
-            Return CStr(value)
+            Return System.Data.OleDb.JetSql.LocalPath(CStr(value))
         End Function
 
     End Class

@@ -6,9 +6,11 @@
 '   UNION (SELECT ..) -> UNION SELECT * FROM (SELECT ..), which SQLite accepts and which keeps
 '                        the operand's own UNION/UNION ALL meaning
 '   FORMAT(date, fmt) -> a registered function that reads Jet's format tokens
+'   CREATE TABLE      -> text columns COLLATE NOCASE: Jet compares and sorts text without case
 
 Imports System.Globalization
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
@@ -24,21 +26,34 @@ Namespace Global.System.Data.OleDb
             "M/d/yyyy H:m:s", "M/d/yyyy h:m:s tt", "M/d/yyyy H:m", "M/d/yyyy h:m tt", "M/d/yyyy"}
 
         Private Shared s_Registered As Boolean
+        Private Shared ReadOnly s_Lock As New Object
 
         Private Sub New()
         End Sub
 
         Friend Shared Sub RegisterFunctions()
-            If s_Registered Then Return
-            SqliteFunction.RegisterFunction(GetType(JetFormatFunction))
-            s_Registered = True
+            SyncLock s_Lock
+                If s_Registered Then Return
+                SqliteFunction.RegisterFunction(GetType(JetFormatFunction))
+                s_Registered = True
+            End SyncLock
         End Sub
+
+        ''' <summary>
+        ''' A path written with Windows separators ("/opt/app\LogData.mdb") with this system's
+        ''' separators, for SQLite, which opens the file itself without Mono's path mapping.
+        ''' </summary>
+        Friend Shared Function LocalPath(ByVal path As String) As String
+            If IO.Path.DirectorySeparatorChar = "\"c Then Return path
+            Return path.Replace("\"c, IO.Path.DirectorySeparatorChar)
+        End Function
 
         Friend Shared Function Translate(ByVal sql As String) As String
             Dim out As New StringBuilder(sql.Length + 32)
             Dim n As Integer = sql.Length
             Dim i As Integer = 0
             Dim afterUnion As Boolean = False
+            Dim createTable As Boolean = Regex.IsMatch(sql, "^\s*CREATE\s+TABLE\b", RegexOptions.IgnoreCase)
 
             ' A first UNION operand in parentheses: SELECT * FROM ( ... ) reads the same rows.
             If sql.TrimStart().StartsWith("(") AndAlso StartsWithWord(sql, sql.IndexOf("("c) + 1, "SELECT") Then
@@ -76,7 +91,16 @@ Namespace Global.System.Data.OleDb
                     End While
                     Dim word As String = sql.Substring(i, j - i)
                     Dim qualified As Boolean = (i > 0 AndAlso sql(i - 1) = "."c)
-                    Select Case word.ToUpperInvariant()
+                    Dim upper As String = word.ToUpperInvariant()
+                    If createTable AndAlso (upper = "VARCHAR" OrElse upper = "CHAR" OrElse upper = "TEXT" OrElse upper = "LONGTEXT" OrElse upper = "MEMO") Then
+                        Dim k As Integer = j
+                        While k < n AndAlso Char.IsWhiteSpace(sql(k))
+                            k += 1
+                        End While
+                        If k < n AndAlso sql(k) = "("c AndAlso sql.IndexOf(")"c, k) > 0 Then j = sql.IndexOf(")"c, k) + 1
+                        word = sql.Substring(i, j - i) & " COLLATE NOCASE"
+                    End If
+                    Select Case upper
                         Case "TRUE"
                             out.Append(If(qualified, word, "-1"))
                             afterUnion = False

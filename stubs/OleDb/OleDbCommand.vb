@@ -1,6 +1,6 @@
 ' Stand-in for System.Data.OleDb.OleDbCommand (Jet): runs the command's Access SQL, translated by
-' JetSql, on the SQLite connection behind its OleDbConnection. Each run gets its own SQLite
-' command, which a reader closes with itself. See OleDbConnection.vb.
+' JetSql, on the SQLite connection behind its OleDbConnection; each run gets its own SQLite
+' command. See OleDbConnection.vb.
 
 Imports System.Data.Common
 Imports Mono.Data.Sqlite
@@ -133,13 +133,11 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Shadows Function ExecuteReader() As OleDbDataReader
-            Dim cmd As SqliteCommand = Prepared()
-            Try
-                Return New OleDbDataReader(cmd.ExecuteReader(), cmd, m_Connection)
-            Catch
-                cmd.Dispose()
-                Throw
-            End Try
+            Using cmd As SqliteCommand = Prepared()
+                Using reader As SqliteDataReader = cmd.ExecuteReader()
+                    Return New OleDbDataReader(reader)
+                End Using
+            End Using
         End Function
 
         Protected Overrides Function ExecuteDbDataReader(ByVal behavior As CommandBehavior) As DbDataReader

@@ -15,8 +15,6 @@ Namespace Global.System.Data.OleDb
         Private m_ConnectionString As String
         Private m_DataSource As String = ""
         Friend Inner As SqliteConnection
-        ' Readers still open when the connection closes are closed with it.
-        Friend OpenReaders As New List(Of OleDbDataReader)
 
         Public Sub New(ByVal connectionString As String)
             Me.ConnectionString = connectionString
@@ -31,7 +29,7 @@ Namespace Global.System.Data.OleDb
                 Dim builder As New DbConnectionStringBuilder()
                 builder.ConnectionString = value
                 Dim source As Object = Nothing
-                If builder.TryGetValue("Data Source", source) Then m_DataSource = CStr(source)
+                If builder.TryGetValue("Data Source", source) Then m_DataSource = JetSql.LocalPath(CStr(source))
             End Set
         End Property
 
@@ -61,15 +59,15 @@ Namespace Global.System.Data.OleDb
         End Property
 
         ''' <summary>
-        ''' Opens the SQLite file; a missing file is an error as with Jet. WAL journaling lets
-        ''' readers on other connections go on while one connection writes; a locked database is
-        ''' waited for up to the command timeout.
+        ''' Opens the SQLite file; a missing file is an error as with Jet. The journal is the plain
+        ''' rollback journal, so the database is the one file alone (compaction replaces it); a
+        ''' database locked by another connection is waited for up to the command timeout.
         ''' </summary>
         Public Overrides Sub Open()
             If Inner IsNot Nothing Then Throw New InvalidOperationException("The connection is already open.")
             If Not IO.File.Exists(m_DataSource) Then Throw New IO.FileNotFoundException("Could not find file '" & m_DataSource & "'.", m_DataSource)
             JetSql.RegisterFunctions()
-            Dim con As New SqliteConnection("Data Source=" & m_DataSource & ";Version=3;FailIfMissing=True;Journal Mode=WAL;Default Timeout=30")
+            Dim con As New SqliteConnection("Data Source=" & m_DataSource & ";Version=3;FailIfMissing=True;Journal Mode=Delete;Default Timeout=30")
             con.Open()
             Try
                 Using cmd As New SqliteCommand("PRAGMA busy_timeout=30000", con)
@@ -84,11 +82,13 @@ Namespace Global.System.Data.OleDb
 
         Public Overrides Sub Close()
             If Inner Is Nothing Then Return
-            For Each reader As OleDbDataReader In OpenReaders.ToArray()
-                reader.Close()
-            Next
             Inner.Close()
             Inner = Nothing
+        End Sub
+
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing Then Close()
+            MyBase.Dispose(disposing)
         End Sub
 
         Public Shadows Function BeginTransaction() As OleDbTransaction

@@ -22,8 +22,19 @@ Public Class Gas
         Me.Name = name : Me.FullScale = fullScale : Me.Digits = digits : Me.Unit = unit : Me.Ambient = ambient
     End Sub
 
+    ' A gas value on the wire: the whole number value x 10^Digits in hex, 8 characters
+    ' (CheckToGasValuePoint(True, text, point) in the program).
     Public Function Format(ByVal v As Double) As String
-        Return v.ToString("F" & Digits, Globalization.CultureInfo.InvariantCulture)
+        Dim raw As Integer = CInt(Math.Round(v * Math.Pow(10, Digits)))
+        Return Convert.ToString(raw, 16).ToUpper().PadLeft(8, "0"c)
+    End Function
+
+    Public Function Parse(ByVal text As String) As Double
+        Try
+            Return Convert.ToInt32(text.Trim(), 16) / Math.Pow(10, Digits)
+        Catch
+            Return Double.NaN
+        End Try
     End Function
 End Class
 
@@ -173,7 +184,7 @@ Public Class Detector
         Return PerSensor(Function(i)
                              Dim g As Gas = GasAt(i)
                              If g Is Nothing Then Return "********"
-                             Return g.Format(Concentration(st, i)).PadLeft(8)
+                             Return g.Format(Concentration(st, i))
                          End Function)
     End Function
 
@@ -182,8 +193,9 @@ Public Class Detector
         Return PerSensor(Function(i)
                              Dim g As Gas = GasAt(i)
                              If g Is Nothing Then Return New String("*"c, 33)
+                             ' The resolution is decimal text: its digits after "." give the point.
                              Dim res As String = If(g.Digits = 0, "1", "0." & New String("0"c, g.Digits - 1) & "1")
-                             Return (i + 1).ToString("000") & g.Name.PadRight(10) & g.Format(g.FullScale).PadLeft(8) & res.PadLeft(8) & g.Unit.PadRight(4)
+                             Return (i + 1).ToString("000") & g.Name.PadRight(10) & g.Format(g.FullScale) & res.PadLeft(8) & g.Unit.PadRight(4)
                          End Function)
     End Function
 
@@ -266,7 +278,7 @@ Public Class Detector
             Case "BO,R" : Return String.Join("", m_LastBump)
             Case "H1,R" : Return String.Join(",", m_CalSdm)
             Case "H3,R" : Return String.Join(",", m_BumpSdm)
-            Case "SZ,R" : Return "00000000,00000000,00000000"
+            Case "SZ,R" : Return "00000000,00000000,00000000,00000000,00000000,00000000,00000000,00000000,00000000"
             Case "SZ,W"
                 ' Zero calibration: only good in clean air (no cylinder gas).
                 m_ZeroOk = True
@@ -308,7 +320,7 @@ Public Class Detector
                 For i As Integer = 0 To SensorCount - 1
                     Dim v As Double = Concentration(st, i)
                     Dim g As Gas = GasAt(i)
-                    Dim txt As String = If(g Is Nothing, "00000000", g.Format(v).PadLeft(8, "0"c))
+                    Dim txt As String = If(g Is Nothing, "00000000", g.Format(v))
                     m_LastBump(i) = DeviceNow.ToString("yyMMddHHmmss") & "," & txt & "," & txt & ","
                     m_BumpSdm(i) = p(0).PadRight(20).Substring(0, 20)
                 Next
@@ -369,7 +381,7 @@ Public Class Detector
     Private Function DefaultRead(ByVal cmd As String, ByVal param As String) As String
         Select Case cmd
             Case "A1", "A2", "A3", "AS", "AW", "SA" : Return PerSensor(Function(i) "       0")
-            Case "LQ", "US", "UZ" : Return PerSensor(Function(i) "0")
+            Case "LQ", "US", "UZ" : Return "0,0,0,0,0,0,0,0"     ' GXForce reads one more than its sensors
             Case "V0" : Return param & "," & New String(" "c, 30)
             Case "BU" : Return "1E,1E,1E,0"
             Case "MR" : Return "0000,0,0"
@@ -397,13 +409,11 @@ Public Class Detector
                 r &= SpanPassChar
                 Continue For
             End If
-            Dim want As Double
-            Double.TryParse(target.Replace("+", ""), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, want)
+            Dim want As Double = g.Parse(target.Replace("+", ""))
             Dim have As Double = Concentration(st, i)
             Dim ok As Boolean = Math.Abs(have - want) <= Math.Max(Math.Abs(want) * 0.1, 0.0001) AndAlso have <> g.Ambient
             If ok Then
-                Dim before As String = g.Format(have * 0.95).PadLeft(8, "0"c)
-                m_LastCal(i) = DeviceNow.ToString("yyMMddHHmmss") & "," & before & "," & g.Format(have).PadLeft(8, "0"c) & ","
+                m_LastCal(i) = DeviceNow.ToString("yyMMddHHmmss") & "," & g.Format(have * 0.95) & "," & g.Format(have) & ","
                 m_CalSdm(i) = st.Serial.PadRight(20).Substring(0, 20)
             End If
             r &= If(ok, SpanPassChar, SpanFailChar)

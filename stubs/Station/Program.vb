@@ -216,8 +216,8 @@ Public Module Program
             End If
         End SyncLock
         If m_Verbose Then
-            Console.WriteLine("> " & Visible(frame))
-            Console.WriteLine("< " & If(reply Is Nothing, "(no answer)", Visible(If(reply.Length > 80, reply.Substring(0, 80) & "...", reply))))
+            Console.WriteLine(Now.ToString("HH:mm:ss.fff") & " > " & Visible(frame))
+            Console.WriteLine(Now.ToString("HH:mm:ss.fff") & " < " & If(reply Is Nothing, "(no answer)", Visible(If(reply.Length > 80, reply.Substring(0, 80) & "...", reply))))
         End If
         Return reply
     End Function

@@ -33,7 +33,7 @@ Public Class Station
             Dim valid As String = If(c <= 3, "1", "0")
             m_Cylinders(nn) = nn & "," & name.PadRight(10) & ",PN" & nn & "    ,SN" & nn & "    ,0271231," & valid & "," & valid & ",010,010,030,030,010,010,0,000,000"
             For g As Integer = 1 To 6
-                m_CylGas(nn & "," & g.ToString("00")) = nn & "," & g.ToString("00") & "," & New String("*"c, 10) & "," & New String("*"c, 10) & ",****,***"
+                m_CylGas(nn & "," & g.ToString("00")) = nn & "," & g.ToString("00") & "," & New String("*"c, 10) & "," & "0".PadRight(10) & ",****,000"
             Next
         Next
         SetCylGas("01", "01", "CH4", "50", "%LEL")
@@ -240,7 +240,7 @@ Public Class Station
                 Return p & "," & ACK
             Case "CG,R"
                 Dim key As String = p & "," & Field(data, 1)
-                Return If(m_CylGas.ContainsKey(key), m_CylGas(key), key & ",**********,**********,****,***")
+                Return If(m_CylGas.ContainsKey(key), m_CylGas(key), key & ",**********,0         ,****,000")
             Case "CG,W"
                 Dim key As String = p & "," & Field(data, 1)
                 m_CylGas(key) = data

@@ -1,8 +1,8 @@
 ' Stand-in for System.Management (WMI): only the classes and members DockingE2 calls
 ' (frmMain.17.vb GetCommPort, SDMBASE.3.vb and GhostSDM.vb ConfirmCommPort).
 ' "SELECT * FROM Win32_USBControllerDevice" is answered from the registry: one row per instance key
-' HKLM\SYSTEM\CurrentControlSet\Enum\USB\VID_10C4&PID_EA60\<instance>\Device Parameters that holds a
-' PortName (written there by the station stand-in, stubs/Station). Every other query returns no rows.
+' HKLM\SYSTEM\CurrentControlSet\Enum\USB\<vid&pid>\<instance> (the station stand-in, stubs/Station,
+' writes VID_10C4&PID_EA60\<instance>\Device Parameters\PortName there). Other queries return no rows.
 Imports Microsoft.Win32
 
 Namespace Global.System.Management
@@ -133,35 +133,37 @@ Namespace Global.System.Management
             m_Query = queryString
         End Sub
 
-        ' Runs the query. Win32_USBControllerDevice: one row per USB instance key with a PortName;
-        ' Dependent is the PnP entity path as Windows spells it, e.g.
+        ' Serialises queries: under Mono two open RegistryKey objects on one key share a handler,
+        ' and closing one makes the other read Nothing, so queries from two threads must not overlap.
+        Private Shared s_Lock As New Object
+
+        ' Runs the query. Win32_USBControllerDevice: one row per USB instance key (as Windows lists
+        ' every device present; the callers read its PortName themselves). Dependent is the PnP entity
+        ' path as Windows spells it, e.g.
         ' \\HOST\root\cimv2:Win32_PnPEntity.DeviceID="USB\\VID_10C4&PID_EA60\\STATION1"
         Public Function [Get]() As ManagementObjectCollection
             Dim result As New ManagementObjectCollection
             If m_Query Is Nothing OrElse m_Query.ToUpper().IndexOf("WIN32_USBCONTROLLERDEVICE") < 0 Then Return result
 
-            Dim usb As RegistryKey = Registry.LocalMachine.OpenSubKey(UsbEnumKey)
-            If usb Is Nothing Then Return result
-            Try
-                For Each idName As String In usb.GetSubKeyNames()
-                    Dim idKey As RegistryKey = usb.OpenSubKey(idName)
-                    If idKey Is Nothing Then Continue For
-                    For Each instName As String In idKey.GetSubKeyNames()
-                        Dim params As RegistryKey = idKey.OpenSubKey(instName & "\Device Parameters")
-                        If params Is Nothing Then Continue For
-                        Dim port As Object = params.GetValue("PortName")
-                        params.Close()
-                        If port Is Nothing Then Continue For
-                        Dim row As New ManagementObject
-                        row("Antecedent") = "\\" & Environment.MachineName & "\root\cimv2:Win32_USBController.DeviceID=""PCI\\VEN_0000&DEV_0000\\0"""
-                        row("Dependent") = "\\" & Environment.MachineName & "\root\cimv2:Win32_PnPEntity.DeviceID=""USB\\" & idName.ToUpper() & "\\" & instName.ToUpper() & """"
-                        result.Add(row)
+            SyncLock s_Lock
+                Dim usb As RegistryKey = Registry.LocalMachine.OpenSubKey(UsbEnumKey)
+                If usb Is Nothing Then Return result
+                Try
+                    For Each idName As String In usb.GetSubKeyNames()
+                        Dim idKey As RegistryKey = usb.OpenSubKey(idName)
+                        If idKey Is Nothing Then Continue For
+                        For Each instName As String In idKey.GetSubKeyNames()
+                            Dim row As New ManagementObject
+                            row("Antecedent") = "\\" & Environment.MachineName & "\root\cimv2:Win32_USBController.DeviceID=""PCI\\VEN_0000&DEV_0000\\0"""
+                            row("Dependent") = "\\" & Environment.MachineName & "\root\cimv2:Win32_PnPEntity.DeviceID=""USB\\" & idName.ToUpper() & "\\" & instName.ToUpper() & """"
+                            result.Add(row)
+                        Next
+                        idKey.Close()
                     Next
-                    idKey.Close()
-                Next
-            Finally
-                usb.Close()
-            End Try
+                Finally
+                    usb.Close()
+                End Try
+            End SyncLock
             Return result
         End Function
 
