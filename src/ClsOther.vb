@@ -54,47 +54,40 @@ Public Class ClsOther
     End Function
 
     ''' <summary>
-    ''' A value field of a detector reply: a whole number (hex text when hex is True, decimal
-    ''' text otherwise) scaled by 10 ^ -point, so "000004D2" with point 1 gives 123.4. A field of
-    ''' asterisks gives -121.
+    ''' A value field of a detector reply: decimal text. With scaled True a text without a
+    ''' decimal point is the whole number value x 10 ^ point ("     125" with point 1 gives 12.5,
+    ''' as Str2Single of the GX-6100), a text with one (the resolution "0.1" of GJ) is the value
+    ''' itself. A field of asterisks gives -121.
     ''' </summary>
-    Public Function CheckToGasValuePoint(ByVal hex As Boolean, ByVal text As String, ByVal point As Integer) As Single
+    Public Function CheckToGasValuePoint(ByVal scaled As Boolean, ByVal text As String, ByVal point As Integer) As Single
         Dim t As String = Trim(text)
         If t = "" OrElse t.Replace("*", "") = "" Then
             Return -121
         End If
-        Dim raw As Long
-        If hex Then
-            raw = Convert.ToInt32(t, 16)
-        Else
-            raw = CLng(t)
+        Dim v As Single = CSngComma(t)
+        If Not scaled OrElse point <= 0 OrElse t.IndexOf("."c) >= 0 OrElse t.IndexOf(","c) >= 0 Then
+            Return v
         End If
-        If point < 0 Then
-            Return CSng(raw)
-        End If
-        Return CSng(raw / 10 ^ point)
+        Return CSng(v * 0.1 ^ point)
     End Function
 
     ''' <summary>
-    ''' The inverse of CheckToGasValuePoint: the value times 10 ^ point as a whole number, in hex
-    ''' (two's complement) or decimal text, right-aligned with zeros to length characters.
+    ''' The inverse of CheckToGasValuePoint: with scaled True the value x 10 ^ point as a whole
+    ''' number (12.5 with point 1 gives "     125", as Single2Str of the GX-6100), else the value
+    ''' with point decimals; right-aligned in length characters.
     ''' </summary>
-    Public Function GasValueAtFormatSendPoint(ByVal hex As Boolean, ByVal value As Single, ByVal point As Integer, ByVal length As Integer) As String
-        Dim raw As Integer = CInt(Math.Round(value * 10 ^ Math.Max(point, 0)))
-        If hex Then
-            Return Convert.ToString(raw, 16).ToUpper().PadLeft(length, "0"c)
+    Public Function GasValueAtFormatSendPoint(ByVal scaled As Boolean, ByVal value As Single, ByVal point As Integer, ByVal length As Integer) As String
+        If scaled Then
+            Return CStr(CInt(value / 0.1 ^ Math.Max(point, 0))).PadLeft(length)
         End If
-        If raw < 0 Then
-            Return "-" & CStr(-raw).PadLeft(length - 1, "0"c)
-        End If
-        Return CStr(raw).PadLeft(length, "0"c)
+        Return Format(value, GasValueFormat(point)).PadLeft(length)
     End Function
 
     ''' <summary>
     ''' A value for the station's five-character result fields: the value with point decimals,
     ''' or "*****" for a marker or a value that does not fit.
     ''' </summary>
-    Public Function GasValueAtFormatSendPointSDM(ByVal hex As Boolean, ByVal value As Single, ByVal point As Integer) As String
+    Public Function GasValueAtFormatSendPointSDM(ByVal scaled As Boolean, ByVal value As Single, ByVal point As Integer) As String
         If IsMarker(value) Then
             Return "*****"
         End If

@@ -1,3 +1,5 @@
+Imports DockingE2.General
+
 ''' <summary>
 ''' Header of the history browser's detail view (frmLog) and of the trend window (frmTrend):
 ''' serial number, station and user, date, sample count and interval or operator, the per-sensor
@@ -138,5 +140,98 @@ Public Class LogHeader
             m_Humidity = value
         End Set
     End Property
+
+    ''' <summary>
+    ''' Prints the record shown: the header fields, the station's judgements, temperature and
+    ''' humidity when there are any, and the sensor list as a table (one page, printer of the
+    ''' settings or the default printer).
+    ''' </summary>
+    Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
+        Try
+            If MessageBox.Show(g_ClsAppMessage.GetMessage("Message037"), Application.ProductName, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = DialogResult.Cancel Then Return
+
+            Dim pr As New System.Drawing.Printing.PrintDocument
+            If g_ClsOther.ExistPrinter(g_Setting.Printer) Then
+                pr.PrinterSettings.PrinterName = g_Setting.Printer
+            End If
+            pr.DefaultPageSettings.Landscape = True
+            AddHandler pr.PrintPage, AddressOf pr_PrintPage
+            pr.Print()
+            pr.Dispose()
+        Catch ex As Exception
+            g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
+            MessageBox.Show(g_ClsAppMessage.GetMessage("Message000"), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    Private Sub pr_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+        Dim g As Graphics = e.Graphics
+        Dim area As Rectangle = e.MarginBounds
+        Dim fnt As New Font(Me.Font.FontFamily, 9)
+        Dim lineH As Single = fnt.GetHeight(g) + 2
+        Dim y As Single = area.Top
+
+        ' Header lines as on the screen.
+        Dim lines As New List(Of String)
+        lines.Add(lblSerialNo.Text & " " & txtSerialNo.Text & "    " & lblStationID.Text & " " & txtStationID.Text & "    " & lblUserID.Text & " " & txtUserID.Text)
+        lines.Add(lblDateTime.Text & " " & txtDateTime.Text)
+        If pnlHistoryDetailTrend.Visible Then lines.Add(lblSampleCount.Text & " " & txtSampleCount.Text & "    " & lblSampleInterval.Text & " " & txtSampleInterval.Text)
+        If pnlOperator.Visible Then lines.Add(lblOperator.Text & " " & txtOperator.Text)
+        Dim judge As String = ""
+        For Each s As String In New String() {GeneralJudge, AlarmJudge, BuzzerJudge}
+            If Trim(s) <> "" Then judge &= IIf(judge = "", "", " / ") & Trim(s)
+        Next
+        If judge <> "" Then lines.Add(judge)
+        If Trim(Temperature) <> "" OrElse Trim(Humidity) <> "" Then lines.Add(Trim(Temperature) & " °C    " & Trim(Humidity) & " %RH")
+        For Each s As String In lines
+            g.DrawString(s, fnt, Brushes.Black, area.Left, y)
+            y += lineH
+        Next
+        y += lineH
+
+        If txtMemo.Visible Then
+            g.DrawString(txtMemo.Text, fnt, Brushes.Black, New RectangleF(area.Left, y, area.Width, area.Bottom - y))
+            fnt.Dispose()
+            Return
+        End If
+
+        ' The sensor list, its columns scaled to the page width.
+        Dim total As Integer = 0
+        For Each col As ColumnHeader In lvwSensor.Columns
+            total += Math.Max(col.Width, 0)
+        Next
+        If total = 0 Then
+            fnt.Dispose()
+            Return
+        End If
+        Dim rows As New List(Of String())
+        Dim head(lvwSensor.Columns.Count - 1) As String
+        For c As Integer = 0 To lvwSensor.Columns.Count - 1
+            head(c) = lvwSensor.Columns(c).Text
+        Next
+        rows.Add(head)
+        For Each item As ListViewItem In lvwSensor.Items
+            Dim cells(lvwSensor.Columns.Count - 1) As String
+            For c As Integer = 0 To Math.Min(item.SubItems.Count, cells.Length) - 1
+                cells(c) = item.SubItems(c).Text
+            Next
+            rows.Add(cells)
+        Next
+        Using sf As New StringFormat(StringFormatFlags.NoWrap)
+            sf.Trimming = StringTrimming.EllipsisCharacter
+            For r As Integer = 0 To rows.Count - 1
+                If y + lineH > area.Bottom Then Exit For
+                Dim x As Single = area.Left
+                For c As Integer = 0 To lvwSensor.Columns.Count - 1
+                    Dim w As Single = area.Width * Math.Max(lvwSensor.Columns(c).Width, 0) / total
+                    g.DrawRectangle(Pens.Black, x, y, w, lineH)
+                    g.DrawString(rows(r)(c), fnt, Brushes.Black, New RectangleF(x + 2, y + 1, w - 4, lineH - 1), sf)
+                    x += w
+                Next
+                y += lineH
+            Next
+        End Using
+        fnt.Dispose()
+    End Sub
 
 End Class

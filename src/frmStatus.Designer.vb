@@ -36,28 +36,28 @@ Partial Class frmStatus
         Me.lblTitle.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Bold)
         Me.lblTitle.Location = New System.Drawing.Point(10, 10)
         Me.lblTitle.Name = "lblTitle"
-        Me.lblTitle.Size = New System.Drawing.Size(420, 24)
+        Me.lblTitle.Size = New System.Drawing.Size(460, 24)
         Me.lblTitle.Text = "Result"
         '
         'chdPort
         '
         Me.chdPort.Text = "Port"
-        Me.chdPort.Width = 70
+        Me.chdPort.Width = 140
         '
         'chdModel
         '
         Me.chdModel.Text = "Model"
-        Me.chdModel.Width = 110
+        Me.chdModel.Width = 100
         '
         'chdSerialNo
         '
         Me.chdSerialNo.Text = "Serial No."
-        Me.chdSerialNo.Width = 140
+        Me.chdSerialNo.Width = 130
         '
         'chdResult
         '
         Me.chdResult.Text = "Result"
-        Me.chdResult.Width = 80
+        Me.chdResult.Width = 70
         '
         'lvwResult
         '
@@ -69,7 +69,7 @@ Partial Class frmStatus
         Me.lvwResult.Location = New System.Drawing.Point(10, 40)
         Me.lvwResult.MultiSelect = False
         Me.lvwResult.Name = "lvwResult"
-        Me.lvwResult.Size = New System.Drawing.Size(420, 200)
+        Me.lvwResult.Size = New System.Drawing.Size(460, 200)
         Me.lvwResult.TabIndex = 1
         Me.lvwResult.UseCompatibleStateImageBehavior = False
         Me.lvwResult.View = System.Windows.Forms.View.Details
@@ -77,7 +77,7 @@ Partial Class frmStatus
         'btnOK
         '
         Me.btnOK.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnOK.Location = New System.Drawing.Point(330, 250)
+        Me.btnOK.Location = New System.Drawing.Point(370, 250)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(100, 28)
         Me.btnOK.TabIndex = 0
@@ -87,7 +87,7 @@ Partial Class frmStatus
         'frmStatus
         '
         Me.AcceptButton = Me.btnOK
-        Me.ClientSize = New System.Drawing.Size(440, 288)
+        Me.ClientSize = New System.Drawing.Size(480, 288)
         Me.Controls.Add(Me.lblTitle)
         Me.Controls.Add(Me.lvwResult)
         Me.Controls.Add(Me.btnOK)

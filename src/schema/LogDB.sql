@@ -1357,6 +1357,13 @@ CREATE TABLE WELRETRO (
 
 -- Latest calibration history per detector.
 CREATE TABLE CLATESTHIST (
-    SERIALNO                     VARCHAR(20)
+    SERIALNO                     VARCHAR(20),
+    MODEL                        VARCHAR(32),
+    GASNO                        SMALLINT,
+    GASNAME                      VARCHAR(64),
+    CAL_DATE                     DATETIME,
+    CAL_BEFORE                   DOUBLE,
+    CAL_AFTER                    DOUBLE,
+    WRITEDATES                   DATETIME
 );
 CREATE INDEX IX_CLATESTHIST_SERIAL ON CLATESTHIST (SERIALNO);

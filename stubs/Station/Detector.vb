@@ -106,7 +106,7 @@ Public Class Detector
         Dim n As Integer = d.SensorCount
         ReDim d.m_LastCal(n - 1) : ReDim d.m_LastBump(n - 1) : ReDim d.m_CalSdm(n - 1) : ReDim d.m_BumpSdm(n - 1)
         For i As Integer = 0 To n - 1
-            d.m_LastCal(i) = "260101090000," & "00000000," & "00000000,"
+            d.m_LastCal(i) = Now.AddDays(-7).ToString("yyMMdd") & "090000," & "00000000," & "00000000,"
             d.m_LastBump(i) = d.m_LastCal(i)
             d.m_CalSdm(i) = New String(" "c, 20)
             d.m_BumpSdm(i) = New String(" "c, 20)

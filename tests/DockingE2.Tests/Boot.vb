@@ -8,6 +8,14 @@ Public Module Boot
         Dim dir As String = Path.Combine(Path.GetTempPath(), "dockinge2-" & Guid.NewGuid().ToString("N"))
         Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
         Directory.CreateDirectory(dir)
+        ' The windows load their images from Application.StartupPath, which under the test runner is the runner's folder.
+        Dim bmp As String = Path.Combine(Application.StartupPath, "bmp")
+        If Not Directory.Exists(bmp) Then
+            Directory.CreateDirectory(bmp)
+            For Each f As String In Directory.GetFiles(Path.Combine(bin, "bmp"))
+                File.Copy(f, Path.Combine(bmp, Path.GetFileName(f)))
+            Next
+        End If
         StartupDirectory = dir
         curCul = Threading.Thread.CurrentThread.CurrentCulture.Name
         g_AppLog = New General.AppLog

@@ -1,0 +1,61 @@
+Imports DockingE2
+
+''' <summary>Drives the program's windows as a user would: waits while the message loop runs, answers dialogs.</summary>
+Public Module Ui
+
+    ''' <summary>Runs the message loop until the condition holds; False when the time runs out.</summary>
+    Public Function WaitFor(ByVal condition As Func(Of Boolean), ByVal seconds As Integer) As Boolean
+        Dim until As Date = Now.AddSeconds(seconds)
+        While Now < until
+            Application.DoEvents()
+            If condition() Then Return True
+            Threading.Thread.Sleep(50)
+        End While
+        Return condition()
+    End Function
+
+    ''' <summary>Each time a window whose type name is typeName is open, clicks its button with the given text.</summary>
+    Public Function Answer(ByVal typeName As String, ByVal buttonText As String) As Timer
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms
+                                   If f.GetType().Name = typeName AndAlso f.Visible Then
+                                       Dim b As Button = FindButton(f, buttonText)
+                                       If b IsNot Nothing Then b.PerformClick()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    Private Function FindButton(ByVal parent As Control, ByVal text As String) As Button
+        For Each c As Control In parent.Controls
+            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = text AndAlso c.Enabled Then Return DirectCast(c, Button)
+            Dim b As Button = FindButton(c, text)
+            If b IsNot Nothing Then Return b
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Starts the program as Sub Main does and shows its main window.</summary>
+    Public Function StartMain() As String
+        Dim dir As String = Boot.Start()
+        g_MainForm = New frmMain
+        g_MainForm.Show()
+        Application.DoEvents()
+        Return dir
+    End Function
+
+    Public Sub CloseMain()
+        If g_MainForm IsNot Nothing Then
+            g_MainForm.EnableComCheck = False
+            For Each cra As BaseCradle In g_Cradles
+                cra.AbortPolling()
+            Next
+            g_MainForm.Dispose()
+            g_MainForm = Nothing
+        End If
+    End Sub
+
+End Module
