@@ -54,40 +54,49 @@ Public Class ClsOther
     End Function
 
     ''' <summary>
-    ''' A value field of a detector reply: decimal text. With scaled True a text without a
-    ''' decimal point is the whole number value x 10 ^ point ("     125" with point 1 gives 12.5,
-    ''' as Str2Single of the GX-6100), a text with one (the resolution "0.1" of GJ) is the value
-    ''' itself. A field of asterisks gives -121.
+    ''' A value field of a detector reply: decimal text such as "    20.9" or "+0050.0" (a "+"
+    ''' is allowed). A text without a decimal point is the whole number value x 10 ^ point, as the
+    ''' GX-6100, 9000Series and EAGLE3 send their levels ("     125" with point 1 gives 12.5, see
+    ''' their Str2Single); with a point it is the value itself (the resolution "0.1" of GJ). A
+    ''' field of asterisks gives -121. withPoint is True in every caller.
     ''' </summary>
-    Public Function CheckToGasValuePoint(ByVal scaled As Boolean, ByVal text As String, ByVal point As Integer) As Single
+    Public Function CheckToGasValuePoint(ByVal withPoint As Boolean, ByVal text As String, ByVal point As Integer) As Single
         Dim t As String = Trim(text)
         If t = "" OrElse t.Replace("*", "") = "" Then
             Return -121
         End If
         Dim v As Single = CSngComma(t)
-        If Not scaled OrElse point <= 0 OrElse t.IndexOf("."c) >= 0 OrElse t.IndexOf(","c) >= 0 Then
+        If point <= 0 OrElse t.IndexOf("."c) >= 0 OrElse t.IndexOf(","c) >= 0 Then
             Return v
         End If
         Return CSng(v * 0.1 ^ point)
     End Function
 
     ''' <summary>
-    ''' The inverse of CheckToGasValuePoint: with scaled True the value x 10 ^ point as a whole
-    ''' number (12.5 with point 1 gives "     125", as Single2Str of the GX-6100), else the value
-    ''' with point decimals; right-aligned in length characters.
+    ''' A value as the detectors and the station read it: decimal text with point decimals
+    ''' (fewer when that does not fit), right-aligned in length characters, so 20.9 with point 1
+    ''' and length 8 gives "    20.9" and a cylinder's 50 with point 4 and length 5 gives
+    ''' "50.00". A marker or a value whose whole part does not fit gives "*****".
+    ''' withPoint is True in every caller.
     ''' </summary>
-    Public Function GasValueAtFormatSendPoint(ByVal scaled As Boolean, ByVal value As Single, ByVal point As Integer, ByVal length As Integer) As String
-        If scaled Then
-            Return CStr(CInt(value / 0.1 ^ Math.Max(point, 0))).PadLeft(length)
+    Public Function GasValueAtFormatSendPoint(ByVal withPoint As Boolean, ByVal value As Single, ByVal point As Integer, ByVal length As Integer) As String
+        If IsMarker(value) Then
+            Return "*****"
         End If
-        Return Format(value, GasValueFormat(point)).PadLeft(length)
+        For p As Integer = Math.Max(point, 0) To 0 Step -1
+            Dim s As String = value.ToString(GasValueFormat(p), Globalization.CultureInfo.InvariantCulture)
+            If s.Length <= length Then
+                Return s.PadLeft(length)
+            End If
+        Next
+        Return "*****"
     End Function
 
     ''' <summary>
     ''' A value for the station's five-character result fields: the value with point decimals,
     ''' or "*****" for a marker or a value that does not fit.
     ''' </summary>
-    Public Function GasValueAtFormatSendPointSDM(ByVal scaled As Boolean, ByVal value As Single, ByVal point As Integer) As String
+    Public Function GasValueAtFormatSendPointSDM(ByVal withPoint As Boolean, ByVal value As Single, ByVal point As Integer) As String
         If IsMarker(value) Then
             Return "*****"
         End If

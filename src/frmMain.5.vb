@@ -433,6 +433,7 @@ Partial Public Class frmMain
                 ' is zero-based, hence j - 1.
                 For j = 1 To g_Cradles.Count
                     If InStr(strPorts, g_Cradles(j - 1).CommPort) = 0 Then
+                        itmDevice = Nothing
                         ' A cradle in error gets a failure icon. Otherwise it gets a disconnected
                         ' icon for its family.
                         If g_Cradles(j - 1).CradleStatus = BaseCradle.EnumStatus.STS_ERROR Then
@@ -472,6 +473,8 @@ Partial Public Class frmMain
                             End Select
                         End If
 
+                        ' GX-6100 and 9000Series links (empty cases above) get no row.
+                        If itmDevice Is Nothing Then Continue For
                         With itmDevice
                             .Text = "[" & CStr(g_Cradles(j - 1).Address) & "]"
                             .SubItems.Add(CStr(g_Cradles(j - 1).Address))

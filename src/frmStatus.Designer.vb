@@ -27,7 +27,9 @@ Partial Class frmStatus
         Me.chdPort = New System.Windows.Forms.ColumnHeader
         Me.chdModel = New System.Windows.Forms.ColumnHeader
         Me.chdSerialNo = New System.Windows.Forms.ColumnHeader
-        Me.chdResult = New System.Windows.Forms.ColumnHeader
+        Me.chdBump = New System.Windows.Forms.ColumnHeader
+        Me.chdCalibration = New System.Windows.Forms.ColumnHeader
+        Me.chdAlarmCheck = New System.Windows.Forms.ColumnHeader
         Me.btnOK = New System.Windows.Forms.Button
         Me.SuspendLayout()
         '
@@ -36,40 +38,50 @@ Partial Class frmStatus
         Me.lblTitle.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Bold)
         Me.lblTitle.Location = New System.Drawing.Point(10, 10)
         Me.lblTitle.Name = "lblTitle"
-        Me.lblTitle.Size = New System.Drawing.Size(460, 24)
+        Me.lblTitle.Size = New System.Drawing.Size(600, 24)
         Me.lblTitle.Text = "Result"
         '
         'chdPort
         '
         Me.chdPort.Text = "Port"
-        Me.chdPort.Width = 140
+        Me.chdPort.Width = 120
         '
         'chdModel
         '
         Me.chdModel.Text = "Model"
-        Me.chdModel.Width = 100
+        Me.chdModel.Width = 90
         '
         'chdSerialNo
         '
         Me.chdSerialNo.Text = "Serial No."
-        Me.chdSerialNo.Width = 130
+        Me.chdSerialNo.Width = 120
         '
-        'chdResult
+        'chdBump
         '
-        Me.chdResult.Text = "Result"
-        Me.chdResult.Width = 70
+        Me.chdBump.Text = "Bump test"
+        Me.chdBump.Width = 85
+        '
+        'chdCalibration
+        '
+        Me.chdCalibration.Text = "Calibration"
+        Me.chdCalibration.Width = 85
+        '
+        'chdAlarmCheck
+        '
+        Me.chdAlarmCheck.Text = "Alarm check"
+        Me.chdAlarmCheck.Width = 85
         '
         'lvwResult
         '
         Me.lvwResult.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.lvwResult.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.chdPort, Me.chdModel, Me.chdSerialNo, Me.chdResult})
+        Me.lvwResult.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.chdPort, Me.chdModel, Me.chdSerialNo, Me.chdBump, Me.chdCalibration, Me.chdAlarmCheck})
         Me.lvwResult.FullRowSelect = True
         Me.lvwResult.Location = New System.Drawing.Point(10, 40)
         Me.lvwResult.MultiSelect = False
         Me.lvwResult.Name = "lvwResult"
-        Me.lvwResult.Size = New System.Drawing.Size(460, 200)
+        Me.lvwResult.Size = New System.Drawing.Size(600, 200)
         Me.lvwResult.TabIndex = 1
         Me.lvwResult.UseCompatibleStateImageBehavior = False
         Me.lvwResult.View = System.Windows.Forms.View.Details
@@ -77,7 +89,7 @@ Partial Class frmStatus
         'btnOK
         '
         Me.btnOK.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnOK.Location = New System.Drawing.Point(370, 250)
+        Me.btnOK.Location = New System.Drawing.Point(510, 250)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(100, 28)
         Me.btnOK.TabIndex = 0
@@ -87,7 +99,7 @@ Partial Class frmStatus
         'frmStatus
         '
         Me.AcceptButton = Me.btnOK
-        Me.ClientSize = New System.Drawing.Size(480, 288)
+        Me.ClientSize = New System.Drawing.Size(620, 288)
         Me.Controls.Add(Me.lblTitle)
         Me.Controls.Add(Me.lvwResult)
         Me.Controls.Add(Me.btnOK)
@@ -96,7 +108,7 @@ Partial Class frmStatus
         Me.Name = "frmStatus"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "Result"
+        Me.Text = "Test results"
         Me.ResumeLayout(False)
     End Sub
 
@@ -105,7 +117,9 @@ Partial Class frmStatus
     Friend WithEvents chdPort As System.Windows.Forms.ColumnHeader
     Friend WithEvents chdModel As System.Windows.Forms.ColumnHeader
     Friend WithEvents chdSerialNo As System.Windows.Forms.ColumnHeader
-    Friend WithEvents chdResult As System.Windows.Forms.ColumnHeader
+    Friend WithEvents chdBump As System.Windows.Forms.ColumnHeader
+    Friend WithEvents chdCalibration As System.Windows.Forms.ColumnHeader
+    Friend WithEvents chdAlarmCheck As System.Windows.Forms.ColumnHeader
     Friend WithEvents btnOK As System.Windows.Forms.Button
 
 End Class

@@ -1,43 +1,52 @@
 ''' <summary>
-''' Result window after a bump test (0), calibration (1) or alarm check (2). It lists every docked
-''' detector that took part in the test with its result. While it is open the main window keeps
-''' the test buttons disabled; closing it enables them again when the main window is idle.
+''' Result window of the tests: one row per detector that took part, one column per test (bump
+''' test 0, calibration 1, alarm check 2). RefreshResult fills the column of the test just ended,
+''' so a bump test followed by a calibration or an alarm check shows all of their results. While
+''' the window is open the main window keeps the test buttons disabled; closing it enables them
+''' again when the main window is idle.
 ''' </summary>
 Public Class frmStatus
 
     Public Sub RefreshResult(ByVal value As Short)
-        Dim testName As String
+        Dim column As Integer
         Select Case value
             Case 0
-                testName = "Bump test"
+                column = chdBump.Index
             Case 1
-                testName = "Calibration"
+                column = chdCalibration.Index
             Case Else
-                testName = "Alarm check"
+                column = chdAlarmCheck.Index
         End Select
-        Me.Text = testName & " result"
-        lblTitle.Text = testName & "  " & Format(Now, "yyyy/MM/dd HH:mm:ss")
+        lblTitle.Text = lvwResult.Columns(column).Text & "  " & Format(Now, "yyyy/MM/dd HH:mm:ss")
 
         lvwResult.BeginUpdate()
-        lvwResult.Items.Clear()
         For Each cradle As BaseCradle In g_Cradles
             Dim dev As BaseDevice = cradle.Device
             If dev IsNot Nothing AndAlso dev.IsSelected Then
-                Dim item As New ListViewItem(cradle.PortName)
-                item.SubItems.Add(dev.Model)
-                item.SubItems.Add(dev.SerialNo)
+                Dim item As ListViewItem = Nothing
+                For Each row As ListViewItem In lvwResult.Items
+                    If row.SubItems(chdSerialNo.Index).Text = dev.SerialNo Then item = row
+                Next
+                If item Is Nothing Then
+                    item = lvwResult.Items.Add(cradle.PortName)
+                    item.UseItemStyleForSubItems = False
+                    item.SubItems.Add(dev.Model)
+                    item.SubItems.Add(dev.SerialNo)
+                    item.SubItems.Add("")
+                    item.SubItems.Add("")
+                    item.SubItems.Add("")
+                End If
                 Select Case DeviceResult(dev, value)
                     Case FormResultStatus.STATUS_GOOD
-                        item.SubItems.Add("PASS")
-                        item.BackColor = Color.PaleGreen
+                        item.SubItems(column).Text = "PASS"
+                        item.SubItems(column).BackColor = Color.PaleGreen
                     Case FormResultStatus.STATUS_BAD
-                        item.SubItems.Add("FAIL")
-                        item.BackColor = Color.LightCoral
+                        item.SubItems(column).Text = "FAIL"
+                        item.SubItems(column).BackColor = Color.LightCoral
                     Case Else
-                        item.SubItems.Add("ERROR")
-                        item.BackColor = Color.Orange
+                        item.SubItems(column).Text = "ERROR"
+                        item.SubItems(column).BackColor = Color.Orange
                 End Select
-                lvwResult.Items.Add(item)
             End If
         Next
         lvwResult.EndUpdate()

@@ -50,7 +50,7 @@ Public Module mdlCalibrationStation
     Public g_check As Boolean = False
 
     ''' <summary>Solenoid number, cylinder gas and timings of the running test, one row a cylinder.</summary>
-    Public dtbSolenoidAndGas As DataTable
+    Public dtbSolenoidAndGas As New DataTable
 
     Public g_EOT As String = ChrW(4)
     Public g_ACK As String = ChrW(6)

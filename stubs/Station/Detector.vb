@@ -22,19 +22,19 @@ Public Class Gas
         Me.Name = name : Me.FullScale = fullScale : Me.Digits = digits : Me.Unit = unit : Me.Ambient = ambient
     End Sub
 
-    ' A gas value on the wire: the whole number value x 10^Digits in hex, 8 characters
-    ' (CheckToGasValuePoint(True, text, point) in the program).
+    ' A gas value on the wire: decimal text with Digits decimals, right-aligned in 8 characters
+    ' (ClsOther.CheckToGasValuePoint / GasValueAtFormatSendPoint in the program), e.g. "    20.9".
     Public Function Format(ByVal v As Double) As String
-        Dim raw As Integer = CInt(Math.Round(v * Math.Pow(10, Digits)))
-        Return Convert.ToString(raw, 16).ToUpper().PadLeft(8, "0"c)
+        Return v.ToString("F" & Digits, Globalization.CultureInfo.InvariantCulture).PadLeft(8)
     End Function
 
+    ' Read back such a text; one without a decimal point counts in units of the last digit.
     Public Function Parse(ByVal text As String) As Double
-        Try
-            Return Convert.ToInt32(text.Trim(), 16) / Math.Pow(10, Digits)
-        Catch
-            Return Double.NaN
-        End Try
+        Dim t As String = text.Trim().Replace(",", ".")
+        Dim v As Double
+        If Not Double.TryParse(t, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, v) Then Return Double.NaN
+        If t.IndexOf("."c) < 0 Then v = v / Math.Pow(10, Digits)
+        Return v
     End Function
 End Class
 
@@ -60,7 +60,6 @@ Public Class Detector
     Private m_SpanChecks As Integer = -1
     Private m_SpanTarget() As String
     Private m_ZeroOk As Boolean
-    Private m_ClearChecks As Integer = -1
     Private m_PowerEvents As New List(Of KeyValuePair(Of Date, Boolean))
     Private m_Flash() As Byte
 
@@ -248,10 +247,11 @@ Public Class Detector
             Case "CP,R" : Return st.FlowThreshold
             Case "DN,R" : Return DensityText(st)
             Case "HA,R"
-                If Kind = DetectorKind.GXForce Then
-                    ' 22 channels as hex Singles; ch1 = pump pressure (drops while the station sucks gas), ch8 = base.
-                    Dim ch(21) As String
-                    For i As Integer = 0 To 21
+                If Kind = DetectorKind.GXForce OrElse Kind = DetectorKind.Ghost Then
+                    ' 22 (GX-Force) / 23 (GX-6100 family) channels as hex Singles; ch1 = pump pressure
+                    ' (drops while the station sucks gas), ch8 = base flow.
+                    Dim ch(22) As String
+                    For i As Integer = 0 To 22
                         ch(i) = SingleHex(100)
                     Next
                     ch(0) = SingleHex(3.9F)
@@ -308,12 +308,15 @@ Public Class Detector
                 If m_SpanChecks = 1 Then Return SUBC
                 Return SpanResult(st)
             Case "S2,R"
-                Dim t As String = New String("0"c, 160)
+                ' Last span calibration: station serials (20) and values (8), comma separated, in the
+                ' order each model reads them (GX-Force: s,v,v,s,v,s,v,v,s,v,v,v; GW3/Welretro: s,v,v,s,v,v,v,v).
                 Dim sno As String = st.Serial.PadRight(20).Substring(0, 20)
-                For Each pos As Integer In New Integer() {0, 39, 69, 108}
-                    t = t.Substring(0, pos) & sno & t.Substring(pos + 20)
+                Dim pattern As String = If(Kind = DetectorKind.GXForce, "svvsvsvvsvvv", "svvsvvvv")
+                Dim parts As New List(Of String)
+                For Each c As Char In pattern
+                    parts.Add(If(c = "s"c, sno, "00000000"))
                 Next
-                Return t
+                Return String.Join(",", parts.ToArray())
             Case "D3,W"
                 ' Fast-bump record: <station serial 20>,... ; the detector stamps its last bump.
                 Dim p() As String = data.Split(","c)
@@ -326,7 +329,7 @@ Public Class Detector
                 Next
                 Return DeviceNow.ToString("yyMMddHHmmss")
             Case "XC,W"
-                m_PowerEvents.Clear() : m_Flash = Nothing : m_ClearChecks = 0
+                m_PowerEvents.Clear() : m_Flash = Nothing
                 Return ACK
             Case "XC,C"
                 Return ACK

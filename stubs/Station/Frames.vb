@@ -33,7 +33,6 @@ Public Module Frames
         Public Command As String
         Public SubCommand As String
         Public Data As String
-        Public SumOk As Boolean
 
         Public Shared Function Parse(ByVal frame As String, ByRef req As Request) As Boolean
             req = Nothing
@@ -47,7 +46,6 @@ Public Module Frames
             req.Command = frame.Substring(5, 2)
             req.SubCommand = frame.Substring(8, 1)
             req.Data = frame.Substring(10, e - 10)
-            req.SumOk = frame.Length >= e + 3 AndAlso frame.Substring(e + 1, 2) = CalculateSum(frame.Substring(0, e + 1))
             Return True
         End Function
 

@@ -20,6 +20,7 @@ Public Class Station
     Private m_Inlets() As String = {"01", "02", "03", "00"}
     Private m_Cylinders As New Dictionary(Of String, String)   ' "nn" -> CY record (nn,<name>,...)
     Private m_CylGas As New Dictionary(Of String, String)      ' "cc,gg" -> CG record
+    Private m_CylValid As New Dictionary(Of String, Boolean)   ' "cc" -> usable for tests (CY,Y valid flag)
     Private m_UseFlags As String = "01,01,01,01"
     Private m_ClockOffset As TimeSpan = TimeSpan.Zero
     Private m_AlarmTest As Boolean
@@ -31,6 +32,7 @@ Public Class Station
             Dim nn As String = c.ToString("00")
             Dim name As String = If(c = 1, "MIX4", If(c = 2, "CO200", If(c = 3, "EMPTY", "")))
             Dim valid As String = If(c <= 3, "1", "0")
+            m_CylValid(nn) = (c <= 3)
             m_Cylinders(nn) = nn & "," & name.PadRight(10) & ",PN" & nn & "    ,SN" & nn & "    ,0271231," & valid & "," & valid & ",010,010,030,030,010,010,0,000,000"
             For g As Integer = 1 To 6
                 m_CylGas(nn & "," & g.ToString("00")) = nn & "," & g.ToString("00") & "," & New String("*"c, 10) & "," & "0".PadRight(10) & ",****,000"
@@ -100,13 +102,16 @@ Public Class Station
         Dim recs As New List(Of String)
         Dim d As Detector = ActiveDetector
         Dim steps As New List(Of String)
+        Dim useFlags() As String = m_UseFlags.Split(","c)
         For i As Integer = 0 To 11
             Dim g As Gas = If(d Is Nothing, Nothing, d.GasAt(i))
             Dim rec As String = New String("*"c, 23) & "**"
             Dim stepNo As Integer = 0
-            If g IsNot Nothing Then
+            Dim used As Boolean = i < useFlags.Length AndAlso useFlags(i).Trim().TrimStart("0"c) <> ""
+            If g IsNot Nothing AndAlso used Then
                 For inlet As Integer = 0 To 3
                     Dim cyl As String = m_Inlets(inlet)
+                    If Not m_CylValid.ContainsKey(cyl) OrElse Not m_CylValid(cyl) Then Continue For
                     Dim found As String = Nothing
                     For gg As Integer = 1 To 6
                         Dim r As String = Nothing
@@ -235,8 +240,25 @@ Public Class Station
                 If n >= 1 AndAlso n <= 4 Then m_Inlets(n - 1) = Field(data, 1).PadLeft(2, "0"c)
                 Return data
             Case "CY,R" : Return If(m_Cylinders.ContainsKey(p), m_Cylinders(p), p & ",,,,0000000,0,0,000,000,000,000,000,000,0,000,000")
-            Case "CY,W", "CY,Y"
+            Case "CY,W"
                 m_Cylinders(p) = data
+                Return p & "," & ACK
+            Case "CY,Y"
+                ' The PC's cylinder for the coming test: nn,valid,realgas,SH,upper,lower, then six
+                ' gases of name(10),conc(10),unit(4). They replace the station's gases of that cylinder.
+                Dim f() As String = data.Split(","c)
+                m_CylValid(p) = Field(data, 1).Trim() = "1"
+                For g As Integer = 0 To 5
+                    Dim k As Integer = 6 + g * 3
+                    If k + 2 >= f.Length Then Exit For
+                    Dim gg As String = (g + 1).ToString("00")
+                    Dim name As String = f(k).Trim()
+                    If name = "" OrElse name = "---" Then
+                        m_CylGas(p & "," & gg) = p & "," & gg & "," & New String("*"c, 10) & "," & "0".PadRight(10) & ",****,000"
+                    Else
+                        SetCylGas(p, gg, name, f(k + 1).Trim(), f(k + 2).Trim())
+                    End If
+                Next
                 Return p & "," & ACK
             Case "CG,R"
                 Dim key As String = p & "," & Field(data, 1)

@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports DockingE2
 
 ''' <summary>Drives the program's windows as a user would: waits while the message loop runs, answers dialogs.</summary>
@@ -14,16 +15,25 @@ Public Module Ui
         Return condition()
     End Function
 
-    ''' <summary>Each time a window whose type name is typeName is open, clicks its button with the given text.</summary>
+    ''' <summary>Each time a window whose type name is typeName is open, clicks its button with the given text.
+    ''' Mono's MessageBox is a Form of type MessageBoxForm. A click may open a modal window whose message loop runs
+    ''' this timer again: the open forms are copied first, and the timer clicks nothing until the click returns.</summary>
     Public Function Answer(ByVal typeName As String, ByVal buttonText As String) As Timer
         Dim t As New Timer With {.Interval = 300}
+        Dim busy As Boolean = False
         AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms
-                                   If f.GetType().Name = typeName AndAlso f.Visible Then
-                                       Dim b As Button = FindButton(f, buttonText)
-                                       If b IsNot Nothing Then b.PerformClick()
-                                   End If
-                               Next
+                               If busy Then Return
+                               busy = True
+                               Try
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                       If f.GetType().Name = typeName AndAlso f.Visible Then
+                                           Dim b As Button = FindButton(f, buttonText)
+                                           If b IsNot Nothing Then b.PerformClick()
+                                       End If
+                                   Next
+                               Finally
+                                   busy = False
+                               End Try
                            End Sub
         t.Start()
         Return t
