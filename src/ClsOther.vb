@@ -76,11 +76,12 @@ Public Class ClsOther
     ''' A value as the detectors and the station read it: decimal text with point decimals
     ''' (fewer when that does not fit), right-aligned in length characters, so 20.9 with point 1
     ''' and length 8 gives "    20.9" and a cylinder's 50 with point 4 and length 5 gives
-    ''' "50.00". A marker or a value whose whole part does not fit gives "*****".
-    ''' withPoint is True in every caller.
+    ''' "50.00". A marker, the "no reading" value &amp;HDDDD (56797) that a reply of asterisks
+    ''' gives, or a value whose whole part does not fit gives "*****". withPoint is True in every
+    ''' caller.
     ''' </summary>
     Public Function GasValueAtFormatSendPoint(ByVal withPoint As Boolean, ByVal value As Single, ByVal point As Integer, ByVal length As Integer) As String
-        If IsMarker(value) Then
+        If IsMarker(value) OrElse value = &HDDDD Then
             Return "*****"
         End If
         For p As Integer = Math.Max(point, 0) To 0 Step -1
@@ -94,10 +95,10 @@ Public Class ClsOther
 
     ''' <summary>
     ''' A value for the station's five-character result fields: the value with point decimals,
-    ''' or "*****" for a marker or a value that does not fit.
+    ''' or "*****" for a marker, the "no reading" value &amp;HDDDD or a value that does not fit.
     ''' </summary>
     Public Function GasValueAtFormatSendPointSDM(ByVal withPoint As Boolean, ByVal value As Single, ByVal point As Integer) As String
-        If IsMarker(value) Then
+        If IsMarker(value) OrElse value = &HDDDD Then
             Return "*****"
         End If
         Dim s As String = Format(value, GasValueFormat(point))

@@ -325,7 +325,7 @@ Partial Public Class EAGLE3
         tmp = m_VQ.R.PNO & vbTab & m_VQ.R.SUM & vbTab & m_VQ.R.VER
         Query = Query & " ," & logOleDB.Val2SqlStr(tmp)
         Query = Query & " ," & logOleDB.Val2SqlStr(Me.BLERomNumber.Read)
-        Query = Query & ")"
+        Query = Query & " ,NULL ,NULL)"
         logOleDB.ExecuteSql(Query)
     End Sub
 
@@ -363,7 +363,7 @@ Partial Public Class EAGLE3
             Query = Query & "CAL_GROUP" & I & ","
             ' The comma is left off only after the last slot so the list closes cleanly before the
             ' closing parenthesis.
-            Query = Query & "CHANNEL_MAP" & I & IIf(I < SensorCmdCount, ",", "")
+            Query = Query & "CHANNEL_MAP" & I & IIf(I < SensorCmd7Count, ",", "")
         Next I
         Query = Query & ") VALUES ("
         Query = Query & " " & newID & ", "

@@ -143,6 +143,7 @@ Partial Public Class EAGLE3
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.LeakDispType) & ","
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.BLEsuspendON) & ","
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.cmdOG.R) & ","
+        execSQL = execSQL & logOleDB.Val2SqlStr(Me.BLEadvertise) & ","
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.cmdEB) & ","
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.BuzzerSilence) & ","
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.Stealth) & ","

@@ -331,7 +331,7 @@ Partial Public Class GX6100
         strSql = strSql & " ," & logOleDB.Val2SqlStr(sPNO)
         strSql = strSql & " ," & logOleDB.Val2SqlStr(BLERomNumber.Read)
 
-        strSql = strSql & ")"
+        strSql = strSql & " ,NULL ,NULL)"
 
         logOleDB.ExecuteSql(strSql)
 
@@ -374,7 +374,7 @@ Partial Public Class GX6100
             strSql = strSql & "ZERO_FOLLOWER" & CStr(intIndex) & ","
             strSql = strSql & "MAINTE_DATE" & CStr(intIndex) & ","
             strSql = strSql & "CAL_GROUP" & CStr(intIndex) & ","
-            strSql = strSql & "CHANNEL_MAP" & CStr(intIndex) & IIf(intIndex < SensorCmdCount, ",", "")
+            strSql = strSql & "CHANNEL_MAP" & CStr(intIndex) & IIf(intIndex < SensorCmd7Count, ",", "")
         Next intIndex
 
         strSql = strSql & ") VALUES ("

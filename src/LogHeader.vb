@@ -164,6 +164,32 @@ Public Class LogHeader
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Opens the calibration certificate of the record shown (enabled by frmLog for a passed
+    ''' calibration), filled from it: model, serial, station, user, date, judgements, and per sensor
+    ''' the cells of the sensor list in frmLog's order (gas(range), span before, after, result,
+    ''' warning, alarm, alarm H, zero applied, before, after, result, applied gas).
+    ''' </summary>
+    Private Sub btnCertificate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCertificate.Click
+        Dim frm As New frmCertificate
+        frm.txtModel_val.Text = Model : frm.txtSerial_val.Text = txtSerialNo.Text : frm.txtStation_val.Text = txtStationID.Text : frm.txtUser_val.Text = txtUserID.Text
+        frm.txtOverallResult_val.Text = GeneralJudge : frm.txtLump_val.Text = AlarmJudge : frm.txtbuzzer_val.Text = BuzzerJudge : frm.CalDate = CalDate
+        Dim boxes() As String = {"Before", "After", "span_result", "_1st", "_2nd", "_3rd", "Zero_apply", "Zero_before", "Zero_after", "Zero_result", "Cons"}
+        For i As Integer = 1 To Math.Min(lvwSensor.Items.Count, 6)
+            Dim cells As ListViewItem.ListViewSubItemCollection = lvwSensor.Items(i - 1).SubItems
+            Dim gas() As String = cells(0).Text.TrimEnd(")"c).Split("("c)
+            For Each box As String In New String() {"", "Zero", "alarm"}
+                frm.Controls.Find("txtGas" & i & box, True)(0).Text = gas(0)
+            Next
+            If gas.Length > 1 Then frm.Controls.Find("txtGas" & i & "Range", True)(0).Text = gas(1)
+            For c As Integer = 1 To Math.Min(cells.Count - 1, boxes.Length)
+                frm.Controls.Find("txtGas" & i & boxes(c - 1), True)(0).Text = cells(c).Text
+            Next
+        Next
+        frm.ShowDialog()
+        frm.Dispose()
+    End Sub
+
     Private Sub pr_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim g As Graphics = e.Graphics
         Dim area As Rectangle = e.MarginBounds

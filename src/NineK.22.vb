@@ -340,7 +340,7 @@ Partial Public Class NineK
         strSQL &= " ," & logOleDB.Val2SqlStr(strCRADLE_ROMNO)
         strSQL &= " ," & logOleDB.Val2SqlStr(BLERomNumber.Read)
 
-        strSQL &= ")"
+        strSQL &= " ,NULL ,NULL)"
         logOleDB.ExecuteSql(strSQL)
     End Sub
 
@@ -380,7 +380,7 @@ Partial Public Class NineK
             strSQL = strSQL & "ZERO_FOLLOWER" & i & ","
             strSQL = strSQL & "MAINTE_DATE" & i & ","
             strSQL = strSQL & "CAL_GROUP" & i & ","
-            strSQL = strSQL & "CHANNEL_MAP" & i & IIf(i < SensorCmdCount, ",", "")
+            strSQL = strSQL & "CHANNEL_MAP" & i & IIf(i < SensorCmd7Count, ",", "")
         Next
         strSQL = strSQL & ") VALUES ("
         strSQL = strSQL & " " & newID & ", "

@@ -15,6 +15,9 @@ Partial Class frmDeviceGW3
         Me.tabInstrument = New System.Windows.Forms.TabControl()
         Me.tpgParameterSetting = New System.Windows.Forms.TabPage()
         Me.tabOption = New System.Windows.Forms.TabControl()
+        ' Mono: TabPage.ImageKey throws while its TabControl has no ImageList.
+        Me.tabInstrument.ImageList = New System.Windows.Forms.ImageList()
+        Me.tabOption.ImageList = New System.Windows.Forms.ImageList()
         Me.User1 = New System.Windows.Forms.TabPage()
         Me.pnlUserMode = New System.Windows.Forms.Panel()
         Me.nudOneTouch = New System.Windows.Forms.NumericUpDown()

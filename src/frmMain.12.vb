@@ -183,8 +183,8 @@ Partial Public Class frmMain
             napply = 1
             rowDetail = Nothing
             For Each rowDetail In dtbSolenoidAndGas.Rows
-                ' napply is the 1-based row number. Rows past cylinderCnt are left as they are.
-                If napply <= cylinderCnt Then
+                ' napply is the 1-based row number. Rows before cylinderCnt are left as they are.
+                If napply >= cylinderCnt Then
                     If rowDetail("Application") > 0 Then
                         Flag = False
                         For Each cra As BaseCradle In mdlCalibrationStation.g_Cradles

@@ -96,6 +96,8 @@ Public Class Detector
             d.Gases.Add(New Gas("O2", 40, 1, "vol%", 20.9))
             d.Gases.Add(New Gas("H2S", 30, 1, "ppm", 0))
             d.Gases.Add(New Gas("CO", 500, 0, "ppm", 0))
+            d.Gases.Add(New Gas("SO2", 20, 1, "ppm", 0))
+            d.Gases.Add(New Gas("NH3", 75, 0, "ppm", 0))
             d.BlockSize = 512 : d.FlashSize = &H100000 : d.PowerRecordSize = &H100
         Else
             Return Nothing
@@ -261,7 +263,22 @@ Public Class Detector
                 End If
                 ' ch0 = battery (CShort("&H"&ch0)*2 must be >= 2202).
                 Return "1000,0800,0800,0800,0800,0800,0800,0800,0800,0800"
-            Case "GJ,R" : Return GasTableText()
+            Case "GJ,R"
+                If Kind <> DetectorKind.Ghost Then Return GasTableText()
+                ' GX-6100 family: 7 channels of 56 chars: nnn name(10) fullscale hi/lo(8+8)
+                ' resolution hi/lo(8+8) unit hi/lo(4+4) double-range(1) sensor type(2 hex).
+                Dim blocks As New List(Of String)
+                For i As Integer = 0 To 6
+                    Dim g As Gas = GasAt(i)
+                    If g Is Nothing Then
+                        blocks.Add("000" & "---".PadRight(10) & "       0       0" & "0       0       " & New String(" "c, 8) & "000")
+                    Else
+                        ' left-aligned: the code also reads the first 4 resolution characters as a number
+                        Dim res As String = If(g.Digits = 0, "1", "0." & New String("0"c, g.Digits - 1) & "1").PadRight(8)
+                        blocks.Add((i + 1).ToString("000") & g.Name.PadRight(10) & g.Format(g.FullScale) & g.Format(g.FullScale) & res & res & g.Unit.PadRight(4) & g.Unit.PadRight(4) & "0" & (i + 1).ToString("X2"))
+                    End If
+                Next
+                Return String.Join(",", blocks.ToArray())
             Case "GJ,W"
                 Return PerSensor(Function(i) (i + 1).ToString("X2"))
             Case "LI,R"
@@ -336,9 +353,15 @@ Public Class Detector
             Case "RO,W"
                 PowerOff()
                 Return ACK
-            Case "DW,W", "DW,C", "FB,W", "FB,R", "AJ,W", "RM,E"
+            Case "DW,W", "DW,C", "FB,W", "FB,R", "AJ,W"
                 Return ACK
-            Case "RM,S" : Return data
+            Case "RM,S"
+                ' Alarm test: 1,1,.. sounds the buzzer and lights the LEDs (seen by the station's HA).
+                st.AlarmTest = data.StartsWith("1,1")
+                Return data
+            Case "RM,E"
+                st.AlarmTest = False
+                Return ACK
             Case "EP,R"
                 rawReply = FlashBlock(req)
                 Return Nothing
@@ -386,13 +409,13 @@ Public Class Detector
             Case "A1", "A2", "A3", "AS", "AW", "SA" : Return PerSensor(Function(i) "       0")
             Case "LQ", "US", "UZ" : Return "0,0,0,0,0,0,0,0"     ' GXForce reads one more than its sensors
             Case "V0" : Return param & "," & New String(" "c, 30)
-            Case "BU" : Return "1E,1E,1E,0"
-            Case "MR" : Return "0000,0,0"
+            Case "BU" : Return "1E,1E,5A,0"
+            Case "MR" : Return "001E,0,0"
             Case "XB" : Return "0,00"
             Case "OI", "B0" : Return "0,0"
             Case "WB" : Return "0,0,0"
             Case "MO", "MP" : Return "0,0000"
-            Case "XP" : Return "005"
+            Case "XP" : Return "030"
             Case "XT" : Return "0A"
             Case "MZ" : Return "00000"
             Case "BS" : Return "SPE0000001"

@@ -195,6 +195,7 @@ Public Module Program
                     End If
                 Loop
             Loop
+        Catch ex As ThreadAbortException
         Catch ex As Exception
             Console.Error.WriteLine("serial: " & ex.Message)
         End Try

@@ -23,7 +23,7 @@ Public Class Station
     Private m_CylValid As New Dictionary(Of String, Boolean)   ' "cc" -> usable for tests (CY,Y valid flag)
     Private m_UseFlags As String = "01,01,01,01"
     Private m_ClockOffset As TimeSpan = TimeSpan.Zero
-    Private m_AlarmTest As Boolean
+    Public AlarmTest As Boolean       ' detector buzzer/LEDs on (alarm check): the station's sensors see it
 
     Public Sub New(ByVal serial As String)
         Me.Serial = serial.PadRight(20).Substring(0, 20)
@@ -147,7 +147,7 @@ Public Class Station
         For i As Integer = 0 To 10
             ch(i) = "0100"
         Next
-        If m_AlarmTest Then
+        If AlarmTest Then
             ch(6) = "0900" : ch(8) = "0900" : ch(9) = "0900" : ch(10) = "0900"
         End If
         ch(11) = "0001"
@@ -186,10 +186,10 @@ Public Class Station
             Case "RC,R", "R2,R" : Return "SDM-BASE," & StationModel & "," & DockedModel
             Case "PC,S", "PC,E", "EX,W", "RS,W", "RO,W", "CY,Z", "CZ,S", "CZ,E", "LZ,W", "JB,S", "JB,E", "EO,W", "RM,E", "BU,W", "SK,W"
                 If cmd = "LZ" Then m_UseFlags = data
-                If cmd = "RM" Then m_AlarmTest = False
+                If cmd = "RM" Then AlarmTest = False
                 Return ACK
             Case "RM,S"
-                m_AlarmTest = data.Length >= 3 AndAlso data.Substring(0, 3) = "1,1"
+                AlarmTest = data.StartsWith("1,1")
                 Return data
             Case "RK,R" : Return If(m_Leds.ContainsKey(p), m_Leds(p), "0")
             Case "RK,W"

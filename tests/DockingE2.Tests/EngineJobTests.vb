@@ -1,19 +1,44 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Net
+Imports System.Net.Sockets
 Imports DockingE2
 
-''' <summary>The test engine (jobs 5, 7, 8, 9, 11, 13) run from the main window against the station stand-in.</summary>
+''' <summary>
+''' The test engine run from the main window against the station stand-in with a docked GX-Force: calibration
+''' (job 5), bump test (job 7), sensor/cylinder choice (job 8), alarm check (job 9), result window and mail (job 11),
+''' cancel (job 13). Each test docks the detector afresh: about 30 s, then the test itself.
+''' </summary>
 Public Class EngineJobTests
     Implements IDisposable
 
-    Private ReadOnly m_Station As StationStandIn
-
-    Public Sub New()
-        m_Station = New StationStandIn("GXForce")
-        StartMain()
-    End Sub
+    Private m_Station As StationStandIn
+    Private ReadOnly m_Answers As New List(Of Timer)
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        For Each t As Timer In m_Answers
+            t.Dispose()
+        Next
         CloseMain()
-        m_Station.Dispose()
+        If m_Station IsNot Nothing Then m_Station.Dispose()
+    End Sub
+
+    ' Starts the stand-in and the program, sets the cylinders as the Cylinders window saves them, and waits
+    ' until the detector is docked and idle.
+    Private Sub StartDocked(ByVal ParamArray options() As String)
+        m_Station = New StationStandIn("GXForce", options)
+        StartMain()
+        SetCylinders()
+        ' Idle for 3 s: the docking pass has read the settings and logs and refreshed the list.
+        Dim since As Date = Date.MaxValue
+        Assert.True(WaitFor(Function()
+                                If Docked() Is Nothing OrElse Docked().Status <> BaseDevice.EnumStatus.Standby OrElse g_MainForm.lvwDevice.Items.Count = 0 Then
+                                    since = Date.MaxValue
+                                    Return False
+                                End If
+                                If since = Date.MaxValue Then since = Now
+                                Return Now >= since.AddSeconds(3)
+                            End Function, 60), "detector not docked")
     End Sub
 
     Private Function Docked() As BaseDevice
@@ -31,8 +56,8 @@ Public Class EngineJobTests
         End Try
     End Function
 
-    ' The Cylinders window's work: the common cylinders as the stand-in holds them (01 CH4/O2/H2S/CO mix, 02 CO)
-    ' on inlets 1 and 2, saved to CommonCylinder.ini.
+    ' What the Cylinders window saves (frmCylinderGas.btnOK_Click): common cylinder 1 = the 4-gas mix and
+    ' cylinder 2 = CO, as the stand-in holds them, on gas inlets 1 and 2.
     Private Sub SetCylinders()
         Dim c As SDMBASE.StructureCylinder = g_Setting.CommonCylinder(0)
         c.CylinderName = "MIX4" : c.valid = True : c.RealGas = True : c.YYYMMDD = Now.AddYears(1)
@@ -49,34 +74,230 @@ Public Class EngineJobTests
         g_Setting.CommonCylinderWrite()
     End Sub
 
-    ' Selects the docked detector's row in the main list, as the user does before pressing a test button.
-    Private Sub SelectDocked()
+    ' Selects the detector's row in the main list and answers the dialogs of a test: frmSelectLZ (sensors, then
+    ' cylinders) and the message boxes (confirmations).
+    Private Sub SelectAndAnswer(Optional ByVal cylinderPage As Boolean = True)
         For Each item As ListViewItem In g_MainForm.lvwDevice.Items
             item.Selected = (Trim(item.SubItems(g_MainForm.chdSerialNo.Index).Text) = "SIM0000001")
         Next
+        m_Answers.Add(Answer("frmSelectLZ", "Next"))
+        If cylinderPage Then m_Answers.Add(Answer("frmSelectLZ", "OK"))
+        m_Answers.Add(Answer("MessageBoxForm", "OK"))
     End Sub
 
-    Private Function Ready() As Boolean
-        Return WaitFor(Function() Docked() IsNot Nothing AndAlso Docked().Status = BaseDevice.EnumStatus.Standby AndAlso g_MainForm.lvwDevice.Items.Count > 0, 60)
+    ' Waits until the detector has one of the end states and the result window is open.
+    Private Function WaitStatus(ByVal seconds As Integer, ByVal ParamArray ends() As BaseDevice.EnumStatus) As BaseDevice.EnumStatus
+        WaitFor(Function() Array.IndexOf(ends, Docked().Status) >= 0 AndAlso ResultRows().Count > 0, seconds)
+        Return Docked().Status
     End Function
 
-    ' Job 7: a bump test of the docked detector passes with the stand-in's cylinders.
+    ' The result window's rows: port, model, serial, PASS/FAIL/ERROR.
+    Private Function ResultRows() As List(Of String)
+        Dim rows As New List(Of String)
+        For Each f As Form In Application.OpenForms
+            If TypeOf f Is frmStatus Then
+                For Each item As ListViewItem In DirectCast(f, frmStatus).lvwResult.Items
+                    rows.Add(Trim(item.SubItems(2).Text) & " " & item.SubItems(3).Text)
+                Next
+            End If
+        Next
+        Return rows
+    End Function
+
+    ' Job 5: a manual calibration zeroes in air and spans every sensor with cylinder 1; each sensor gets a
+    ' calibration history row and the result window shows the pass.
+    <Fact>
+    Public Sub CalibrationPasses()
+        StartDocked()
+        SelectAndAnswer()
+        g_MainForm.btnCalibration.PerformClick()
+        Assert.Equal(BaseDevice.EnumStatus.CalibrationSuccess, WaitStatus(240, BaseDevice.EnumStatus.CalibrationSuccess, BaseDevice.EnumStatus.CalibrationFail, BaseDevice.EnumStatus.CalibrationError))
+        Assert.True(Count("SELECT COUNT(*) FROM CHISTORY") > 0, "no CHISTORY row")
+        Assert.Equal({"SIM0000001 PASS"}, ResultRows().ToArray())
+    End Sub
+
+    ' Job 7: a manual bump test passes with the gas of cylinder 1; one BUMP row, every sensor judged a pass.
     <Fact>
     Public Sub BumpTestPasses()
-        SetCylinders()
-        Assert.True(Ready(), "detector not ready")
-        SelectDocked()
-        Dim t1 As Timer = Answer("frmSelectLZ", "Next")
-        Dim t2 As Timer = Answer("frmSelectLZ", "OK")
-        Dim t3 As Timer = Answer("MessageBoxForm", "OK")
-        Try
-            g_MainForm.btnBump.PerformClick()
-            Assert.True(WaitFor(Function() Docked().Status = BaseDevice.EnumStatus.BumpSuccess OrElse Docked().Status = BaseDevice.EnumStatus.BumpFail OrElse Docked().Status = BaseDevice.EnumStatus.BumpError, 180), "no end: " & Docked().Status.ToString())
-            Assert.Equal(BaseDevice.EnumStatus.BumpSuccess, Docked().Status)
-            Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP"))
-        Finally
-            t1.Dispose() : t2.Dispose() : t3.Dispose()
-        End Try
+        StartDocked()
+        SelectAndAnswer()
+        g_MainForm.btnBump.PerformClick()
+        Assert.Equal(BaseDevice.EnumStatus.BumpSuccess, WaitStatus(180, BaseDevice.EnumStatus.BumpSuccess, BaseDevice.EnumStatus.BumpFail, BaseDevice.EnumStatus.BumpError))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP"))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 2 AND GAS2JUDGE = 2 AND GAS3JUDGE = 2 AND GAS4JUDGE = 2"))
+        Assert.Equal({"SIM0000001 PASS"}, ResultRows().ToArray())
     End Sub
+
+    ' The bump test judges the concentrations the detector reads: with empty cylinders it fails.
+    <Fact>
+    Public Sub BumpTestFailsWithoutGas()
+        StartDocked("--no-gas")
+        SelectAndAnswer()
+        g_MainForm.btnBump.PerformClick()
+        Assert.Equal(BaseDevice.EnumStatus.BumpFail, WaitStatus(180, BaseDevice.EnumStatus.BumpSuccess, BaseDevice.EnumStatus.BumpFail, BaseDevice.EnumStatus.BumpError))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 1"))
+        Assert.Equal({"SIM0000001 FAIL"}, ResultRows().ToArray())
+    End Sub
+
+    ' Job 8: after the sensor page, frmSelectLZ shows the cylinder sequence the station planned: cylinder 1 (MIX4)
+    ' on gas inlet 1 for all four sensors. Cancel leaves the detector idle and runs no test.
+    <Fact>
+    Public Sub SelectLZShowsCylinderAndCancelRunsNoTest()
+        StartDocked()
+        SelectAndAnswer(False)
+        Dim seen As String = ""
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                   Dim dlg As frmSelectLZ = TryCast(f, frmSelectLZ)
+                                   If dlg IsNot Nothing AndAlso dlg.btnOK.Text = "OK" AndAlso dlg.btnOK.Enabled Then
+                                       t.Stop()
+                                       Try
+                                           For Each row As DataRow In dtbSolenoidAndGas.Rows
+                                               seen &= row("CylinderName") & "/" & row("SolenoidNo") & "/" & row("CH4") & "/" & row("CO") & ";"
+                                           Next
+                                       Catch ex As Exception
+                                           seen &= ex.Message
+                                       End Try
+                                       dlg.btnCancel.PerformClick()
+                                   End If
+                               Next
+                           End Sub
+        m_Answers.Add(t)
+        t.Start()
+        g_MainForm.btnBump.PerformClick()
+        Assert.Equal("MIX4/2/50/50;", seen)
+        Assert.Equal(BaseDevice.EnumStatus.Standby, Docked().Status)
+        Assert.Equal(frmMain.EnumStatus.STANDBY, g_MainForm.Status)
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM BUMP"))
+    End Sub
+
+    ' Job 9: the alarm check sees the station's photo sensors and microphone rise while the detector's LEDs and
+    ' buzzer are on; it passes and is recorded.
+    <Fact>
+    Public Sub AlarmCheckPasses()
+        StartDocked()
+        SelectAndAnswer()
+        g_MainForm.btnAlarmCheck.PerformClick()
+        Assert.Equal(BaseDevice.EnumStatus.AlarmCheckSuccess, WaitStatus(120, BaseDevice.EnumStatus.AlarmCheckSuccess, BaseDevice.EnumStatus.AlarmCheckFail, BaseDevice.EnumStatus.AlarmCheckError))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM ALARM_CHECK"))
+        Assert.Equal({"SIM0000001 PASS"}, ResultRows().ToArray())
+    End Sub
+
+    ' Job 11: with mail on, the result of each detector goes to the mail server of the settings.
+    <Fact>
+    Public Sub ResultIsMailed()
+        Using smtp As New SmtpListener
+            StartDocked()
+            g_Setting.SendEmail = True
+            g_Setting.SendOnlyFail = False
+            g_Setting.EmailServerIP = "127.0.0.1"
+            g_Setting.SendFrom = "station@example.com"
+            g_Setting.SendTo = "safety@example.com"
+            SelectAndAnswer()
+            g_MainForm.btnAlarmCheck.PerformClick()
+            Assert.Equal(BaseDevice.EnumStatus.AlarmCheckSuccess, WaitStatus(120, BaseDevice.EnumStatus.AlarmCheckSuccess, BaseDevice.EnumStatus.AlarmCheckFail, BaseDevice.EnumStatus.AlarmCheckError))
+            Assert.True(WaitFor(Function() smtp.Messages.Count > 0, 20), "no mail")
+            Dim mail As SmtpListener.Mail = smtp.Messages(0)
+            Assert.Contains("RCPT TO:<safety@example.com>", mail.Envelope)
+            Assert.Equal("Result of SIM0000001", Trim(mail.Subject))
+            Assert.Contains("SIM0000001", mail.Body)
+        End Using
+    End Sub
+
+    ' Job 13: Cancel during a bump test stops it; the main window returns to standby and no pass is recorded.
+    <Fact>
+    Public Sub CancelStopsRunningBump()
+        StartDocked()
+        SelectAndAnswer()
+        g_MainForm.btnBump.PerformClick()
+        Assert.True(WaitFor(Function() Docked().Status = BaseDevice.EnumStatus.Bump AndAlso g_MainForm.btnCancel.Visible, 60), "bump did not start")
+        g_MainForm.btnCancel.PerformClick()
+        Assert.True(WaitFor(Function() g_MainForm.Status = frmMain.EnumStatus.STANDBY, 60), "still running")
+        Assert.NotEqual(BaseDevice.EnumStatus.BumpSuccess, Docked().Status)
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 2"))
+    End Sub
+
+    ''' <summary>A minimal SMTP server on 127.0.0.1:25 that keeps each message's envelope and text.</summary>
+    Private Class SmtpListener
+        Implements IDisposable
+
+        Public Class Mail
+            Public Envelope As String
+            Public Subject As String
+            Public Body As String
+        End Class
+
+        Public ReadOnly Messages As New List(Of Mail)
+        Private ReadOnly m_Listener As New TcpListener(IPAddress.Loopback, 25)
+        Private ReadOnly m_Thread As Threading.Thread
+
+        Public Sub New()
+            m_Listener.Start()
+            m_Thread = New Threading.Thread(AddressOf Serve) With {.IsBackground = True}
+            m_Thread.Start()
+        End Sub
+
+        Private Sub Serve()
+            Try
+                While True
+                    Using client As TcpClient = m_Listener.AcceptTcpClient(), stream As NetworkStream = client.GetStream()
+                        Dim reader As New StreamReader(stream)
+                        Dim writer As New StreamWriter(stream) With {.AutoFlush = True, .NewLine = vbCrLf}
+                        writer.WriteLine("220 localhost")
+                        Dim envelope As New Text.StringBuilder
+                        Do
+                            Dim line As String = reader.ReadLine()
+                            If line Is Nothing Then Exit Do
+                            envelope.AppendLine(line)
+                            Dim verb As String = line.ToUpperInvariant()
+                            If verb.StartsWith("DATA") Then
+                                writer.WriteLine("354 go on")
+                                Dim m As New Mail With {.Envelope = envelope.ToString(), .Subject = "", .Body = ""}
+                                Dim inHead As Boolean = True
+                                Dim base64 As Boolean = False
+                                Do
+                                    line = reader.ReadLine()
+                                    If line Is Nothing OrElse line = "." Then Exit Do
+                                    If inHead AndAlso line = "" Then
+                                        inHead = False
+                                    ElseIf inHead AndAlso line.StartsWith("Subject: ") Then
+                                        m.Subject = Decode(line.Substring(9))
+                                    ElseIf inHead AndAlso line.ToLowerInvariant() = "content-transfer-encoding: base64" Then
+                                        base64 = True
+                                    ElseIf Not inHead Then
+                                        m.Body &= line & If(base64, "", vbCrLf)
+                                    End If
+                                Loop
+                                If base64 Then m.Body = Text.Encoding.UTF8.GetString(Convert.FromBase64String(m.Body))
+                                SyncLock Messages
+                                    Messages.Add(m)
+                                End SyncLock
+                                envelope.Clear()
+                                writer.WriteLine("250 queued")
+                            ElseIf verb.StartsWith("QUIT") Then
+                                writer.WriteLine("221 bye")
+                                Exit Do
+                            Else
+                                writer.WriteLine("250 ok")
+                            End If
+                        Loop
+                    End Using
+                End While
+            Catch
+            End Try
+        End Sub
+
+        ' A header text, or its RFC 2047 form =?utf-8?B?...?=.
+        Private Shared Function Decode(ByVal value As String) As String
+            Dim m As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(value, "^=\?[^?]+\?B\?([^?]*)\?=$", Text.RegularExpressions.RegexOptions.IgnoreCase)
+            If Not m.Success Then Return value
+            Return Text.Encoding.UTF8.GetString(Convert.FromBase64String(m.Groups(1).Value))
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            m_Listener.Stop()
+        End Sub
+    End Class
 
 End Class

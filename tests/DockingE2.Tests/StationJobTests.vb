@@ -17,7 +17,10 @@ Public Class StationJobTests
     End Sub
 
     Private Function Docked() As BaseDevice
-        Return g_Cradles.DeviceBySerialNo("SIM0000001", "GX-Force")
+        For Each cra As BaseCradle In g_Cradles
+            If cra.Device IsNot Nothing AndAlso Trim(cra.Device.SerialNo) = "SIM0000001" Then Return cra.Device
+        Next
+        Return Nothing
     End Function
 
     Private Function Count(ByVal sql As String) As Integer

@@ -19,6 +19,11 @@ Public Module Ui
     ''' Mono's MessageBox is a Form of type MessageBoxForm. A click may open a modal window whose message loop runs
     ''' this timer again: the open forms are copied first, and the timer clicks nothing until the click returns.</summary>
     Public Function Answer(ByVal typeName As String, ByVal buttonText As String) As Timer
+        Return OnForm(typeName, Sub(f) Press(f, buttonText))
+    End Function
+
+    ''' <summary>Each time a window whose type name is typeName is open, runs act on it (one at a time, as Answer).</summary>
+    Public Function OnForm(ByVal typeName As String, ByVal act As Action(Of Form)) As Timer
         Dim t As New Timer With {.Interval = 300}
         Dim busy As Boolean = False
         AddHandler t.Tick, Sub()
@@ -26,10 +31,7 @@ Public Module Ui
                                busy = True
                                Try
                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                       If f.GetType().Name = typeName AndAlso f.Visible Then
-                                           Dim b As Button = FindButton(f, buttonText)
-                                           If b IsNot Nothing Then b.PerformClick()
-                                       End If
+                                       If f.GetType().Name = typeName AndAlso f.Visible Then act(f)
                                    Next
                                Finally
                                    busy = False
@@ -37,6 +39,13 @@ Public Module Ui
                            End Sub
         t.Start()
         Return t
+    End Function
+
+    ''' <summary>Clicks the window's enabled button with the given text; False when it has none.</summary>
+    Public Function Press(ByVal f As Control, ByVal buttonText As String) As Boolean
+        Dim b As Button = FindButton(f, buttonText)
+        If b IsNot Nothing Then b.PerformClick()
+        Return b IsNot Nothing
     End Function
 
     Private Function FindButton(ByVal parent As Control, ByVal text As String) As Button

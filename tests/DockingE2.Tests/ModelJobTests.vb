@@ -1,0 +1,105 @@
+Imports DockingE2
+
+''' <summary>Jobs 3, 12 and 15 for the other detector models: a -04 model (Welretro) and a GW-3 in a station, and the
+''' direct-linked GX-6100 / 9000Series / EAGLE3 that the program makes a GhostSDM of (job 32).</summary>
+Public Class ModelJobTests
+    Implements IDisposable
+
+    Private m_Station As StationStandIn
+
+    Public Sub New()
+        StartMain()
+        ' Job 12 runs on docking only when the settings ask for it.
+        g_Setting.MustReadLogs = True
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If f IsNot g_MainForm Then f.Dispose()
+        Next
+        CloseMain()
+        If m_Station IsNot Nothing Then m_Station.Dispose()
+    End Sub
+
+    Private Function Docked(ByVal model As String) As BaseDevice
+        For Each cra As BaseCradle In g_Cradles
+            If cra.Device IsNot Nothing AndAlso Trim(cra.Device.SerialNo) = "SIM0000001" AndAlso cra.Device.Model = model Then Return cra.Device
+        Next
+        Return Nothing
+    End Function
+
+    Private Function Count(ByVal sql As String) As Integer
+        Dim db As New General.OleDbCon(g_Setting.DataLocation, "<db-password>", 1000, 10)
+        Try
+            Return CInt(db.SelectSqlScalar(sql))
+        Finally
+            db.Disconnect()
+        End Try
+    End Function
+
+    ''' <summary>Docks the model and waits until the detector is listed, its settings are stored (IDS TYPE 0 and a
+    ''' row in its model table) and its logs are downloaded (a LOG_HEAD row).</summary>
+    Private Function Dock(ByVal standInModel As String, ByVal model As String, ByVal table As String) As BaseDevice
+        m_Station = New StationStandIn(standInModel)
+        Assert.True(WaitFor(Function() g_Cradles.CradleByPort(m_Station.PortName) IsNot Nothing, 30), "station not found")
+        Assert.True(WaitFor(Function() Docked(model) IsNot Nothing, 40), "detector not listed")
+        Dim where As String = " WHERE SERIALNO LIKE 'SIM0000001%' AND MODEL = '" & model & "'"
+        Assert.True(WaitFor(Function() Count("SELECT COUNT(*) FROM IDS" & where & " AND TYPE = 0") > 0, 60), "settings not stored")
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM " & table & " WHERE ID IN (SELECT ID FROM IDS" & where & ")"))
+        Assert.True(WaitFor(Function() Count("SELECT COUNT(*) FROM LOG_HEAD" & where) > 0, 60), "logs not downloaded")
+        Return Docked(model)
+    End Function
+
+    ''' <summary>Double-clicks (Open) the detector's row in the main list and answers the password prompt.</summary>
+    Private Function OpenDeviceWindow(Of T As Form)() As T
+        Assert.True(WaitFor(Function()
+                                For Each item As ListViewItem In g_MainForm.lvwDevice.Items
+                                    item.Selected = (Trim(item.SubItems(g_MainForm.chdSerialNo.Index).Text) = "SIM0000001")
+                                    If item.Selected Then Return True
+                                Next
+                                Return False
+                            End Function, 30), "no row in the list")
+        Dim answer As Timer = Ui.Answer("frmPassword", "OK")
+        Try
+            g_MainForm.mniOpen.PerformClick()
+            Dim win As T = Nothing
+            Assert.True(WaitFor(Function()
+                                    win = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                    Return win IsNot Nothing
+                                End Function, 20), "no device window")
+            Return win
+        Finally
+            answer.Dispose()
+        End Try
+    End Function
+
+    ' Jobs 3, 12, 15: a CO-04 (Welretro family) in an SDM-04 station.
+    <Fact>
+    Public Sub WelretroIsRegisteredReadAndShown()
+        Dock("CO-04", "CO-04", "WELRETRO")
+        Assert.True(Count("SELECT COUNT(*) FROM PORT WHERE GASNAME1 = 'CO' AND FULL_SCALE1 = 500") > 0, "gas table not stored")
+        Dim win As frmDeviceWelretro = OpenDeviceWindow(Of frmDeviceWelretro)()
+        Assert.Equal("SIM0000001", Trim(win.txtHeaderSerialNo.Text))
+        Assert.Equal("CO-04", win.txtHeaderModel.Text)
+        Assert.StartsWith("CO", CStr(win.dgvSensor.Rows(0).Cells(0).Value))
+    End Sub
+
+    ' Jobs 3, 12, 15: a GW-3(CO) in an SDM-GW3 station.
+    <Fact>
+    Public Sub GW3IsRegisteredReadAndShown()
+        Dock("GW3", "GW-3(CO)", "GW3")
+        Assert.True(Count("SELECT COUNT(*) FROM PORT WHERE GASNAME1 = 'CO' AND FULL_SCALE1 = 500") > 0, "gas table not stored")
+        Dim win As frmDeviceGW3 = OpenDeviceWindow(Of frmDeviceGW3)()
+        Assert.Equal("SIM0000001", Trim(win.txtHeaderSerialNo.Text))
+        Assert.Equal("GW-3(CO)", win.txtHeaderModel.Text)
+        Assert.StartsWith("CO", CStr(win.dgvSensor.Rows(0).Cells(0).Value))
+    End Sub
+
+    ' Job 32: a GX-6100 answers the identification itself; the program makes a GhostSDM and registers it.
+    <Fact>
+    Public Sub GX6100IsRegisteredAndRead()
+        Dock("GX6100", "GX-6100", "GX6100")
+        Assert.IsType(Of GhostSDM)(g_Cradles.CradleByPort(m_Station.PortName))
+    End Sub
+
+End Class
