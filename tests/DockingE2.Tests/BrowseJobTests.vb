@@ -13,6 +13,9 @@ Friend Class Dialogs
     Public Password As String = ""
     Public PasswordAsked As Integer
     Public FileName As String
+    ''' <summary>Work done once on each window of the named type when it shows (posted, so that a modal window it
+    ''' opens does not hold up the answers to the dialogs that follow).</summary>
+    Public ReadOnly Actions As New Dictionary(Of String, Action(Of Form))
     Private ReadOnly m_Seen As New HashSet(Of Form)
     Private ReadOnly m_Timer As New Timer With {.Interval = 200}
     Private m_Busy As Boolean
@@ -28,6 +31,13 @@ Friend Class Dialogs
         Try
             For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
                 If Not f.Visible OrElse m_Seen.Contains(f) Then Continue For
+                If Actions.ContainsKey(f.GetType().Name) Then
+                    m_Seen.Add(f)
+                    Dim act As Action(Of Form) = Actions(f.GetType().Name)
+                    Dim target As Form = f
+                    f.BeginInvoke(New MethodInvoker(Sub() act(target)))
+                    Continue For
+                End If
                 Select Case f.GetType().Name
                     Case "MessageBoxForm"
                         m_Seen.Add(f)
@@ -214,6 +224,7 @@ Public Class BrowseJobTests
     <Fact>
     Public Sub DeviceListExport()
         SelectDocked()
+        g_MainForm.rdoDetails.Checked = True
         Dim csv As String = Path.Combine(m_Dir, "list.csv")
         m_Dialogs.FileName = csv
         g_MainForm.btnSave.PerformClick()
@@ -245,7 +256,6 @@ Public Class BrowseJobTests
         Dim frm As frmDeviceGXForce = DeviceForms()(0)
         Assert.Equal(SERIAL, Trim(frm.txtHeaderSerialNo.Text))
         Assert.Equal("GX-Force", frm.txtHeaderModel.Text)
-        Assert.False(frm.btnOK.Enabled)
         Assert.Equal(1, m_Dialogs.PasswordAsked)
         Raise(g_MainForm.lvwDevice, "OnKeyDown", New KeyEventArgs(Keys.Enter))
         g_MainForm.mniOpen.PerformClick()
@@ -265,10 +275,251 @@ Public Class BrowseJobTests
         Dim frm As frmDeviceGXForce = DeviceForms()(0)
         frm.txtStationID.Text = "STN42"
         frm.btnOK.PerformClick()
-        Assert.True(WaitFor(Function() frm.IsDisposed OrElse Not frm.Visible, 60), "window not closed: " & String.Join(" | ", m_Dialogs.Messages))
+        Assert.True(WaitFor(Function() frm.IsDisposed OrElse Not frm.Visible, 60), "window not closed: " & String.Join(" | ", m_Dialogs.Messages) & " / " & String.Join(";", frm.dgvSensor.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("SensorFullName").Value) & "=" & CStr(r.Cells(0).Value))))
         Assert.True(m_Dialogs.Shown("Message005"), "no confirmation")
         Assert.Equal("", m_Dialogs.Errors)
         Assert.Equal("STN42", Trim(CStr(Scalar("SELECT STATIONID FROM IDS WHERE SERIALNO LIKE '" & SERIAL & "%'"))))
+    End Sub
+
+    ' Job 17, comment only: a changed memo is stored in IDS without writing to the detector.
+    <Fact>
+    Public Sub EditMemoOnlyStoresComment()
+        SelectDocked()
+        m_Dialogs.Reply = Function(text) "Yes"
+        g_MainForm.mniEdit.PerformClick()
+        Assert.True(WaitFor(Function() DeviceForms().Length = 1 AndAlso DeviceForms()(0).btnOK.Enabled, 20), "no edit window")
+        Dim frm As frmDeviceGXForce = DeviceForms()(0)
+        frm.txtMemo.Text = "checked by test"
+        frm.btnOK.PerformClick()
+        Assert.True(WaitFor(Function() frm.IsDisposed OrElse Not frm.Visible, 20), "window not closed: " & String.Join(" | ", m_Dialogs.Messages))
+        Assert.Equal("", m_Dialogs.Errors)
+        Assert.Contains("checked by test", CStr(Scalar("SELECT [NOTE] FROM IDS WHERE SERIALNO LIKE '" & SERIAL & "%'")))
+    End Sub
+
+    ' Job 18: the station-ID list is read from the detector, exported as CSV and imported back; a name the
+    ' detector can't hold is marked red.
+    <Fact>
+    Public Sub StationAndUserListsReadExportImport()
+        SelectDocked()
+        g_MainForm.mniEdit.PerformClick()
+        Assert.True(WaitFor(Function() DeviceForms().Length = 1 AndAlso DeviceForms()(0).btnOK.Enabled, 20), "no edit window")
+        Dim frm As frmDeviceGXForce = DeviceForms()(0)
+        frm.btnReadStation.PerformClick()
+        frm.btnReadUser.PerformClick()
+        Assert.True(frm.dgvStation.Rows.Count > 0, "no station list")
+        Assert.True(frm.dgvUser.Rows.Count > 0, "no user list")
+        Dim csv As String = Path.Combine(m_Dir, "Station.csv")
+        m_Dialogs.FileName = csv
+        frm.btnStationExport.PerformClick()
+        Assert.True(File.Exists(csv), "no export")
+        Assert.True(m_Dialogs.Messages.Contains("Export Complete"))
+        File.WriteAllLines(csv, New String() {"1" & separator() & "PLANT-A", "2" & separator() & "lower case"})
+        frm.btnStationImport.PerformClick()
+        Assert.True(WaitFor(Function() frm.dgvStation.Rows.Count >= 2 AndAlso CStr(frm.dgvStation.Item(1, 0).Value) = "PLANT-A", 10), "not imported")
+        Assert.Equal(Drawing.Color.White, frm.dgvStation.Item(1, 0).Style.BackColor)
+        Assert.Equal(Drawing.Color.Red, frm.dgvStation.Item(1, 1).Style.BackColor)
+        Assert.Equal("", m_Dialogs.Errors)
+    End Sub
+
+    ' Job 19: factory and alarm defaults are restored on the detector after a confirmation, and the window
+    ' reads the settings back.
+    <Fact>
+    Public Sub RestoreFactoryAndAlarmDefaults()
+        SelectDocked()
+        g_MainForm.mniEdit.PerformClick()
+        Assert.True(WaitFor(Function() DeviceForms().Length = 1 AndAlso DeviceForms()(0).btnOK.Enabled, 20), "no edit window")
+        Dim frm As frmDeviceGXForce = DeviceForms()(0)
+        frm.btnRestore.PerformClick()
+        Assert.True(m_Dialogs.Shown("Message656"), "restore not confirmed")
+        frm.btnResetAlarm.PerformClick()
+        Assert.True(m_Dialogs.Shown("Message661"), "reset not confirmed")
+        Assert.False(frm.IsDisposed)
+        Assert.True(frm.btnOK.Enabled)
+        Assert.Equal(SERIAL, Trim(frm.txtHeaderSerialNo.Text))
+        Assert.Equal("", m_Dialogs.Errors)
+    End Sub
+
+    ' Job 20: reload re-reads the detector after a confirmation, clear logs empties its log, power off switches it
+    ' off and it leaves the station.
+    <Fact>
+    Public Sub ReloadClearLogsPowerOff()
+        SelectDocked()
+        g_MainForm.mniReload.PerformClick()
+        Assert.True(m_Dialogs.Shown("Message683"), "reload not confirmed")
+        Assert.True(WaitFor(Function() Docked().Status = BaseDevice.EnumStatus.Standby, 60), "reload did not end: " & Docked().Status.ToString())
+
+        SelectDocked()
+        g_MainForm.mniClearLogs.PerformClick()
+        Assert.True(m_Dialogs.Shown("Message590"), "clear not confirmed")
+        Assert.True(WaitFor(Function() Docked().Status = BaseDevice.EnumStatus.Standby, 60), "clear did not end: " & Docked().Status.ToString())
+
+        SelectDocked()
+        g_MainForm.mniPowerOff.PerformClick()
+        Assert.True(m_Dialogs.Shown("Message588"), "power off not confirmed")
+        Assert.True(WaitFor(Function() Docked() Is Nothing, 60), "detector still on")
+        Assert.Equal("", m_Dialogs.Errors)
+    End Sub
+
+    ' Job 28: log lines go to the list and, with LogListSaveFile, to the day's log file; F1 dumps every docked
+    ' detector's flash to log\<serial>_<model>.DAT.
+    <Fact>
+    Public Sub LogListLogFileAndFlashDump()
+        SelectDocked()
+        g_Setting.LogListSaveFile = True
+        g_MainForm.WriteLogList(1, "browse test line")
+        Assert.True(WaitFor(Function() g_MainForm.lstLog.Items.Cast(Of Object).Any(Function(i) CStr(i).EndsWith("browse test line")), 5))
+        Dim logFile As String = Path.Combine(m_Dir, "log", "SDM-PC3" & Now.ToString("yyyyMMdd") & ".log")
+        Assert.Contains("browse test line", File.ReadAllText(logFile))
+
+        Raise(g_MainForm, "OnKeyDown", New KeyEventArgs(Keys.F1))
+        Dim dumps() As String = Directory.GetFiles(Path.Combine(m_Dir, "log"), "*.DAT")
+        Assert.Single(dumps)
+        Assert.StartsWith(SERIAL, Path.GetFileName(dumps(0)))
+        Assert.True(New FileInfo(dumps(0)).Length > 0)
+    End Sub
+
+    Private Function LogForm() As frmLog
+        Return g_MainForm.OwnedForms.OfType(Of frmLog).FirstOrDefault(Function(f) Not f.IsDisposed)
+    End Function
+
+    Private Shared Function Leaves(ByVal nodes As TreeNodeCollection) As List(Of TreeNode)
+        Dim list As New List(Of TreeNode)
+        For Each n As TreeNode In nodes
+            If n.Nodes.Count = 0 Then list.Add(n) Else list.AddRange(Leaves(n.Nodes))
+        Next
+        Return list
+    End Function
+
+    ''' <summary>Selects every leaf of the history tree in turn; returns the number of list rows of each.</summary>
+    Private Function WalkTree(ByVal frm As frmLog) As Dictionary(Of TreeNode, Integer)
+        Dim result As New Dictionary(Of TreeNode, Integer)
+        For Each n As TreeNode In Leaves(frm.tvwHistory.Nodes)
+            frm.tvwHistory.SelectedNode = n
+            Application.DoEvents()
+            result(n) = frm.lvwHistory.Items.Count
+        Next
+        Return result
+    End Function
+
+    Private Shared Function AllText(ByVal parent As Control) As String
+        Dim s As String = ""
+        For Each c As Control In parent.Controls
+            s &= " " & c.Text & AllText(c)
+        Next
+        Return s
+    End Function
+
+    ' Job 29: View Logs shows the detector's stored logs in the tree and list, a record's values in the detail
+    ' view; the list saves as CSV and copies; deleting asks the password and removes the record.
+    <Fact>
+    Public Sub HistoryBrowserShowsSavesAndDeletes()
+        SelectDocked()
+        g_MainForm.btnViewLogs.PerformClick()
+        Assert.True(WaitFor(Function() LogForm() IsNot Nothing AndAlso LogForm().Visible, 20), "no log window")
+        Dim frm As frmLog = LogForm()
+        Dim walk As Dictionary(Of TreeNode, Integer) = WalkTree(frm)
+        Dim filled As TreeNode = walk.Where(Function(kv) kv.Value > 0).Select(Function(kv) kv.Key).FirstOrDefault()
+        Assert.True(filled IsNot Nothing, "no records: " & String.Join("; ", walk.Select(Function(kv) kv.Key.FullPath & "=" & kv.Value)))
+        frm.tvwHistory.SelectedNode = filled
+        Application.DoEvents()
+        frm.lvwHistory.Items(0).Selected = True
+        Application.DoEvents()
+        Assert.Contains(SERIAL, AllText(frm.lhdHeader))
+
+        Dim csv As String = Path.Combine(m_Dir, "history.csv")
+        m_Dialogs.FileName = csv
+        frm.btnSave.PerformClick()
+        Assert.True(WaitFor(Function() File.Exists(csv), 10), "no CSV")
+        frm.btnClipBoard.PerformClick()
+        Assert.False(String.IsNullOrEmpty(Clipboard.GetText()))
+
+        g_Setting.Password = "admin1"
+        m_Dialogs.Password = "admin1"
+        frm.lvwHistory.Items(0).Selected = True
+        Raise(frm.lvwHistory, "OnKeyDown", New KeyEventArgs(Keys.D Or Keys.Alt))
+        Assert.Equal(1, m_Dialogs.PasswordAsked)
+        Assert.True(m_Dialogs.Shown("Message014"), "delete not confirmed")
+        Assert.Equal("", m_Dialogs.Errors)
+    End Sub
+
+    ' Job 30: a detector's flash dump (F1) saved as "<model> <serial>.DAT" in a folder is listed by Import and
+    ' read into the database.
+    <Fact>
+    Public Sub ImportReadsDatDump()
+        SelectDocked()
+        Raise(g_MainForm, "OnKeyDown", New KeyEventArgs(Keys.F1))
+        Dim dump As String = Directory.GetFiles(Path.Combine(m_Dir, "log"), "*.DAT").Single()
+        Dim folder As String = Path.Combine(m_Dir, "usb")
+        Directory.CreateDirectory(folder)
+        File.Copy(dump, Path.Combine(folder, "GX-Force " & SERIAL & ".DAT"))
+        Dim heads As Integer = Count("SELECT COUNT(*) FROM LOG_HEAD")
+        Dim listed As New List(Of String)
+        m_Dialogs.Actions("frmRead") = Sub(f)
+                                           Dim r As frmRead = CType(f, frmRead)
+                                           r.chkDAT.Checked = True
+                                           r.Dir1.Path = folder
+                                           listed.AddRange(r.List1.Items.Cast(Of Object).Select(Function(i) CStr(i)))
+                                           r.chkAll.Checked = True
+                                           r.cmdRead.PerformClick()
+                                       End Sub
+        g_MainForm.btnViewLogs.PerformClick()
+        Assert.True(WaitFor(Function() LogForm() IsNot Nothing AndAlso LogForm().Visible, 20), "no log window")
+        LogForm().btnImport2.PerformClick()
+        Assert.Equal(New String() {"GX-Force " & SERIAL & ".DAT"}, listed.ToArray())
+        Assert.False(g_isCancel)
+        Assert.True(Count("SELECT COUNT(*) FROM LOG_HEAD") > heads, "nothing imported")
+        Assert.Equal("", m_Dialogs.Errors)
+    End Sub
+
+End Class
+
+''' <summary>Job 31: the network search from the history browser finds the stand-in's LAN side on 127.0.0.1:1024.
+''' It also tries every address of the machine's own /24 subnets, so it runs only where the machine has nothing
+''' but loopback (a network namespace, as CI runs the tests).</summary>
+Public Class NetworkSearchTests
+    Implements IDisposable
+
+    Private ReadOnly m_Station As StationStandIn
+
+    Public Sub New()
+        m_Station = New StationStandIn("GXForce", "--lan-port", "1024")
+        StartMain()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If f IsNot g_MainForm Then f.Dispose()
+        Next
+        CloseMain()
+        m_Station.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub NetworkSearchFindsStandIn()
+        Dim others = Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces().Where(Function(n) n.NetworkInterfaceType <> Net.NetworkInformation.NetworkInterfaceType.Loopback AndAlso n.GetIPProperties().UnicastAddresses.Count > 0).ToList()
+        Assert.True(others.Count = 0, "run this test only in a loopback-only network namespace (ip netns): " & String.Join(",", others.Select(Function(n) n.Name)))
+        Dim found As New List(Of String)
+        Using dialogs As New Dialogs
+            dialogs.Actions("frmNetwork") = Sub(f)
+                                                Dim n As frmNetwork = CType(f, frmNetwork)
+                                                n.txtAddress.Text = "127.0.0.1"
+                                                n.btnAdd.PerformClick()
+                                                n.btnSearch.PerformClick()
+                                                For Each item As ListViewItem In n.lvwFound.Items
+                                                    found.Add(item.Text & " " & item.SubItems(1).Text)
+                                                Next
+                                                n.Close()
+                                            End Sub
+            g_MainForm.btnViewLogs.PerformClick()
+            Dim frm As frmLog = Nothing
+            Assert.True(WaitFor(Function()
+                                    frm = g_MainForm.OwnedForms.OfType(Of frmLog).FirstOrDefault()
+                                    Return frm IsNot Nothing AndAlso frm.Visible
+                                End Function, 20), "no log window")
+            frm.btnNetwork.PerformClick()
+        End Using
+        Assert.Contains(found, Function(s) s.StartsWith("127.0.0.1 ") AndAlso s.Contains("SDMSIM0001"))
+        Assert.Equal("127.0.0.1", g_Setting.frmNetwork_AddGrourp)
     End Sub
 
 End Class

@@ -87,21 +87,24 @@ Public Class EngineJobTests
 
     ' Waits until the detector has one of the end states and the result window is open.
     Private Function WaitStatus(ByVal seconds As Integer, ByVal ParamArray ends() As BaseDevice.EnumStatus) As BaseDevice.EnumStatus
-        WaitFor(Function() Array.IndexOf(ends, Docked().Status) >= 0 AndAlso ResultRows().Count > 0, seconds)
+        WaitFor(Function() Array.IndexOf(ends, Docked().Status) >= 0 AndAlso ResultRows(0).Length > 0, seconds)
         Return Docked().Status
     End Function
 
-    ' The result window's rows: port, model, serial, PASS/FAIL/ERROR.
-    Private Function ResultRows() As List(Of String)
+    ' The result window's rows: serial and the result (PASS/FAIL/ERROR) in the column of test 0 (bump),
+    ' 1 (calibration) or 2 (alarm check).
+    Private Function ResultRows(ByVal test As Short) As String()
         Dim rows As New List(Of String)
         For Each f As Form In Application.OpenForms
-            If TypeOf f Is frmStatus Then
-                For Each item As ListViewItem In DirectCast(f, frmStatus).lvwResult.Items
-                    rows.Add(Trim(item.SubItems(2).Text) & " " & item.SubItems(3).Text)
+            Dim frm As frmStatus = TryCast(f, frmStatus)
+            If frm IsNot Nothing Then
+                Dim col As ColumnHeader = {frm.chdBump, frm.chdCalibration, frm.chdAlarmCheck}(test)
+                For Each item As ListViewItem In frm.lvwResult.Items
+                    rows.Add(Trim(item.SubItems(frm.chdSerialNo.Index).Text) & " " & item.SubItems(col.Index).Text)
                 Next
             End If
         Next
-        Return rows
+        Return rows.ToArray()
     End Function
 
     ' Job 5: a manual calibration zeroes in air and spans every sensor with cylinder 1; each sensor gets a
@@ -113,7 +116,7 @@ Public Class EngineJobTests
         g_MainForm.btnCalibration.PerformClick()
         Assert.Equal(BaseDevice.EnumStatus.CalibrationSuccess, WaitStatus(240, BaseDevice.EnumStatus.CalibrationSuccess, BaseDevice.EnumStatus.CalibrationFail, BaseDevice.EnumStatus.CalibrationError))
         Assert.True(Count("SELECT COUNT(*) FROM CHISTORY") > 0, "no CHISTORY row")
-        Assert.Equal({"SIM0000001 PASS"}, ResultRows().ToArray())
+        Assert.Equal({"SIM0000001 PASS"}, ResultRows(1))
     End Sub
 
     ' Job 7: a manual bump test passes with the gas of cylinder 1; one BUMP row, every sensor judged a pass.
@@ -125,7 +128,7 @@ Public Class EngineJobTests
         Assert.Equal(BaseDevice.EnumStatus.BumpSuccess, WaitStatus(180, BaseDevice.EnumStatus.BumpSuccess, BaseDevice.EnumStatus.BumpFail, BaseDevice.EnumStatus.BumpError))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP"))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 2 AND GAS2JUDGE = 2 AND GAS3JUDGE = 2 AND GAS4JUDGE = 2"))
-        Assert.Equal({"SIM0000001 PASS"}, ResultRows().ToArray())
+        Assert.Equal({"SIM0000001 PASS"}, ResultRows(0))
     End Sub
 
     ' The bump test judges the concentrations the detector reads: with empty cylinders it fails.
@@ -136,7 +139,7 @@ Public Class EngineJobTests
         g_MainForm.btnBump.PerformClick()
         Assert.Equal(BaseDevice.EnumStatus.BumpFail, WaitStatus(180, BaseDevice.EnumStatus.BumpSuccess, BaseDevice.EnumStatus.BumpFail, BaseDevice.EnumStatus.BumpError))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 1"))
-        Assert.Equal({"SIM0000001 FAIL"}, ResultRows().ToArray())
+        Assert.Equal({"SIM0000001 FAIL"}, ResultRows(0))
     End Sub
 
     ' Job 8: after the sensor page, frmSelectLZ shows the cylinder sequence the station planned: cylinder 1 (MIX4)
@@ -181,7 +184,7 @@ Public Class EngineJobTests
         g_MainForm.btnAlarmCheck.PerformClick()
         Assert.Equal(BaseDevice.EnumStatus.AlarmCheckSuccess, WaitStatus(120, BaseDevice.EnumStatus.AlarmCheckSuccess, BaseDevice.EnumStatus.AlarmCheckFail, BaseDevice.EnumStatus.AlarmCheckError))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM ALARM_CHECK"))
-        Assert.Equal({"SIM0000001 PASS"}, ResultRows().ToArray())
+        Assert.Equal({"SIM0000001 PASS"}, ResultRows(2))
     End Sub
 
     ' Job 11: with mail on, the result of each detector goes to the mail server of the settings.
