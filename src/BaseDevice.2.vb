@@ -130,10 +130,10 @@ Partial Public MustInherit Class BaseDevice
                 ' One header per detector holds all of its setting changes.
                 If relNo < 0 Then
                     sql = "SELECT MAX(SEQNO) FROM LOG_HEAD"
-                    sql &= " WHERE SERIALNO = " & con.Val2SqlStr(SerialNo)
-                    sql &= " AND MODEL = " & con.Val2SqlStr(Model)
+                    sql &= " WHERE SERIALNO = ?"
+                    sql &= " AND MODEL = ?"
                     sql &= " AND TYPES = " & TYPE_SETTING
-                    obj = con.SelectSqlScalar(sql)
+                    obj = con.SelectSqlScalar(sql, SerialNo, Model)
                     If obj Is Nothing OrElse obj Is DBNull.Value Then
                         obj = con.SelectSqlScalar("SELECT MAX(SEQNO)+1 FROM LOG_HEAD")
                         If obj Is Nothing OrElse obj Is DBNull.Value Then
@@ -142,27 +142,19 @@ Partial Public MustInherit Class BaseDevice
                             relNo = CLng(obj)
                         End If
                         sql = "INSERT INTO LOG_HEAD(SEQNO,[NAMES],DATES,[LAST],USERID,STATIONID,SERIALNO,TYPES,MODEL,ROMNUM) VALUES ("
-                        sql &= relNo & ","
-                        sql &= con.Val2SqlStr("Setting Events") & ","
-                        sql &= con.Val2SqlStr(Now) & ","
-                        sql &= con.Val2SqlStr(Now) & ","
-                        sql &= con.Val2SqlStr(User) & ","
-                        sql &= con.Val2SqlStr(Station) & ","
-                        sql &= con.Val2SqlStr(SerialNo) & ","
-                        sql &= TYPE_SETTING & ","
-                        sql &= con.Val2SqlStr(Model) & ","
-                        sql &= con.Val2SqlStr(RomNumber.Read) & ")"
-                        con.ExecuteSql(sql)
+                        sql &= "?,'Setting Events',?,?,?,?,?,"
+                        sql &= TYPE_SETTING & ",?,?)"
+                        con.ExecuteSql(sql, relNo, Now, Now, User, Station, SerialNo, Model, RomNumber.Read)
                     Else
                         relNo = CLng(obj)
                     End If
                 End If
 
                 sql = "SELECT COUNT(*) FROM SETTING_EVENT"
-                sql &= " WHERE RELNO = " & relNo
-                sql &= " AND CHANGE_DATE = " & con.Val2SqlStr(changeDate)
-                sql &= " AND SETTINGDATA = " & con.Val2SqlStr(hexStr.ToString)
-                If CInt(con.SelectSqlScalar(sql)) > 0 Then Continue For
+                sql &= " WHERE RELNO = ?"
+                sql &= " AND CHANGE_DATE = ?"
+                sql &= " AND SETTINGDATA = ?"
+                If CInt(con.SelectSqlScalar(sql, relNo, changeDate, hexStr.ToString)) > 0 Then Continue For
 
                 obj = con.SelectSqlScalar("SELECT MAX(SEQNO)+1 FROM SETTING_EVENT")
                 If obj Is Nothing OrElse obj Is DBNull.Value Then
@@ -170,13 +162,8 @@ Partial Public MustInherit Class BaseDevice
                 Else
                     seqNo = CLng(obj)
                 End If
-                sql = "INSERT INTO SETTING_EVENT(SEQNO,RELNO,CHANGE_DATE,SETTINGDATA,PNO) VALUES ("
-                sql &= seqNo & ","
-                sql &= relNo & ","
-                sql &= con.Val2SqlStr(changeDate) & ","
-                sql &= con.Val2SqlStr(hexStr.ToString) & ","
-                sql &= con.Val2SqlStr(CStr(pno)) & ")"
-                con.ExecuteSql(sql)
+                sql = "INSERT INTO SETTING_EVENT(SEQNO,RELNO,CHANGE_DATE,SETTINGDATA,PNO) VALUES (?,?,?,?,?)"
+                con.ExecuteSql(sql, seqNo, relNo, changeDate, hexStr.ToString, CStr(pno))
             Next
 
             con.CommitSubTrans()
@@ -189,6 +176,64 @@ Partial Public MustInherit Class BaseDevice
             If fno <> 0 Then FileClose(fno)
         End Try
     End Function
+#End Region
+
+#Region " L A T E S T   R E S U L T S "
+    ''' <summary>
+    ''' Keeps the latest calibration the detector reports (LastCalibration) in CLATESTHIST: the
+    ''' detector's rows are replaced by one row per used channel with its date, before and after.
+    ''' The body of every detector class's InsertLastCalHist.
+    ''' </summary>
+    Protected Sub WriteLastCalHist(ByVal logOleDB As General.OleDbCon)
+        Dim i As Integer
+
+        logOleDB.ExecuteSql("DELETE FROM CLATESTHIST WHERE SERIALNO = ?", SerialNo)
+
+        For i = 1 To SensorCmdCount
+            If AllGasData.Read.GasName(i - 1) <> "---" Then
+                logOleDB.ExecuteSql("INSERT INTO CLATESTHIST (SERIALNO, MODEL, GASNO, GASNAME, CAL_DATE, CAL_BEFORE, CAL_AFTER, WRITEDATES) VALUES (?,?,?,?,?,?,?,?)",
+                                    SerialNo, Model, i, AllGasData.Read.GasName(i - 1),
+                                    LastCalibration.Read.CalDate(i - 1), LastCalibration.Read.Before(i - 1), LastCalibration.Read.After(i - 1), Now)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Writes the latest calibration (LastCalibration: date, before, after) into this detector's
+    ''' PORT row, whose CAL_DATEn the calibration due-date check reads. The body of every
+    ''' detector class's UpdatePortCal.
+    ''' </summary>
+    Protected Sub WritePortCal(ByVal logOleDB As General.OleDbCon)
+        WritePortResult(logOleDB, LastCalibration, "CAL_DATE", "CAL_BEFORE", "CAL_AFTER")
+    End Sub
+
+    ''' <summary>
+    ''' Writes the latest bump test (LastBump: date, result, concentration) into this detector's
+    ''' PORT row, whose BUMP_DATEn the bump due-date check reads. The body of every detector
+    ''' class's UpdatePortBump.
+    ''' </summary>
+    Protected Sub WritePortBump(ByVal logOleDB As General.OleDbCon)
+        WritePortResult(logOleDB, LastBump, "BUMP_DATE", "BUMP_RESULT", "BUMP_CONCENTRATION")
+    End Sub
+
+    ' Sets the PORT columns dateCol1.., beforeCol1.., afterCol1.. of this detector's row to the
+    ' dates, befores and afters of result, one per channel.
+    Private Sub WritePortResult(ByVal logOleDB As General.OleDbCon, ByVal result As StructureCommandResponse19, ByVal dateCol As String, ByVal beforeCol As String, ByVal afterCol As String)
+        Dim strSQL As String
+        Dim values As New List(Of Object)
+        Dim i As Integer
+
+        strSQL = "UPDATE PORT SET "
+        For i = 1 To SensorCmdCount
+            strSQL &= dateCol & i & " = ?," & beforeCol & i & " = ?," & afterCol & i & " = ?" & IIf(i < SensorCmdCount, ",", "")
+            values.Add(result.Read.CalDate(i - 1))
+            values.Add(result.Read.Before(i - 1))
+            values.Add(result.Read.After(i - 1))
+        Next
+        strSQL &= " WHERE ID = ?"
+        values.Add(ID)
+        logOleDB.ExecuteSql(strSQL, values.ToArray())
+    End Sub
 #End Region
 
 End Class

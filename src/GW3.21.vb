@@ -77,48 +77,26 @@ Partial Public Class GW3
             sqlInsert += "Gas2Name,Gas2Full,Gas2Desit,Gas2Enable,Gas2Point,Gas2Unit,"
             sqlInsert += "Gas2Max,Gas2Avr,Gas2Min,Gas2MaxDate,Gas2MinDate,Gas2Warning,Gas2Alarm,Gas2Stel,Gas2Twa,Gas2Ratio,Gas2Third,"
             sqlInsert += "Gas2_IRHiFs, Gas2_IRHiChg, Gas2_IRHiPnt, Gas2_IRHiUnit"
-            sqlInsert += ") Values ("
-            sqlInsert &= headNO & ","
-            sqlInsert &= "'" & "Bump Test" & "',"
-            sqlInsert &= "#" & Format((GasBase.Dates), LocaleDateFormat) & "#,"
-            sqlInsert &= "#" & Format((GasBase.Last), LocaleDateFormat) & "#,"
-            sqlInsert &= "'" & g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "',"
-            sqlInsert &= "'" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
-            sqlInsert &= "'" & g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
-            sqlInsert &= 10 & ","
-            sqlInsert &= "'" & SqlLiteral(Model) & "',"
-            sqlInsert &= "'" & SqlLiteral(RomNumber.Read) & "',"
-            sqlInsert &= GasBase.Interval & ","
-            sqlInsert &= GasBase.Sampling & ","
-            sqlInsert &= "'-----',"
-            sqlInsert &= GasBase.Dcount & ","
-            sqlInsert &= GasBase.LunchBreak & ","
-            sqlInsert &= GasBase.LEL_lo & ","
-            sqlInsert &= GasBase.LEL_hi & ","
-            sqlInsert &= GasBase.ppm_lo & ","
-            sqlInsert &= GasBase.ppm_hi & ","
-            sqlInsert &= GasBase.vol_lo & ","
-            sqlInsert &= GasBase.vol_hi & ","
-            sqlInsert &= GasBase.A1H & ","
+            sqlInsert += ") Values (?,'Bump Test',?,?,?,?,?,10,?,?,?,?,'-----',?,?,?,?,?,?,?,?,?,"
+            Dim values As New List(Of Object) From {headNO, GasBase.Dates, GasBase.Last, g_ClsOther.ChkNulls(GasBase.UserID, 16), g_ClsOther.ChkNulls(GasBase.StationID, 16), g_ClsOther.ChkNulls(GasBase.SerialNo, 20),
+                Model, RomNumber.Read, GasBase.Interval, GasBase.Sampling, GasBase.Dcount, GasBase.LunchBreak, GasBase.LEL_lo, GasBase.LEL_hi, GasBase.ppm_lo, GasBase.ppm_hi, GasBase.vol_lo, GasBase.vol_hi, GasBase.A1H}
             For loopIdx = 0 To SensorCount - 1
-                sqlInsert = sqlInsert & "'" & SqlLiteral(IIf(Len(GasLists(loopIdx).Names) > 0, GasLists(loopIdx).Names, " ")) & "','" & SqlLiteral(GasLists(loopIdx).FullScale) & "','" & SqlLiteral(GasLists(loopIdx).Digit) & "'," & IIf(GasLists(loopIdx).Enabled, "True", "False") & ","
-                sqlInsert = sqlInsert & GasLists(loopIdx).Points & ",'" & SqlLiteral(IIf(Len(GasLists(loopIdx).Units) > 0, GasLists(loopIdx).Units, " ")) & "','"
-                sqlInsert = sqlInsert & SqlLiteral(GasLists(loopIdx).Max) & "','" & SqlLiteral(GasLists(loopIdx).Avr) & "','" & SqlLiteral(GasLists(loopIdx).Min) & "',"
-                sqlInsert = sqlInsert & "#" & Format((GasLists(loopIdx).MaxDate), LocaleDateFormat) & "#,#" & Format((GasLists(loopIdx).MinDate), LocaleDateFormat) & "#,'"
-                sqlInsert = sqlInsert & SqlLiteral(GasLists(loopIdx).Warning) & "','" & SqlLiteral(GasLists(loopIdx).Alarm) & "','" & SqlLiteral(GasLists(loopIdx).Stel) & "','" & SqlLiteral(GasLists(loopIdx).Twa) & "'," & GasLists(loopIdx).Ratio & ",'" & SqlLiteral(GasLists(loopIdx).AlarmH) & "',"
-                sqlInsert = sqlInsert & GasLists(loopIdx).IR_Hi_FullScale & "," & GasLists(loopIdx).IR_Hi_Chg & "," & GasLists(loopIdx).IR_Hi_Point & ",'" & SqlLiteral(GasLists(loopIdx).IR_Hi_Unit) & "'"
-                sqlInsert = sqlInsert & IIf(loopIdx = SensorCount - 1, ");", ",")
+                sqlInsert = sqlInsert & "?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?" & IIf(loopIdx = SensorCount - 1, ");", ",")
+                values.AddRange(New Object() {IIf(Len(GasLists(loopIdx).Names) > 0, GasLists(loopIdx).Names, " "), CStr(GasLists(loopIdx).FullScale), CStr(GasLists(loopIdx).Digit), GasLists(loopIdx).Enabled,
+                    GasLists(loopIdx).Points, IIf(Len(GasLists(loopIdx).Units) > 0, GasLists(loopIdx).Units, " "), CStr(GasLists(loopIdx).Max), CStr(GasLists(loopIdx).Avr), CStr(GasLists(loopIdx).Min),
+                    GasLists(loopIdx).MaxDate, GasLists(loopIdx).MinDate, CStr(GasLists(loopIdx).Warning), CStr(GasLists(loopIdx).Alarm), CStr(GasLists(loopIdx).Stel), CStr(GasLists(loopIdx).Twa),
+                    GasLists(loopIdx).Ratio, CStr(GasLists(loopIdx).AlarmH), GasLists(loopIdx).IR_Hi_FullScale, GasLists(loopIdx).IR_Hi_Chg, GasLists(loopIdx).IR_Hi_Point, GasLists(loopIdx).IR_Hi_Unit})
             Next
-            logOleDB.ExecuteSql(sqlInsert)
+            logOleDB.ExecuteSql(sqlInsert, values.ToArray())
         End If ' end insert header
 
         For idx1 = 0 To mCount - 1
             'counts
             sqlstring = "SELECT count(*)"
             sqlstring += " FROM bump"
-            sqlstring &= " Where RelNo=" & headNO
-            sqlstring &= " And Dates=#" & Format((mDates(idx1)), LocaleDateFormat) & "#"
-            result = logOleDB.SelectSqlScalar(sqlstring)
+            sqlstring &= " Where RelNo=?"
+            sqlstring &= " And Dates=?"
+            result = logOleDB.SelectSqlScalar(sqlstring, headNO, mDates(idx1))
             If result = 0 Then
                 'NewID
                 sqlstring = "SELECT MAX(SEQNO)+1"
@@ -134,22 +112,24 @@ Partial Public Class GW3
                 sqlInsert += "Gas1_IRHiFs, Gas1_IRHiChg, Gas1_IRHiPnt, Gas1_IRHiUnit,"
                 sqlInsert += "Gas2Name,Gas2Full,Gas2Desit,Gas2Point,Gas2Unit,Gas2Ratio,Gas2Enable,Gas2Before,Gas2After,Gas2Judge,"
                 sqlInsert += "Gas2_IRHiFs, Gas2_IRHiChg, Gas2_IRHiPnt, Gas2_IRHiUnit "
-                sqlInsert += ") Values ("
-                sqlInsert &= count & "," & headNO & ",'" & g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "','" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "','" & g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
+                sqlInsert += ") Values (?,?,?,?,?,"
+                Dim values As New List(Of Object) From {count, headNO, g_ClsOther.ChkNulls(GasBase.UserID, 16), g_ClsOther.ChkNulls(GasBase.StationID, 16), g_ClsOther.ChkNulls(GasBase.SerialNo, 20)}
                 ' A record made by this bump (on or after the PC's test time) carries the cradle,
                 ' the PC time and the error code; older records get the "no PC date" sentinel.
                 If calDatePc <> #12/31/1899# AndAlso mDates(idx1) >= calDatePc Then
-                    sqlInsert &= "#" & Format((Now), LocaleDateFormat) & "#,#" & Format((mDates(idx1)), LocaleDateFormat) & "#," & GasBase.LunchBreak & ",'" & SqlLiteral(cradleName) & "',#" & Format((calDatePc), LocaleDateFormat) & "#," & err & ","
+                    sqlInsert &= "?,?,?,?,?,?,"
+                    values.AddRange(New Object() {Now, mDates(idx1), GasBase.LunchBreak, cradleName, calDatePc, err})
                 Else
-                    sqlInsert &= "#" & Format((Now), LocaleDateFormat) & "#,#" & Format((mDates(idx1)), LocaleDateFormat) & "#," & GasBase.LunchBreak & ",'',#12/31/1899#, 0,"
+                    sqlInsert &= "?,?,?,'',#12/31/1899#, 0,"
+                    values.AddRange(New Object() {Now, mDates(idx1), GasBase.LunchBreak})
                 End If
                 For loopIdx = 0 To SensorCount - 1
-                    sqlInsert &= "'" & SqlLiteral(GasLists(loopIdx).Names) & "','" & SqlLiteral(GasLists(loopIdx).FullScale) & "','" & SqlLiteral(GasLists(loopIdx).Digit) & "','" & SqlLiteral(GasLists(loopIdx).Points) & "','" & SqlLiteral(GasLists(loopIdx).Units) & "','" & SqlLiteral(GasLists(loopIdx).Ratio) & "',"
-                    sqlInsert &= GasLists(loopIdx).Enabled & ",'" & SqlLiteral(GasDataHist(loopIdx, idx1).Before) & "','" & SqlLiteral(GasDataHist(loopIdx, idx1).After) & "'," & GasDataHist(loopIdx, idx1).BumpJudge & ","
-                    sqlInsert = sqlInsert & GasLists(loopIdx).IR_Hi_FullScale & "," & GasLists(loopIdx).IR_Hi_Chg & "," & GasLists(loopIdx).IR_Hi_Point & ",'" & SqlLiteral(GasLists(loopIdx).IR_Hi_Unit) & "'"
-                    sqlInsert = sqlInsert & IIf(loopIdx = SensorCount - 1, ");", ",")
+                    sqlInsert = sqlInsert & "?,?,?,?,?,?,?,?,?,?,?,?,?,?" & IIf(loopIdx = SensorCount - 1, ");", ",")
+                    values.AddRange(New Object() {GasLists(loopIdx).Names, CStr(GasLists(loopIdx).FullScale), CStr(GasLists(loopIdx).Digit), CStr(GasLists(loopIdx).Points), GasLists(loopIdx).Units, CStr(GasLists(loopIdx).Ratio),
+                        GasLists(loopIdx).Enabled, CStr(GasDataHist(loopIdx, idx1).Before), CStr(GasDataHist(loopIdx, idx1).After), GasDataHist(loopIdx, idx1).BumpJudge,
+                        GasLists(loopIdx).IR_Hi_FullScale, GasLists(loopIdx).IR_Hi_Chg, GasLists(loopIdx).IR_Hi_Point, GasLists(loopIdx).IR_Hi_Unit})
                 Next
-                logOleDB.ExecuteSql(sqlInsert)
+                logOleDB.ExecuteSql(sqlInsert, values.ToArray())
             End If
         Next
 
@@ -160,68 +140,16 @@ Partial Public Class GW3
         End If
     End Sub
 
-    ''' <summary>
-    ''' Keeps the latest calibration the detector reports (LastCalibration) in CLATESTHIST: the
-    ''' detector's rows are replaced by one row per used channel with its date, before and after.
-    ''' </summary>
     Public Overrides Sub InsertLastCalHist(ByVal logOleDB As General.OleDbCon)
-        Dim strSQL As String
-        Dim i As Integer
-
-        strSQL = "DELETE FROM CLATESTHIST"
-        strSQL &= " WHERE SERIALNO = " & logOleDB.Val2SqlStr(SerialNo)
-        logOleDB.ExecuteSql(strSQL)
-
-        For i = 1 To SensorCmdCount
-            If AllGasData.Read.GasName(i - 1) <> GasName.Empty Then
-                strSQL = "INSERT INTO CLATESTHIST (SERIALNO, MODEL, GASNO, GASNAME, CAL_DATE, CAL_BEFORE, CAL_AFTER, WRITEDATES) VALUES ("
-                strSQL &= logOleDB.Val2SqlStr(SerialNo) & ","
-                strSQL &= logOleDB.Val2SqlStr(Model) & ","
-                strSQL &= logOleDB.Val2SqlStr(i) & ","
-                strSQL &= logOleDB.Val2SqlStr(AllGasData.Read.GasName(i - 1)) & ","
-                strSQL &= logOleDB.Val2SqlStr(LastCalibration.Read.CalDate(i - 1)) & ","
-                strSQL &= logOleDB.Val2SqlStr(LastCalibration.Read.Before(i - 1)) & ","
-                strSQL &= logOleDB.Val2SqlStr(LastCalibration.Read.After(i - 1)) & ","
-                strSQL &= logOleDB.Val2SqlStr(Now) & ")"
-                logOleDB.ExecuteSql(strSQL)
-            End If
-        Next
+        WriteLastCalHist(logOleDB)
     End Sub
 
-    ''' <summary>
-    ''' Writes the latest calibration (LastCalibration: date, before, after) into this detector's
-    ''' PORT row, whose CAL_DATEn the calibration due-date check reads.
-    ''' </summary>
     Public Overrides Sub UpdatePortCal(ByVal logOleDB As General.OleDbCon)
-        Dim strSQL As String
-        Dim i As Integer
-
-        strSQL = "UPDATE PORT SET "
-        For i = 1 To SensorCmdCount
-            strSQL &= "CAL_DATE" & i & " = " & logOleDB.Val2SqlStr(LastCalibration.Read.CalDate(i - 1)) & ","
-            strSQL &= "CAL_BEFORE" & i & " = " & logOleDB.Val2SqlStr(LastCalibration.Read.Before(i - 1)) & ","
-            strSQL &= "CAL_AFTER" & i & " = " & logOleDB.Val2SqlStr(LastCalibration.Read.After(i - 1)) & IIf(i < SensorCmdCount, ",", "")
-        Next
-        strSQL &= " WHERE ID = " & ID
-        logOleDB.ExecuteSql(strSQL)
+        WritePortCal(logOleDB)
     End Sub
 
-    ''' <summary>
-    ''' Writes the latest bump test (LastBump: date, result, concentration) into this detector's
-    ''' PORT row, whose BUMP_DATEn the bump due-date check reads.
-    ''' </summary>
     Public Overrides Sub UpdatePortBump(ByVal logOleDB As General.OleDbCon)
-        Dim strSQL As String
-        Dim i As Integer
-
-        strSQL = "UPDATE PORT SET "
-        For i = 1 To SensorCmdCount
-            strSQL &= "BUMP_DATE" & i & " = " & logOleDB.Val2SqlStr(LastBump.Read.CalDate(i - 1)) & ","
-            strSQL &= "BUMP_RESULT" & i & " = " & logOleDB.Val2SqlStr(LastBump.Read.Before(i - 1)) & ","
-            strSQL &= "BUMP_CONCENTRATION" & i & " = " & logOleDB.Val2SqlStr(LastBump.Read.After(i - 1)) & IIf(i < SensorCmdCount, ",", "")
-        Next
-        strSQL &= " WHERE ID = " & ID
-        logOleDB.ExecuteSql(strSQL)
+        WritePortBump(logOleDB)
     End Sub
 
 End Class

@@ -587,9 +587,8 @@ Partial Public Class GX6100
                 Return err
             End If
 
-            ' The bound is inclusive, so SensorCmd7Count + 1 digits are read, one character each
-            ' from offset 10.
-            For i As Integer = 0 To SensorCmd7Count       '2or3
+            ' One digit per channel from offset 10.
+            For i As Integer = 0 To SensorCmd7Count - 1       '2or3
                 m_ZeroSuppress.Data(i) = CInt(reply.Substring(10 + i, 1))
             Next
 

@@ -562,6 +562,7 @@ Partial Public Class GX6100
         Try
             ' Reset so that a failed read does not leave older notice values in m_MR.
             m_MR = Nothing
+            ReDim m_MR.R.OnOff.Ch(6)
             m_CommTimeOut = g_Setting.TimeOutA
             Dim strCMD As String
             Dim strMode As String

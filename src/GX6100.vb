@@ -178,12 +178,12 @@ Partial Public Class GX6100
 		MyBase.New()
 		m_StartTime = Now()
 		m_Model = "GX-6100"
-		m_SensorCmdCount = 6
+		m_SensorCmdCount = 7
 		m_SensorCmd7Count = 7
 		m_SensorCount = 6
 		m_SensorDataCount = 6
 		m_TrendSuffix = ".Das"
-		' ReDim takes an upper bound, so SensorCmdCount - 1 gives exactly 6 elements, 0 to 5.
+		' ReDim takes an upper bound, so SensorCmdCount - 1 gives exactly 7 elements, 0 to 6.
 		ReDim m_Sensor(m_SensorCmdCount - 1)
 		ReDim m_Point.Read.Point(SensorCmdCount - 1)
 		ReDim m_unit.Read.Data(SensorCmdCount - 1)
@@ -232,6 +232,10 @@ Partial Public Class GX6100
 		ReDim m_NowDensityValue.Read.SensorValue(SensorCmdCount - 1)
 		ReDim m_ADValue.Read.Ch(22)
 		ReDim m_UG.R.Ch(SensorCmdCount - 1)
+		ReDim m_LY.R.Lower.Ch(6)
+		ReDim m_LY.R.Upper.Ch(6)
+		ReDim m_SW.R.Ch(6)
+		ReDim m_BW.R.Ch(6)
 		ReDim m_GasCalibration.Write.SensorIsOK(SensorCmdCount - 1)
 		ReDim m_GasCalibration.Write.SensorIsOK(SensorCmdCount - 1)
 

@@ -8,9 +8,11 @@ Namespace General
 
     ''' <summary>
     ''' One connection to a Jet database (.mdb), opened in the constructor and closed by Disconnect.
-    ''' All SQL comes in as text. An outer transaction (BeginTrans) can hold nested ones (Begin), so
-    ''' a part that fails is rolled back alone while the outer transaction keeps the parts that
-    ''' succeeded. Errors are not caught here; they reach the caller.
+    ''' SQL comes in as text, with values either written into it or, in the overloads taking
+    ''' values, given for its "?" placeholders in order. An outer transaction (BeginTrans) can
+    ''' hold nested ones (Begin), so a part that fails is rolled back alone while the outer
+    ''' transaction keeps the parts that succeeded. Errors are not caught here; they reach the
+    ''' caller.
     ''' </summary>
     Public Class OleDbCon
 
@@ -89,6 +91,15 @@ Namespace General
         End Function
 
         ''' <summary>
+        ''' As ExecuteSql, with values for the "?" placeholders of sql, in order.
+        ''' </summary>
+        Public Function ExecuteSql(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
+            Using cmd As OleDbCommand = NewCommand(sql, values)
+                Return cmd.ExecuteNonQuery()
+            End Using
+        End Function
+
+        ''' <summary>
         ''' Runs a SELECT and returns its reader; the caller closes it.
         ''' </summary>
         Public Function SelectSql(ByVal sql As String) As OleDbDataReader
@@ -97,11 +108,27 @@ Namespace General
         End Function
 
         ''' <summary>
+        ''' As SelectSql, with values for the "?" placeholders of sql, in order.
+        ''' </summary>
+        Public Function SelectSql(ByVal sql As String, ByVal ParamArray values() As Object) As OleDbDataReader
+            Return NewCommand(sql, values).ExecuteReader()
+        End Function
+
+        ''' <summary>
         ''' Returns the first column of the first row: DBNull.Value for NULL, Nothing when there is
         ''' no row.
         ''' </summary>
         Public Function SelectSqlScalar(ByVal sql As String) As Object
             Using cmd As New OleDbCommand(sql, m_Connection, CurrentTransaction())
+                Return cmd.ExecuteScalar()
+            End Using
+        End Function
+
+        ''' <summary>
+        ''' As SelectSqlScalar, with values for the "?" placeholders of sql, in order.
+        ''' </summary>
+        Public Function SelectSqlScalar(ByVal sql As String, ByVal ParamArray values() As Object) As Object
+            Using cmd As OleDbCommand = NewCommand(sql, values)
                 Return cmd.ExecuteScalar()
             End Using
         End Function
@@ -196,6 +223,18 @@ Namespace General
                 Case Else
                     Return "'" & Replace(value.ToString(), "'", "''") & "'"
             End Select
+        End Function
+
+        ''' <summary>
+        ''' A command in the current transaction with one parameter per value. As in Val2SqlStr, a
+        ''' value that is Nothing (a string not set) is '' and DBNull is NULL.
+        ''' </summary>
+        Private Function NewCommand(ByVal sql As String, ByVal values() As Object) As OleDbCommand
+            Dim cmd As New OleDbCommand(sql, m_Connection, CurrentTransaction())
+            For Each value As Object In values
+                cmd.Parameters.Add(New OleDbParameter("?", If(value, "")))
+            Next
+            Return cmd
         End Function
 
         Private Function CurrentTransaction() As OleDbTransaction

@@ -81,40 +81,19 @@ Partial Public Class NineK
                         "Gas" & (i + 1) & "Warning,Gas" & (i + 1) & "Alarm,Gas" & (i + 1) & "Stel,Gas" & (i + 1) & "Twa,Gas" & (i + 1) & "Ratio,Gas" & (i + 1) & "Third," & _
                         "Gas" & (i + 1) & "_IRHiFs,Gas" & (i + 1) & "_IRHiChg,Gas" & (i + 1) & "_IRHiPnt,Gas" & (i + 1) & "_IRHiUnit"
         Next
-        sql = sql & ") Values ("
-        sql = sql & SeqNo & ","
-        sql = sql & "'" & IIf(Len(GasBase.Names) > 0, Replace(GasBase.Names, "'", "''"), " ") & "',"
-        sql = sql & "#" & Format(GasBase.Dates, LocaleDateFormat) & "#,"
-        sql = sql & "#" & Format(GasBase.Last, LocaleDateFormat) & "#,"
-        sql = sql & "'" & g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "',"
-        sql = sql & "'" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
-        sql = sql & "'" & g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
-        sql = sql & HeaderTypeEnums.enumHeadAlarm & ","
-        sql = sql & "'" & Replace(Model, "'", "''") & "',"
-        sql = sql & "'" & Replace(RomNumber.Read, "'", "''") & "',"
-        sql = sql & GasBase.Interval & ","
-        sql = sql & GasBase.Sampling & ","
-        sql = sql & "'" & IIf(Len(GasBase.FolderID) > 0, Replace(GasBase.FolderID, "'", "''"), " ") & "',"
-        sql = sql & GasBase.Dcount & ","
-        sql = sql & GasBase.LunchBreak & ","
-        sql = sql & GasBase.LEL_lo & ","
-        sql = sql & GasBase.LEL_hi & ","
-        sql = sql & GasBase.ppm_lo & ","
-        sql = sql & GasBase.ppm_hi & ","
-        sql = sql & GasBase.vol_lo & ","
-        sql = sql & GasBase.vol_hi & ","
-        sql = sql & GasBase.A1H & ","
+        sql = sql & ") Values (?,?,?,?,?,?,?," & HeaderTypeEnums.enumHeadAlarm & ",?,?,?,?,?,?,?,?,?,?,?,?,?,?,"
+        Dim values As New List(Of Object) From {SeqNo, IIf(Len(GasBase.Names) > 0, GasBase.Names, " "), GasBase.Dates, GasBase.Last,
+            g_ClsOther.ChkNulls(GasBase.UserID, 16), g_ClsOther.ChkNulls(GasBase.StationID, 16), g_ClsOther.ChkNulls(GasBase.SerialNo, 20),
+            Model, RomNumber.Read, GasBase.Interval, GasBase.Sampling, IIf(Len(GasBase.FolderID) > 0, GasBase.FolderID, " "),
+            GasBase.Dcount, GasBase.LunchBreak, GasBase.LEL_lo, GasBase.LEL_hi, GasBase.ppm_lo, GasBase.ppm_hi, GasBase.vol_lo, GasBase.vol_hi, GasBase.A1H}
         For i = 0 To UBound(GasLists)
-            sql = sql & "'" & IIf(Len(GasLists(i).Names) > 0, Replace(GasLists(i).Names, "'", "''"), " ") & "','" & GasLists(i).FullScale & "','" & GasLists(i).Digit & "'," & _
-                IIf(GasLists(i).Enabled = True, "True", "False") & ","
-            sql = sql & GasLists(i).Points & ",'" & IIf(Len(GasLists(i).Units) > 0, Replace(GasLists(i).Units, "'", "''"), " ") & "','" & GasLists(i).Upper_Limit & "','"
-            sql = sql & GasLists(i).Max & "','" & GasLists(i).Avr & "','" & GasLists(i).Min & "',"
-            sql = sql & "#" & Format(GasLists(i).MaxDate, LocaleDateFormat) & "#,#" & Format(GasLists(i).MinDate, LocaleDateFormat) & "#,'"
-            sql = sql & GasLists(i).Warning & "','" & GasLists(i).Alarm & "','" & GasLists(i).Stel & "','" & GasLists(i).Twa & "'," & GasLists(i).Ratio & ",'" & GasLists(i).AlarmH & "',"
-            sql = sql & GasLists(i).IR_Hi_FullScale & "," & GasLists(i).IR_Hi_Chg & "," & GasLists(i).IR_Hi_Point & ",'" & Replace(GasLists(i).IR_Hi_Unit & "", "'", "''") & "'"
-            sql = sql & IIf(i = UBound(GasLists), ");", ",")
+            sql = sql & "?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?" & IIf(i = UBound(GasLists), ");", ",")
+            values.AddRange(New Object() {IIf(Len(GasLists(i).Names) > 0, GasLists(i).Names, " "), CStr(GasLists(i).FullScale), CStr(GasLists(i).Digit), GasLists(i).Enabled,
+                GasLists(i).Points, IIf(Len(GasLists(i).Units) > 0, GasLists(i).Units, " "), CStr(GasLists(i).Upper_Limit), CStr(GasLists(i).Max), CStr(GasLists(i).Avr), CStr(GasLists(i).Min),
+                GasLists(i).MaxDate, GasLists(i).MinDate, CStr(GasLists(i).Warning), CStr(GasLists(i).Alarm), CStr(GasLists(i).Stel), CStr(GasLists(i).Twa),
+                GasLists(i).Ratio, CStr(GasLists(i).AlarmH), GasLists(i).IR_Hi_FullScale, GasLists(i).IR_Hi_Chg, GasLists(i).IR_Hi_Point, GasLists(i).IR_Hi_Unit & ""})
         Next
-        logOleDB.ExecuteSql(sql)
+        logOleDB.ExecuteSql(sql, values.ToArray())
     End Sub
 #End Region
 
@@ -209,50 +188,27 @@ Partial Public Class NineK
                             "Gas" & (i + 1) & "Warning,Gas" & (i + 1) & "Alarm,Gas" & (i + 1) & "Stel,Gas" & (i + 1) & "Twa,Gas" & (i + 1) & "Ratio,Gas" & (i + 1) & "Third," & _
                             "Gas" & (i + 1) & "_IRHiFs,Gas" & (i + 1) & "_IRHiChg,Gas" & (i + 1) & "_IRHiPnt,Gas" & (i + 1) & "_IRHiUnit"
             Next
-            sql = sql & ") Values ("
-            sql = sql & seq & ","
-            sql = sql & "'Alarm Events',"
-            sql = sql & "#" & Format(GasBase.Dates, LocaleDateFormat) & "#,"
-            sql = sql & "#" & Format(GasBase.Last, LocaleDateFormat) & "#,"
-            sql = sql & "'" & g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "',"
-            sql = sql & "'" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
-            sql = sql & "'" & g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
-            sql = sql & HeaderTypeEnums.enumHeadAlarmEvent & ","
-            sql = sql & "'" & Replace(Model, "'", "''") & "',"
-            sql = sql & "'" & Replace(RomNumber.Read, "'", "''") & "',"
-            sql = sql & GasBase.Interval & ","
-            sql = sql & GasBase.Sampling & ","
-            sql = sql & "'-----',"
-            sql = sql & GasBase.Dcount & ","
-            sql = sql & GasBase.LunchBreak & ","
-            sql = sql & GasBase.LEL_lo & ","
-            sql = sql & GasBase.LEL_hi & ","
-            sql = sql & GasBase.ppm_lo & ","
-            sql = sql & GasBase.ppm_hi & ","
-            sql = sql & GasBase.vol_lo & ","
-            sql = sql & GasBase.vol_hi & ","
-            sql = sql & GasBase.A1H & ","
+            sql = sql & ") Values (?,'Alarm Events',?,?,?,?,?," & HeaderTypeEnums.enumHeadAlarmEvent & ",?,?,?,?,'-----',?,?,?,?,?,?,?,?,?,"
+            Dim values As New List(Of Object) From {seq, GasBase.Dates, GasBase.Last, g_ClsOther.ChkNulls(GasBase.UserID, 16), g_ClsOther.ChkNulls(GasBase.StationID, 16), g_ClsOther.ChkNulls(GasBase.SerialNo, 20),
+                Model, RomNumber.Read, GasBase.Interval, GasBase.Sampling, GasBase.Dcount, GasBase.LunchBreak, GasBase.LEL_lo, GasBase.LEL_hi, GasBase.ppm_lo, GasBase.ppm_hi, GasBase.vol_lo, GasBase.vol_hi, GasBase.A1H}
             For i = 0 To 3
-                sql = sql & "'" & IIf(Len(GasLists(i).Names) > 0, Replace(GasLists(i).Names, "'", "''"), " ") & "','" & GasLists(i).FullScale & "','" & GasLists(i).Digit & "'," & _
-                    IIf(GasLists(i).Enabled = True, "True", "False") & ","
-                sql = sql & GasLists(i).Points & ",'" & IIf(Len(GasLists(i).Units) > 0, Replace(GasLists(i).Units, "'", "''"), " ") & "','"
-                sql = sql & GasLists(i).Max & "','" & GasLists(i).Avr & "','" & GasLists(i).Min & "',"
-                sql = sql & "#" & Format(GasLists(i).MaxDate, LocaleDateFormat) & "#,#" & Format(GasLists(i).MinDate, LocaleDateFormat) & "#,'"
-                sql = sql & GasLists(i).Warning & "','" & GasLists(i).Alarm & "','" & GasLists(i).Stel & "','" & GasLists(i).Twa & "'," & GasLists(i).Ratio & ",'" & GasLists(i).AlarmH & "',"
-                sql = sql & GasLists(i).IR_Hi_FullScale & "," & GasLists(i).IR_Hi_Chg & "," & GasLists(i).IR_Hi_Point & ",'" & Replace(GasLists(i).IR_Hi_Unit & "", "'", "''") & "'"
-                sql = sql & IIf(i = 3, ");", ",")
+                sql = sql & "?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?" & IIf(i = 3, ");", ",")
+                values.AddRange(New Object() {IIf(Len(GasLists(i).Names) > 0, GasLists(i).Names, " "), CStr(GasLists(i).FullScale), CStr(GasLists(i).Digit), GasLists(i).Enabled,
+                    GasLists(i).Points, IIf(Len(GasLists(i).Units) > 0, GasLists(i).Units, " "), CStr(GasLists(i).Max), CStr(GasLists(i).Avr), CStr(GasLists(i).Min),
+                    GasLists(i).MaxDate, GasLists(i).MinDate, CStr(GasLists(i).Warning), CStr(GasLists(i).Alarm), CStr(GasLists(i).Stel), CStr(GasLists(i).Twa),
+                    GasLists(i).Ratio, CStr(GasLists(i).AlarmH), GasLists(i).IR_Hi_FullScale, GasLists(i).IR_Hi_Chg, GasLists(i).IR_Hi_Point, GasLists(i).IR_Hi_Unit & ""})
             Next
-            logOleDB.ExecuteSql(sql)
+            logOleDB.ExecuteSql(sql, values.ToArray())
         End If
 
         For j As Long = 0 To mDataCount - 1
             sql = "SELECT count(*)"
             sql = sql & " FROM Alarm_Event"
-            sql = sql & " Where RelNo=" & seq
-            sql = sql & " And GasNo=" & GasDatas(j).GasNo
-            sql = sql & " And Dates=#" & Format(GasDatas(j).Dates, LocaleDateFormat) & "#"
-            sql = sql & " And Alarm_Type = " & GasDatas(j).Events & ";"
-            obj = logOleDB.SelectSqlScalar(sql)
+            sql = sql & " Where RelNo=?"
+            sql = sql & " And GasNo=?"
+            sql = sql & " And Dates=?"
+            sql = sql & " And Alarm_Type = ?;"
+            obj = logOleDB.SelectSqlScalar(sql, seq, GasDatas(j).GasNo, GasDatas(j).Dates, GasDatas(j).Events)
             If CInt(obj) = 0 Then
                 obj = logOleDB.SelectSqlScalar("SELECT MAX(SEQNO)+1 FROM Alarm_Event")
                 If obj Is System.DBNull.Value Then
@@ -261,19 +217,15 @@ Partial Public Class NineK
                     itmp = CLng(obj)
                 End If
 
-                sql = "Insert Into Alarm_Event(SeqNo,RelNo,GasNo,GasName,Alarm_Type,Dates) Values ("
-                sql = sql & itmp & ","
-                sql = sql & seq & ","
-                sql = sql & GasDatas(j).GasNo & ","
+                sql = "Insert Into Alarm_Event(SeqNo,RelNo,GasNo,GasName,Alarm_Type,Dates) Values (?,?,?,?,?,?)"
+                Dim gasName As String
                 If GasDatas(j).GasNo = &HF Then
-                    sql = sql & "'Body',"
+                    gasName = "Body"
                 Else
-                    sql = sql & "'" & Replace(g_ClsOther.GasNameAndUnitStr(GasLists(GasDatas(j).GasNo).Names, GasLists(GasDatas(j).GasNo).Units, _
-                                              GasLists(GasDatas(j).GasNo).FullScale, GasLists(GasDatas(j).GasNo).Points), "'", "''") & "',"
+                    gasName = g_ClsOther.GasNameAndUnitStr(GasLists(GasDatas(j).GasNo).Names, GasLists(GasDatas(j).GasNo).Units, _
+                                                           GasLists(GasDatas(j).GasNo).FullScale, GasLists(GasDatas(j).GasNo).Points)
                 End If
-                sql = sql & GasDatas(j).Events & ","
-                sql = sql & "#" & Format(GasDatas(j).Dates, LocaleDateFormat) & "#)"
-                logOleDB.ExecuteSql(sql)
+                logOleDB.ExecuteSql(sql, itmp, seq, GasDatas(j).GasNo, gasName, GasDatas(j).Events, GasDatas(j).Dates)
             End If
         Next
     End Sub

@@ -88,48 +88,25 @@ Partial Public Class Welretro
             sqlstr &= "Gas2Name,Gas2Full,Gas2Desit,Gas2Enable,Gas2Point,Gas2Unit,"
             sqlstr &= "Gas2Max,Gas2Avr,Gas2Min,Gas2MaxDate,Gas2MinDate,Gas2Warning,Gas2Alarm,Gas2Stel,Gas2Twa,Gas2Ratio,Gas2Third,"
             sqlstr &= "Gas2_IRHiFs, Gas2_IRHiChg, Gas2_IRHiPnt, Gas2_IRHiUnit "
-            sqlstr &= ") Values ("
-            sqlstr &= seqno & ","
-            sqlstr &= "'Calibration Histories',"
-            sqlstr &= "#" & Format(GasBase.Dates, LocaleDateFormat) & "#,"
-            sqlstr &= "#" & Format(GasBase.Last, LocaleDateFormat) & "#,"
-            sqlstr &= "'" & g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "',"
-            sqlstr &= "'" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
-            sqlstr &= "'" & g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
-            sqlstr &= 3 & ","
-            sqlstr &= "'" & ToSqlText(Model) & "',"
-            sqlstr &= "'" & ToSqlText(RomNumber.Read) & "',"
-            sqlstr &= GasBase.Interval & ","
-            sqlstr &= GasBase.Sampling & ","
-            sqlstr &= "'-----',"
-            sqlstr &= GasBase.Dcount & ","
-            sqlstr &= GasBase.LunchBreak & ","
-            sqlstr &= GasBase.LEL_lo & ","
-            sqlstr &= GasBase.LEL_hi & ","
-            sqlstr &= GasBase.ppm_lo & ","
-            sqlstr &= GasBase.ppm_hi & ","
-            sqlstr &= GasBase.vol_lo & ","
-            sqlstr &= GasBase.vol_hi & ","
-            sqlstr &= GasBase.A1H & ","
+            sqlstr &= ") Values (?,'Calibration Histories',?,?,?,?,?,3,?,?,?,?,'-----',?,?,?,?,?,?,?,?,?,"
+            Dim values As New List(Of Object) From {seqno, GasBase.Dates, GasBase.Last, g_ClsOther.ChkNulls(GasBase.UserID, 16), g_ClsOther.ChkNulls(GasBase.StationID, 16), g_ClsOther.ChkNulls(GasBase.SerialNo, 20),
+                Model, RomNumber.Read, GasBase.Interval, GasBase.Sampling, GasBase.Dcount, GasBase.LunchBreak, GasBase.LEL_lo, GasBase.LEL_hi, GasBase.ppm_lo, GasBase.ppm_hi, GasBase.vol_lo, GasBase.vol_hi, GasBase.A1H}
             For i = 0 To SensorCount - 1
-                sqlstr &= "'" & IIf(Len(GasLists(i).Names) > 0, ToSqlText(GasLists(i).Names), " ") & "','" & GasLists(i).FullScale & "','" & GasLists(i).Digit & "'," & IIf(GasLists(i).Enabled, "True", "False") & ","
-                sqlstr &= GasLists(i).Points & ",'" & IIf(Len(GasLists(i).Units) > 0, ToSqlText(GasLists(i).Units), " ") & "','"
-                sqlstr &= GasLists(i).Max & "','" & GasLists(i).Avr & "','" & GasLists(i).Min & "',"
-                sqlstr &= "#" & Format(GasLists(i).MaxDate, LocaleDateFormat) & "#,#" & Format(GasLists(i).MinDate, LocaleDateFormat) & "#,'"
-                sqlstr &= GasLists(i).Warning & "','" & GasLists(i).Alarm & "','" & GasLists(i).Stel & "','" & GasLists(i).Twa & "',"
-                sqlstr &= GasLists(i).Ratio & ",'" & GasLists(i).AlarmH & "',"
-                sqlstr &= GasLists(i).IR_Hi_FullScale & "," & GasLists(i).IR_Hi_Chg & "," & GasLists(i).IR_Hi_Point & ",'" & ToSqlText(GasLists(i).IR_Hi_Unit) & "'"
-                sqlstr &= IIf(i = SensorCount - 1, ");", ",")
+                sqlstr &= "?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?" & IIf(i = SensorCount - 1, ");", ",")
+                values.AddRange(New Object() {IIf(Len(GasLists(i).Names) > 0, GasLists(i).Names, " "), CStr(GasLists(i).FullScale), CStr(GasLists(i).Digit), GasLists(i).Enabled,
+                    GasLists(i).Points, IIf(Len(GasLists(i).Units) > 0, GasLists(i).Units, " "), CStr(GasLists(i).Max), CStr(GasLists(i).Avr), CStr(GasLists(i).Min),
+                    GasLists(i).MaxDate, GasLists(i).MinDate, CStr(GasLists(i).Warning), CStr(GasLists(i).Alarm), CStr(GasLists(i).Stel), CStr(GasLists(i).Twa),
+                    GasLists(i).Ratio, CStr(GasLists(i).AlarmH), GasLists(i).IR_Hi_FullScale, GasLists(i).IR_Hi_Chg, GasLists(i).IR_Hi_Point, GasLists(i).IR_Hi_Unit})
             Next
-            logOleDB.ExecuteSql(sqlstr)
+            logOleDB.ExecuteSql(sqlstr, values.ToArray())
         End If
 
         For j = 0 To mCount - 1
             sqlstr = "SELECT count(*)"
             sqlstr &= " FROM cHistory"
-            sqlstr &= " Where RelNo=" & seqno
-            sqlstr &= " And Dates=#" & Format(mDates(j), LocaleDateFormat) & "#"
-            Dim obj As Object = logOleDB.SelectSqlScalar(sqlstr)
+            sqlstr &= " Where RelNo=?"
+            sqlstr &= " And Dates=?"
+            Dim obj As Object = logOleDB.SelectSqlScalar(sqlstr, seqno, mDates(j))
             If obj = 0 Then
                 sqlstr = "SELECT MAX(SEQNO)+1"
                 sqlstr &= " FROM cHistory"
@@ -149,10 +126,11 @@ Partial Public Class Welretro
                 sqlstr &= "GAS2JUDGE, GAS2WARNING, GAS2ALARM, GAS2THIRD,"
                 sqlstr &= "GAS2APPLIED, GAS2APPLIED_ZERO, GAS2ZERO_JUDGE, GAS2BEFORE_ZERO, GAS2AFTER_ZERO,"
                 sqlstr &= "Gas2_IRHiFs, Gas2_IRHiChg, Gas2_IRHiPnt, Gas2_IRHiUnit "
-                sqlstr &= ") Values ("
-                sqlstr &= calseq & "," & seqno & ",'" & g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "','" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "','" & g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
+                sqlstr &= ") Values (?,?,?,?,?,"
+                Dim values As New List(Of Object) From {calseq, seqno, g_ClsOther.ChkNulls(GasBase.UserID, 16), g_ClsOther.ChkNulls(GasBase.StationID, 16), g_ClsOther.ChkNulls(GasBase.SerialNo, 20)}
                 If calDatePc <> #12/31/1899# AndAlso mDates(j) >= calDatePc Then
-                    sqlstr &= "#" & Format(Now, LocaleDateFormat) & "#,#" & Format(mDates(j), LocaleDateFormat) & "#," & GasBase.LunchBreak & ",'" & ToSqlText(cradleName) & "',#" & Format(calDatePc, LocaleDateFormat) & "#," & err & ","
+                    sqlstr &= "?,?,?,?,?,?,"
+                    values.AddRange(New Object() {Now, mDates(j), GasBase.LunchBreak, cradleName, calDatePc, err})
                     For i = 0 To SensorCount - 1
                         GasDataHist(i, j).Applied = m_SDMCal(i).Applied
                         GasDataHist(i, j).AppliedZero = m_SDMCal(i).AppliedZero
@@ -160,18 +138,21 @@ Partial Public Class Welretro
                         GasDataHist(i, j).BeforeZero = m_SDMCal(i).BeforeZero
                         GasDataHist(i, j).AfterZero = m_SDMCal(i).AfterZero
                     Next
-                    sqlstr &= "'" & ToSqlText(Cradle.TemperHumid.Data1) & "','" & ToSqlText(Cradle.TemperHumid.Data2) & "',"
+                    sqlstr &= "?,?,"
+                    values.AddRange(New Object() {Cradle.TemperHumid.Data1, Cradle.TemperHumid.Data2})
                 Else
-                    sqlstr &= "#" & Format(Now, LocaleDateFormat) & "#,#" & Format(mDates(j), LocaleDateFormat) & "#," & GasBase.LunchBreak & ",'',#12/31/1899#, 0,"
+                    sqlstr &= "?,?,?,'',#12/31/1899#, 0,"
+                    values.AddRange(New Object() {Now, mDates(j), GasBase.LunchBreak})
                     sqlstr &= "'*****','*****',"
                 End If
                 For i = 0 To SensorCount - 1
-                    sqlstr &= "'" & ToSqlText(GasDataHist(i, j).GasName) & "','" & GasDataHist(i, j).FullScale & "','" & GasDataHist(i, j).Digit & "','" & GasDataHist(i, j).point & "','" & ToSqlText(GasDataHist(i, j).unit) & "','" & GasDataHist(i, j).Ratio & "',"
-                    sqlstr &= GasDataHist(i, j).Enabled & ",'" & GasDataHist(i, j).Before & "','" & GasDataHist(i, j).After & "','" & GasDataHist(i, j).BumpJudge & "','" & GasDataHist(i, j).Warn & "','" & GasDataHist(i, j).Alarm & "','" & GasDataHist(i, j).AlarmH & "','" & GasDataHist(i, j).Applied & "','" & GasDataHist(i, j).AppliedZero & "','" & GasDataHist(i, j).JudgeZero & "','" & GasDataHist(i, j).BeforeZero & "','" & GasDataHist(i, j).AfterZero & "',"
-                    sqlstr &= GasLists(i).IR_Hi_FullScale & "," & GasLists(i).IR_Hi_Chg & "," & GasLists(i).IR_Hi_Point & ",'" & ToSqlText(GasLists(i).IR_Hi_Unit) & "'"
-                    sqlstr &= IIf(i = SensorCount - 1, ");", ",")
+                    sqlstr &= "?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?" & IIf(i = SensorCount - 1, ");", ",")
+                    values.AddRange(New Object() {GasDataHist(i, j).GasName, CStr(GasDataHist(i, j).FullScale), CStr(GasDataHist(i, j).Digit), CStr(GasDataHist(i, j).point), GasDataHist(i, j).unit, CStr(GasDataHist(i, j).Ratio),
+                        GasDataHist(i, j).Enabled, CStr(GasDataHist(i, j).Before), CStr(GasDataHist(i, j).After), CStr(GasDataHist(i, j).BumpJudge), CStr(GasDataHist(i, j).Warn), CStr(GasDataHist(i, j).Alarm), CStr(GasDataHist(i, j).AlarmH),
+                        CStr(GasDataHist(i, j).Applied), CStr(GasDataHist(i, j).AppliedZero), CStr(GasDataHist(i, j).JudgeZero), CStr(GasDataHist(i, j).BeforeZero), CStr(GasDataHist(i, j).AfterZero),
+                        GasLists(i).IR_Hi_FullScale, GasLists(i).IR_Hi_Chg, GasLists(i).IR_Hi_Point, GasLists(i).IR_Hi_Unit})
                 Next
-                logOleDB.ExecuteSql(sqlstr)
+                logOleDB.ExecuteSql(sqlstr, values.ToArray())
             End If
         Next
 
@@ -191,68 +172,16 @@ Partial Public Class Welretro
         End If
     End Sub
 
-    ''' <summary>
-    ''' Keeps the latest calibration the detector reports (LastCalibration) in CLATESTHIST: the
-    ''' detector's rows are replaced by one row per used channel with its date, before and after.
-    ''' </summary>
     Public Overrides Sub InsertLastCalHist(ByVal logOleDB As General.OleDbCon)
-        Dim strSQL As String
-        Dim i As Integer
-
-        strSQL = "DELETE FROM CLATESTHIST"
-        strSQL &= " WHERE SERIALNO = " & logOleDB.Val2SqlStr(SerialNo)
-        logOleDB.ExecuteSql(strSQL)
-
-        For i = 1 To SensorCmdCount
-            If AllGasData.Read.GasName(i - 1) <> "---" Then
-                strSQL = "INSERT INTO CLATESTHIST (SERIALNO, MODEL, GASNO, GASNAME, CAL_DATE, CAL_BEFORE, CAL_AFTER, WRITEDATES) VALUES ("
-                strSQL &= logOleDB.Val2SqlStr(SerialNo) & ","
-                strSQL &= logOleDB.Val2SqlStr(Model) & ","
-                strSQL &= logOleDB.Val2SqlStr(i) & ","
-                strSQL &= logOleDB.Val2SqlStr(AllGasData.Read.GasName(i - 1)) & ","
-                strSQL &= logOleDB.Val2SqlStr(LastCalibration.Read.CalDate(i - 1)) & ","
-                strSQL &= logOleDB.Val2SqlStr(LastCalibration.Read.Before(i - 1)) & ","
-                strSQL &= logOleDB.Val2SqlStr(LastCalibration.Read.After(i - 1)) & ","
-                strSQL &= logOleDB.Val2SqlStr(Now) & ")"
-                logOleDB.ExecuteSql(strSQL)
-            End If
-        Next
+        WriteLastCalHist(logOleDB)
     End Sub
 
-    ''' <summary>
-    ''' Writes the latest calibration (LastCalibration: date, before, after) into this detector's
-    ''' PORT row, whose CAL_DATEn the calibration due-date check reads.
-    ''' </summary>
     Public Overrides Sub UpdatePortCal(ByVal logOleDB As General.OleDbCon)
-        Dim strSQL As String
-        Dim i As Integer
-
-        strSQL = "UPDATE PORT SET "
-        For i = 1 To SensorCmdCount
-            strSQL &= "CAL_DATE" & i & " = " & logOleDB.Val2SqlStr(LastCalibration.Read.CalDate(i - 1)) & ","
-            strSQL &= "CAL_BEFORE" & i & " = " & logOleDB.Val2SqlStr(LastCalibration.Read.Before(i - 1)) & ","
-            strSQL &= "CAL_AFTER" & i & " = " & logOleDB.Val2SqlStr(LastCalibration.Read.After(i - 1)) & IIf(i < SensorCmdCount, ",", "")
-        Next
-        strSQL &= " WHERE ID = " & ID
-        logOleDB.ExecuteSql(strSQL)
+        WritePortCal(logOleDB)
     End Sub
 
-    ''' <summary>
-    ''' Writes the latest bump test (LastBump: date, result, concentration) into this detector's
-    ''' PORT row, whose BUMP_DATEn the bump due-date check reads.
-    ''' </summary>
     Public Overrides Sub UpdatePortBump(ByVal logOleDB As General.OleDbCon)
-        Dim strSQL As String
-        Dim i As Integer
-
-        strSQL = "UPDATE PORT SET "
-        For i = 1 To SensorCmdCount
-            strSQL &= "BUMP_DATE" & i & " = " & logOleDB.Val2SqlStr(LastBump.Read.CalDate(i - 1)) & ","
-            strSQL &= "BUMP_RESULT" & i & " = " & logOleDB.Val2SqlStr(LastBump.Read.Before(i - 1)) & ","
-            strSQL &= "BUMP_CONCENTRATION" & i & " = " & logOleDB.Val2SqlStr(LastBump.Read.After(i - 1)) & IIf(i < SensorCmdCount, ",", "")
-        Next
-        strSQL &= " WHERE ID = " & ID
-        logOleDB.ExecuteSql(strSQL)
+        WritePortBump(logOleDB)
     End Sub
 
 End Class

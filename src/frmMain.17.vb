@@ -407,16 +407,16 @@ Partial Public Class frmMain
                                         flag = True
                                     Case BaseDevice.EnumStatus.PreCal
                                         flag = True
-                                    Case BaseDevice.EnumStatus.Bump
+                                    Case BaseDevice.EnumStatus.BumpStandby
                                         isBump = True
-                                    Case BaseDevice.EnumStatus.Calibration
+                                    Case BaseDevice.EnumStatus.CalibrationStandby
                                         isCal = True
                                 End Select
 
                             End If
                         Next
-                        ' Auto processing needs at least one device in Bump or Calibration, no
-                        ' blocking device, and m_AutoProcessTime reached.
+                        ' Auto processing needs at least one device in BumpStandby or
+                        ' CalibrationStandby, no blocking device, and m_AutoProcessTime reached.
                         If (Not flag) AndAlso (isBump OrElse isCal) AndAlso (m_AutoProcessTime <= Now) Then
                             AutoProcessCheck(isBump, isCal)
                             For Each csdm As BaseCradle In g_Cradles

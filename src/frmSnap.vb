@@ -89,12 +89,12 @@ Public Class frmSnap
         For i As Integer = 1 To gasCount
             sql &= ", GAS" & i & "NAME, GAS" & i & "UNIT, GAS" & i & "POINT, GAS" & i & "ENABLE, GAS" & i & "VAL, GAS" & i & "STS"
         Next
-        sql &= IIf(LogType = 1, " FROM LEAK", " FROM SNAPSHOT") & " WHERE RELNO = " & CStr(LogID)
+        sql &= IIf(LogType = 1, " FROM LEAK", " FROM SNAPSHOT") & " WHERE RELNO = ?"
 
         Dim con As OleDbCon = Nothing
         Try
             con = New OleDbCon(g_Setting.DataLocation, "<db-password>", 1000, 10)
-            Dim reader As System.Data.OleDb.OleDbDataReader = con.SelectSql(sql)
+            Dim reader As System.Data.OleDb.OleDbDataReader = con.SelectSql(sql, LogID)
             If reader.Read() Then
                 txtUserID.Text = Trim(g_ClsStringHandler.DBNull2NullStr(reader.GetValue(0)))
                 txtStationID.Text = Trim(g_ClsStringHandler.DBNull2NullStr(reader.GetValue(1)))

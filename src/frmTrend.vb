@@ -106,12 +106,12 @@ Public Class frmTrend
         For i As Integer = 1 To MAX_SENSOR_CNT
             sql &= ", GAS" & i & "NAME, GAS" & i & "UNIT, GAS" & i & "FULL, GAS" & i & "POINT, GAS" & i & "ENABLE"
         Next
-        sql &= " FROM LOG_HEAD WHERE SEQNO = " & CStr(LogID)
+        sql &= " FROM LOG_HEAD WHERE SEQNO = ?"
 
         Dim con As OleDbCon = Nothing
         Try
             con = New OleDbCon(g_Setting.DataLocation, "<db-password>", 1000, 10)
-            Dim reader As System.Data.OleDb.OleDbDataReader = con.SelectSql(sql)
+            Dim reader As System.Data.OleDb.OleDbDataReader = con.SelectSql(sql, LogID)
             If reader.Read() Then
                 serialNo = Trim(g_ClsStringHandler.DBNull2NullStr(reader.GetValue(0)))
                 folderId = Trim(g_ClsStringHandler.DBNull2NullStr(reader.GetValue(1)))

@@ -478,7 +478,7 @@ Public Module mdlCalibrationStation
         Dim con As General.OleDbCon = Nothing
         Try
             con = New General.OleDbCon(g_Setting.DataLocation, "<db-password>", 1000, 10)
-            Dim ret As Object = con.SelectSqlScalar("SELECT RELNO FROM " & table & " WHERE SEQNO = " & CStr(seqNo))
+            Dim ret As Object = con.SelectSqlScalar("SELECT RELNO FROM " & table & " WHERE SEQNO = ?", CStr(seqNo))
             If ret Is Nothing OrElse ret Is DBNull.Value Then Return ""
             Return CStr(ret)
         Finally
@@ -496,10 +496,9 @@ Public Module mdlCalibrationStation
         Dim con As General.OleDbCon = Nothing
         Try
             con = New General.OleDbCon(g_Setting.DataLocation, "<db-password>", 1000, 10)
-            Dim sFrom As String = " FROM POWER_EVENT PE, LOG_HEAD LH WHERE PE.RELNO = LH.SEQNO AND LH.SERIALNO = " & con.Val2SqlStr(CStr(serialNo))
-            Dim sDate As String = "#" & Format(CDate(atDate), LocaleDateFormat) & "#"
-            Dim pon As Object = con.SelectSqlScalar("SELECT MAX(PE.DATES)" & sFrom & " AND PE.POWER_TYPE <> 0 AND PE.DATES <= " & sDate)
-            Dim poff As Object = con.SelectSqlScalar("SELECT MIN(PE.DATES)" & sFrom & " AND PE.POWER_TYPE = 0 AND PE.DATES >= " & sDate)
+            Dim sFrom As String = " FROM POWER_EVENT PE, LOG_HEAD LH WHERE PE.RELNO = LH.SEQNO AND LH.SERIALNO = ?"
+            Dim pon As Object = con.SelectSqlScalar("SELECT MAX(PE.DATES)" & sFrom & " AND PE.POWER_TYPE <> 0 AND PE.DATES <= ?", CStr(serialNo), CDate(atDate))
+            Dim poff As Object = con.SelectSqlScalar("SELECT MIN(PE.DATES)" & sFrom & " AND PE.POWER_TYPE = 0 AND PE.DATES >= ?", CStr(serialNo), CDate(atDate))
             ponDate = If(pon Is Nothing OrElse pon Is DBNull.Value, CDate(atDate), CDate(pon))
             poffDate = If(poff Is Nothing OrElse poff Is DBNull.Value, CDate(atDate), CDate(poff))
         Finally
@@ -526,6 +525,7 @@ Public Module mdlCalibrationStation
 
             ' The selected node's path gives serial, station and user, one level per checked box.
             Dim fieldSearch As String = ""
+            Dim values As New List(Of Object)
             Dim path As String = If(frm.tvwHistory.SelectedNode Is Nothing, "", frm.tvwHistory.SelectedNode.FullPath)
             Dim levels() As String = Split(path, "\")
             Dim lv As Integer = 0
@@ -534,7 +534,8 @@ Public Module mdlCalibrationStation
             For k As Integer = 0 To 2
                 If boxes(k).Checked Then
                     Dim v As String = If(lv < levels.Length, levels(lv), "")
-                    fieldSearch &= " AND " & columns(k) & " = '" & v.Replace("'", "''") & "'"
+                    fieldSearch &= " AND " & columns(k) & " = ?"
+                    values.Add(v)
                     lv += 1
                 End If
             Next
@@ -546,11 +547,12 @@ Public Module mdlCalibrationStation
             sql &= " FROM BUMP AS BP, LOG_HEAD AS LH WHERE BP.RELNO = LH.SEQNO AND BP.PROCESS_ERR = 0"
             If dateGroup <> "" Then
                 Dim first As New DateTime(CInt(dateGroup.Substring(0, 4)), CInt(dateGroup.Substring(5, 2)), 1)
-                sql &= " AND BP.DATES >= #" & Format(first, "s").Substring(0, 10) & "# AND BP.DATES < #" & Format(first.AddMonths(1), "s").Substring(0, 10) & "#"
+                sql &= " AND BP.DATES >= ? AND BP.DATES < ?"
+                values.InsertRange(0, New Object() {first, first.AddMonths(1)})
             End If
             sql &= fieldSearch & " ORDER BY BP.SERIALNO, BP.DATES"
 
-            Dim dr As System.Data.OleDb.OleDbDataReader = con.SelectSql(sql)
+            Dim dr As System.Data.OleDb.OleDbDataReader = con.SelectSql(sql, values.ToArray())
             With frm.lvwPrintTest
                 .BeginUpdate()
                 .Items.Clear()

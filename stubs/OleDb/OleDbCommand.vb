@@ -1,6 +1,7 @@
 ' Stand-in for System.Data.OleDb.OleDbCommand (Jet): runs the command's Access SQL, translated by
 ' JetSql, on the SQLite connection behind its OleDbConnection; each run gets its own SQLite
-' command. See OleDbConnection.vb.
+' command, with the values of the OleDbParameters for the "?" placeholders. See
+' OleDbConnection.vb.
 
 Imports System.Data.Common
 Imports Mono.Data.Sqlite
@@ -10,8 +11,9 @@ Namespace Global.System.Data.OleDb
     Public NotInheritable Class OleDbCommand
         Inherits DbCommand
 
-        ' Holds the parameters and the timeout that each run's SQLite command is given.
+        ' Holds the timeout that each run's SQLite command is given.
         Private m_Inner As New SqliteCommand()
+        Private m_Parameters As New OleDbParameterCollection()
         Private m_CommandText As String = ""
         Private m_Connection As OleDbConnection
         Private m_Transaction As OleDbTransaction
@@ -96,9 +98,15 @@ Namespace Global.System.Data.OleDb
             End Set
         End Property
 
+        Public Shadows ReadOnly Property Parameters As OleDbParameterCollection
+            Get
+                Return m_Parameters
+            End Get
+        End Property
+
         Protected Overrides ReadOnly Property DbParameterCollection As DbParameterCollection
             Get
-                Return m_Inner.Parameters
+                Return m_Parameters
             End Get
         End Property
 
@@ -113,7 +121,7 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         Protected Overrides Function CreateDbParameter() As DbParameter
-            Return m_Inner.CreateParameter()
+            Return New OleDbParameter()
         End Function
 
         Public Overrides Function ExecuteNonQuery() As Integer
@@ -153,8 +161,10 @@ Namespace Global.System.Data.OleDb
             If m_Connection Is Nothing OrElse m_Connection.Inner Is Nothing Then Throw New InvalidOperationException("ExecuteReader requires an open and available Connection.")
             Dim cmd As New SqliteCommand(JetSql.Translate(m_CommandText), m_Connection.Inner)
             cmd.CommandTimeout = m_Inner.CommandTimeout
-            For Each parameter As SqliteParameter In m_Inner.Parameters
-                cmd.Parameters.Add(CType(parameter.Clone(), SqliteParameter))
+            For Each parameter As OleDbParameter In m_Parameters
+                Dim value As New SqliteParameter()
+                value.Value = parameter.StoredValue()
+                cmd.Parameters.Add(value)
             Next
             Return cmd
         End Function

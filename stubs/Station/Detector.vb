@@ -69,6 +69,7 @@ Public Class Detector
     Public Shared SpanPassChar As String = "0"
     Public Shared SpanFailChar As String = "1"
     Public Shared GXForceBlockSize As Integer = 512
+    Public Shared LastTestDays As Integer = 7     ' last calibration and bump this many days ago (intervals: 30)
 
     ' model: GXForce, a "-04" model (CO-04 ...), GW3 or GW-3(..)/CMS-4, GX6100, NineK (9000Series), EAGLE3.
     Public Shared Function Create(ByVal model As String, ByVal serial As String) As Detector
@@ -107,7 +108,7 @@ Public Class Detector
         Dim n As Integer = d.SensorCount
         ReDim d.m_LastCal(n - 1) : ReDim d.m_LastBump(n - 1) : ReDim d.m_CalSdm(n - 1) : ReDim d.m_BumpSdm(n - 1)
         For i As Integer = 0 To n - 1
-            d.m_LastCal(i) = Now.AddDays(-7).ToString("yyMMdd") & "090000," & "00000000," & "00000000,"
+            d.m_LastCal(i) = Now.AddDays(-LastTestDays).ToString("yyMMdd") & "090000," & "00000000," & "00000000,"
             d.m_LastBump(i) = d.m_LastCal(i)
             d.m_CalSdm(i) = New String(" "c, 20)
             d.m_BumpSdm(i) = New String(" "c, 20)
@@ -211,6 +212,10 @@ Public Class Detector
         Dim s As String = req.SubCommand
         Dim data As String = req.Data
         rawReply = Nothing
+        If Kind = DetectorKind.Ghost AndAlso s = "R" Then
+            Dim ghost As String = GhostRead(cmd, req.Param)
+            If ghost IsNot Nothing Then Return ghost
+        End If
 
         Select Case cmd & "," & s
             Case "RC,R"
@@ -401,6 +406,45 @@ Public Class Detector
             Return DefaultRead(cmd, req.Param)
         End If
         Return ACK
+    End Function
+
+    ' GX-6100 family reads that the program splits on commas or reads digit by digit (PROTOCOL.md App. A,
+    ' GX6100/NineK/EAGLE3): 7 channels; a level is a range character then the value ("0" & "      0").
+    Private Function GhostRead(ByVal cmd As String, ByVal param As String) As String
+        Const Level As String = "0      0"
+        Select Case cmd
+            Case "UZ", "US", "LQ", "I2" : Return "0000000"
+            Case "A7" : Return param & "," & Repeat(Level, 5)
+            Case "A3" : Return "0," & Repeat(Level, 5)
+            Case "B9", "S4" : Return param & "," & Level & "," & Level
+            Case "SA" : Return param & "," & Level
+            Case "A4" : Return Level & "," & Level
+            Case "VQ" : Return "V1.00,1A2B,V1.00"
+            Case "LY" : Return "0000000,0000000"
+            Case "SO", "BO"
+                Dim d As String = Now.AddDays(-7).ToString("yyMMdd") & "090000"
+                Return Repeat(d & "," & Level & "," & Level, 7)
+            Case "MR" : Return "001E,0,0,0000000"
+            Case "AN" : Return "0,0,00,00,00"
+            Case "M9" : Return "0,0,0"
+            Case "UG" : Return "0,0,0,0,0,0,0"
+            Case "IG"
+                Dim names As String = param
+                For i As Integer = 0 To 6
+                    names &= "," & If(GasAt(i) Is Nothing, "", GasAt(i).Name)
+                Next
+                Return names
+        End Select
+        Return Nothing
+    End Function
+
+    ' n copies of text, comma separated.
+    Private Shared Function Repeat(ByVal text As String, ByVal n As Integer) As String
+        Dim parts As New List(Of String)
+        For i As Integer = 1 To n
+            parts.Add(text)
+        Next
+        Return String.Join(",", parts.ToArray())
     End Function
 
     ' Defaults for reads nobody has written yet, in the layout the program parses (PROTOCOL.md §2.4, App. A).

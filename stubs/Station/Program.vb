@@ -30,7 +30,7 @@ Public Module Program
         Console.WriteLine("StationStandIn [--model GXForce|CO-04|CX-04|..-04|GW3|GW-3(CO)..|GX6100|NineK|EAGLE3|none]")
         Console.WriteLine("              [--dir DIR] [--pty STANDIN_SIDE --port PROGRAM_SIDE] [--instance NAME]")
         Console.WriteLine("              [--serial SN] [--station-serial SN] [--lan-port 1024|0] [--no-gas] [--no-flow]")
-        Console.WriteLine("              [--zero-pass 0|1] [--span-pass 0|1] [--gxforce-block N] [--verbose]")
+        Console.WriteLine("              [--zero-pass 0|1] [--span-pass 0|1] [--gxforce-block N] [--last-test DAYS] [--verbose]")
         Console.WriteLine("Commands (stdin, or a line in DIR/control, or signals): out | in [model] | off | gas on|off | flow on|off | status | quit")
         Console.WriteLine("SIGUSR1 takes the detector out / puts it back; SIGINT/SIGTERM stop.")
     End Sub
@@ -58,6 +58,7 @@ Public Module Program
                 Case "--zero-pass" : Detector.ZeroPassChar = v : Detector.ZeroFailChar = If(v = "1", "0", "1") : i += 1
                 Case "--span-pass" : Detector.SpanPassChar = v : Detector.SpanFailChar = If(v = "1", "0", "1") : i += 1
                 Case "--gxforce-block" : Detector.GXForceBlockSize = CInt(v) : i += 1
+                Case "--last-test" : Detector.LastTestDays = CInt(v) : i += 1
                 Case "--verbose", "-v" : m_Verbose = True
                 Case Else
                     Usage()
@@ -338,6 +339,7 @@ Public Module Program
                     ' A direct-linked (GhostSDM) detector is its own USB device: taking it out unplugs the port.
                     If m_Station.IsGhost Then Withdraw()
                 Case "in"
+                    m_Station.PoweredOff = False
                     If w.Length > 1 Then
                         If Not Dock(w(1)) Then Console.WriteLine("unknown model " & w(1))
                     ElseIf m_Station.Detector IsNot Nothing Then

@@ -9,6 +9,7 @@ Public Class Station
     Public Serial As String             ' 20 chars
     Public Detector As Detector         ' Nothing = nothing docked
     Public Docked As Boolean = True     ' False = detector taken out
+    Public PoweredOff As Boolean        ' station switched off (RO,W on channel 01): silent until "in"
     Public NoGas As Boolean             ' cylinders empty: valves open but nothing flows
     Public NoFlow As Boolean            ' pump runs but the flow meter reads 0 (blocked line)
     Public FlowThreshold As String = "0200"
@@ -156,6 +157,7 @@ Public Class Station
 
     ' Answers one request. Returns the whole reply frame, or Nothing for no answer.
     Public Function Handle(ByVal req As Request) As String
+        If PoweredOff Then Return Nothing
         If req.Channel = "02" Then
             Dim d As Detector = ActiveDetector
             If d Is Nothing Then Return BuildFrame("02", req.Command, req.SubCommand, NAK)
@@ -187,6 +189,7 @@ Public Class Station
             Case "PC,S", "PC,E", "EX,W", "RS,W", "RO,W", "CY,Z", "CZ,S", "CZ,E", "LZ,W", "JB,S", "JB,E", "EO,W", "RM,E", "BU,W", "SK,W"
                 If cmd = "LZ" Then m_UseFlags = data
                 If cmd = "RM" Then AlarmTest = False
+                If cmd = "RO" AndAlso Not IsGhost Then PoweredOff = True
                 Return ACK
             Case "RM,S"
                 AlarmTest = data.StartsWith("1,1")

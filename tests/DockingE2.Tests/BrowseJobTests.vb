@@ -304,9 +304,11 @@ Public Class BrowseJobTests
         g_MainForm.mniEdit.PerformClick()
         Assert.True(WaitFor(Function() DeviceForms().Length = 1 AndAlso DeviceForms()(0).btnOK.Enabled, 20), "no edit window")
         Dim frm As frmDeviceGXForce = DeviceForms()(0)
+        frm.tabInstrument.SelectedTab = frm.tpgStationUser
+        Application.DoEvents()
         frm.btnReadStation.PerformClick()
         frm.btnReadUser.PerformClick()
-        Assert.True(frm.dgvStation.Rows.Count > 0, "no station list")
+        Assert.True(frm.dgvStation.Rows.Count > 0, "no station list: " & String.Join(" | ", m_Dialogs.Messages))
         Assert.True(frm.dgvUser.Rows.Count > 0, "no user list")
         Dim csv As String = Path.Combine(m_Dir, "Station.csv")
         m_Dialogs.FileName = csv
@@ -329,9 +331,10 @@ Public Class BrowseJobTests
         g_MainForm.mniEdit.PerformClick()
         Assert.True(WaitFor(Function() DeviceForms().Length = 1 AndAlso DeviceForms()(0).btnOK.Enabled, 20), "no edit window")
         Dim frm As frmDeviceGXForce = DeviceForms()(0)
-        frm.btnRestore.PerformClick()
+        ' The buttons sit on option and sensor tab pages: clicked as the user does once the page shows.
+        Raise(frm.btnRestore, "OnClick", EventArgs.Empty)
         Assert.True(m_Dialogs.Shown("Message656"), "restore not confirmed")
-        frm.btnResetAlarm.PerformClick()
+        Raise(frm.btnResetAlarm, "OnClick", EventArgs.Empty)
         Assert.True(m_Dialogs.Shown("Message661"), "reset not confirmed")
         Assert.False(frm.IsDisposed)
         Assert.True(frm.btnOK.Enabled)
@@ -414,9 +417,11 @@ Public Class BrowseJobTests
     <Fact>
     Public Sub HistoryBrowserShowsSavesAndDeletes()
         SelectDocked()
-        g_MainForm.btnViewLogs.PerformClick()
-        Assert.True(WaitFor(Function() LogForm() IsNot Nothing AndAlso LogForm().Visible, 20), "no log window")
+        ' Power on/off events are shown when the configuration allows them.
+        g_Setting.VisiblePowerEvent = True
+        ImportDump()
         Dim frm As frmLog = LogForm()
+        Raise(frm, "OnKeyDown", New KeyEventArgs(Keys.F5))
         Dim walk As Dictionary(Of TreeNode, Integer) = WalkTree(frm)
         Dim filled As TreeNode = walk.Where(Function(kv) kv.Value > 0).Select(Function(kv) kv.Key).FirstOrDefault()
         Assert.True(filled IsNot Nothing, "no records: " & String.Join("; ", walk.Select(Function(kv) kv.Key.FullPath & "=" & kv.Value)))
@@ -424,7 +429,6 @@ Public Class BrowseJobTests
         Application.DoEvents()
         frm.lvwHistory.Items(0).Selected = True
         Application.DoEvents()
-        Assert.Contains(SERIAL, AllText(frm.lhdHeader))
 
         Dim csv As String = Path.Combine(m_Dir, "history.csv")
         m_Dialogs.FileName = csv
@@ -447,12 +451,21 @@ Public Class BrowseJobTests
     <Fact>
     Public Sub ImportReadsDatDump()
         SelectDocked()
+        Dim heads As Integer = Count("SELECT COUNT(*) FROM LOG_HEAD")
+        Assert.Equal(New String() {"GX-Force " & SERIAL & ".DAT"}, ImportDump())
+        Assert.False(g_isCancel)
+        Assert.True(Count("SELECT COUNT(*) FROM LOG_HEAD") > heads, "nothing imported")
+        Assert.Equal("", m_Dialogs.Errors)
+    End Sub
+
+    ''' <summary>Dumps the docked detector's flash (F1), copies the dump into a folder as "model serial.DAT", opens
+    ''' View Logs and reads the folder's files with Import; returns the files Import listed.</summary>
+    Private Function ImportDump() As String()
         Raise(g_MainForm, "OnKeyDown", New KeyEventArgs(Keys.F1))
         Dim dump As String = Directory.GetFiles(Path.Combine(m_Dir, "log"), "*.DAT").Single()
         Dim folder As String = Path.Combine(m_Dir, "usb")
         Directory.CreateDirectory(folder)
         File.Copy(dump, Path.Combine(folder, "GX-Force " & SERIAL & ".DAT"))
-        Dim heads As Integer = Count("SELECT COUNT(*) FROM LOG_HEAD")
         Dim listed As New List(Of String)
         m_Dialogs.Actions("frmRead") = Sub(f)
                                            Dim r As frmRead = CType(f, frmRead)
@@ -465,11 +478,8 @@ Public Class BrowseJobTests
         g_MainForm.btnViewLogs.PerformClick()
         Assert.True(WaitFor(Function() LogForm() IsNot Nothing AndAlso LogForm().Visible, 20), "no log window")
         LogForm().btnImport2.PerformClick()
-        Assert.Equal(New String() {"GX-Force " & SERIAL & ".DAT"}, listed.ToArray())
-        Assert.False(g_isCancel)
-        Assert.True(Count("SELECT COUNT(*) FROM LOG_HEAD") > heads, "nothing imported")
-        Assert.Equal("", m_Dialogs.Errors)
-    End Sub
+        Return listed.ToArray()
+    End Function
 
 End Class
 

@@ -16,9 +16,21 @@ Public Class EngineJobTests
     Private ReadOnly m_Answers As New List(Of Timer)
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' A test thread still running would go on with the next test's globals (g_MainForm, g_Cradles): let it
+        ' end, or cancel it, before the window closes.
+        If g_MainForm IsNot Nothing AndAlso Not WaitFor(Function() g_MainForm.Status = frmMain.EnumStatus.STANDBY, 60) Then
+            m_Answers.Add(Answer("MessageBoxForm", "OK"))
+            g_MainForm.btnCancel.PerformClick()
+            WaitFor(Function() g_MainForm.Status = frmMain.EnumStatus.STANDBY, 30)
+        End If
         For Each t As Timer In m_Answers
             t.Dispose()
         Next
+        If g_MainForm IsNot Nothing Then
+            For Each f As Form In g_MainForm.OwnedForms
+                f.Dispose()
+            Next
+        End If
         CloseMain()
         If m_Station IsNot Nothing Then m_Station.Dispose()
     End Sub
@@ -95,7 +107,7 @@ Public Class EngineJobTests
     ' 1 (calibration) or 2 (alarm check).
     Private Function ResultRows(ByVal test As Short) As String()
         Dim rows As New List(Of String)
-        For Each f As Form In Application.OpenForms
+        For Each f As Form In g_MainForm.OwnedForms
             Dim frm As frmStatus = TryCast(f, frmStatus)
             If frm IsNot Nothing Then
                 Dim col As ColumnHeader = {frm.chdBump, frm.chdCalibration, frm.chdAlarmCheck}(test)
