@@ -725,7 +725,7 @@ Partial Public Class GX6100
             Dim r As Boolean = False
             Dim retGet As Boolean
             '最終レコードを読む
-            retGet = GetBinDump2(CStr(ep), ep, lgSz)
+            retGet = GetBinDump2(mBinDumpPath, ep, ep, lgSz)
             If retGet = False Then
                 Return r
             End If
@@ -733,9 +733,9 @@ Partial Public Class GX6100
             ' The second read differs only in its third argument: lgSz when the check returns
             ' exactly 1, otherwise 0.
             If retIn = 1 Then
-                GetBinDump2(CStr(sp), ep, lgSz)
+                GetBinDump2(mBinDumpPath, sp, ep, lgSz)
             Else
-                GetBinDump2(CStr(sp), ep, 0)
+                GetBinDump2(mBinDumpPath, sp, ep, 0)
             End If
             r = True
             Return r

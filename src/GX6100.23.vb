@@ -103,15 +103,15 @@ Partial Public Class GX6100 : Inherits BaseDevice
         '----------------------
         'cmdI2C
         strtmp = ""
-        ' The eight cmdI2C entries are joined with no separator, so the length of each entry
+        ' The seven cmdI2C entries are joined with no separator, so the length of each entry
         ' decides how the stored text can be split back.
-        For i = 0 To 7
+        For i = 0 To 6
             strtmp &= Me.cmdI2C(i)
         Next
         strSqlQuery += logOleDB.Val2SqlStr(strtmp) & ","
         'cmdI2
         strtmp = ""
-        For i = 0 To 7
+        For i = 0 To 6
             strtmp &= Me.cmdI2(i)
         Next
         strSqlQuery += logOleDB.Val2SqlStr(strtmp) & ","

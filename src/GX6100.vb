@@ -73,7 +73,7 @@ Partial Public Class GX6100
 	Protected m_AlarmFunction As StructureCommandResponse4
 
 	' 2014/08/27 Add Start
-	Private m_A7(5) As ResponseA7
+	Private m_A7(6) As ResponseA7
 	Private m_A3 As ResponseA7
 	' 2014/08/27 Add End
 	Private m_B9(5) As ResponseB9
@@ -160,7 +160,7 @@ Partial Public Class GX6100
 	Protected m_KeySound As StructureCommandResponse4
 
 	Private m_AnyTimeIrDA As Short
-	Protected m_RadioRuleString(5) As StructureCommandResponse9
+	Protected m_RadioRuleString(6) As StructureCommandResponse9
 
 	Private m_V1(2) As Byte
 	Private m_M9 As ResponseM9
@@ -236,6 +236,8 @@ Partial Public Class GX6100
 		ReDim m_LY.R.Upper.Ch(6)
 		ReDim m_SW.R.Ch(6)
 		ReDim m_BW.R.Ch(6)
+		ReDim m_SO.R.Ch(6)
+		ReDim m_BO.R.Ch(6)
 		ReDim m_GasCalibration.Write.SensorIsOK(SensorCmdCount - 1)
 		ReDim m_GasCalibration.Write.SensorIsOK(SensorCmdCount - 1)
 

@@ -451,6 +451,9 @@ Public Class ctrlCylinder
 
         ms = g_ClsAppMessage.GetMessage("String544")
 
+        ' Filling the gas rows is not an edit (Mono raises CellValueChanged for the rows added).
+        Dim doNotExec As Boolean = m_DoNotExec
+        m_DoNotExec = True
         dgvGas.Rows.Clear()
         For Xy = 1 To 6
 
@@ -463,6 +466,7 @@ Public Class ctrlCylinder
             dgvGas.Rows.Add(aGasinfo)
         Next
         ' The unit column stays 60 wide, and the cmbUnit overlay takes its size from that cell.
+        m_DoNotExec = doNotExec
         dgvGas.Columns(3).Width = 60
     End Sub
 

@@ -47,7 +47,9 @@ Partial Public Class frmDeviceGXForce
         '       Form Control
         '---------------------------------------------------------------------------
         btnViewLogs.Image = New Bitmap(IO.File.OpenRead(Application.StartupPath & "\bmp\MainLog.gif"))
-        ' The tab pages are rebuilt so they always appear in this order.
+        ' The tab pages are rebuilt so they always appear in this order. Mono's TabControl throws when
+        ' the page holding the focus (Restore's button on a reload) is removed, so the focus moves first.
+        tabInstrument.Focus()
         tabInstrument.TabPages.Clear()
         tabInstrument.TabPages.Add(tpgParameterSetting)
         tabInstrument.TabPages.Add(tpgSensorSetting)

@@ -501,6 +501,9 @@ Partial Public Class frmSDMConfig
 
         Dim TmpString As String
         TmpString = mdlCalibrationStation.g_ClsAppMessage.GetMessage("String544") 'Caption_Auto
+        ' Filling the gas rows is not an edit (Mono raises CellValueChanged for the rows added).
+        Dim doNotExec As Boolean = m_DoNotExec
+        m_DoNotExec = True
         dgvGas.Rows.Clear()
         Dim tmpData As String
 
@@ -522,6 +525,7 @@ Partial Public Class frmSDMConfig
 
         Next
 
+        m_DoNotExec = doNotExec
         dgvGas.Columns(3).Width = 60
 
     End Sub

@@ -428,6 +428,7 @@ Public Class Detector
             Case "AN" : Return "0,0,00,00,00"
             Case "M9" : Return "0,0,0"
             Case "UG" : Return "0,0,0,0,0,0,0"
+            Case "PS" : Return Repeat("260101", 7)
             Case "IG"
                 Dim names As String = param
                 For i As Integer = 0 To 6

@@ -12,13 +12,15 @@ Public Class AdminJobTests
     Private ReadOnly m_Timers As New List(Of Timer)
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each t As Timer In m_Timers
-            t.Dispose()
-        Next
+        ' A window left open by a failed test may ask before it goes: the answer is OK.
+        m_Timers.Add(Answer("MessageBoxForm", "OK"))
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If f IsNot g_MainForm Then f.Dispose()
         Next
         CloseMain()
+        For Each t As Timer In m_Timers
+            t.Dispose()
+        Next
         If m_Station IsNot Nothing Then m_Station.Dispose()
     End Sub
 
@@ -165,21 +167,23 @@ Public Class AdminJobTests
                                 Return frm IsNot Nothing AndAlso frm.Visible
                             End Function, 20), "no cylinder window")
         Dim grid As DataGridView = frm.CtrlCylinder.dgvCylinder
-        grid.CurrentCell = grid.Item(2, 0)
-        grid.Item(2, 0).Value = "PN-4711"
+        grid.CurrentCell = grid.Item(2, 1)
+        grid.Item(2, 1).Value = "PN-4711"
         Press(frm, "OK")
         Assert.True(WaitFor(Function() frm.IsDisposed OrElse Not frm.Visible, 10), "the cylinder window stayed open")
-        Assert.Equal("PN-4711", g_Setting.CommonCylinder(0).PNo)
-        Dim cyl As String = Ini("Cylinder", "1", m_Dir & "\CommonCylinder.ini")
+        Assert.Equal("PN-4711", g_Setting.CommonCylinder(1).PNo)
+        Dim cyl As String = Ini("Cylinder", "2", m_Dir & "\CommonCylinder.ini")
         Assert.Equal("PN-4711", cyl.Split(ControlChars.Tab)(1))
     End Sub
 
     ' ---------------------------------------------------------------- job 25: Delete key
 
+    ' A detector registered at an earlier docking: its IDS, model and PORT rows as the registration writes them.
     Private Sub StoreDevice(ByVal id As Integer, ByVal serial As String)
-        Execute(g_Setting.DataLocation, "INSERT INTO IDS (ID, TYPE, MODEL, SERIALNO, STATIONID, USERID) VALUES (" & id & ", 0, 'GX-Force', '" & serial & "', 'ST', 'US')")
-        Execute(g_Setting.DataLocation, "INSERT INTO GXFORCE (ID) VALUES (" & id & ")")
-        Execute(g_Setting.DataLocation, "INSERT INTO PORT (ID) VALUES (" & id & ")")
+        Execute(g_Setting.DataLocation, "INSERT INTO IDS (ID, TYPE, MODEL, SERIALNO, STATIONID, USERID, DATE_TIME, LOAD_DATE, TREND_CYCLE, CRADLE_SERIALNO) VALUES (" &
+                id & ", 0, 'GX-Force', '" & serial & "', 'ST', 'US', #2026/01/10 10:00:00#, #2026/01/10 10:00:00#, 0, 'SDMSIM0001')")
+        Execute(g_Setting.DataLocation, "INSERT INTO GXFORCE (ID, AP, SC, SD, SM, BK, BJ, BL, MR) VALUES (" & id & ", 0, 180, 0, 0, 30, 180, 0, '0')")
+        Execute(g_Setting.DataLocation, "INSERT INTO PORT (ID, CHANNEL_MAP1, BUMP_DATE1, CAL_DATE1) VALUES (" & id & ", 1, #2026/01/10 10:00:00#, #2026/01/10 10:00:00#)")
     End Sub
 
     Private Function Listed(ByVal serial As String) As Boolean
@@ -260,6 +264,7 @@ Public Class AdminJobTests
     <Fact>
     Public Sub CertificateIsFilledFromTheCalibrationRecord()
         m_Dir = Boot.Start()
+        g_Setting.LastCertificateType = "en-US"
         Dim host As New Form With {.Width = 900, .Height = 400}
         Dim lhd As New LogHeader With {.Dock = DockStyle.Fill}
         host.Controls.Add(lhd)

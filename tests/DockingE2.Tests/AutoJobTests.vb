@@ -160,6 +160,8 @@ Public Class AutoJobTests
                                 look = Now.AddSeconds(2)
                                 Return Count("SELECT COUNT(*) FROM BUMP") > 0 AndAlso Count("SELECT COUNT(*) FROM CHISTORY") > 0
                             End Function, 480), "no bump and calibration")
+        ' Cancel shows while a run is going on.
+        Assert.True(WaitFor(Function() g_MainForm.btnCancel.CanSelect, 120), "no run after the first two")
         g_MainForm.btnCancel.PerformClick()
         Assert.True(WaitFor(Function() g_MainForm.Status = frmMain.EnumStatus.STANDBY, 60), "not stopped")
         Assert.Equal(-1, g_LoadTestInterval)

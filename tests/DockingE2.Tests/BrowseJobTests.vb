@@ -252,7 +252,7 @@ Public Class BrowseJobTests
     Public Sub DeviceWindowOpensByDoubleClickEnterAndOpen()
         SelectDocked()
         Raise(g_MainForm.lvwDevice, "OnDoubleClick", EventArgs.Empty)
-        Assert.True(WaitFor(Function() DeviceForms().Length = 1, 10), "no device window: " & String.Join(" | ", m_Dialogs.Messages) & Row().SubItems.Count & "/" & g_MainForm.lvwDevice.Columns.Count & "/" & g_MainForm.lvwDevice.SelectedItems.Count & "/" & String.Join(";", g_MainForm.lvwDevice.SelectedItems(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text)))
+        Assert.True(WaitFor(Function() DeviceForms().Length = 1, 10), "no device window: " & String.Join(" | ", m_Dialogs.Messages))
         Dim frm As frmDeviceGXForce = DeviceForms()(0)
         Assert.Equal(SERIAL, Trim(frm.txtHeaderSerialNo.Text))
         Assert.Equal("GX-Force", frm.txtHeaderModel.Text)
@@ -331,10 +331,18 @@ Public Class BrowseJobTests
         g_MainForm.mniEdit.PerformClick()
         Assert.True(WaitFor(Function() DeviceForms().Length = 1 AndAlso DeviceForms()(0).btnOK.Enabled, 20), "no edit window")
         Dim frm As frmDeviceGXForce = DeviceForms()(0)
-        ' The buttons sit on option and sensor tab pages: clicked as the user does once the page shows.
-        Raise(frm.btnRestore, "OnClick", EventArgs.Empty)
+        ' Restore sits on the maintenance tab of the parameter page, reset on the sensor page: the user shows
+        ' the page and clicks the button, which takes the focus.
+        frm.tabOption.SelectedTab = frm.Mainte
+        Application.DoEvents()
+        frm.btnRestore.Focus()
+        frm.btnRestore.PerformClick()
         Assert.True(m_Dialogs.Shown("Message656"), "restore not confirmed")
-        Raise(frm.btnResetAlarm, "OnClick", EventArgs.Empty)
+        Assert.True(frm.btnOK.Enabled)
+        frm.tabInstrument.SelectedTab = frm.tpgSensorSetting
+        Application.DoEvents()
+        frm.btnResetAlarm.Focus()
+        frm.btnResetAlarm.PerformClick()
         Assert.True(m_Dialogs.Shown("Message661"), "reset not confirmed")
         Assert.False(frm.IsDisposed)
         Assert.True(frm.btnOK.Enabled)
@@ -374,11 +382,22 @@ Public Class BrowseJobTests
         Dim logFile As String = Path.Combine(m_Dir, "log", "SDM-PC3" & Now.ToString("yyyyMMdd") & ".log")
         Assert.Contains("browse test line", File.ReadAllText(logFile))
 
-        Raise(g_MainForm, "OnKeyDown", New KeyEventArgs(Keys.F1))
+        FlashDump()
         Dim dumps() As String = Directory.GetFiles(Path.Combine(m_Dir, "log"), "*.DAT")
         Assert.Single(dumps)
         Assert.StartsWith(SERIAL, Path.GetFileName(dumps(0)))
         Assert.True(New FileInfo(dumps(0)).Length > 0)
+    End Sub
+
+    ''' <summary>F1: the flash dump of every docked detector. The key talks to the detector from the window's
+    ''' thread, so the polling threads are stopped around it, as the program does before its other direct commands.</summary>
+    Private Sub FlashDump()
+        Assert.True(WaitFor(Function() g_MainForm.PollingEnable(False) = 0, 30), "polling did not stop")
+        Try
+            Raise(g_MainForm, "OnKeyDown", New KeyEventArgs(Keys.F1))
+        Finally
+            g_MainForm.PollingEnable(True)
+        End Try
     End Sub
 
     Private Function LogForm() As frmLog
@@ -437,6 +456,7 @@ Public Class BrowseJobTests
         frm.btnClipBoard.PerformClick()
         Assert.False(String.IsNullOrEmpty(Clipboard.GetText()))
 
+        Dim stored As Integer = Count("SELECT COUNT(*) FROM POWER_EVENT") + Count("SELECT COUNT(*) FROM LOG_HEAD")
         g_Setting.Password = "admin1"
         m_Dialogs.Password = "admin1"
         frm.lvwHistory.Items(0).Selected = True
@@ -444,6 +464,58 @@ Public Class BrowseJobTests
         Assert.Equal(1, m_Dialogs.PasswordAsked)
         Assert.True(m_Dialogs.Shown("Message014"), "delete not confirmed")
         Assert.Equal("", m_Dialogs.Errors)
+        Assert.True(Count("SELECT COUNT(*) FROM POWER_EVENT") + Count("SELECT COUNT(*) FROM LOG_HEAD") < stored, "nothing deleted")
+    End Sub
+
+    ' Job 29 with a test record: a bump test run from the main window is listed under its serial's "Bump test"
+    ' node; its detail view shows the record's serial number, and the list saves as CSV.
+    <Fact>
+    Public Sub HistoryBrowserShowsBumpTest()
+        Dim c As SDMBASE.StructureCylinder = g_Setting.CommonCylinder(0)
+        c.CylinderName = "MIX4" : c.valid = True : c.RealGas = True : c.YYYMMDD = Now.AddYears(1)
+        g_Setting.CommonCylinder(0) = c
+        Dim gases(,) As String = {{"CH4", "50", "%LEL"}, {"O2", "12", "vol%"}, {"H2S", "25", "ppm"}, {"CO", "50", "ppm"}}
+        For i As Integer = 0 To 3
+            g_Setting.CommonCylinderGas(0, i) = New SDMBASE.strCylinderGas With {.GasName = gases(i, 0), .concentration = CSng(gases(i, 1)), .unit = gases(i, 2)}
+        Next
+        g_Setting.CommonInlet(0) = 1
+        g_Setting.CommonCylinderWrite()
+        SelectDocked()
+        Dim t1 As Timer = Answer("frmSelectLZ", "Next")
+        Dim t2 As Timer = Answer("frmSelectLZ", "OK")
+        Try
+            g_MainForm.btnBump.PerformClick()
+            Dim ends() As BaseDevice.EnumStatus = {BaseDevice.EnumStatus.BumpSuccess, BaseDevice.EnumStatus.BumpFail, BaseDevice.EnumStatus.BumpError}
+            Assert.True(WaitFor(Function() Array.IndexOf(ends, Docked().Status) >= 0, 180), "no bump result: " & Docked().Status.ToString())
+        Finally
+            t1.Dispose() : t2.Dispose()
+        End Try
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP"))
+
+        g_MainForm.btnViewLogs.PerformClick()
+        Assert.True(WaitFor(Function() LogForm() IsNot Nothing AndAlso LogForm().Visible, 20), "no log window")
+        Dim frm As frmLog = LogForm()
+        Dim walk As Dictionary(Of TreeNode, Integer) = WalkTree(frm)
+        Dim bump As TreeNode = walk.Keys.FirstOrDefault(Function(n) n.FullPath.Contains(g_ClsAppMessage.GetMessage("String064")) AndAlso walk(n) > 0)
+        Assert.True(bump IsNot Nothing, "no bump record: " & String.Join("; ", walk.Select(Function(kv) kv.Key.FullPath & "=" & kv.Value)))
+        frm.tvwHistory.SelectedNode = bump
+        Application.DoEvents()
+        frm.lvwHistory.Items(0).Selected = True
+        Application.DoEvents()
+        Assert.Contains(SERIAL, AllText(frm.lhdHeader))
+        Dim csv As String = Path.Combine(m_Dir, "bump.csv")
+        m_Dialogs.FileName = csv
+        frm.btnSave.PerformClick()
+        Assert.True(WaitFor(Function() File.Exists(csv), 10), "no CSV")
+        Assert.Equal("", m_Dialogs.Errors)
+
+        frm.btnPrint.PerformClick()
+        Assert.True(m_Dialogs.Shown("Message037"), "print not confirmed")
+        If Drawing.Printing.PrinterSettings.InstalledPrinters.Count > 0 Then
+            Assert.Equal("", m_Dialogs.Errors)
+        Else
+            Assert.True(WaitFor(Function() m_Dialogs.Shown("Message000"), 5))
+        End If
     End Sub
 
     ' Job 30: a detector's flash dump (F1) saved as "<model> <serial>.DAT" in a folder is listed by Import and
@@ -461,7 +533,7 @@ Public Class BrowseJobTests
     ''' <summary>Dumps the docked detector's flash (F1), copies the dump into a folder as "model serial.DAT", opens
     ''' View Logs and reads the folder's files with Import; returns the files Import listed.</summary>
     Private Function ImportDump() As String()
-        Raise(g_MainForm, "OnKeyDown", New KeyEventArgs(Keys.F1))
+        FlashDump()
         Dim dump As String = Directory.GetFiles(Path.Combine(m_Dir, "log"), "*.DAT").Single()
         Dim folder As String = Path.Combine(m_Dir, "usb")
         Directory.CreateDirectory(folder)

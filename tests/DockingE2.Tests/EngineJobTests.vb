@@ -18,10 +18,10 @@ Public Class EngineJobTests
     Public Sub Dispose() Implements IDisposable.Dispose
         ' A test thread still running would go on with the next test's globals (g_MainForm, g_Cradles): let it
         ' end, or cancel it, before the window closes.
-        If g_MainForm IsNot Nothing AndAlso Not WaitFor(Function() g_MainForm.Status = frmMain.EnumStatus.STANDBY, 60) Then
+        If g_MainForm IsNot Nothing AndAlso Not WaitFor(Function() Not Running(), 60) Then
             m_Answers.Add(Answer("MessageBoxForm", "OK"))
             g_MainForm.btnCancel.PerformClick()
-            WaitFor(Function() g_MainForm.Status = frmMain.EnumStatus.STANDBY, 30)
+            WaitFor(Function() Not Running(), 30)
         End If
         For Each t As Timer In m_Answers
             t.Dispose()
@@ -52,6 +52,13 @@ Public Class EngineJobTests
                                 Return Now >= since.AddSeconds(3)
                             End Function, 60), "detector not docked")
     End Sub
+
+    ' Is the main window's test thread (calibration, bump test, alarm check) running?
+    Private Function Running() As Boolean
+        Dim field As Reflection.FieldInfo = GetType(frmMain).GetField("m_CommandThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim t As Threading.Thread = TryCast(field.GetValue(g_MainForm), Threading.Thread)
+        Return t IsNot Nothing AndAlso t.IsAlive
+    End Function
 
     Private Function Docked() As BaseDevice
         Dim cra As BaseCradle = g_Cradles.CradleByPort(m_Station.PortName)
@@ -97,10 +104,16 @@ Public Class EngineJobTests
         m_Answers.Add(Answer("MessageBoxForm", "OK"))
     End Sub
 
-    ' Waits until the detector has one of the end states and the result window is open.
-    Private Function WaitStatus(ByVal seconds As Integer, ByVal ParamArray ends() As BaseDevice.EnumStatus) As BaseDevice.EnumStatus
-        WaitFor(Function() Array.IndexOf(ends, Docked().Status) >= 0 AndAlso ResultRows(0).Length > 0, seconds)
-        Return Docked().Status
+    ' Presses a test button (enabled: no other test is running) and waits until the test thread has ended and
+    ' the result window shows the detector's result in the column of test 0 (bump), 1 (calibration) or
+    ' 2 (alarm check). Returns the detector's status then.
+    Private Function RunTest(ByVal button As Button, ByVal test As Short, ByVal seconds As Integer) As BaseDevice.EnumStatus
+        Dim dev As BaseDevice = Docked()
+        Assert.True(button.Enabled AndAlso button.Visible, button.Name & " not enabled")
+        button.PerformClick()
+        Assert.True(WaitFor(Function() Not Running() AndAlso ResultRows(test).Length > 0 AndAlso Not ResultRows(test)(0).EndsWith(" "), seconds), "no result")
+        Assert.Equal(frmMain.EnumStatus.STANDBY, g_MainForm.Status)
+        Return dev.Status
     End Function
 
     ' The result window's rows: serial and the result (PASS/FAIL/ERROR) in the column of test 0 (bump),
@@ -119,16 +132,20 @@ Public Class EngineJobTests
         Return rows.ToArray()
     End Function
 
-    ' Job 5: a manual calibration zeroes in air and spans every sensor with cylinder 1; each sensor gets a
-    ' calibration history row and the result window shows the pass.
+    ' Job 5: a manual calibration zeroes in air and spans every sensor with cylinder 1, then (setting
+    ' AlarmCheckAfterCalibration, on by default) checks the alarms. Each sensor's latest calibration is kept
+    ' (CLATESTHIST: before and after values, after = the cylinder's concentration) and the result window shows
+    ' both passes.
     <Fact>
     Public Sub CalibrationPasses()
         StartDocked()
         SelectAndAnswer()
-        g_MainForm.btnCalibration.PerformClick()
-        Assert.Equal(BaseDevice.EnumStatus.CalibrationSuccess, WaitStatus(240, BaseDevice.EnumStatus.CalibrationSuccess, BaseDevice.EnumStatus.CalibrationFail, BaseDevice.EnumStatus.CalibrationError))
-        Assert.True(Count("SELECT COUNT(*) FROM CHISTORY") > 0, "no CHISTORY row")
+        RunTest(g_MainForm.btnCalibration, 1, 300)
         Assert.Equal({"SIM0000001 PASS"}, ResultRows(1))
+        Assert.Equal({"SIM0000001 PASS"}, ResultRows(2))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM CLATESTHIST WHERE GASNAME = 'CH4' AND CAL_AFTER = 50"))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM CLATESTHIST WHERE GASNAME = 'O2' AND CAL_AFTER = 12"))
+        Assert.Equal(4, Count("SELECT COUNT(*) FROM CLATESTHIST WHERE CAL_AFTER > CAL_BEFORE"))
     End Sub
 
     ' Job 7: a manual bump test passes with the gas of cylinder 1; one BUMP row, every sensor judged a pass.
@@ -136,22 +153,23 @@ Public Class EngineJobTests
     Public Sub BumpTestPasses()
         StartDocked()
         SelectAndAnswer()
-        g_MainForm.btnBump.PerformClick()
-        Assert.Equal(BaseDevice.EnumStatus.BumpSuccess, WaitStatus(180, BaseDevice.EnumStatus.BumpSuccess, BaseDevice.EnumStatus.BumpFail, BaseDevice.EnumStatus.BumpError))
+        Assert.Equal(BaseDevice.EnumStatus.BumpSuccess, RunTest(g_MainForm.btnBump, 0, 180))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP"))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 2 AND GAS2JUDGE = 2 AND GAS3JUDGE = 2 AND GAS4JUDGE = 2"))
         Assert.Equal({"SIM0000001 PASS"}, ResultRows(0))
     End Sub
 
-    ' The bump test judges the concentrations the detector reads: with empty cylinders it fails.
+    ' The bump test judges the concentrations the detector reads: with empty cylinders every sensor fails, and
+    ' (setting CalibrationAfterTestFailure, on by default) the calibration that follows on the same cylinder
+    ' fails too.
     <Fact>
     Public Sub BumpTestFailsWithoutGas()
         StartDocked("--no-gas")
         SelectAndAnswer()
-        g_MainForm.btnBump.PerformClick()
-        Assert.Equal(BaseDevice.EnumStatus.BumpFail, WaitStatus(180, BaseDevice.EnumStatus.BumpSuccess, BaseDevice.EnumStatus.BumpFail, BaseDevice.EnumStatus.BumpError))
-        Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 1"))
+        RunTest(g_MainForm.btnBump, 0, 240)
         Assert.Equal({"SIM0000001 FAIL"}, ResultRows(0))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 1 AND GAS2JUDGE = 1 AND GAS3JUDGE = 1 AND GAS4JUDGE = 1"))
+        Assert.Equal(BaseDevice.EnumStatus.CalibrationFail, Docked().LastStatus)
     End Sub
 
     ' Job 8: after the sensor page, frmSelectLZ shows the cylinder sequence the station planned: cylinder 1 (MIX4)
@@ -193,8 +211,7 @@ Public Class EngineJobTests
     Public Sub AlarmCheckPasses()
         StartDocked()
         SelectAndAnswer()
-        g_MainForm.btnAlarmCheck.PerformClick()
-        Assert.Equal(BaseDevice.EnumStatus.AlarmCheckSuccess, WaitStatus(120, BaseDevice.EnumStatus.AlarmCheckSuccess, BaseDevice.EnumStatus.AlarmCheckFail, BaseDevice.EnumStatus.AlarmCheckError))
+        Assert.Equal(BaseDevice.EnumStatus.AlarmCheckSuccess, RunTest(g_MainForm.btnAlarmCheck, 2, 120))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM ALARM_CHECK"))
         Assert.Equal({"SIM0000001 PASS"}, ResultRows(2))
     End Sub
@@ -210,8 +227,7 @@ Public Class EngineJobTests
             g_Setting.SendFrom = "station@example.com"
             g_Setting.SendTo = "safety@example.com"
             SelectAndAnswer()
-            g_MainForm.btnAlarmCheck.PerformClick()
-            Assert.Equal(BaseDevice.EnumStatus.AlarmCheckSuccess, WaitStatus(120, BaseDevice.EnumStatus.AlarmCheckSuccess, BaseDevice.EnumStatus.AlarmCheckFail, BaseDevice.EnumStatus.AlarmCheckError))
+            Assert.Equal(BaseDevice.EnumStatus.AlarmCheckSuccess, RunTest(g_MainForm.btnAlarmCheck, 2, 120))
             Assert.True(WaitFor(Function() smtp.Messages.Count > 0, 20), "no mail")
             Dim mail As SmtpListener.Mail = smtp.Messages(0)
             Assert.Contains("RCPT TO:<safety@example.com>", mail.Envelope)
@@ -228,7 +244,7 @@ Public Class EngineJobTests
         g_MainForm.btnBump.PerformClick()
         Assert.True(WaitFor(Function() Docked().Status = BaseDevice.EnumStatus.Bump AndAlso g_MainForm.btnCancel.Visible, 60), "bump did not start")
         g_MainForm.btnCancel.PerformClick()
-        Assert.True(WaitFor(Function() g_MainForm.Status = frmMain.EnumStatus.STANDBY, 60), "still running")
+        Assert.True(WaitFor(Function() Not Running() AndAlso g_MainForm.Status = frmMain.EnumStatus.STANDBY, 60), "still running")
         Assert.NotEqual(BaseDevice.EnumStatus.BumpSuccess, Docked().Status)
         Assert.Equal(0, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 2"))
     End Sub
