@@ -60,10 +60,23 @@ Public Module Ui
     ''' <summary>Starts the program as Sub Main does and shows its main window.</summary>
     Public Function StartMain() As String
         Dim dir As String = Boot.Start()
+        If m_Watchdog IsNot Nothing Then m_Watchdog.Dispose()
+        m_Watchdog = CloseForgottenMessages()
         g_MainForm = New frmMain
         g_MainForm.Show()
         Application.DoEvents()
         Return dir
+    End Function
+
+    Private m_Watchdog As Timer
+
+    ''' <summary>A message box that no test answers within 30 s is closed, so that one test's fault cannot stop the run.</summary>
+    Private Function CloseForgottenMessages() As Timer
+        Dim seen As New Dictionary(Of Form, Date)
+        Return OnForm("MessageBoxForm", Sub(f)
+                                            If Not seen.ContainsKey(f) Then seen(f) = Now
+                                            If Now > seen(f).AddSeconds(30) Then f.Close()
+                                        End Sub)
     End Function
 
     Public Sub CloseMain()
