@@ -30,6 +30,8 @@ Partial Public Class frmDeviceGW3
         btnViewLogs.Image = New Bitmap(IO.File.OpenRead(Application.StartupPath + "\bmp\MainLog.gif"))
 
         ' Clearing and re-adding fixes the tab order as parameters, sensors, station user.
+        ' Mono throws when the page being removed holds the focus.
+        tabInstrument.Focus()
         tabInstrument.TabPages.Clear()
         tabInstrument.TabPages.Add(tpgParameterSetting)
         tabInstrument.TabPages.Add(tpgSensorSetting)

@@ -30,6 +30,8 @@ Partial Public Class frmDeviceWelretro
         Me.btnViewLogs.Image = New Bitmap(IO.File.OpenRead(Application.StartupPath & "\bmp\MainLog.gif"))
 
         ' Fixes the order of the instrument tabs whatever the designer order was.
+        ' Mono throws when the page being removed holds the focus.
+        tabInstrument.Focus()
         tabInstrument.TabPages.Clear()
         tabInstrument.TabPages.Add(tpgParameterSetting)
         tabInstrument.TabPages.Add(tpgSensorSetting)

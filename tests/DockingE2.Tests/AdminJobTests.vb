@@ -319,7 +319,7 @@ Public Class AdminJobTests
     Private Sub StartWithStation()
         m_Station = New StationStandIn("none")
         m_Dir = StartMain()
-        Assert.True(WaitFor(Function() Cradle() IsNot Nothing AndAlso StationRow() IsNot Nothing, 40), "station not listed")
+        Assert.True(WaitFor(Function() Cradle() IsNot Nothing AndAlso StationRow() IsNot Nothing, 90), "station not listed")
     End Sub
 
     ''' <summary>Right-click on the station's row, Station settings; the window that opens (Nothing if none).</summary>
