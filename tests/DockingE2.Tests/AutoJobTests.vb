@@ -163,7 +163,9 @@ Public Class AutoJobTests
         ' Cancel shows while a run is going on.
         Assert.True(WaitFor(Function() g_MainForm.btnCancel.CanSelect, 120), "no run after the first two")
         g_MainForm.btnCancel.PerformClick()
-        Assert.True(WaitFor(Function() g_MainForm.Status = frmMain.EnumStatus.STANDBY, 60), "not stopped")
+        ' The aborted run ends by turning the port scan back on.
+        Assert.True(WaitFor(Function() g_MainForm.EnableComCheck, 120), "not stopped")
+        Assert.Equal(frmMain.EnumStatus.STANDBY, g_MainForm.Status)
         Assert.Equal(-1, g_LoadTestInterval)
     End Sub
 

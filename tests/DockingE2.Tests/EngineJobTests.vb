@@ -148,20 +148,22 @@ Public Class EngineJobTests
         Assert.Equal(4, Count("SELECT COUNT(*) FROM CLATESTHIST WHERE CAL_AFTER > CAL_BEFORE"))
     End Sub
 
-    ' Job 7: a manual bump test passes with the gas of cylinder 1; one BUMP row, every sensor judged a pass.
+    ' Job 7: a manual bump test passes with the gas of cylinder 1: one BUMP row, every sensor judged a pass; then
+    ' (setting AlarmCheckAfterBump, on by default) the alarm check runs. The result window shows both passes.
     <Fact>
     Public Sub BumpTestPasses()
         StartDocked()
         SelectAndAnswer()
-        Assert.Equal(BaseDevice.EnumStatus.BumpSuccess, RunTest(g_MainForm.btnBump, 0, 180))
+        RunTest(g_MainForm.btnBump, 0, 180)
+        Assert.Equal({"SIM0000001 PASS"}, ResultRows(0))
+        Assert.Equal({"SIM0000001 PASS"}, ResultRows(2))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP"))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 2 AND GAS2JUDGE = 2 AND GAS3JUDGE = 2 AND GAS4JUDGE = 2"))
-        Assert.Equal({"SIM0000001 PASS"}, ResultRows(0))
     End Sub
 
     ' The bump test judges the concentrations the detector reads: with empty cylinders every sensor fails, and
-    ' (setting CalibrationAfterTestFailure, on by default) the calibration that follows on the same cylinder
-    ' fails too.
+    ' the calibration that follows on the same cylinder (setting CalibrationAfterTestFailure, on by default)
+    ' records no new calibration.
     <Fact>
     Public Sub BumpTestFailsWithoutGas()
         StartDocked("--no-gas")
@@ -169,7 +171,7 @@ Public Class EngineJobTests
         RunTest(g_MainForm.btnBump, 0, 240)
         Assert.Equal({"SIM0000001 FAIL"}, ResultRows(0))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 1 AND GAS2JUDGE = 1 AND GAS3JUDGE = 1 AND GAS4JUDGE = 1"))
-        Assert.Equal(BaseDevice.EnumStatus.CalibrationFail, Docked().LastStatus)
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM CLATESTHIST WHERE CAL_AFTER > CAL_BEFORE"))
     End Sub
 
     ' Job 8: after the sensor page, frmSelectLZ shows the cylinder sequence the station planned: cylinder 1 (MIX4)
