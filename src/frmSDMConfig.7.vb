@@ -94,12 +94,20 @@ Partial Public Class frmSDMConfig
         Handles chkAutoBump.CheckedChanged, chkAutoBumpPast.CheckedChanged, chkAutoCalPast.CheckedChanged, _
         chkAutoCalibration.CheckedChanged, chkCA.CheckedChanged, chkFastBump.CheckedChanged, _
         rdoON.CheckedChanged, rdoOff.CheckedChanged, _
-        nudIW1.ValueChanged, nudIW2.ValueChanged, nudIW3.ValueChanged, nudUL.Validated, _
+        nudIW1.ValueChanged, nudIW2.ValueChanged, nudIW3.ValueChanged, _
         txtDGateway.TextChanged, txtIP.TextChanged, txtPassword.TextChanged, txtSubnet.TextChanged
         If m_DoNotExec Then
             Exit Sub
         End If
         m_IsModify = True
+    End Sub
+
+    ''' <summary>
+    ''' Validated also comes when the window closes (Mono validates every control then), so only a
+    ''' contrast that differs from the station's is an edit.
+    ''' </summary>
+    Private Sub nudUL_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nudUL.Validated
+        If Not m_DoNotExec AndAlso nudUL.Value <> CType(g_Cradles.CradleByPort(m_port), SDMBASE).contrast Then m_IsModify = True
     End Sub
 
     Private Sub chkIW_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _

@@ -336,6 +336,15 @@ Public Class AdminJobTests
         Return frm
     End Function
 
+    ''' <summary>Brings the tab page holding the control to the front, as the user does before using it.</summary>
+    Private Shared Sub ShowTab(ByVal c As Control)
+        While c IsNot Nothing AndAlso Not TypeOf c Is TabPage
+            c = c.Parent
+        End While
+        If c IsNot Nothing Then DirectCast(c.Parent, TabControl).SelectedTab = DirectCast(c, TabPage)
+        Application.DoEvents()
+    End Sub
+
     Private Sub SaveStationSettings(ByVal frm As frmSDMConfig)
         frm.btnUpdateSDM.PerformClick()
         Assert.True(WaitFor(Function() frm.IsDisposed OrElse Not frm.Visible, 60), "the station settings did not close")
@@ -360,9 +369,10 @@ Public Class AdminJobTests
         Auto("frmMail", Sub(f)
                             Dim m As frmMail = DirectCast(f, frmMail)
                             m.chkMailFuntion.Checked = True
-                            m.txtIP.Text = "127.0.0.1" : m.txtFrom.Text = "station@example.org" : m.txtTo.Text = "admin@example.org"
+                            m.txtIP.Text = "127.0.0.2" : m.txtFrom.Text = "station@example.org" : m.txtTo.Text = "admin@example.org"
                             Press(f, "OK")
                         End Sub)
+        ShowTab(frm.btnMail)
         frm.btnMail.PerformClick()
         SaveStationSettings(frm)
 
@@ -374,7 +384,7 @@ Public Class AdminJobTests
         Assert.Equal("PN-22", Trim(cra.Cylinder(0).PNo))
         Assert.Equal("station@example.org", Trim(cra.MailFromTo.SendFrom))
         Assert.Equal("admin@example.org", Trim(cra.MailFromTo.SendTo))
-        Assert.Equal("127.0.0.1", Trim(cra.MailSetting.ServerIP))
+        Assert.Equal("127.0.0.2", Trim(cra.MailSetting.ServerIP))
         ' ... saved to Current.sdm ...
         Dim sdm As String = m_Dir & "\Current.sdm"
         Assert.Equal("05:35", Ini("Automatic", "ExecTime", sdm))

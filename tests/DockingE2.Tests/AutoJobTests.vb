@@ -4,7 +4,7 @@ Imports DockingE2
 
 ''' <summary>
 ''' The jobs the program runs by itself or from the main list's context menu, against the station stand-in:
-''' auto power-off of idle detectors (job 4), automatic bump test when due (job 6), the load-test loop (job 10),
+''' auto power-off of idle detectors (job 4), automatic bump test and calibration when due (job 6), the load-test loop (job 10),
 ''' log download (job 12) and power-off of empty stations (job 21).
 ''' </summary>
 Public Class AutoJobTests
@@ -128,6 +128,11 @@ Public Class AutoJobTests
         Assert.False(WaitFor(Function() Cradle() IsNot Nothing, 8), "station came back")
     End Sub
 
+    ' True once the detector has the status and the run is over (it ends by turning the port scan back on).
+    Private Function Ended(ByVal status As BaseDevice.EnumStatus) As Boolean
+        Return Docked() IsNot Nothing AndAlso Docked().Status = status AndAlso g_MainForm.EnableComCheck
+    End Function
+
     ' Job 6: a detector whose last bump (its PORT dates) is older than its bump interval is bump-tested by itself
     ' once WaitingTimeForAutoProcess has passed, with no click.
     <Fact>
@@ -137,8 +142,20 @@ Public Class AutoJobTests
         g_Setting.AutoBumpTest = True
         g_Setting.WaitingTimeForAutoProcess = 3
         Assert.True(WaitFor(Function() Docked() IsNot Nothing AndAlso Docked().Status = BaseDevice.EnumStatus.BumpStandby, 60), "bump not due")
-        Assert.True(WaitFor(Function() Docked() IsNot Nothing AndAlso Docked().Status = BaseDevice.EnumStatus.BumpSuccess, 240), "no bump test")
+        Assert.True(WaitFor(Function() Ended(BaseDevice.EnumStatus.BumpSuccess), 240), "no bump test")
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP"))
+    End Sub
+
+    ' Job 6: likewise a detector whose last calibration is older than its calibration interval is calibrated.
+    <Fact>
+    Public Sub DueCalibrationRunsByItself()
+        Start("GXForce", "--last-test", "40")
+        UseSampleCylinders()
+        g_Setting.AutoCalibration = True
+        g_Setting.WaitingTimeForAutoProcess = 3
+        Assert.True(WaitFor(Function() Docked() IsNot Nothing AndAlso Docked().Status = BaseDevice.EnumStatus.CalibrationStandby, 60), "calibration not due")
+        Assert.True(WaitFor(Function() Ended(BaseDevice.EnumStatus.CalibrationSuccess), 300), "no calibration")
+        Assert.True(Count("SELECT COUNT(*) FROM CHISTORY") > 0, "no CHISTORY row")
     End Sub
 
     ' Job 10: with g_LoadTestInterval > 0 and alternating, one Bump click runs a bump test, then a calibration of

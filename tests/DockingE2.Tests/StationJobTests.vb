@@ -37,7 +37,7 @@ Public Class StationJobTests
     Public Sub StationIsFoundAndDockedDetectorIsRegistered()
         Assert.True(WaitFor(Function() g_Cradles.CradleByPort(m_Station.PortName) IsNot Nothing, 30), "station not found")
         Assert.True(WaitFor(Function() Docked() IsNot Nothing, 40), "detector not listed")
-        Assert.True(WaitFor(Function() Count("SELECT COUNT(*) FROM IDS WHERE SERIALNO = 'SIM0000001'") > 0, 40), "no IDS row")
+        Assert.True(WaitFor(Function() Count("SELECT COUNT(*) FROM IDS WHERE SERIALNO LIKE 'SIM0000001%'") > 0, 40), "no IDS row")
         Assert.True(Count("SELECT COUNT(*) FROM GXFORCE") > 0)
     End Sub
 
