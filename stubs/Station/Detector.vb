@@ -212,6 +212,10 @@ Public Class Detector
         Dim s As String = req.SubCommand
         Dim data As String = req.Data
         rawReply = Nothing
+        If Model = "EAGLE3" Then
+            Dim eagle As String = EagleAnswer(req)
+            If eagle IsNot Nothing Then Return eagle
+        End If
         If Kind = DetectorKind.Ghost AndAlso s = "R" Then
             Dim ghost As String = GhostRead(cmd, req.Param)
             If ghost IsNot Nothing Then Return ghost
@@ -408,37 +412,6 @@ Public Class Detector
         Return ACK
     End Function
 
-    ' GX-6100 family reads that the program splits on commas or reads digit by digit (PROTOCOL.md App. A,
-    ' GX6100/NineK/EAGLE3): 7 channels; a level is a range character then the value ("0" & "      0").
-    Private Function GhostRead(ByVal cmd As String, ByVal param As String) As String
-        Const Level As String = "0      0"
-        Select Case cmd
-            Case "UZ", "US", "LQ", "I2" : Return "0000000"
-            Case "A7" : Return param & "," & Repeat(Level, 5)
-            Case "A3" : Return "0," & Repeat(Level, 5)
-            Case "B9", "S4" : Return param & "," & Level & "," & Level
-            Case "SA" : Return param & "," & Level
-            Case "A4" : Return Level & "," & Level
-            Case "VQ" : Return "V1.00,1A2B,V1.00"
-            Case "LY" : Return "0000000,0000000"
-            Case "SO", "BO"
-                Dim d As String = Now.AddDays(-7).ToString("yyMMdd") & "090000"
-                Return Repeat(d & "," & Level & "," & Level, 7)
-            Case "MR" : Return "001E,0,0,0000000"
-            Case "AN" : Return "0,0,00,00,00"
-            Case "M9" : Return "0,0,0"
-            Case "UG" : Return "0,0,0,0,0,0,0"
-            Case "PS" : Return Repeat("260101", 7)
-            Case "IG"
-                Dim names As String = param
-                For i As Integer = 0 To 6
-                    names &= "," & If(GasAt(i) Is Nothing, "", GasAt(i).Name)
-                Next
-                Return names
-        End Select
-        Return Nothing
-    End Function
-
     ' n copies of text, comma separated.
     Private Shared Function Repeat(ByVal text As String, ByVal n As Integer) As String
         Dim parts As New List(Of String)
@@ -490,48 +463,5 @@ Public Class Detector
             r &= If(ok, SpanPassChar, SpanFailChar)
         Next
         Return r
-    End Function
-
-    ' The flash image: power on/off records at the start of the power area (PROTOCOL.md §2.7),
-    ' the rest erased (0xFF). Rebuilt when the events change; log clear empties it.
-    Private Function FlashImage() As Byte()
-        If m_Flash IsNot Nothing Then Return m_Flash
-        Dim img(FlashSize - 1) As Byte
-        For i As Integer = 0 To img.Length - 1
-            img(i) = &HFF
-        Next
-        Dim pos As Integer = 0
-        For Each ev As KeyValuePair(Of Date, Boolean) In m_PowerEvents
-            If pos + PowerRecordSize > &H640 AndAlso Kind = DetectorKind.GW3 Then Exit For
-            Dim d As Date = ev.Key
-            img(pos) = 0 : img(pos + 1) = 1
-            img(pos + 2) = CByte(d.Year - 2000) : img(pos + 3) = CByte(d.Month) : img(pos + 4) = CByte(d.Day)
-            img(pos + 5) = CByte(d.Hour) : img(pos + 6) = CByte(d.Minute) : img(pos + 7) = CByte(d.Second)
-            img(pos + 8) = If(ev.Value, CByte(1), CByte(0))
-            For k As Integer = 9 To PowerRecordSize - 1
-                img(pos + k) = 0
-            Next
-            pos += PowerRecordSize
-        Next
-        m_Flash = img
-        Return img
-    End Function
-
-    ' EP,R,<block hex>: header + block bytes + ETX + sum + EOT, of exactly the length the model's code reads.
-    Private Function FlashBlock(ByVal req As Request) As String
-        Dim blk As Integer = 0
-        Try
-            blk = Convert.ToInt32(req.Param, 16)
-        Catch
-        End Try
-        Dim img() As Byte = FlashImage()
-        Dim start As Integer = blk * BlockSize
-        Dim sb As New Text.StringBuilder
-        For i As Integer = 0 To BlockSize - 1
-            sb.Append(If(start + i < img.Length, ChrW(img(start + i)), ChrW(&HFF)))
-        Next
-        Dim head As String = STX & "0002EP,R," & If(ShortEpHeader, "", req.Param.PadLeft(4, "0"c) & ",")
-        Dim body As String = head & sb.ToString() & ETX
-        Return body & CalculateSum(body) & EOT
     End Function
 End Class

@@ -1,0 +1,34 @@
+' Stand-in for the GX-6100 family's own answers (part of Detector, see Detector.vb).
+
+Partial Public Class Detector
+    ' GX-6100 family reads that the program splits on commas or reads digit by digit (PROTOCOL.md App. A,
+    ' GX6100/NineK/EAGLE3): 7 channels; a level is a range character then the value ("0" & "      0").
+    Private Function GhostRead(ByVal cmd As String, ByVal param As String) As String
+        Const Level As String = "0      0"
+        Select Case cmd
+            Case "UZ", "US", "LQ", "I2" : Return "0000000"
+            Case "A7" : Return param & "," & Repeat(Level, 5)
+            Case "A3" : Return "0," & Repeat(Level, 5)
+            Case "B9", "S4" : Return param & "," & Level & "," & Level
+            Case "SA" : Return param & "," & Level
+            Case "A4" : Return Level & "," & Level
+            Case "VQ" : Return "V1.00,1A2B,V1.00"
+            Case "LY" : Return "0000000,0000000"
+            Case "SO", "BO"
+                Dim d As String = Now.AddDays(-7).ToString("yyMMdd") & "090000"
+                Return Repeat(d & "," & Level & "," & Level, 7)
+            Case "MR" : Return "001E,0,0,0000000"
+            Case "AN" : Return "0,0,00,00,00"
+            Case "M9" : Return "0,0,0"
+            Case "UG" : Return "0,0,0,0,0,0,0"
+            Case "PS" : Return Repeat("260101", 7)
+            Case "IG"
+                Dim names As String = param
+                For i As Integer = 0 To 6
+                    names &= "," & If(GasAt(i) Is Nothing, "", GasAt(i).Name)
+                Next
+                Return names
+        End Select
+        Return Nothing
+    End Function
+End Class
