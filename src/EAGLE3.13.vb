@@ -357,7 +357,7 @@ Partial Public Class EAGLE3
             wEvent = g_ClsOther.CheckToEventValue(CStr(vData(st + 3)))
             If wParam = 15 Then
                 cnt = 0
-                cnt1 = m_SensorCmdCount - 1
+                cnt1 = m_SensorCount - 1
             Else
                 cnt = wParam
                 cnt1 = wParam

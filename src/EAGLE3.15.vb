@@ -76,7 +76,10 @@ Partial Public Class EAGLE3
                 SQLStr = SQLStr & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
                 SQLStr = SQLStr & "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,Gas5UpperLimit,"
                 SQLStr = SQLStr & "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third,"
-                SQLStr = SQLStr & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit"
+                SQLStr = SQLStr & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+                SQLStr = SQLStr & "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,Gas6UpperLimit,"
+                SQLStr = SQLStr & "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third,"
+                SQLStr = SQLStr & "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
                 SQLStr = SQLStr & ") Values ("
                 SQLStr = SQLStr & CStr(Sno) & ","
                 SQLStr = SQLStr & "'" & IIf(Len(GasBase.Names) > 0, Replace(GasBase.Names, "'", "''"), " ") & "',"
@@ -108,7 +111,7 @@ Partial Public Class EAGLE3
 
                 SQLStr = SQLStr & CStr(GasBase.A1H) & ","
 
-                For j As Integer = 0 To SensorCount - 1 + 1
+                For j As Integer = 0 To SensorCount - 1
                     SQLStr = SQLStr & "'" & IIf(Len(GasLists(j).Names) > 0, Replace(GasLists(j).Names, "'", "''"), " ") & "','" & GasLists(j).FullScale & "','" & GasLists(j).Digit & "'," & IIf(GasLists(j).Enabled, "True", "False") & ","
                     SQLStr = SQLStr & CStr(GasLists(j).Points) & ",'" & IIf(Len(GasLists(j).Units) > 0, Replace(GasLists(j).Units, "'", "''"), " ") & "','" & GasLists(j).Upper_Limit & "','"
                     SQLStr = SQLStr & GasLists(j).Max & "','" & GasLists(j).Avr & "','" & GasLists(j).Min & "',"
@@ -116,7 +119,7 @@ Partial Public Class EAGLE3
                     SQLStr = SQLStr & GasLists(j).Warning & "','" & GasLists(j).Alarm & "','" & GasLists(j).Stel & "','" & GasLists(j).Twa & "'," & GasLists(j).Ratio & ",'"
                     SQLStr = SQLStr & GasLists(j).AlarmH & "',"
                     SQLStr = SQLStr & GasLists(j).IR_Hi_FullScale & "," & GasLists(j).IR_Hi_Chg & "," & GasLists(j).IR_Hi_Point & ",'" & Replace(GasLists(j).IR_Hi_Unit, "'", "''") & "'"
-                    SQLStr = SQLStr & IIf(j = SensorCount - 1 + 1, ");", ",")
+                    SQLStr = SQLStr & IIf(j = SensorCount - 1, ");", ",")
                 Next
 
                 logOleDB.ExecuteSql(SQLStr)

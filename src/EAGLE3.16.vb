@@ -69,7 +69,10 @@ Partial Public Class EAGLE3
                   "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
         sqlstr &= "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,Gas5UpperLimit," & _
                   "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third," & _
-                  "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit"
+                  "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+        sqlstr &= "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,Gas6UpperLimit," & _
+                  "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third," & _
+                  "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
         sqlstr &= ") Values ("
 
 
@@ -108,10 +111,9 @@ Partial Public Class EAGLE3
         sqlstr &= GasBase.A1H & ","
 
         Dim J As Integer
-        ' This loop runs SensorCount + 1 times, and the column list above names five gas groups.
-        ' The values line up with the columns only when SensorCount is 4. Each group holds 22
-        ' values after the 22 fixed ones.
-        For J = 0 To SensorCount - 1 + 1
+        ' This loop runs SensorCount (6) times, one per gas group of the column list above. Each
+        ' group holds 22 values after the 22 fixed ones.
+        For J = 0 To SensorCount - 1
             sqlstr &= "'" & IIf(Len(GasLists(J).Names) > 0, Replace(GasLists(J).Names, "'", "''"), " ") & "',"
             sqlstr &= "'" & SqlText(GasLists(J).FullScale) & "',"
             sqlstr &= "'" & SqlText(GasLists(J).Digit) & "',"
@@ -139,7 +141,7 @@ Partial Public Class EAGLE3
             sqlstr &= "'" & Replace(GasLists(J).IR_Hi_Unit, "'", "''") & "'"
 
             ' The last gas group closes the VALUES list; every earlier group ends with a comma.
-            sqlstr &= IIf(J = SensorCount - 1 + 1, ");", ",")
+            sqlstr &= IIf(J = SensorCount - 1, ");", ",")
         Next J
         logOleDB.ExecuteSql(sqlstr)
 
@@ -299,7 +301,13 @@ Partial Public Class EAGLE3
                       "Gas3_IRHiFs, Gas3_IRHiChg, Gas3_IRHiPnt, Gas3_IRHiUnit,"
             sqlstr &= "Gas4Name,Gas4Full,Gas4Desit,Gas4Enable,Gas4Point,Gas4Unit," & _
                       "Gas4Max,Gas4Avr,Gas4Min,Gas4MaxDate,Gas4MinDate,Gas4Warning,Gas4Alarm,Gas4Stel,Gas4Twa,Gas4Ratio,Gas4Third," & _
-                      "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit"
+                      "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
+            sqlstr &= "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit," & _
+                      "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third," & _
+                      "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            sqlstr &= "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit," & _
+                      "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third," & _
+                      "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
             sqlstr &= ") Values ("
 
             sqlstr &= EventCheck & ","
@@ -335,8 +343,8 @@ Partial Public Class EAGLE3
             sqlstr &= GasBase.A1H & ","
 
             Dim J As Integer
-            ' Four gas groups are listed here, so the values match only when SensorCount is 4.
-            ' Each group has 21 values, because this header has no UpperLimit column.
+            ' Six gas groups are listed here, one per sensor (SensorCount = 6). Each group has 21
+            ' values, because this header has no UpperLimit column.
             For J = 0 To SensorCount - 1
                 sqlstr &= "'" & IIf(Len(GasLists(J).Names) > 0, Replace(GasLists(J).Names, "'", "''"), " ") & "',"
                 sqlstr &= "'" & SqlText(GasLists(J).FullScale) & "',"

@@ -105,7 +105,13 @@ Partial Public Class EAGLE3
             sql = sql & "Gas3_IRHiFs, Gas3_IRHiChg, Gas3_IRHiPnt, Gas3_IRHiUnit,"
             sql = sql & "Gas4Name,Gas4Full,Gas4Desit,Gas4Enable,Gas4Point,Gas4Unit,"
             sql = sql & "Gas4Max,Gas4Avr,Gas4Min,Gas4MaxDate,Gas4MinDate,Gas4Warning,Gas4Alarm,Gas4Stel,Gas4Twa,Gas4Ratio,Gas4Third,"
-            sql = sql & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit"
+            sql = sql & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
+            sql = sql & "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,"
+            sql = sql & "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third,"
+            sql = sql & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            sql = sql & "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,"
+            sql = sql & "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third,"
+            sql = sql & "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
             sql = sql & ") Values ("
             sql = sql & seqno & ","
             sql = sql & "'Trouble Events',"
@@ -129,8 +135,8 @@ Partial Public Class EAGLE3
             sql = sql & GasBase.vol_lo & ","
             sql = sql & GasBase.vol_hi & ","
             sql = sql & GasBase.A1H & ","
-            ' The column list names exactly four gas groups of 19 fields each, so this loop must
-            ' emit four groups or the column and value counts will not match.
+            ' The column list names six gas groups of 19 fields each, one per sensor (SensorCount = 6),
+            ' so the column and value counts match.
             For i = 0 To SensorCount - 1
                 ' Empty names and units are written as a single space rather than an empty string.
                 sql = sql & "'" & SqlText(IIf(Len(GasLists(i).Names) > 0, GasLists(i).Names, " ")) & "','" & SqlText(GasLists(i).FullScale) & "','" & SqlText(GasLists(i).Digit) & "'," & IIf(GasLists(i).Enabled, "True", "False") & ","

@@ -87,16 +87,16 @@ Partial Public Class EAGLE3
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.AlarmPattern.Read) & ","
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.AlarmFunction.Read) & ","
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.LaunchBreakOnOff.Read) & ","
-        ' Eight entries are joined with no separator, so the stored text can only be split back if
+        ' Seven entries are joined with no separator, so the stored text can only be split back if
         ' each entry's width is known.
         Dim tmpSTR As String = ""
         Dim i As Integer = 0
-        For i = 0 To 7
+        For i = 0 To 6
             tmpSTR = tmpSTR & Me.cmdI2C(i)
         Next
         execSQL = execSQL & logOleDB.Val2SqlStr(tmpSTR) & ","
         tmpSTR = ""
-        For i = 0 To 7
+        For i = 0 To 6
             tmpSTR = tmpSTR & Me.cmdI2(i)
         Next
         execSQL = execSQL & logOleDB.Val2SqlStr(tmpSTR) & ","

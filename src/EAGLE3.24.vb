@@ -41,7 +41,7 @@ Partial Public Class EAGLE3
                 iHeadID = CType(vTmpVal1, Long)
             End If
 
-            ' The column list names five fixed gas groups. The loop below must emit values in this
+            ' The column list names six fixed gas groups. The loop below must emit values in this
             ' exact order, or the insert fails or shifts columns.
             sSql = "Insert Into Log_Head(SeqNo,[Names],Dates,[Last],UserID,StationID,SerialNo,Types,RomNum,[Interval],Sampling,FolderID,Dcount,LunchBreak,LEL_lo,LEL_hi,ppm_lo,ppm_hi,vol_lo,vol_hi,"
             sSql = sSql & "Gas1Name,Gas1Full,Gas1DESIT,Gas1Enable,Gas1Point,Gas1Unit,"
@@ -59,6 +59,9 @@ Partial Public Class EAGLE3
             sSql = sSql & "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,"
             sSql = sSql & "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third,"
             sSql = sSql & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            sSql = sSql & "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,"
+            sSql = sSql & "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third,"
+            sSql = sSql & "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit,"
             sSql = sSql & "Model) Values ("
             sSql = sSql & iHeadID & ","
             ' An empty name is stored as a single space instead of ''.
@@ -77,7 +80,7 @@ Partial Public Class EAGLE3
             'are connecting to when downloading files.
             sSql = sSql & 11 & ","
 
-            sSql = sSql & RomNumber.Read & ","
+            sSql = sSql & "'" & RomNumber.Read & "',"
             sSql = sSql & GasBase.Interval & ","
             sSql = sSql & GasBase.Sampling & ","
             sSql = sSql & "'" & IIf(Len(GasBase.FolderID) > 0, Replace(GasBase.FolderID, "'", "''"), " ") & "',"
@@ -90,9 +93,8 @@ Partial Public Class EAGLE3
             sSql = sSql & GasBase.vol_lo & ","
             sSql = sSql & GasBase.vol_hi & ","
 
-            ' This runs SensorCount + 1 times, indexes 0 to SensorCount. The statement is only
-            ' valid when that equals the five gas groups listed above.
-            For iPos1 = 0 To SensorCount - 1 + 1
+            ' This runs SensorCount (6) times, one per gas group listed above.
+            For iPos1 = 0 To SensorCount - 1
                 ' The order is Name, Full, Desit, Enable. Enabled goes in as an unquoted
                 ' True/False literal.
                 sSql = sSql & "'" & IIf(Len(GasLists(iPos1).Names) > 0, Replace(GasLists(iPos1).Names, "'", "''"), " ") & "','" & _
@@ -157,7 +159,8 @@ Partial Public Class EAGLE3
             sSql = sSql & "Gas2Name,Gas2Full,Gas2Desit,Gas2Point,Gas2Unit,Gas2Enable,Gas2val,Gas2sts,"
             sSql = sSql & "Gas3Name,Gas3Full,Gas3Desit,Gas3Point,Gas3Unit,Gas3Enable,Gas3val,Gas3sts,"
             sSql = sSql & "Gas4Name,Gas4Full,Gas4Desit,Gas4Point,Gas4Unit,Gas4Enable,Gas4val,Gas4sts,"
-            sSql = sSql & "Gas5Name,Gas5Full,Gas5Desit,Gas5Point,Gas5Unit,Gas5Enable,Gas5val,Gas5sts) values ("
+            sSql = sSql & "Gas5Name,Gas5Full,Gas5Desit,Gas5Point,Gas5Unit,Gas5Enable,Gas5val,Gas5sts,"
+            sSql = sSql & "Gas6Name,Gas6Full,Gas6Desit,Gas6Point,Gas6Unit,Gas6Enable,Gas6val,Gas6sts) values ("
             sSql = sSql & lngMaxSeqNo & ","
             ' RelNo links this row to the Log_Head SeqNo just used.
             sSql = sSql & iHeadID & ","
@@ -169,7 +172,7 @@ Partial Public Class EAGLE3
             sSql = sSql & "#" & Format(Now, mdlCalibrationStation.LocaleDateFormat) & "#,"
             sSql = sSql & "#" & Format(GasBase.Dates, mdlCalibrationStation.LocaleDateFormat) & "#,"
 
-            For iPos1 = 0 To SensorCount - 1 + 1
+            For iPos1 = 0 To SensorCount - 1
                 sSql = sSql & "'" & IIf(Len(GasLists(iPos1).Names) > 0, Replace(GasLists(iPos1).Names, "'", "''"), " ") & "',"
                 sSql = sSql & "'" & SqlText(GasLists(iPos1).FullScale) & "',"
                 sSql = sSql & "'" & SqlText(GasLists(iPos1).Digit) & "',"
@@ -177,12 +180,12 @@ Partial Public Class EAGLE3
                 sSql = sSql & IIf(Len(GasLists(iPos1).Units) > 0, Replace(GasLists(iPos1).Units, "'", "''"), " ") & "',"
                 sSql = sSql & IIf(GasLists(iPos1).Enabled, "True", "False") & ","
                 ' GasDatasSnap is read by the same index as GasLists, so it needs at least
-                ' SensorCount + 1 entries.
+                ' SensorCount entries.
                 sSql = sSql & "'" & SqlText(GasDatasSnap(iPos1).Values) & "',"
 
                 ' The last pass closes the statement with ");". This test must match the loop's
                 ' upper bound.
-                sSql = sSql & GasDatasSnap(iPos1).Events & IIf(iPos1 = SensorCount - 1 + 1, ");", ",")
+                sSql = sSql & GasDatasSnap(iPos1).Events & IIf(iPos1 = SensorCount - 1, ");", ",")
             Next iPos1
             logOleDB.ExecuteSql(sSql)
         End If

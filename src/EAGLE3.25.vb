@@ -48,6 +48,9 @@ Partial Public Class EAGLE3
             SQL = SQL & "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,"
             SQL = SQL & "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third,"
             SQL = SQL & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            SQL = SQL & "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,"
+            SQL = SQL & "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third,"
+            SQL = SQL & "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit,"
             SQL = SQL & "Model) Values ("
             SQL = SQL & SeqNumber & ","
             ' An empty or Nothing name is stored as a single space, not an empty string.
@@ -60,7 +63,7 @@ Partial Public Class EAGLE3
             SQL = SQL & "'" & g_ClsOther.ChkNullsQuotes(Me.GasBase.StationID, 16) & "',"
             SQL = SQL & "'" & SqlLiteral(g_ClsOther.ChkNulls(Me.GasBase.SerialNo, 20)) & "',"
             SQL = SQL & 13 & ","
-            SQL = SQL & Me.RomNumber.Read & ","
+            SQL = SQL & "'" & Me.RomNumber.Read & "',"
             SQL = SQL & Me.GasBase.Interval & ","
             SQL = SQL & Me.GasBase.Sampling & ","
             SQL = SQL & "'" & IIf(Len(Me.GasBase.FolderID) > 0, SqlLiteral(Me.GasBase.FolderID), " ") & "',"
@@ -75,10 +78,8 @@ Partial Public Class EAGLE3
             SQL = SQL & Me.GasBase.vol_lo & ","
             SQL = SQL & Me.GasBase.vol_hi & ","
             SQL = SQL & Me.GasBase.A1H & ","
-            ' The loop runs SensorCount + 1 times, while the column list names five gas groups, so
-            ' the values line up only when SensorCount + 1 is 5. GasLists and GasDatasSnap must
-            ' hold an entry at index SensorCount.
-            For i = 0 To Me.SensorCount - 1 + 1
+            ' The column list names six gas groups, one per sensor (SensorCount = 6).
+            For i = 0 To Me.SensorCount - 1
                 SQL = SQL & "'" & IIf(Len(Me.GasLists(i).Names) > 0, SqlLiteral(Me.GasLists(i).Names), " ") & "','" & Me.GasLists(i).FullScale & "','" & Me.GasLists(i).Digit & "'," & IIf(Me.GasLists(i).Enabled, "True", "False") & ","
                 SQL = SQL & Me.GasLists(i).Points & ",'" & IIf(Len(Me.GasLists(i).Units) > 0, SqlLiteral(Me.GasLists(i).Units), " ") & "','"
                 SQL = SQL & Me.GasLists(i).Max & "','" & Me.GasLists(i).Avr & "','" & Me.GasLists(i).Min & "',"
@@ -118,7 +119,9 @@ Partial Public Class EAGLE3
             ' A LunchBreak of 2 is written as PEAK. Every other value, including 0, is written as
             ' BASE.
             SQL = SQL & IIf(Me.GasBase.LunchBreak = 2, "'PEAK'", "'BASE'") & ","
-            For i = 0 To Me.SensorCount - 1 + 1
+            ' Leak has five gas groups, fewer than SensorCount (6), so this loop stops at the
+            ' table's fifth group and the sixth sensor is not stored here.
+            For i = 0 To 4
                 SQL = SQL & "'" & IIf(Len(Me.GasLists(i).Names) > 0, SqlLiteral(Me.GasLists(i).Names), " ") & "','"
                 SQL = SQL & Me.GasLists(i).FullScale & "','"
                 SQL = SQL & Me.GasLists(i).Digit & "',"
@@ -126,9 +129,9 @@ Partial Public Class EAGLE3
                 SQL = SQL & IIf(Len(Me.GasLists(i).Units) > 0, SqlLiteral(Me.GasLists(i).Units), " ") & "',"
                 SQL = SQL & IIf(Me.GasLists(i).Enabled, "True", "False") & ",'"
                 SQL = SQL & Me.GasDatasSnap(i).Values & "',"
-                ' On the last entry (i = SensorCount) this closes the statement. The leak insert
-                ' has no trailing Model column, unlike the header insert.
-                SQL = SQL & Me.GasDatasSnap(i).Events & IIf(i = (Me.SensorCount - 1 + 1), ");", ",")
+                ' On the last entry (i = 4) this closes the statement. The leak insert has no
+                ' trailing Model column, unlike the header insert.
+                SQL = SQL & Me.GasDatasSnap(i).Events & IIf(i = 4, ");", ",")
             Next
             logOleDB.ExecuteSql(SQL)
 
@@ -170,7 +173,13 @@ Partial Public Class EAGLE3
             SQL = SQL & "Gas3_IRHiFs, Gas3_IRHiChg, Gas3_IRHiPnt, Gas3_IRHiUnit,"
             SQL = SQL & "Gas4Name,Gas4Full,Gas4Desit,Gas4Enable,Gas4Point,Gas4Unit,"
             SQL = SQL & "Gas4Max,Gas4Avr,Gas4Min,Gas4MaxDate,Gas4MinDate,Gas4Warning,Gas4Alarm,Gas4Stel,Gas4Twa,Gas4Ratio,"
-            SQL = SQL & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit"
+            SQL = SQL & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
+            SQL = SQL & "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,"
+            SQL = SQL & "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,"
+            SQL = SQL & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            SQL = SQL & "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,"
+            SQL = SQL & "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,"
+            SQL = SQL & "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
             SQL = SQL & ") Values ("
             SQL = SQL & SeqNumber & ","
             SQL = SQL & "'Alarm Check',"
@@ -194,8 +203,7 @@ Partial Public Class EAGLE3
             SQL = SQL & Me.GasBase.vol_lo & ","
             SQL = SQL & Me.GasBase.vol_hi & ","
             SQL = SQL & Me.GasBase.A1H & ","
-            ' Only four gas groups are listed here, with no Third column, so SensorCount must be 4
-            ' for the values to match the columns.
+            ' Six gas groups are listed here, one per sensor, with no Third column.
             For i = 0 To Me.SensorCount - 1
                 SQL = SQL & "'" & IIf(Len(Me.GasLists(i).Names) > 0, SqlLiteral(Me.GasLists(i).Names), " ") & "','"
                 SQL = SQL & Me.GasLists(i).FullScale & "','"

@@ -75,6 +75,7 @@ Partial Public Class EAGLE3
             End If
 
             For i As Integer = o To f
+                idx = i + n + 1 : dat = CStr(d(l + i))
                 ' Record layout (1-based): 1-3 short name, 4-13 name, 14-21 full scale, 22-29 LO
                 ' full scale, 30-37 digit, 38-45 LO digit, 46-49 unit, 50-53 LO unit, 54
                 ' second-range flag, 55-56 type.

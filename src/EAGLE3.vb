@@ -25,8 +25,8 @@ Partial Public Class EAGLE3
 
     Private GasBase As GasIntervalBaseInfoType
     Private tmpGasBase As GasIntervalBaseInfoType
-    Friend GasLists(4) As GasIntervalListDataType
-    Private tmpGasLists(4) As GasIntervalListDataType
+    Friend GasLists(5) As GasIntervalListDataType
+    Private tmpGasLists(5) As GasIntervalListDataType
     ''' <summary>
     ''' Bounds are upper indexes, so GasEvents holds 2049 entries, GasDatas 1025 and SettingDatas
     ''' 513.
@@ -108,12 +108,12 @@ Partial Public Class EAGLE3
     Private m_SW As BaseCommunication.ResponseByteChCmd
     Private m_SO As ResponseSBO_E3
     Protected m_AlarmFunction As BaseCommunication.StructureCommandResponse4
-    Private m_A7(5) As ResponseA7
+    Private m_A7(6) As ResponseA7
     Private m_B9(5) As ResponseB9
     Protected m_BuzzerSilence As Integer                'SI  2011.06.17 '2018.11.05
     Protected m_SPENo As BaseCommunication.StructureCommandResponse9
     Protected m_vibration As String                     'LB,VB        '2008.05.08
-    Protected m_RadioRuleString(5) As BaseCommunication.StructureCommandResponse9  'LR
+    Protected m_RadioRuleString(6) As BaseCommunication.StructureCommandResponse9  'LR
 
     Private m_S4(6) As ResponseS4
     Private m_SA(6) As ResponseSA
@@ -143,13 +143,13 @@ Partial Public Class EAGLE3
         m_startTime = Now
 
         m_Model = "EAGLE3"
-        m_SensorCmdCount = 6
+        m_SensorCmdCount = 7
         m_SensorCmd7Count = 7
         m_SensorCount = 6
         m_SensorDataCount = 6 '2011-02-23
         m_TrendSuffix = ".Das"
 
-        ' ReDim takes the upper bound, so Count - 1 gives exactly SensorCmdCount (6) or
+        ' ReDim takes the upper bound, so Count - 1 gives exactly SensorCmdCount (7) or
         ' SensorCmd7Count (7) elements.
         ReDim m_Sensor(m_SensorCmdCount - 1)
         ReDim m_Point.Read.Point(SensorCmdCount - 1)
@@ -173,6 +173,7 @@ Partial Public Class EAGLE3
         ReDim m_AllGasData.Read.Digit(SensorCmd7Count - 1)
         ReDim m_AllGasData.Read.Unit(SensorCmd7Count - 1)
         ReDim m_AllGasData.Read.Type(SensorCmd7Count - 1)
+        ReDim m_AllGasData.Read.Wrange(SensorCmd7Count - 1)
         '========================================
         ReDim m_AllGasData_LO.Read.GasName(SensorCmd7Count - 1)
         ReDim m_AllGasData_LO.Read.GasName3(SensorCmd7Count - 1)
@@ -180,6 +181,7 @@ Partial Public Class EAGLE3
         ReDim m_AllGasData_LO.Read.Digit(SensorCmd7Count - 1)
         ReDim m_AllGasData_LO.Read.Unit(SensorCmd7Count - 1)
         ReDim m_AllGasData_LO.Read.Type(SensorCmd7Count - 1)
+        ReDim m_AllGasData_LO.Read.Wrange(SensorCmd7Count - 1)
 
         '2008.02.14存ｾ============================
         ReDim m_ZeroCalibration.Write.SensorIsOK(SensorCmd7Count - 1)
@@ -223,6 +225,10 @@ Partial Public Class EAGLE3
         ReDim m_UG.R.Ch(SensorCmdCount - 1)
         ReDim m_LY.R.Lower.Ch(6)
         ReDim m_LY.R.Upper.Ch(6)
+        ReDim m_SW.R.Ch(6)
+        ReDim m_BW.R.Ch(6)
+        ReDim m_SO.R.Ch(6)
+        ReDim m_BO.R.Ch(6)
         '===================================================
 
         '2007.04.09Ｆ========================================

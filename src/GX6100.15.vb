@@ -97,9 +97,8 @@ Partial Public Class GX6100
                 nSeqNo = CLng(vTemp)
             End If
 
-            ' The column list names five gas blocks of 15 columns. The loop below must emit
-            ' exactly five blocks in this same column order, which holds only when SensorCount is
-            ' 4.
+            ' The column list names LOG_HEAD's six gas blocks. The loop below emits one block per
+            ' sensor (SensorCount = 6) in this same column order.
             nStr = "Insert Into Log_Head(SeqNo,[Names],Dates,[Last],UserID,StationID,SerialNo,Types,Model,RomNum,[Interval],Sampling,FolderID,Dcount,LunchBreak,LEL_lo,LEL_hi,ppm_lo,ppm_hi,vol_lo,vol_hi,A1H,"
             nStr = nStr & "Gas1Name,Gas1Full,Gas1DESIT,Gas1Enable,Gas1Point,Gas1Unit,Gas1UpperLimit,"
             nStr = nStr & "Gas1Max,Gas1Avr,Gas1Min,Gas1MaxDate,Gas1MinDate,Gas1Warning,Gas1Alarm,Gas1Stel,Gas1Twa,Gas1Ratio,Gas1Third,"
@@ -115,7 +114,10 @@ Partial Public Class GX6100
             nStr = nStr & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
             nStr = nStr & "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,Gas5UpperLimit,"
             nStr = nStr & "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third,"
-            nStr = nStr & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit"
+            nStr = nStr & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            nStr = nStr & "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,Gas6UpperLimit,"
+            nStr = nStr & "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third,"
+            nStr = nStr & "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
             nStr = nStr & ") Values ("
             nStr = nStr & nSeqNo & ","
             nStr = nStr & "'" & IIf(Len(GasBase.Names) > 0, Replace(GasBase.Names, "'", "''"), " ") & "',"
@@ -146,7 +148,7 @@ Partial Public Class GX6100
             nStr = nStr & GasBase.vol_lo & ","
             nStr = nStr & GasBase.vol_hi & ","
             nStr = nStr & GasBase.A1H & ","
-            For i = 0 To (SensorCount - 1) + 1 Step 1
+            For i = 0 To (SensorCount - 1) Step 1
                 nStr = nStr & "'" & IIf(Len(GasLists(i).Names) > 0, Replace(GasLists(i).Names, "'", "''"), " ") & "','"
                 nStr = nStr & GasLists(i).FullScale & "','"
                 nStr = nStr & GasLists(i).Digit & "',"
@@ -171,7 +173,7 @@ Partial Public Class GX6100
                 nStr = nStr & GasLists(i).IR_Hi_Point & ","
                 nStr = nStr & "'" & Replace(GasLists(i).IR_Hi_Unit, "'", "''") & "'"
                 ' The last gas block closes the statement instead of adding a comma.
-                nStr = nStr & IIf(i = (SensorCount - 1) + 1, ");", ",")
+                nStr = nStr & IIf(i = (SensorCount - 1), ");", ",")
             Next i
 
             logOleDB.ExecuteSql(nStr)

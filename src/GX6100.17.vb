@@ -118,7 +118,13 @@ Partial Public Class GX6100
             w = w & "Gas3_IRHiFs, Gas3_IRHiChg, Gas3_IRHiPnt, Gas3_IRHiUnit,"
             w = w & "Gas4Name,Gas4Full,Gas4Desit,Gas4Enable,Gas4Point,Gas4Unit,"
             w = w & "Gas4Max,Gas4Avr,Gas4Min,Gas4MaxDate,Gas4MinDate,Gas4Warning,Gas4Alarm,Gas4Stel,Gas4Twa,Gas4Ratio,Gas4Third,"
-            w = w & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit"
+            w = w & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
+            w = w & "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,"
+            w = w & "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third,"
+            w = w & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            w = w & "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,"
+            w = w & "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third,"
+            w = w & "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
             w = w & ") Values ("
             w = w & CStr(n_relno) & ","
             w = w & "'Trouble Events',"
@@ -143,8 +149,7 @@ Partial Public Class GX6100
             w = w & CStr(GasBase.vol_hi) & ","
             w = w & CStr(GasBase.A1H) & ","
 
-            ' The column list names exactly four gas blocks, so SensorCount must be 4 or the value
-            ' count will not match the columns.
+            ' The column list names six gas blocks, one per sensor (SensorCount = 6).
             For j = 0 To SensorCount - 1
                 ' An empty name or unit is stored as a single space.
                 w = w & "'" & EscapeSqlLiteral(IIf(Len(GasLists(j).Names) > 0, GasLists(j).Names, " ")) & "','"

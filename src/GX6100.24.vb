@@ -43,6 +43,9 @@ Partial Public Class GX6100
             sSQL &= "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,"
             sSQL &= "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third,"
             sSQL &= "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            sSQL &= "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,"
+            sSQL &= "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third,"
+            sSQL &= "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit,"
             sSQL &= "Model) Values ("
 
             sSQL &= maxSeq & ","
@@ -57,7 +60,7 @@ Partial Public Class GX6100
             sSQL = sSQL & "'" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
             sSQL = sSQL & "'" & g_ClsOther.ChkNullsQuotes(GasBase.SerialNo, 20) & "',"
             sSQL = sSQL & CStr(11) & ","
-            sSQL = sSQL & RomNumber.Read & ","
+            sSQL = sSQL & "'" & RomNumber.Read & "',"
             sSQL = sSQL & (GasBase.Interval) & ","
             sSQL = sSQL & (GasBase.Sampling) & ","
             sSQL = sSQL & "'" & IIf(Len(GasBase.FolderID) > 0, Replace(GasBase.FolderID, "'", "''"), " ") & "',"
@@ -71,10 +74,9 @@ Partial Public Class GX6100
             sSQL = sSQL & (GasBase.vol_hi) & ","
 
             Dim x As Integer
-            ' This runs SensorCount + 1 times, and each pass adds one Gas block of values. That
-            ' count must equal the five Gas column groups above, or the VALUES list will not match
-            ' the column list. GasLists needs at least that many entries.
-            For x = 0 To SensorCount - 1 + 1
+            ' This runs SensorCount (6) times, and each pass adds one Gas block of values for the
+            ' six Gas column groups above.
+            For x = 0 To SensorCount - 1
                 'Gas Data
                 sSQL = sSQL & "'" & IIf(Len(GasLists(x).Names) > 0, Replace(GasLists(x).Names, "'", "''"), " ") & "','"
                 sSQL = sSQL & Replace(CStr(GasLists(x).FullScale), "'", "''") & "','"
@@ -129,7 +131,8 @@ Partial Public Class GX6100
             sSQL &= "Gas2Name,Gas2Full,Gas2Desit,Gas2Point,Gas2Unit,Gas2Enable,Gas2val,Gas2sts,"
             sSQL &= "Gas3Name,Gas3Full,Gas3Desit,Gas3Point,Gas3Unit,Gas3Enable,Gas3val,Gas3sts,"
             sSQL &= "Gas4Name,Gas4Full,Gas4Desit,Gas4Point,Gas4Unit,Gas4Enable,Gas4val,Gas4sts,"
-            sSQL &= "Gas5Name,Gas5Full,Gas5Desit,Gas5Point,Gas5Unit,Gas5Enable,Gas5val,Gas5sts) values ("
+            sSQL &= "Gas5Name,Gas5Full,Gas5Desit,Gas5Point,Gas5Unit,Gas5Enable,Gas5val,Gas5sts,"
+            sSQL &= "Gas6Name,Gas6Full,Gas6Desit,Gas6Point,Gas6Unit,Gas6Enable,Gas6val,Gas6sts) values ("
 
             ' RelNo takes the header's sequence number, which is the link between the two records.
             sSQL &= snapSeq & "," & maxSeq & ","
@@ -141,9 +144,9 @@ Partial Public Class GX6100
             sSQL = sSQL & "#" & Format(Now(), LocaleDateFormat) & "#,"
             sSQL = sSQL & "#" & Format(GasBase.Dates, LocaleDateFormat) & "#,"
 
-            ' This must run the same number of times as the header loop and fill the five Gas
-            ' groups. GasDatasSnap needs the same number of entries as GasLists.
-            For x = 0 To SensorCount - 1 + 1
+            ' This must run the same number of times as the header loop and fill the six Gas
+            ' groups. GasDatasSnap needs at least as many entries as GasLists.
+            For x = 0 To SensorCount - 1
                 sSQL = sSQL & "'" & IIf(Len(GasLists(x).Names) > 0, Replace(GasLists(x).Names, "'", "''"), " ") & "',"
                 sSQL = sSQL & "'" & Replace(CStr(GasLists(x).FullScale), "'", "''") & "',"
                 sSQL = sSQL & "'" & Replace(CStr(GasLists(x).Digit), "'", "''") & "',"
@@ -153,7 +156,7 @@ Partial Public Class GX6100
                 sSQL = sSQL & "'" & Replace(CStr(GasDatasSnap(x).Values), "'", "''") & "',"
                 ' The last pass closes the statement. This test must use the same bound as the
                 ' loop, or the SQL is left open or given an extra comma.
-                sSQL = sSQL & GasDatasSnap(x).Events & IIf(x = SensorCount - 1 + 1, ");", ",")
+                sSQL = sSQL & GasDatasSnap(x).Events & IIf(x = SensorCount - 1, ");", ",")
             Next
             logOleDB.ExecuteSql(sSQL)
         End If

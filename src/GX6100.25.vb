@@ -43,6 +43,9 @@ Partial Public Class GX6100
             sSQL = sSQL & "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,"
             sSQL = sSQL & "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third,"
             sSQL = sSQL & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            sSQL = sSQL & "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,"
+            sSQL = sSQL & "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third,"
+            sSQL = sSQL & "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit,"
             sSQL = sSQL & "Model) Values ("
 
             sSQL = sSQL & calDuplicateNo & ","
@@ -58,7 +61,7 @@ Partial Public Class GX6100
             ' Types is a fixed value per record kind: 13 for leak headers, 15 for alarm check
             ' headers.
             sSQL = sSQL & 13 & ","
-            sSQL = sSQL & RomNumber.Read & ","
+            sSQL = sSQL & "'" & RomNumber.Read & "',"
             sSQL = sSQL & GasBase.Interval & ","
             sSQL = sSQL & GasBase.Sampling & ","
             sSQL = sSQL & "'" & IIf(Len(GasBase.FolderID) > 0, Replace(GasBase.FolderID, "'", "''"), " ") & "',"
@@ -72,10 +75,8 @@ Partial Public Class GX6100
             sSQL = sSQL & GasBase.vol_lo & ","
             sSQL = sSQL & GasBase.vol_hi & ","
             sSQL = sSQL & GasBase.A1H & ","
-            ' The column list names five gas blocks, so this loop must run exactly five times;
-            ' with a bound of SensorCount - 1 + 1 that holds only when SensorCount is 4, and
-            ' GasLists needs an entry at index SensorCount.
-            For i = 0 To SensorCount - 1 + 1
+            ' The column list names six gas blocks, one per sensor (SensorCount = 6).
+            For i = 0 To SensorCount - 1
                 sSQL = sSQL & "'" & IIf(Len(GasLists(i).Names) > 0, Replace(GasLists(i).Names, "'", "''"), " ") & "','" & GasLists(i).FullScale & "','" & GasLists(i).Digit & "'," & IIf(GasLists(i).Enabled, "True", "False") & ","
                 sSQL = sSQL & GasLists(i).Points & ",'" & IIf(Len(GasLists(i).Units) > 0, Replace(GasLists(i).Units, "'", "''"), " ") & "','"
                 sSQL = sSQL & GasLists(i).Max & "','" & GasLists(i).Avr & "','" & GasLists(i).Min & "',"
@@ -116,9 +117,9 @@ Partial Public Class GX6100
             sSQL = sSQL & "#" & Format(GasBase.Dates, LocaleDateFormat) & "#,"
             ' Only GasPeak gives PEAK; every other LunchBreak value is stored as BASE.
             sSQL = sSQL & IIf(GasBase.LunchBreak = eLunchEnum.GasPeak, "'PEAK'", "'BASE'") & ","
-            ' Same five-pass rule as the header loop; GasDatasSnap also needs an entry at index
-            ' SensorCount.
-            For i = 0 To SensorCount - 1 + 1
+            ' Leak has five gas groups, fewer than SensorCount (6), so this loop stops at the
+            ' table's fifth group and the sixth sensor is not stored here.
+            For i = 0 To 4
                 sSQL = sSQL & "'" & IIf(Len(GasLists(i).Names) > 0, Replace(GasLists(i).Names, "'", "''"), " ") & "','"
                 sSQL = sSQL & GasLists(i).FullScale & "','"
                 sSQL = sSQL & GasLists(i).Digit & "',"
@@ -128,7 +129,7 @@ Partial Public Class GX6100
                 sSQL = sSQL & GasDatasSnap(i).Values & "',"
                 ' The last pass closes the statement, so this test must use the same bound as the
                 ' For line or the SQL is left open or closed early.
-                sSQL = sSQL & GasDatasSnap(i).Events & IIf(i = SensorCount - 1 + 1, ");", ",")
+                sSQL = sSQL & GasDatasSnap(i).Events & IIf(i = 4, ");", ",")
             Next
             logOleDB.ExecuteSql(sSQL)
         End If
@@ -167,7 +168,13 @@ Partial Public Class GX6100
             sSQL = sSQL & "Gas3_IRHiFs, Gas3_IRHiChg, Gas3_IRHiPnt, Gas3_IRHiUnit,"
             sSQL = sSQL & "Gas4Name,Gas4Full,Gas4Desit,Gas4Enable,Gas4Point,Gas4Unit,"
             sSQL = sSQL & "Gas4Max,Gas4Avr,Gas4Min,Gas4MaxDate,Gas4MinDate,Gas4Warning,Gas4Alarm,Gas4Stel,Gas4Twa,Gas4Ratio,"
-            sSQL = sSQL & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit"
+            sSQL = sSQL & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
+            sSQL = sSQL & "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,"
+            sSQL = sSQL & "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,"
+            sSQL = sSQL & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            sSQL = sSQL & "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,"
+            sSQL = sSQL & "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,"
+            sSQL = sSQL & "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
             sSQL = sSQL & ") Values ("
             sSQL = sSQL & calDuplicateNo & ","
             sSQL = sSQL & "'Alarm Check',"
@@ -191,9 +198,8 @@ Partial Public Class GX6100
             sSQL = sSQL & GasBase.vol_lo & ","
             sSQL = sSQL & GasBase.vol_hi & ","
             sSQL = sSQL & GasBase.A1H & ","
-            ' This header names only four gas blocks, so here the loop stops at SensorCount - 1,
-            ' one block fewer than the leak header; SensorCount must be 4 for the value count to
-            ' match.
+            ' This header names six gas blocks, one per sensor, without the Third column the leak
+            ' header writes.
             For i = 0 To SensorCount - 1
                 sSQL = sSQL & "'" & IIf(Len(GasLists(i).Names) > 0, Replace(GasLists(i).Names, "'", "''"), " ") & "','" & GasLists(i).FullScale & "','" & GasLists(i).Digit & "'," & IIf(GasLists(i).Enabled, "True", "False") & ","
                 sSQL = sSQL & GasLists(i).Points & ",'" & IIf(Len(GasLists(i).Units) > 0, Replace(GasLists(i).Units, "'", "''"), " ") & "','"

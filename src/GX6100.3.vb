@@ -436,22 +436,22 @@ Partial Public Class GX6100
                     m_unit.Read.Data(i - 1) = 0
                     m_SensorType.Read.Type(i - 1) = -100
                 Else
-                    ' Mid is 1-based, so positions 22 to 29 hold the digit field. The point
+                    ' Mid is 1-based, so positions 30 to 37 hold the (Hi) digit field. The point
                     ' position is taken from it before scaling the full scale and digit values.
-                    m_Point.Read.Point(i - 1) = g_ClsOther.CheckPointPos(Mid(tmp, 22, 8))
+                    m_Point.Read.Point(i - 1) = g_ClsOther.CheckPointPos(Mid(tmp, 30, 8))
                     m_AllGasData.Read.GasName3(i - 1) = Mid(tmp, 1, 3)
                     m_AllGasData.Read.GasName(i - 1) = Mid(tmp, 4, 10).Trim
                     m_AllGasData.Read.FullScale(i - 1) = g_ClsOther.CheckToGasValuePoint(True, Mid(tmp, 14, 8), m_Point.Read.Point(i - 1))
-                    m_AllGasData.Read.Digit(i - 1) = g_ClsOther.CheckToGasValuePoint(True, Mid(tmp, 22, 8), m_Point.Read.Point(i - 1))
-                    m_AllGasData.Read.Unit(i - 1) = Mid(tmp, 30, 4).Trim
-                    ' Type is filled from the same unit text as Unit.
-                    m_AllGasData.Read.Type(i - 1) = Mid(tmp, 30, 4).Trim
+                    m_AllGasData.Read.Digit(i - 1) = g_ClsOther.CheckToGasValuePoint(True, Mid(tmp, 30, 8), m_Point.Read.Point(i - 1))
+                    m_AllGasData.Read.Unit(i - 1) = Mid(tmp, 46, 4).Trim
+                    ' Type is filled from the sensor type (hex) at 55 to 56, as SensorType below.
+                    m_AllGasData.Read.Type(i - 1) = "&H" & Mid(tmp, 55, 2)
                     m_GasCombination.Read.Sensor(i - 1) = i
 
                     m_name.Read.Data(i - 1) = Mid(tmp, 4, 10).Trim
                     m_FullScale.Read.Data(i - 1) = g_ClsOther.CheckToGasValuePoint(True, Mid(tmp, 14, 8), m_Point.Read.Point(i - 1))
-                    m_digit.Read.Data(i - 1) = g_ClsOther.CheckToGasValuePoint(True, Mid(tmp, 22, 8), m_Point.Read.Point(i - 1))
-                    m_unit.Read.Data(i - 1) = g_ClsOther.StrUnitCode(Mid(tmp, 30, 4).Trim)
+                    m_digit.Read.Data(i - 1) = g_ClsOther.CheckToGasValuePoint(True, Mid(tmp, 30, 8), m_Point.Read.Point(i - 1))
+                    m_unit.Read.Data(i - 1) = g_ClsOther.StrUnitCode(Mid(tmp, 46, 4).Trim)
                     m_SensorType.Read.Type(i - 1) = 0
 
                 End If

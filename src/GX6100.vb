@@ -21,8 +21,8 @@ Partial Public Class GX6100
 	'GX2009
 	Private GasBase As GasIntervalBaseInfoType						 'ガスインターバル基本情報
 	Private tmpGasBase As GasIntervalBaseInfoType            'ガスインターバル基本情報
-	Friend GasLists(4) As GasIntervalListDataType   'ガスインターバルリストデータ
-	Private tmpGasLists(4) As GasIntervalListDataType   'ガスインターバルリストデータ
+	Friend GasLists(5) As GasIntervalListDataType   'ガスインターバルリストデータ
+	Private tmpGasLists(5) As GasIntervalListDataType   'ガスインターバルリストデータ
 	''' <summary>
 	''' VB bounds are upper bounds, so GasEvents holds 2049 entries (0 to 2048). Likewise GasDatas
 	''' holds 1025, SettingDatas 513, and LIData 5 by 31.
@@ -316,6 +316,7 @@ Partial Public Class GX6100
 		IntervalSectorSz = &H100                    ' Interval Sector SIZE       :256     &H100
 		CalibrationSectorSp = &H80000               ' Calibration Sector Start Point:524288  &H80000
 		CalibrationSectorSz = &H20000               ' Calibration Sector SIZE      :131072  &H20000
+		CalibrationSectorEp = &H80000               ' Calibration Sector End   Point:524288  &H80000 (one area)
 		AlarmTrendSectorSp = &H20000                ' Alarm Trend Sector Start Point:131072  &H20000
 		AlarmTrendSectorEp = &H44000                ' Trend Sector End   Point:278528  &H44000
 		AlarmTrendSectorSz = &H4000                 ' Alarm Trend Sector SIZE      :16384   &H4000
@@ -325,8 +326,10 @@ Partial Public Class GX6100
 		AlarmHeadSectorSz = &H4000                  ' Alarm Head Sector SIZE      :16384   &H4000
 		EventAlarmSectorSp = &H60000                ' Event Alarm Sector Start Point  :393216  &H60000
 		EventAlarmSectorSz = &H10000                ' Event Alarm Head Sector SIZE      :65536 &H10000
+		EventAlarmSectorEp = &H60000                ' Event Alarm Sector End   Point  :393216  &H60000 (one area)
 		EventTroubleSectorSp = &H70000              ' Event Trouble Sector Start Point  :458752  &H70000
 		EventTroubleSectorSz = &H10000              ' Event Trouble Head Sector SIZE      :65536 &H10000
+		EventTroubleSectorEp = &H70000              ' Event Trouble Sector End   Point  :458752  &H70000 (one area)
 		SnapSectorSp = &H4F000                      ' Event Snap Sector Start Point    :323584  &H4F000
 		SnapSectorSz = &H11000                      ' Event Snap Sector Head SIZE      :69632  &H11000
 		SettingSectorSp = &H10000                   ' Setting Sector Start Point       :65536  &H10000
@@ -346,6 +349,7 @@ Partial Public Class GX6100
 		LG_ALARM_DATA_SZ = &H10                     'Alarm Data Record SIZE         :16   &H10
 
 		LG_ALARM_RECORD = 720
+		LG_ALARM_TREND_SZ = LG_ALARM_RECORD * LG_ALARM_DATA_SZ
 		FLASH_SIZE = &H100000
 		IRDA_GETN = &H200
 

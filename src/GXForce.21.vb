@@ -80,7 +80,7 @@ Partial Public Class GXForce
             sSql = sSql & 11 & ","
 
             '--- RomNumber                      
-            sSql = sSql & Me.RomNumber.Read & ","
+            sSql = sSql & "'" & Me.RomNumber.Read & "',"
 
             '--- Interval Sample Time
             sSql = sSql & Me.GasBase.Interval & ","

@@ -227,6 +227,7 @@ Partial Public Class GXForce
         LG_ALARM_HEAD_SZ = &H100
         LG_ALARM_DATA_SZ = &H10
         LG_ALARM_RECORD = 720
+        LG_ALARM_TREND_SZ = LG_ALARM_RECORD * LG_ALARM_DATA_SZ
         FLASH_SIZE = &H100000
         IRDA_GETN = &H200
     End Sub

@@ -110,7 +110,10 @@ Partial Public Class NineK
             tSql = tSql & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
             tSql = tSql & "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,Gas5UpperLimit,"
             tSql = tSql & "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third,"
-            tSql = tSql & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit"
+            tSql = tSql & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            tSql = tSql & "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,Gas6UpperLimit,"
+            tSql = tSql & "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third,"
+            tSql = tSql & "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
             tSql = tSql & ") Values ("
             tSql = tSql & seqno & ","
 
@@ -144,9 +147,9 @@ Partial Public Class NineK
             tSql = tSql & GasBase.vol_lo & ","
             tSql = tSql & GasBase.vol_hi & ","
             tSql = tSql & GasBase.A1H & ","
-            ' Values are emitted for indexes 0 to SensorCount. SensorCount + 1 must equal the five
-            ' gas column groups listed above, or the INSERT column count won't match.
-            For i = 0 To SensorCount - 1 + 1
+            ' Values are emitted for indexes 0 to SensorCount - 1, one group per sensor for the six
+            ' gas column groups listed above.
+            For i = 0 To SensorCount - 1
                 tSql = tSql & "'" & IIf(Len(GasLists(i).Names) > 0, Replace(GasLists(i).Names, "'", "''"), " ") & "','"
                 tSql = tSql & GasLists(i).FullScale & "','"
                 tSql = tSql & GasLists(i).Digit & "',"
@@ -166,7 +169,7 @@ Partial Public Class NineK
                 tSql = tSql & GasLists(i).AlarmH & "',"
                 tSql = tSql & GasLists(i).IR_Hi_FullScale & "," & GasLists(i).IR_Hi_Chg & "," & GasLists(i).IR_Hi_Point & ",'" & Replace(GasLists(i).IR_Hi_Unit, "'", "''") & "'"
                 ' Only the last gas group closes the VALUES list.
-                tSql = tSql & IIf(i = SensorCount - 1 + 1, ");", ",")
+                tSql = tSql & IIf(i = SensorCount - 1, ");", ",")
             Next i
             logOleDB.ExecuteSql(tSql)
 

@@ -42,7 +42,7 @@ Partial Public Class NineK
             End If
             
             ' Types is always 10 and FolderID is always '-----' for bump-test headers. The column
-            ' list names four gas slots, so the value count matches only when SensorCount is 4.
+            ' list names six gas slots, one per sensor (SensorCount = 6).
             strSQL = "Insert Into Log_Head(SeqNo,[Names],Dates,[Last],UserID,StationID,SerialNo,Types,Model,RomNum," & _
                      "[Interval],Sampling,FolderID,Dcount,LunchBreak,LEL_lo,LEL_hi,ppm_lo,ppm_hi,vol_lo,vol_hi," & _
                      "A1H," & _
@@ -57,7 +57,13 @@ Partial Public Class NineK
                      "Gas3_IRHiFs, Gas3_IRHiChg, Gas3_IRHiPnt, Gas3_IRHiUnit," & _
                      "Gas4Name,Gas4Full,Gas4Desit,Gas4Enable,Gas4Point,Gas4Unit," & _
                      "Gas4Max,Gas4Avr,Gas4Min,Gas4MaxDate,Gas4MinDate,Gas4Warning,Gas4Alarm,Gas4Stel,Gas4Twa,Gas4Ratio,Gas4Third," & _
-                     "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit" & _
+                     "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit," & _
+                     "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit," & _
+                     "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third," & _
+                     "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit," & _
+                     "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit," & _
+                     "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third," & _
+                     "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit" & _
                      ") Values (" & RelNo & ",'Bump Test',#" & VB.Format(GasBase.Dates, LocaleDateFormat) & "#,#" & VB.Format(GasBase.Last, LocaleDateFormat) & "#,'" & _
                      g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "','" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "','" & QuoteText(g_ClsOther.ChkNulls(GasBase.SerialNo, 20)) & "'," & _
                      10 & ",'" & QuoteText(Model) & "','" & QuoteText(RomNumber.Read) & "'," & GasBase.Interval & "," & GasBase.Sampling & ",'-----'," & GasBase.Dcount & "," & GasBase.LunchBreak & "," & GasBase.LEL_lo & "," & GasBase.LEL_hi & "," & GasBase.ppm_lo & "," & GasBase.ppm_hi & "," & GasBase.vol_lo & "," & GasBase.vol_hi & "," & _
@@ -109,7 +115,11 @@ Partial Public Class NineK
                 strSQL = strSQL & "Gas3Name,Gas3Full,Gas3Desit,Gas3Point,Gas3Unit,Gas3Ratio,Gas3Enable,Gas3Before,Gas3After,Gas3Judge,"
                 strSQL = strSQL & "Gas3_IRHiFs, Gas3_IRHiChg, Gas3_IRHiPnt, Gas3_IRHiUnit,"
                 strSQL = strSQL & "Gas4Name,Gas4Full,Gas4Desit,Gas4Point,Gas4Unit,Gas4Ratio,Gas4Enable,Gas4Before,Gas4After,Gas4Judge,"
-                strSQL = strSQL & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit"
+                strSQL = strSQL & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
+                strSQL = strSQL & "Gas5Name,Gas5Full,Gas5Desit,Gas5Point,Gas5Unit,Gas5Ratio,Gas5Enable,Gas5Before,Gas5After,Gas5Judge,"
+                strSQL = strSQL & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+                strSQL = strSQL & "Gas6Name,Gas6Full,Gas6Desit,Gas6Point,Gas6Unit,Gas6Ratio,Gas6Enable,Gas6Before,Gas6After,Gas6Judge,"
+                strSQL = strSQL & "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
                 strSQL = strSQL & ") Values ("
                 strSQL = strSQL & BumpSeqNo & "," & RelNo & ",'" & g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "','" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "','" & QuoteText(g_ClsOther.ChkNulls(GasBase.SerialNo, 20)) & "',"
 

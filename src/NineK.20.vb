@@ -59,11 +59,16 @@ Partial Public Class NineK
             ValueParams &= "Gas3_IRHiFs, Gas3_IRHiChg, Gas3_IRHiPnt, Gas3_IRHiUnit,"
             ValueParams &= "Gas4Name,Gas4Full,Gas4Desit,Gas4Enable,Gas4Point,Gas4Unit,"
             ValueParams &= "Gas4Max,Gas4Avr,Gas4Min,Gas4MaxDate,Gas4MinDate,Gas4Warning,Gas4Alarm,Gas4Stel,Gas4Twa,Gas4Ratio,Gas4Third,"
-            ValueParams &= "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit"
+            ValueParams &= "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
+            ValueParams &= "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,"
+            ValueParams &= "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third,"
+            ValueParams &= "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            ValueParams &= "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,"
+            ValueParams &= "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third,"
+            ValueParams &= "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
             ValueParams &= ") Values ("
             ' Values are positional and must follow the column list above exactly. Each gas adds
-            ' 21 values, and the list names four gases, so the statement only matches when
-            ' SensorCount is 4.
+            ' 21 values, and the list names six gases, one per sensor (SensorCount = 6).
             ValueParams = ValueParams & CStr(SeqNo) & ","
             If GasBase.Sampling = 0 Then
                 ValueParams = ValueParams & "'Calibration Histories',"
@@ -170,7 +175,15 @@ Partial Public Class NineK
                     ValueParams &= "Gas4Name,Gas4Full,Gas4Desit,Gas4Point,Gas4Unit,Gas4Ratio,Gas4Enable,Gas4Before,Gas4After,"
                     ValueParams &= "GAS4JUDGE, GAS4WARNING, GAS4ALARM, GAS4THIRD,"
                     ValueParams &= "GAS4APPLIED, GAS4APPLIED_ZERO, GAS4ZERO_JUDGE, GAS4BEFORE_ZERO, GAS4AFTER_ZERO,"
-                    ValueParams &= "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit"
+                    ValueParams &= "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
+                    ValueParams &= "Gas5Name,Gas5Full,Gas5Desit,Gas5Point,Gas5Unit,Gas5Ratio,Gas5Enable,Gas5Before,Gas5After,"
+                    ValueParams &= "GAS5JUDGE, GAS5WARNING, GAS5ALARM, GAS5THIRD,"
+                    ValueParams &= "GAS5APPLIED, GAS5APPLIED_ZERO, GAS5ZERO_JUDGE, GAS5BEFORE_ZERO, GAS5AFTER_ZERO,"
+                    ValueParams &= "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+                    ValueParams &= "Gas6Name,Gas6Full,Gas6Desit,Gas6Point,Gas6Unit,Gas6Ratio,Gas6Enable,Gas6Before,Gas6After,"
+                    ValueParams &= "GAS6JUDGE, GAS6WARNING, GAS6ALARM, GAS6THIRD,"
+                    ValueParams &= "GAS6APPLIED, GAS6APPLIED_ZERO, GAS6ZERO_JUDGE, GAS6BEFORE_ZERO, GAS6AFTER_ZERO,"
+                    ValueParams &= "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
                     ValueParams &= ") Values ("
                     ValueParams = ValueParams & CStr(RowSeqNo) & "," & CStr(SeqNo) & ",'" & _
                         g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "','" & _
@@ -280,7 +293,11 @@ Partial Public Class NineK
                     ValueParams &= "Gas3Name,Gas3Full,Gas3Desit,Gas3Point,Gas3Unit,Gas3Ratio,Gas3Enable,Gas3Before,Gas3After,Gas3Judge,"
                     ValueParams &= "Gas3_IRHiFs, Gas3_IRHiChg, Gas3_IRHiPnt, Gas3_IRHiUnit,"
                     ValueParams &= "Gas4Name,Gas4Full,Gas4Desit,Gas4Point,Gas4Unit,Gas4Ratio,Gas4Enable,Gas4Before,Gas4After,Gas4Judge,"
-                    ValueParams &= "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit"
+                    ValueParams &= "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
+                    ValueParams &= "Gas5Name,Gas5Full,Gas5Desit,Gas5Point,Gas5Unit,Gas5Ratio,Gas5Enable,Gas5Before,Gas5After,Gas5Judge,"
+                    ValueParams &= "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+                    ValueParams &= "Gas6Name,Gas6Full,Gas6Desit,Gas6Point,Gas6Unit,Gas6Ratio,Gas6Enable,Gas6Before,Gas6After,Gas6Judge,"
+                    ValueParams &= "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
                     ValueParams &= ") Values ("
                     ValueParams = ValueParams & CStr(RowSeqNo) & "," & CStr(SeqNo) & ",'" & _
                         g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "','" & _

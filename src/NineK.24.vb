@@ -35,6 +35,9 @@ Partial Public Class NineK
             lsSql += "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,"
             lsSql += "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third,"
             lsSql += "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            lsSql += "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,"
+            lsSql += "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third,"
+            lsSql += "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit,"
             lsSql += "Model) Values ("
             lsSql += lnRelNo & ","
             lsSql = lsSql & "'" & IIf(Len(GasBase.Names) > 0, Replace(GasBase.Names, "'", "''"), " ") & "',"
@@ -44,7 +47,7 @@ Partial Public Class NineK
             lsSql = lsSql & "'" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
             lsSql = lsSql & "'" & g_ClsOther.ChkNullsQuotes(GasBase.SerialNo, 20) & "',"
             lsSql = lsSql & 11 & ","
-            lsSql = lsSql & RomNumber.Read & ","
+            lsSql = lsSql & "'" & RomNumber.Read & "',"
             lsSql = lsSql & GasBase.Interval & ","
             lsSql = lsSql & GasBase.Sampling & ","
             lsSql = lsSql & "'" & IIf(Len(GasBase.FolderID) > 0, Replace(GasBase.FolderID, "'", "''"), " ") & "',"
@@ -56,7 +59,7 @@ Partial Public Class NineK
             lsSql = lsSql & GasBase.ppm_hi & ","
             lsSql = lsSql & GasBase.vol_lo & ","
             lsSql = lsSql & GasBase.vol_hi & ","
-            For ch As Integer = 0 To SensorCount - 1 + 1
+            For ch As Integer = 0 To SensorCount - 1
                 lsSql = lsSql & "'" & IIf(Len(GasLists(ch).Names) > 0, Replace(GasLists(ch).Names, "'", "''"), " ") & "','"
                 lsSql = lsSql & GasLists(ch).FullScale & "','"
                 lsSql = lsSql & GasLists(ch).Digit & "',"
@@ -93,14 +96,15 @@ Partial Public Class NineK
             lsSql += "Gas2Name,Gas2Full,Gas2Desit,Gas2Point,Gas2Unit,Gas2Enable,Gas2val,Gas2sts,"
             lsSql += "Gas3Name,Gas3Full,Gas3Desit,Gas3Point,Gas3Unit,Gas3Enable,Gas3val,Gas3sts,"
             lsSql += "Gas4Name,Gas4Full,Gas4Desit,Gas4Point,Gas4Unit,Gas4Enable,Gas4val,Gas4sts,"
-            lsSql += "Gas5Name,Gas5Full,Gas5Desit,Gas5Point,Gas5Unit,Gas5Enable,Gas5val,Gas5sts) values ("
+            lsSql += "Gas5Name,Gas5Full,Gas5Desit,Gas5Point,Gas5Unit,Gas5Enable,Gas5val,Gas5sts,"
+            lsSql += "Gas6Name,Gas6Full,Gas6Desit,Gas6Point,Gas6Unit,Gas6Enable,Gas6val,Gas6sts) values ("
             lsSql &= lnSeqNo & "," & lnRelNo & ","
             lsSql = lsSql & "'" & g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "',"
             lsSql = lsSql & "'" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
             lsSql = lsSql & "'" & g_ClsOther.ChkNullsQuotes(GasBase.SerialNo, 16) & "',"
             lsSql = lsSql & "#" & Format(Now, mdlCalibrationStation.LocaleDateFormat) & "#,"
             lsSql = lsSql & "#" & Format(GasBase.Dates, mdlCalibrationStation.LocaleDateFormat) & "#,"
-            For ch As Integer = 0 To SensorCount - 1 + 1
+            For ch As Integer = 0 To SensorCount - 1
                 lsSql = lsSql & "'" & IIf(Len(GasLists(ch).Names) > 0, Replace(GasLists(ch).Names, "'", "''"), " ") & "',"
                 lsSql = lsSql & "'" & GasLists(ch).FullScale & "',"
                 lsSql = lsSql & "'" & GasLists(ch).Digit & "',"
@@ -109,7 +113,7 @@ Partial Public Class NineK
                 lsSql = lsSql & IIf(GasLists(ch).Enabled, "True", "False") & ","
                 lsSql = lsSql & "'" & GasDatasSnap(ch).Values & "',"
 
-                lsSql = lsSql & GasDatasSnap(ch).Events & IIf(ch = SensorCount - 1 + 1, ");", ",")
+                lsSql = lsSql & GasDatasSnap(ch).Events & IIf(ch = SensorCount - 1, ");", ",")
             Next
             logOleDB.ExecuteSql(lsSql)
         End If

@@ -43,6 +43,9 @@ Partial Public Class NineK
             strSQL = strSQL & "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,"
             strSQL = strSQL & "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,Gas5Third,"
             strSQL = strSQL & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            strSQL = strSQL & "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,"
+            strSQL = strSQL & "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,Gas6Third,"
+            strSQL = strSQL & "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit,"
             strSQL = strSQL & "Model) Values ("
             ' The header's SeqNo is reused as RelNo in the detail row, which links the two rows.
             strSQL = strSQL & RelNo & ","
@@ -58,7 +61,7 @@ Partial Public Class NineK
             'data header
             strSQL = strSQL & CInt(HeaderTypeEnums.enumHeadLeakSnapShot) & ","
 
-            strSQL = strSQL & RomNumber.Read & ","
+            strSQL = strSQL & "'" & RomNumber.Read & "',"
 
             strSQL = strSQL & GasBase.Interval & ","
             strSQL = strSQL & GasBase.Sampling & ","
@@ -74,10 +77,9 @@ Partial Public Class NineK
             strSQL = strSQL & GasBase.vol_hi & ","
             strSQL = strSQL & GasBase.A1H & ","
             ' Each pass writes 21 values for one GasN column group, in the column order above, and
-            ' AlarmH goes into GasNThird. The loop covers indices 0 to SensorCount, so GasLists
-            ' needs SensorCount+1 entries. The pass count must equal the five gas groups in the
-            ' column list.
-            For i = 0 To SensorCount - 1 + 1
+            ' AlarmH goes into GasNThird. The loop covers indices 0 to SensorCount - 1, one pass
+            ' for each of the six gas groups in the column list.
+            For i = 0 To SensorCount - 1
                 strSQL = strSQL & "'" & SqlText(IIf(Len(GasLists(i).Names) > 0, GasLists(i).Names, " ")) & "','" & SqlText(GasLists(i).FullScale) & "','" & SqlText(GasLists(i).Digit) & "'," _
                                & IIf(GasLists(i).Enabled, "True", "False") & ","
                 strSQL = strSQL & GasLists(i).Points & ",'" & SqlText(IIf(Len(GasLists(i).Units) > 0, GasLists(i).Units, " ")) & "','"
@@ -121,7 +123,9 @@ Partial Public Class NineK
             strSQL = strSQL & "#" & Format(GasBase.Dates, LocaleDateFormat) & "#,"
             ' A LunchBreak of 2 is recorded as PEAK, and any other value as BASE.
             strSQL = strSQL & IIf(GasBase.LunchBreak = 2, "'PEAK'", "'BASE'") & ","
-            For i = 0 To SensorCount - 1 + 1
+            ' Leak has five gas groups, fewer than SensorCount (6), so this loop stops at the
+            ' table's fifth group and the sixth sensor is not stored here.
+            For i = 0 To 4
                 strSQL = strSQL & "'" & SqlText(IIf(Len(GasLists(i).Names) > 0, GasLists(i).Names, " ")) & "','"
                 strSQL = strSQL & SqlText(GasLists(i).FullScale) & "','"
                 strSQL = strSQL & SqlText(GasLists(i).Digit) & "',"
@@ -133,7 +137,7 @@ Partial Public Class NineK
                 strSQL = strSQL & SqlText(GasDatasSnap(i).Values) & "',"
                 ' The last pass closes the statement with ");" instead of a comma. This test must
                 ' use the same upper bound as the For line.
-                strSQL = strSQL & GasDatasSnap(i).Events & IIf(i = SensorCount - 1 + 1, ");", ",")
+                strSQL = strSQL & GasDatasSnap(i).Events & IIf(i = 4, ");", ",")
             Next
             logOleDB.ExecuteSql(strSQL)
         End If
@@ -164,9 +168,8 @@ Partial Public Class NineK
                 RelNo = CLng(objectValue)
             End If
 
-            ' This column list differs from the snapshot header. Model follows Types, there is no
-            ' GasNThird, and there are only four gas groups. The values below must keep this
-            ' order.
+            ' This column list differs from the snapshot header. Model follows Types and there is
+            ' no GasNThird. The values below must keep this order.
             strSQL = "Insert Into Log_Head(SeqNo,[Names],Dates,[Last],UserID,StationID,SerialNo,Types,Model,RomNum,[Interval],Sampling,FolderID,Dcount,LunchBreak,LEL_lo,LEL_hi,ppm_lo,ppm_hi,vol_lo,vol_hi,A1H,"
             strSQL = strSQL & "Gas1Name,Gas1Full,Gas1DESIT,Gas1Enable,Gas1Point,Gas1Unit,"
             strSQL = strSQL & "Gas1Max,Gas1Avr,Gas1Min,Gas1MaxDate,Gas1MinDate,Gas1Warning,Gas1Alarm,Gas1Stel,Gas1Twa,Gas1Ratio,"
@@ -179,7 +182,13 @@ Partial Public Class NineK
             strSQL = strSQL & "Gas3_IRHiFs, Gas3_IRHiChg, Gas3_IRHiPnt, Gas3_IRHiUnit,"
             strSQL = strSQL & "Gas4Name,Gas4Full,Gas4Desit,Gas4Enable,Gas4Point,Gas4Unit,"
             strSQL = strSQL & "Gas4Max,Gas4Avr,Gas4Min,Gas4MaxDate,Gas4MinDate,Gas4Warning,Gas4Alarm,Gas4Stel,Gas4Twa,Gas4Ratio,"
-            strSQL = strSQL & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit"
+            strSQL = strSQL & "Gas4_IRHiFs, Gas4_IRHiChg, Gas4_IRHiPnt, Gas4_IRHiUnit,"
+            strSQL = strSQL & "Gas5Name,Gas5Full,Gas5Desit,Gas5Enable,Gas5Point,Gas5Unit,"
+            strSQL = strSQL & "Gas5Max,Gas5Avr,Gas5Min,Gas5MaxDate,Gas5MinDate,Gas5Warning,Gas5Alarm,Gas5Stel,Gas5Twa,Gas5Ratio,"
+            strSQL = strSQL & "Gas5_IRHiFs, Gas5_IRHiChg, Gas5_IRHiPnt, Gas5_IRHiUnit,"
+            strSQL = strSQL & "Gas6Name,Gas6Full,Gas6Desit,Gas6Enable,Gas6Point,Gas6Unit,"
+            strSQL = strSQL & "Gas6Max,Gas6Avr,Gas6Min,Gas6MaxDate,Gas6MinDate,Gas6Warning,Gas6Alarm,Gas6Stel,Gas6Twa,Gas6Ratio,"
+            strSQL = strSQL & "Gas6_IRHiFs, Gas6_IRHiChg, Gas6_IRHiPnt, Gas6_IRHiUnit"
             strSQL = strSQL & ") Values ("
             strSQL = strSQL & RelNo & ","
             strSQL = strSQL & "'Alarm Check',"

@@ -480,7 +480,7 @@ Partial Public Class NineK
                 Else
                     ' The decimal point position must be read before FullScale and Digit, because
                     ' both conversions use it.
-                    m_Point.Read.Point(i - 1) = g_ClsOther.CheckPointPos((Mid(sKari, 22, 8)))
+                    m_Point.Read.Point(i - 1) = g_ClsOther.CheckPointPos((Mid(sKari, 30, 8)))
 
                     m_AllGasData.Read.GasName3(i - 1) = (Mid(sKari, 1, 3))
 
@@ -488,16 +488,16 @@ Partial Public Class NineK
 
                     m_AllGasData.Read.FullScale(i - 1) = g_ClsOther.CheckToGasValuePoint(True, (Mid(sKari, 14, 8)), m_Point.Read.Point(i - 1))
 
-                    m_AllGasData.Read.Digit(i - 1) = g_ClsOther.CheckToGasValuePoint(True, (Mid(sKari, 22, 8)), m_Point.Read.Point(i - 1))
+                    m_AllGasData.Read.Digit(i - 1) = g_ClsOther.CheckToGasValuePoint(True, (Mid(sKari, 30, 8)), m_Point.Read.Point(i - 1))
 
 
-                    m_AllGasData.Read.Unit(i - 1) = (Mid(sKari, 30, 4).Trim)    '(1)
-                    m_AllGasData.Read.Type(i - 1) = (Mid(sKari, 30, 4).Trim)    '(2)
+                    m_AllGasData.Read.Unit(i - 1) = (Mid(sKari, 46, 4).Trim)    '(1)
+                    m_AllGasData.Read.Type(i - 1) = "&H" & Mid(sKari, 55, 2)    '(2)
                     m_GasCombination.Read.Sensor(i - 1) = i
                     m_name.Read.Data(i - 1) = (Mid(sKari, 4, 10).Trim)
                     m_FullScale.Read.Data(i - 1) = g_ClsOther.CheckToGasValuePoint(True, (Mid(sKari, 14, 8)), m_Point.Read.Point(i - 1))
-                    m_digit.Read.Data(i - 1) = g_ClsOther.CheckToGasValuePoint(True, (Mid(sKari, 22, 8)), m_Point.Read.Point(i - 1))
-                    m_unit.Read.Data(i - 1) = g_ClsOther.StrUnitCode(Mid(sKari, 30, 4).Trim)
+                    m_digit.Read.Data(i - 1) = g_ClsOther.CheckToGasValuePoint(True, (Mid(sKari, 30, 8)), m_Point.Read.Point(i - 1))
+                    m_unit.Read.Data(i - 1) = g_ClsOther.StrUnitCode(Mid(sKari, 46, 4).Trim)
                     m_SensorType.Read.Type(i - 1) = 0
                 End If
 

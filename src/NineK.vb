@@ -23,11 +23,10 @@ Partial Public Class NineK
     Private GasBase As GasIntervalBaseInfoType
     Private tmpGasBase As GasIntervalBaseInfoType
     ''' <summary>
-    ''' Indices 0 to 4 give five entries. This matches the first dimension of LIData and m_TableNo,
-    ''' so resizing one means resizing the others.
+    ''' Indices 0 to 5 give six entries, one per sensor block of a log header (SensorCount).
     ''' </summary>
-    Friend GasLists(4) As GasIntervalListDataType
-    Private tmpGasLists(4) As GasIntervalListDataType
+    Friend GasLists(5) As GasIntervalListDataType
+    Private tmpGasLists(5) As GasIntervalListDataType
     ''' <summary>
     ''' VB upper bounds are inclusive, so this holds 2049 events. GasDatas holds 1025 and
     ''' SettingDatas 513.
@@ -351,6 +350,7 @@ Partial Public Class NineK
         ' 512-byte records it holds 256 of them.
         CalibrationSectorSp = &H80000
         CalibrationSectorSz = &H20000
+        CalibrationSectorEp = &H80000
 
         'Alarm EventセクターエントリーLogの直下に設けた(バンクNo)-----------------------------
         AlarmTrendSectorSp = &H20000 '131072(&H20000)...70000_Free6Sector9～256(&H100)*720=184320(&H2D000)
@@ -365,9 +365,11 @@ Partial Public Class NineK
 
         EventAlarmSectorSp = &H60000
         EventAlarmSectorSz = &H10000
+        EventAlarmSectorEp = &H60000
 
         EventTroubleSectorSp = &H70000
         EventTroubleSectorSz = &H10000
+        EventTroubleSectorEp = &H70000
 
         ' &H4F000 plus &H11000 ends at &H60000, where the alarm event region begins. With 256-byte
         ' records it holds 272 snapshots.

@@ -1,4 +1,4 @@
-' Stand-in for the GX-6100 family's own answers (part of Detector, see Detector.vb).
+' Stand-in for the GX-6100 family's own answers and log records (part of Detector, see Detector.vb).
 
 Partial Public Class Detector
     ' GX-6100 family reads that the program splits on commas or reads digit by digit (PROTOCOL.md App. A,
@@ -31,4 +31,21 @@ Partial Public Class Detector
         End Select
         Return Nothing
     End Function
+
+    ' The GX-6100 family's log flash (Flash.vb): the sensors' last bump test (BO,R) as a page of the calibration
+    ' area &H80000, as GX6100.CalibrationHistoryFileRead reads it: a log header of its date (FlashHeader), 2 bytes,
+    ' then per sensor &H70 + sensor, the value after, the value before, the judge (1 = pass) and the sign.
+    Private Sub AddGhostRecords(ByVal img() As Byte)
+        Dim d As Date = Date.ParseExact(m_LastBump(0).Substring(0, 12), "yyMMddHHmmss", Globalization.CultureInfo.InvariantCulture)
+        Dim p As Integer = FlashHeader(img, &H80000, 1, &H40, 0, d, 0)
+        img(p) = 0 : img(p + 1) = 0 : p += 2
+        For j As Integer = 0 To Gases.Count - 1
+            Dim f() As String = m_LastBump(j).Split(","c)
+            img(p) = CByte(&H70 + j)
+            FlashWord(img, p + 1, FlashCode(Gases(j), Gases(j).Parse(f(2))))
+            FlashWord(img, p + 3, FlashCode(Gases(j), Gases(j).Parse(f(1))))
+            img(p + 5) = 1 : img(p + 6) = 0
+            p += 7
+        Next
+    End Sub
 End Class

@@ -38,15 +38,15 @@ Public Class ModelJobTests
     End Function
 
     ''' <summary>Docks the model and waits until the detector is listed, its settings are stored (IDS TYPE 0 and a
-    ''' row in its model table) and, when logs is True, its logs are downloaded (a LOG_HEAD row).</summary>
-    Private Function Dock(ByVal standInModel As String, ByVal model As String, ByVal table As String, Optional ByVal logs As Boolean = True) As BaseDevice
+    ''' row in its model table) and its logs are downloaded (a LOG_HEAD row).</summary>
+    Private Function Dock(ByVal standInModel As String, ByVal model As String, ByVal table As String) As BaseDevice
         m_Station = New StationStandIn(standInModel)
         Assert.True(WaitFor(Function() g_Cradles.CradleByPort(m_Station.PortName) IsNot Nothing, 30), "station not found")
         Assert.True(WaitFor(Function() Docked(model) IsNot Nothing, 40), "detector not listed")
         Dim where As String = " WHERE SERIALNO LIKE 'SIM0000001%' AND MODEL = '" & model & "'"
         Assert.True(WaitFor(Function() Count("SELECT COUNT(*) FROM IDS" & where & " AND TYPE = 0") > 0, 60), "settings not stored")
         Assert.Equal(1, Count("SELECT COUNT(*) FROM " & table & " WHERE ID IN (SELECT ID FROM IDS" & where & ")"))
-        If logs Then Assert.True(WaitFor(Function() Count("SELECT COUNT(*) FROM LOG_HEAD" & where) > 0, 60), "logs not downloaded")
+        Assert.True(WaitFor(Function() Count("SELECT COUNT(*) FROM LOG_HEAD" & where) > 0, 60), "logs not downloaded")
         Return Docked(model)
     End Function
 
@@ -95,13 +95,17 @@ Public Class ModelJobTests
         Assert.StartsWith("CO", CStr(win.dgvSensor.Rows(0).Cells(0).Value))
     End Sub
 
-    ' Job 32: a GX-6100 answers the identification itself; the program makes a GhostSDM, registers the detector
-    ' and stores its settings. (Its log download still fails: the LOG_HEAD inserts name 4 gases, it has 6.)
+    ' Jobs 32, 12: a GX-6100 answers the identification itself; the program makes a GhostSDM, registers the detector,
+    ' stores its settings (gas table with units) and downloads its logs: the power on/off events and the last bump
+    ' test (the detector's own record: six gas groups, the first four judged a pass), each under a LOG_HEAD row.
+    ' (A 9000Series takes the same path: its NineK object reports the model GX-6100, so a GX6100 object serves it.)
     <Fact>
     Public Sub GX6100IsRegisteredAndRead()
-        Dock("GX6100", "GX-6100", "GX6100", logs:=False)
+        Dock("GX6100", "GX-6100", "GX6100")
         Assert.IsType(Of GhostSDM)(g_Cradles.CradleByPort(m_Station.PortName))
-        Assert.True(Count("SELECT COUNT(*) FROM PORT WHERE GASNAME1 = 'CH4' AND GASNAME4 = 'CO'") > 0, "gas table not stored")
+        Assert.True(Count("SELECT COUNT(*) FROM PORT WHERE GASNAME1 = 'CH4' AND GASNAME4 = 'CO' AND UNIT4 = " & g_ClsOther.StrUnitCode("ppm")) > 0, "gas table not stored")
+        Assert.True(Count("SELECT COUNT(*) FROM POWER_EVENT WHERE RELNO IN (SELECT SEQNO FROM LOG_HEAD WHERE MODEL = 'GX-6100')") > 0, "events not stored")
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 2 AND GAS4JUDGE = 2 AND GAS6NAME = 'NH3'"))
     End Sub
 
 End Class
