@@ -175,6 +175,10 @@ Partial Public Class frmMain
                             dev.Status = GasDevice.EnumStatus.BumpStandby
                         End If
                     Next
+                    ' The last run cleared Application on the cylinders it finished; the next run needs them again.
+                    For Each row As DataRow In dtbSolenoidAndGas.Rows
+                        row("Application") = 1
+                    Next
                     RefreshDeviceListStatus()
                 End If
 

@@ -134,12 +134,14 @@ Public Class AutoJobTests
     End Function
 
     ' Job 6: a detector whose last bump (its PORT dates) is older than its bump interval is bump-tested by itself
-    ' once WaitingTimeForAutoProcess has passed, with no click.
-    <Fact(Skip:="Job 6: the automatic bump test did not reach BumpSuccess within 4 min in a full CI run (open; the automatic calibration test covers job 6)")>
+    ' once WaitingTimeForAutoProcess has passed, with no click. With the alarm check after the bump off, the run
+    ' ends in BumpSuccess (with it on, the detector ends in AlarmCheckSuccess and is powered off 15 s later).
+    <Fact>
     Public Sub DueBumpTestRunsByItself()
         Start("GXForce", "--last-test", "40")
         UseSampleCylinders()
         g_Setting.AutoBumpTest = True
+        g_Setting.AlarmCheckAfterBump = False
         g_Setting.WaitingTimeForAutoProcess = 3
         Assert.True(WaitFor(Function() Docked() IsNot Nothing AndAlso Docked().Status = BaseDevice.EnumStatus.BumpStandby, 60), "bump not due")
         Assert.True(WaitFor(Function() Ended(BaseDevice.EnumStatus.BumpSuccess), 240), "no bump test")
@@ -161,11 +163,13 @@ Public Class AutoJobTests
 
     ' Job 10: with g_LoadTestInterval > 0 and alternating, one Bump click runs a bump test, then a calibration of
     ' the same detector, and so on until Cancel.
-    <Fact(Skip:="Job 10: every calibration of the alternating loop is cancelled at once (frmMain.9.vb, open fault)")>
+    <Fact>
     Public Sub LoadTestAlternatesBumpAndCalibration()
         Start("GXForce")
         UseSampleCylinders()
         WaitDocked()
+        g_Setting.AlarmCheckAfterBump = False
+        g_Setting.AlarmCheckAfterCalibration = False
         g_LoadTestInterval = 1
         g_LoadTestAlternately = True
         SelectRow(g_MainForm.chdSerialNo, "SIM0000001")

@@ -108,4 +108,13 @@ Public Class ModelJobTests
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 2 AND GAS4JUDGE = 2 AND GAS6NAME = 'NH3'"))
     End Sub
 
+    ' Job 32: a docked EAGLE3 answers the identification itself; the program makes a GhostSDM, registers the
+    ' detector, stores its settings (IDS, PORT with its gas table, EAGLE3) and downloads its logs.
+    <Fact>
+    Public Sub EAGLE3IsRegisteredReadAndDownloaded()
+        Dock("EAGLE3", "EAGLE3", "EAGLE3")
+        Assert.IsType(Of GhostSDM)(g_Cradles.CradleByPort(m_Station.PortName))
+        Assert.True(Count("SELECT COUNT(*) FROM PORT WHERE GASNAME1 = 'CH4' AND GASNAME4 = 'CO' AND FULL_SCALE4 = 500 AND GASNAME6 = 'NH3'") > 0, "gas table not stored")
+    End Sub
+
 End Class
