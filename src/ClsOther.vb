@@ -132,7 +132,7 @@ Public Class ClsOther
         Return "0." & New String("0"c, p)
     End Function
 
-    ' True for the marker numbers that stand for no value, a level that is off, or an event.
+    ' True for the marker numbers that stand for no value, a level that is off ("*****", as the windows test for it), or an event.
     Private Function IsMarker(ByVal value As Single) As Boolean
         Return value <= -100 AndAlso value = Math.Floor(value)
     End Function
@@ -143,7 +143,7 @@ Public Class ClsOther
             Case -101, -100
                 Return "---"
             Case -121
-                Return "OFF"
+                Return "*****"
             Case -118, -137
                 Return "OVER"
             Case -173

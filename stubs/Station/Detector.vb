@@ -195,10 +195,28 @@ Public Class Detector
         Return PerSensor(Function(i)
                              Dim g As Gas = GasAt(i)
                              If g Is Nothing Then Return New String("*"c, 33)
-                             ' The resolution is decimal text: its digits after "." give the point.
-                             Dim res As String = If(g.Digits = 0, "1", "0." & New String("0"c, g.Digits - 1) & "1")
-                             Return (i + 1).ToString("000") & g.Name.PadRight(10) & g.Format(g.FullScale) & res.PadLeft(8) & g.Unit.PadRight(4)
+                             Return (i + 1).ToString("000") & g.Name.PadRight(10) & g.Format(g.FullScale) & Resolution(g).PadLeft(8) & g.Unit.PadRight(4)
                          End Function)
+    End Function
+
+    ' The resolution is decimal text: its digits after "." give the point.
+    Private Shared Function Resolution(ByVal g As Gas) As String
+        Return If(g.Digits = 0, "1", "0." & New String("0"c, g.Digits - 1) & "1")
+    End Function
+
+    ' A GX-Force gas's levels as its gas table (LI) holds them, 8 wide, "********" = off: warn, alarm,
+    ' alarmH, STEL, TWA, auto-calibration value, then the low/high limits of alarm, STEL, TWA and
+    ' calibration. The program's edit window checks the levels against these limits before it saves.
+    Private Shared Function LevelTexts(ByVal g As Gas) As String()
+        Dim off As Double = Double.NaN
+        Dim v() As Double
+        Select Case g.Name
+            Case "CH4" : v = New Double() {10, 50, 50, off, off, 0, 5, 60, off, off, off, off, 0, 10}
+            Case "O2" : v = New Double() {19.5, 18, 25, off, off, 20.9, 10, 30, off, off, off, off, 19, 23}
+            Case "H2S" : v = New Double() {5, 30, 30, 5, 1, 0, 1, 30, 1, 30, 1, 30, 0, 3}
+            Case Else : v = New Double() {25, 50, 500, 200, 25, 0, 10, 500, 10, 500, 10, 500, 0, 50}   ' CO
+        End Select
+        Return Array.ConvertAll(v, Function(x) If(Double.IsNaN(x), "********", g.Format(x)))
     End Function
 
     ' Hex text of a Single (Hex2Single in the program), for the GX-Force HA channels.
@@ -292,8 +310,17 @@ Public Class Detector
                 Return PerSensor(Function(i) (i + 1).ToString("X2"))
             Case "LI,R"
                 If Kind <> DetectorKind.GXForce Then Return NAK   ' no gas tables: the program skips them
+                ' gg,tt,nnn,name(10),fullscale(8),resolution(8),unit(4), then the 14 levels of LevelTexts.
+                ' Table i+1 of channel i holds the docked gas (as GJ,W reports); the others are unused.
                 Dim p() As String = data.Split(","c)
-                Dim row As String = p(0) & "," & If(p.Length > 1, p(1), "00") & ",000,**********"
+                Dim tbl As String = If(p.Length > 1, p(1), "00")
+                Dim ch As Integer = Convert.ToInt32(p(0), 16)
+                Dim g As Gas = GasAt(ch)
+                If g IsNot Nothing AndAlso Convert.ToInt32(tbl, 16) = ch + 1 Then
+                    Return p(0) & "," & tbl & "," & (ch + 1).ToString("000") & "," & g.Name.PadRight(10) & "," & g.Format(g.FullScale) & "," &
+                        Resolution(g).PadLeft(8) & "," & g.Unit.PadRight(4) & "," & String.Join(",", LevelTexts(g)) & ","
+                End If
+                Dim row As String = p(0) & "," & tbl & ",000,**********"
                 For i As Integer = 1 To 17
                     row &= ",       0"
                 Next
@@ -384,10 +411,22 @@ Public Class Detector
         End Select
 
         ' Per-gas settings of the GX-Force (index nn): nn,value,value,...
+        ' Unwritten ones give the gas table's levels: A7 warn..twa, B9/B8/B7 alarm/STEL/TWA limits, SA
+        ' auto-calibration value, S4 calibration limits.
         If Kind = DetectorKind.GXForce AndAlso s = "R" AndAlso (cmd = "A7" OrElse cmd = "B9" OrElse cmd = "B8" OrElse cmd = "B7" OrElse cmd = "SA" OrElse cmd = "S4") Then
             Dim key As String = cmd & "," & req.Param
             If m_Store.ContainsKey(key) Then Return m_Store(key)
-            Return req.Param & ",       0,       0,       0,       0,       0"
+            Dim g As Gas = GasAt(CInt(Val(req.Param)))
+            If g Is Nothing Then Return req.Param & ",       0,       0,       0,       0,       0"
+            Dim lv() As String = LevelTexts(g)
+            Select Case cmd
+                Case "A7" : Return req.Param & "," & String.Join(",", lv, 0, 5)
+                Case "SA" : Return req.Param & "," & lv(5)
+                Case "B9" : Return req.Param & "," & lv(6) & "," & lv(7)
+                Case "B8" : Return req.Param & "," & lv(8) & "," & lv(9)
+                Case "B7" : Return req.Param & "," & lv(10) & "," & lv(11)
+                Case Else : Return req.Param & "," & lv(12) & "," & lv(13)
+            End Select
         End If
         ' Per-sensor settings of GW3/Welretro with a 0/1 parameter: p,v1,v2
         If (Kind = DetectorKind.GW3 OrElse Kind = DetectorKind.Welretro) AndAlso s = "R" AndAlso (cmd = "B9" OrElse cmd = "B8" OrElse cmd = "B7" OrElse cmd = "S4" OrElse cmd = "TT") Then
@@ -459,6 +498,7 @@ Public Class Detector
             If ok Then
                 m_LastCal(i) = DeviceNow.ToString("yyMMddHHmmss") & "," & g.Format(have * 0.95) & "," & g.Format(have) & ","
                 m_CalSdm(i) = st.Serial.PadRight(20).Substring(0, 20)
+                m_Flash = Nothing
             End If
             r &= If(ok, SpanPassChar, SpanFailChar)
         Next

@@ -265,8 +265,9 @@ Public Class BrowseJobTests
         Assert.Equal("", m_Dialogs.Errors)
     End Sub
 
-    ' Job 17: Edit opens the window in edit mode; a new station ID is written to the detector and the database.
-    <Fact(Skip:="Job 17: the station stand-in answers LI,R with empty gas tables, so the edit window refuses to save (open in the stand-in issue)")>
+    ' Job 17: Edit opens the window in edit mode; a new station ID and CO warning level pass the window's checks
+    ' against the gas table, are written to the detector, read back and stored in the database.
+    <Fact>
     Public Sub EditWritesSettings()
         SelectDocked()
         m_Dialogs.Reply = Function(text) "Yes"
@@ -274,11 +275,14 @@ Public Class BrowseJobTests
         Assert.True(WaitFor(Function() DeviceForms().Length = 1 AndAlso DeviceForms()(0).btnOK.Enabled, 20), "no edit window")
         Dim frm As frmDeviceGXForce = DeviceForms()(0)
         frm.txtStationID.Text = "STN42"
+        frm.dgvSensor("Warning", 3).Value = "30"
         frm.btnOK.PerformClick()
         Assert.True(WaitFor(Function() frm.IsDisposed OrElse Not frm.Visible, 60), "window not closed: " & String.Join(" | ", m_Dialogs.Messages) & " / " & String.Join(";", frm.dgvSensor.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("SensorFullName").Value) & "=" & CStr(r.Cells(0).Value))))
         Assert.True(m_Dialogs.Shown("Message005"), "no confirmation")
+        Assert.Equal(1, m_Dialogs.PasswordAsked)
         Assert.Equal("", m_Dialogs.Errors)
         Assert.Equal("STN42", Trim(CStr(Scalar("SELECT STATIONID FROM IDS WHERE SERIALNO LIKE '" & SERIAL & "%'"))))
+        Assert.Equal(30.0, CDbl(Scalar("SELECT P.WARNING4 FROM PORT P, IDS I WHERE P.ID = I.ID AND I.SERIALNO LIKE '" & SERIAL & "%'")))
     End Sub
 
     ' Job 17, comment only: a changed memo is stored in IDS without writing to the detector.
