@@ -52,15 +52,6 @@ Public Class AutoJobTests
         Assert.True(WaitFor(Function() Docked() IsNot Nothing AndAlso Docked().IsAutoPowerOff AndAlso Docked().Status = BaseDevice.EnumStatus.Standby, 60), "detector not docked")
     End Sub
 
-    Private Function Count(ByVal sql As String) As Integer
-        Dim db As New General.OleDbCon(g_Setting.DataLocation, "<db-password>", 1000, 10)
-        Try
-            Return CInt(db.SelectSqlScalar(sql))
-        Finally
-            db.Disconnect()
-        End Try
-    End Function
-
     ' True once the main window's log list has the catalogue message, filled in with the argument.
     Private Function Logged(ByVal message As String, ByVal arg As String) As Boolean
         Dim text As String = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage(message), arg)

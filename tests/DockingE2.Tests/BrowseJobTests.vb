@@ -132,15 +132,6 @@ Public Class BrowseJobTests
         Return Nothing
     End Function
 
-    Private Function Count(ByVal sql As String) As Integer
-        Dim db As New General.OleDbCon(g_Setting.DataLocation, "<db-password>", 1000, 10)
-        Try
-            Return CInt(db.SelectSqlScalar(sql))
-        Finally
-            db.Disconnect()
-        End Try
-    End Function
-
     Private Function Scalar(ByVal sql As String) As Object
         Dim db As New General.OleDbCon(g_Setting.DataLocation, "<db-password>", 1000, 10)
         Try

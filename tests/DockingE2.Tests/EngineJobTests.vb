@@ -66,15 +66,6 @@ Public Class EngineJobTests
         Return cra.Device
     End Function
 
-    Private Function Count(ByVal sql As String) As Integer
-        Dim db As New General.OleDbCon(g_Setting.DataLocation, "<db-password>", 1000, 10)
-        Try
-            Return CInt(db.SelectSqlScalar(sql))
-        Finally
-            db.Disconnect()
-        End Try
-    End Function
-
     ' What the Cylinders window saves (frmCylinderGas.btnOK_Click): common cylinder 1 = the 4-gas mix and
     ' cylinder 2 = CO, as the stand-in holds them, on gas inlets 1 and 2.
     Private Sub SetCylinders()

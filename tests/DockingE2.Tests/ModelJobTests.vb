@@ -28,15 +28,6 @@ Public Class ModelJobTests
         Return Nothing
     End Function
 
-    Private Function Count(ByVal sql As String) As Integer
-        Dim db As New General.OleDbCon(g_Setting.DataLocation, "<db-password>", 1000, 10)
-        Try
-            Return CInt(db.SelectSqlScalar(sql))
-        Finally
-            db.Disconnect()
-        End Try
-    End Function
-
     ''' <summary>Docks the model and waits until the detector is listed, its settings are stored (IDS TYPE 0 and a
     ''' row in its model table) and its logs are downloaded (a LOG_HEAD row).</summary>
     Private Function Dock(ByVal standInModel As String, ByVal model As String, ByVal table As String) As BaseDevice

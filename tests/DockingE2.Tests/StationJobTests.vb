@@ -23,15 +23,6 @@ Public Class StationJobTests
         Return Nothing
     End Function
 
-    Private Function Count(ByVal sql As String) As Integer
-        Dim db As New General.OleDbCon(g_Setting.DataLocation, "<db-password>", 1000, 10)
-        Try
-            Return CInt(db.SelectSqlScalar(sql))
-        Finally
-            db.Disconnect()
-        End Try
-    End Function
-
     ' Jobs 1-3: the main window finds the station on its port, then registers the docked detector in the database.
     <Fact>
     Public Sub StationIsFoundAndDockedDetectorIsRegistered()

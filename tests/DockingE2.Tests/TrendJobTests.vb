@@ -24,15 +24,6 @@ Public Class TrendJobTests
         m_Station.Dispose()
     End Sub
 
-    Private Function Count(ByVal sql As String) As Integer
-        Dim db As New General.OleDbCon(g_Setting.DataLocation, "<db-password>", 1000, 10)
-        Try
-            Return CInt(db.SelectSqlScalar(sql))
-        Finally
-            db.Disconnect()
-        End Try
-    End Function
-
     Private Function Owned(Of T As Form)() As T
         Return g_MainForm.OwnedForms.OfType(Of T).FirstOrDefault(Function(f) Not f.IsDisposed)
     End Function

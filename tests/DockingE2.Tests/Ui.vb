@@ -90,4 +90,14 @@ Public Module Ui
         End If
     End Sub
 
+    ''' <summary>The number a SELECT COUNT(*) on the program's log database gives.</summary>
+    Public Function Count(ByVal sql As String) As Integer
+        Dim db As New General.OleDbCon(g_Setting.DataLocation, "<db-password>", 1000, 10)
+        Try
+            Return CInt(db.SelectSqlScalar(sql))
+        Finally
+            db.Disconnect()
+        End Try
+    End Function
+
 End Module
