@@ -150,7 +150,7 @@ Public Class LogHeader
         Try
             If MessageBox.Show(g_ClsAppMessage.GetMessage("Message037"), Application.ProductName, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = DialogResult.Cancel Then Return
 
-            Dim pr As New System.Drawing.Printing.PrintDocument
+            Dim pr As New BitmapPrintDocument
             If g_ClsOther.ExistPrinter(g_Setting.Printer) Then
                 pr.PrinterSettings.PrinterName = g_Setting.Printer
             End If

@@ -228,7 +228,7 @@ Partial Public Class frmLog
             ' from where the last page stopped.
             m_SRforPrint = New System.IO.StreamReader(ms)
 
-            Dim pr As New System.Drawing.Printing.PrintDocument
+            Dim pr As New BitmapPrintDocument
 
             ' An empty name leaves the document on the system default printer. A configured
             ' printer that no longer exists falls back to it.

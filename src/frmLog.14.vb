@@ -114,7 +114,7 @@ Partial Public Class frmLog
             ' call continues where the last one stopped.
             m_SRforPrint = New StreamReader(o)
 
-            Dim pdcDoc As New PrintDocument()
+            Dim pdcDoc As New BitmapPrintDocument()
             If printName <> "" Then
                 pdcDoc.PrinterSettings.PrinterName = printName
             End If

@@ -43,7 +43,7 @@ Partial Public Class frmMain
 			msDeviceList = MakeDeviceListStream("" & vbTab)
 			m_SRforPrint = New StreamReader(msDeviceList)
 
-			pdcDeviceList = New Drawing.Printing.PrintDocument()
+			pdcDeviceList = New BitmapPrintDocument()
 			If prnName <> "" Then
 				pdcDeviceList.PrinterSettings.PrinterName = prnName
 			End If

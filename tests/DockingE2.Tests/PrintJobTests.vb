@@ -1,14 +1,10 @@
 Imports System.Drawing
-Imports System.Drawing.Printing
+Imports System.IO
 Imports System.Linq
-Imports System.Reflection
 Imports DockingE2
 
-''' <summary>Job 29, Print: the history browser's list printed with its Print button. Under Mono a printer's page
-''' (CUPS-PDF too) loses every string drawn in a layout rectangle, because libgdiplus places printer text 100/72 too
-''' far out, outside the rectangle's clip: the printed list shows only its title and rule. So the pages are drawn
-''' the printer-less way (MONO.md §9): with no printer installed, Print sets the job up and ends in the program's
-''' error message, and the program's own page handler then draws the pages on bitmaps.</summary>
+''' <summary>Job 29, Print: the history browser's list printed with its Print button to a CUPS-PDF queue, the
+''' default printer (README, Printing), and the PDF's pages read back as images.</summary>
 Public Class PrintJobTests
     Implements IDisposable
 
@@ -32,7 +28,9 @@ Public Class PrintJobTests
 
     <Fact>
     Public Sub HistoryListPrintsRows()
-        Assert.True(PrinterSettings.InstalledPrinters.Count = 0, "run this test with no printer installed (no cupsd), as CI does")
+        ' cups-pdf writes its files to the folder named by Out in its settings.
+        Dim outDir As String = File.ReadAllLines("/etc/cups/cups-pdf.conf").First(Function(l) l.StartsWith("Out ")).Substring(4).Trim()
+        Dim before() As String = Directory.GetFiles(outDir, "*.pdf")
         ' The docked detector's logs are downloaded on docking; its power-on event is listed.
         g_Setting.MustReadLogs = True
         g_Setting.VisiblePowerEvent = True
@@ -54,35 +52,35 @@ Public Class PrintJobTests
 
         frm.btnPrint.PerformClick()
         Assert.True(m_Dialogs.Shown("Message037"), "print not confirmed")
-        Assert.True(WaitFor(Function() m_Dialogs.Shown("Message000"), 5), "no error message without a printer")
+        Dim pdf As String = Nothing
+        Assert.True(WaitFor(Function()
+                                pdf = Directory.GetFiles(outDir, "*.pdf").Except(before).FirstOrDefault()
+                                Return pdf IsNot Nothing AndAlso File.GetLastWriteTime(pdf) < Now.AddSeconds(-2)
+                            End Function, 60), "nothing printed")
+        Assert.Equal("", m_Dialogs.Errors)
 
-        ' Print has made the list's text and column formats; it sets the page counter to 1 only after the page
-        ' settings, which throw first without a printer. Then the pages as the printer would get them (A4 at
-        ' 1/100 inch, the margins Print sets): below the rule under the column names each list row is one band of text.
-        GetType(frmLog).GetField("m_CountPage", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, 1)
-        Dim printPage As MethodInfo = GetType(frmLog).GetMethod("pdcHistory_Print", BindingFlags.NonPublic Or BindingFlags.Instance)
+        ' The pages at 100 dpi, 1/100 inch a pixel as the program draws them: below the rule under the column
+        ' names each list row is one band of text.
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "print" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Process.Start(New ProcessStartInfo("pdftoppm", "-r 100 -png """ & pdf & """ """ & Path.Combine(dir, "page") & """") With {.UseShellExecute = False}).WaitForExit()
         Dim rows As Integer = 0
-        Dim pages As Integer = 0
-        Dim args As PrintPageEventArgs
-        Do
-            Using bmp As New Bitmap(827, 1169), g As Graphics = Graphics.FromImage(bmp)
-                g.Clear(Color.White)
-                args = New PrintPageEventArgs(g, New Rectangle(10, 40, 777, 1049), New Rectangle(0, 0, 827, 1169), New PageSettings())
-                printPage.Invoke(frm, New Object() {frm, args})
-                pages += 1
+        For Each png As String In Directory.GetFiles(dir, "*.png").OrderBy(Function(p) p)
+            Using bmp As New Bitmap(png)
                 Dim dark = Function(x As Integer, y As Integer) bmp.GetPixel(x, y).GetBrightness() < 0.6
-                Dim y0 As Integer = Enumerable.Range(0, 1169).First(Function(y) Enumerable.Range(10, 777).Count(Function(x) dark(x, y)) > 700)
+                Dim y0 As Integer = Enumerable.Range(0, bmp.Height).First(Function(y) Enumerable.Range(10, 777).Count(Function(x) dark(x, y)) > 700)
                 While Enumerable.Range(10, 777).Count(Function(x) dark(x, y0)) > 700
                     y0 += 1
                 End While
                 Dim inked As Boolean = False
-                For y As Integer = y0 To 1168
-                    Dim ink As Boolean = Enumerable.Range(0, 827).Any(Function(x) dark(x, y))
+                For y As Integer = y0 To bmp.Height - 1
+                    Dim ink As Boolean = Enumerable.Range(0, bmp.Width).Any(Function(x) dark(x, y))
                     If ink AndAlso Not inked Then rows += 1
                     inked = ink
                 Next
             End Using
-        Loop While args.HasMorePages AndAlso pages < 50
+        Next
+        Directory.Delete(dir, True)
         Assert.Equal(frm.lvwHistory.Items.Count, rows)
     End Sub
 
