@@ -154,11 +154,16 @@ Public Class AutoJobTests
 
     ' Job 10: with g_LoadTestInterval > 0 and alternating, one Bump click runs a bump test, then a calibration of
     ' the same detector, and so on until Cancel.
-    <Fact(Skip:="Job 10: passed alone, but hung once in a full run right after the loop's first calibration (the program's log stops at RefreshDeviceList's lock; open)")>
+    <Fact>
     Public Sub LoadTestAlternatesBumpAndCalibration()
         Start("GXForce")
         UseSampleCylinders()
         WaitDocked()
+        ' Under Mono two threads reading the station's registry key at once can miss it, and the port scan then drops
+        ' the station between two runs (its list refresh can deadlock with the run's own). The loop does not poll the
+        ' cradle, so after the check still due it polls no more and the port scan is the key's only reader.
+        g_Setting.InquiryInterval = 3600
+        WaitFor(Function() False, 3)
         g_Setting.AlarmCheckAfterBump = False
         g_Setting.AlarmCheckAfterCalibration = False
         g_LoadTestInterval = 1
