@@ -13,7 +13,7 @@ Partial Public Class GXForce
     Private Sub InsertLeakSnap(ByVal logOleDB As OleDbCon)
         Dim RelCode As Long
 
-        RelCode = CheckDuplicate(logOleDB, mdlCalibrationStation.HeaderTypeEnums.enumHeadLeakSnapShot)
+        RelCode = CheckDuplicate(logOleDB, General.mdlCalibrationStation.HeaderTypeEnums.enumHeadLeakSnapShot)
         If RelCode < 0 Then
             Dim CountCol As Object, ii As Long
             Dim strTemp, commandStr As String
@@ -54,11 +54,11 @@ Partial Public Class GXForce
             commandStr = commandStr & "'" & IIf(Len(GasBase.Names) > 0, Replace(GasBase.Names, "'", "''"), " ") & "',"
             ' Dates go in as # literals formatted with LocaleDateFormat, so the database must read
             ' that format as a date.
-            commandStr = commandStr & "#" & Format(GasBase.Dates, mdlCalibrationStation.LocaleDateFormat) & "#,"
-            commandStr = commandStr & "#" & Format(GasBase.Last, mdlCalibrationStation.LocaleDateFormat) & "#,"
-            commandStr = commandStr & "'" & mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "',"
-            commandStr = commandStr & "'" & mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
-            commandStr = commandStr & "'" & mdlCalibrationStation.g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
+            commandStr = commandStr & "#" & Format(GasBase.Dates, General.mdlCalibrationStation.LocaleDateFormat) & "#,"
+            commandStr = commandStr & "#" & Format(GasBase.Last, General.mdlCalibrationStation.LocaleDateFormat) & "#,"
+            commandStr = commandStr & "'" & General.mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "',"
+            commandStr = commandStr & "'" & General.mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
+            commandStr = commandStr & "'" & General.mdlCalibrationStation.g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
             ' This method always writes Types 13 and InsertAlarmCheck writes 15, so the value
             ' tells the two header kinds apart.
             commandStr = commandStr & 13 & ","
@@ -89,8 +89,8 @@ Partial Public Class GXForce
                 commandStr = commandStr & GasLists(xxx).Max & "','"
                 commandStr = commandStr & GasLists(xxx).Avr & "','"
                 commandStr = commandStr & GasLists(xxx).Min & "',"
-                commandStr = commandStr & "#" & Format(GasLists(xxx).MaxDate, mdlCalibrationStation.LocaleDateFormat) & "#,#"
-                commandStr = commandStr & Format(GasLists(xxx).MinDate, mdlCalibrationStation.LocaleDateFormat) & "#,'"
+                commandStr = commandStr & "#" & Format(GasLists(xxx).MaxDate, General.mdlCalibrationStation.LocaleDateFormat) & "#,#"
+                commandStr = commandStr & Format(GasLists(xxx).MinDate, General.mdlCalibrationStation.LocaleDateFormat) & "#,'"
                 commandStr = commandStr & GasLists(xxx).Warning & "','"
                 commandStr = commandStr & GasLists(xxx).Alarm & "','"
                 commandStr = commandStr & GasLists(xxx).Stel & "','"
@@ -128,12 +128,12 @@ Partial Public Class GXForce
             commandStr = commandStr & "Gas5Name,Gas5Full,Gas5Desit,Gas5Point,Gas5Unit,Gas5Enable,Gas5val,Gas5sts) values ("
             ' RelNo is the SeqNo of the header just inserted, which ties the snapshot to it.
             commandStr = commandStr & CStr(ii) & "," & RelCode & ","
-            commandStr = commandStr & "'" & mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "',"
-            commandStr = commandStr & "'" & mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
-            commandStr = commandStr & "'" & mdlCalibrationStation.g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
+            commandStr = commandStr & "'" & General.mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "',"
+            commandStr = commandStr & "'" & General.mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
+            commandStr = commandStr & "'" & General.mdlCalibrationStation.g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
             ' WriteDates is the time the row is written. Dates repeats the header's GasBase.Dates.
-            commandStr = commandStr & "#" & Format(Now, mdlCalibrationStation.LocaleDateFormat) & "#,"
-            commandStr = commandStr & "#" & Format(GasBase.Dates, mdlCalibrationStation.LocaleDateFormat) & "#,"
+            commandStr = commandStr & "#" & Format(Now, General.mdlCalibrationStation.LocaleDateFormat) & "#,"
+            commandStr = commandStr & "#" & Format(GasBase.Dates, General.mdlCalibrationStation.LocaleDateFormat) & "#,"
             ' A LunchBreak of 2 writes mode PEAK, and any other value writes BASE.
             commandStr = commandStr & IIf(GasBase.LunchBreak = 2, "'PEAK'", "'BASE'") & ","
             For xxx = 0 To SensorCount
@@ -161,7 +161,7 @@ Partial Public Class GXForce
         Dim CountCol As Object, ii As Long
         Dim strTemp, commandStr As String
 
-        RelCode = CheckDuplicate(logOleDB, mdlCalibrationStation.HeaderTypeEnums.enumHeadAlarmCheck)
+        RelCode = CheckDuplicate(logOleDB, General.mdlCalibrationStation.HeaderTypeEnums.enumHeadAlarmCheck)
         If RelCode < 0 Then
             strTemp = "SELECT MAX(SEQNO)+1"
             strTemp = strTemp & " FROM Log_Head"
@@ -188,11 +188,11 @@ Partial Public Class GXForce
             commandStr = commandStr & RelCode & ","
             ' Names and FolderID hold fixed text for alarm-check headers.
             commandStr = commandStr & "'Alarm Check',"
-            commandStr = commandStr & "#" & Format(GasBase.Dates, mdlCalibrationStation.LocaleDateFormat) & "#,"
-            commandStr = commandStr & "#" & Format(GasBase.Last, mdlCalibrationStation.LocaleDateFormat) & "#,"
-            commandStr = commandStr & "'" & mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "',"
-            commandStr = commandStr & "'" & mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
-            commandStr = commandStr & "'" & mdlCalibrationStation.g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
+            commandStr = commandStr & "#" & Format(GasBase.Dates, General.mdlCalibrationStation.LocaleDateFormat) & "#,"
+            commandStr = commandStr & "#" & Format(GasBase.Last, General.mdlCalibrationStation.LocaleDateFormat) & "#,"
+            commandStr = commandStr & "'" & General.mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "',"
+            commandStr = commandStr & "'" & General.mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
+            commandStr = commandStr & "'" & General.mdlCalibrationStation.g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
             commandStr = commandStr & 15 & ","
             commandStr = commandStr & "'" & Replace(Model, "'", "''") & "',"
             commandStr = commandStr & "'" & RomNumber.Read & "',"
@@ -220,8 +220,8 @@ Partial Public Class GXForce
                 commandStr = commandStr & GasLists(xxx).Max & "','"
                 commandStr = commandStr & GasLists(xxx).Avr & "','"
                 commandStr = commandStr & GasLists(xxx).Min & "',"
-                commandStr = commandStr & "#" & Format(GasLists(xxx).MaxDate, mdlCalibrationStation.LocaleDateFormat) & "#,#"
-                commandStr = commandStr & Format(GasLists(xxx).MinDate, mdlCalibrationStation.LocaleDateFormat) & "#,'"
+                commandStr = commandStr & "#" & Format(GasLists(xxx).MaxDate, General.mdlCalibrationStation.LocaleDateFormat) & "#,#"
+                commandStr = commandStr & Format(GasLists(xxx).MinDate, General.mdlCalibrationStation.LocaleDateFormat) & "#,'"
                 commandStr = commandStr & GasLists(xxx).Warning & "','"
                 commandStr = commandStr & GasLists(xxx).Alarm & "','"
                 commandStr = commandStr & GasLists(xxx).Stel & "','"
@@ -241,7 +241,7 @@ Partial Public Class GXForce
         ' This allows at most one check row per header and PC date, so a repeated call with the
         ' same calDatePc adds nothing.
         commandStr = commandStr & " Where RelNo=" & RelCode
-        commandStr = commandStr & " And Dates=#" & Format(calDatePc, mdlCalibrationStation.LocaleDateFormat) & "#"
+        commandStr = commandStr & " And Dates=#" & Format(calDatePc, General.mdlCalibrationStation.LocaleDateFormat) & "#"
         CountCol = logOleDB.SelectSqlScalar(commandStr)
         ' With Option Strict Off, the returned count object is compared numerically with 0.
         If CountCol = 0 Then
@@ -258,14 +258,14 @@ Partial Public Class GXForce
             commandStr = commandStr & " VIBRATION, LIGHT, BUZZER"
             commandStr = commandStr & ") Values ("
             commandStr = commandStr & ii & "," & RelCode & ",'"
-            commandStr = commandStr & mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "','"
-            commandStr = commandStr & mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "','"
-            commandStr = commandStr & mdlCalibrationStation.g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
-            commandStr = commandStr & "#" & Format(Now, mdlCalibrationStation.LocaleDateFormat) & "#,#"
+            commandStr = commandStr & General.mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "','"
+            commandStr = commandStr & General.mdlCalibrationStation.g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "','"
+            commandStr = commandStr & General.mdlCalibrationStation.g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
+            commandStr = commandStr & "#" & Format(Now, General.mdlCalibrationStation.LocaleDateFormat) & "#,#"
             ' calDatePc fills both Dates and Date_Pc.
-            commandStr = commandStr & Format(calDatePc, mdlCalibrationStation.LocaleDateFormat) & "#,'"
+            commandStr = commandStr & Format(calDatePc, General.mdlCalibrationStation.LocaleDateFormat) & "#,'"
             commandStr = commandStr & Replace(cradle, "'", "''") & "',#"
-            commandStr = commandStr & Format(calDatePc, mdlCalibrationStation.LocaleDateFormat) & "#,"
+            commandStr = commandStr & Format(calDatePc, General.mdlCalibrationStation.LocaleDateFormat) & "#,"
             ' The columns run VIBRATION, LIGHT, BUZZER, so the results follow that order and not
             ' the parameter order.
             commandStr = commandStr & VibratorResult & "," & LEDResult & "," & BuzzerResult & ")"

@@ -44,7 +44,7 @@ Partial Public Class SDMBASE
     '自動ダウンロード機能設定
     Protected m_DownloadCycle As Integer
     Protected m_AutoDownload As Integer
-    Friend m_AdsorbedGas(29) As DockingE2.mdlCalibrationStation.CorrectType
+    Friend m_AdsorbedGas(29) As DockingE2.General.mdlCalibrationStation.CorrectType
 
     '自動パワーオフ
     Protected m_AutoPowerOffTime As Integer

@@ -65,9 +65,9 @@ Partial Public Class frmMain
                         ' cylinderCnt is 1-based. Each character of CylinderGasMap(cylinderCnt -
                         ' 1) stands for one sensor, and InStr gives 0 when no sensor takes this
                         ' cylinder's gas.
-                        If S.Status = BaseDevice.EnumStatus.Calibration AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") And S.err = g_ERR_SUCCESS Then
+                        If S.Status = BaseDevice.EnumStatus.Calibration AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") And S.err = General.g_ERR_SUCCESS Then
                             y = S.Cradle.FlowVolumeRead '$$Return 0-> sucess, 1-> Daq Busy
-                            If Not y = g_ERR_SUCCESS Then
+                            If Not y = General.g_ERR_SUCCESS Then
                                 ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                 WriteLogList(1, ErrMessage)
 
@@ -99,7 +99,7 @@ Partial Public Class frmMain
                                 End If
                             End If
                             y = S.NowDensityValueRead '$$Return 0-> sucess, 1-> Daq Busy
-                            If Not y = g_ERR_SUCCESS Then
+                            If Not y = General.g_ERR_SUCCESS Then
                                 ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                 WriteLogList(1, ErrMessage)
 
@@ -113,12 +113,12 @@ Partial Public Class frmMain
                                 WriteLogList(2, "DN " + SerialNoStr)
                             End If
                             Threading.Thread.Sleep(500)
-                        ElseIf (S.Status = BaseDevice.EnumStatus.Calibration Or S.Status = BaseDevice.EnumStatus.Bump) AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") = 0 And S.err = g_ERR_SUCCESS Then
+                        ElseIf (S.Status = BaseDevice.EnumStatus.Calibration Or S.Status = BaseDevice.EnumStatus.Bump) AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") = 0 And S.err = General.g_ERR_SUCCESS Then
 
                             If S.BalvePomp.Read = SDM.Station.EnumStatusYesNo.Yes Then
                                 If Now >= pumpOffEndTimeAir Then
                                     y = S.BalvePompWrite(SDM.Station.EnumStatusYesNo.No)
-                                    If Not y = g_ERR_SUCCESS Then
+                                    If Not y = General.g_ERR_SUCCESS Then
                                         ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                         WriteLogList(1, ErrMessage)
 
@@ -172,7 +172,7 @@ Partial Public Class frmMain
                 S.booleanTmp = False
                 Try
 
-                    If S.Status = BaseDevice.EnumStatus.Calibration AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") And S.err = g_ERR_SUCCESS Then
+                    If S.Status = BaseDevice.EnumStatus.Calibration AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") And S.err = General.g_ERR_SUCCESS Then
                         Dim point() As Single
                         Dim checked() As Boolean
                         ReDim point(S.SensorCmdCount - 1)
@@ -242,7 +242,7 @@ Partial Public Class frmMain
                             WriteLogList(1, SerialNoStr)
 
                             y = S.GasCalibrationWrite2(point)
-                            If Not y = g_ERR_SUCCESS Then
+                            If Not y = General.g_ERR_SUCCESS Then
 
                                 ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                 WriteLogList(1, ErrMessage)
@@ -277,7 +277,7 @@ Partial Public Class frmMain
                     Try
                         S.booleanTmp2 = False
 
-                        If S.Status = BaseDevice.EnumStatus.Calibration AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") And S.booleanTmp And S.err = g_ERR_SUCCESS Then
+                        If S.Status = BaseDevice.EnumStatus.Calibration AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") And S.booleanTmp And S.err = General.g_ERR_SUCCESS Then
 
 
                             y = S.GasCalibrationCheck()
@@ -286,7 +286,7 @@ Partial Public Class frmMain
                             If Not y = -5 Then
 
                                 '1:Normal success 2:IR success
-                                If Not y = g_ERR_SUCCESS Then
+                                If Not y = General.g_ERR_SUCCESS Then
 
                                     ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                     WriteLogList(1, ErrMessage)
@@ -327,12 +327,12 @@ Partial Public Class frmMain
                                 ' 20090402 (Job 3.10.289) - Modify for DBF time change < end >
                             End If
 
-                        ElseIf (S.Status = BaseDevice.EnumStatus.Calibration Or S.Status = BaseDevice.EnumStatus.Bump) AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") = 0 And S.err = g_ERR_SUCCESS Then
+                        ElseIf (S.Status = BaseDevice.EnumStatus.Calibration Or S.Status = BaseDevice.EnumStatus.Bump) AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") = 0 And S.err = General.g_ERR_SUCCESS Then
 
                             If S.BalvePomp.Read = SDM.Station.EnumStatusYesNo.Yes Then
                                 If Now >= pumpOffEndTimeAir Then
                                     y = S.BalvePompWrite(SDM.Station.EnumStatusYesNo.No)
-                                    If Not y = g_ERR_SUCCESS Then
+                                    If Not y = General.g_ERR_SUCCESS Then
                                         ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                         WriteLogList(1, ErrMessage)
 
@@ -381,16 +381,16 @@ Partial Public Class frmMain
                     Try
                         S.booleanTmp2 = False
 
-                        If S.Status = BaseDevice.EnumStatus.Calibration AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") And S.booleanTmp And S.err = g_ERR_SUCCESS Then
+                        If S.Status = BaseDevice.EnumStatus.Calibration AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") And S.booleanTmp And S.err = General.g_ERR_SUCCESS Then
 
                             Threading.Thread.Sleep(1000)
 
-                        ElseIf (S.Status = BaseDevice.EnumStatus.Calibration Or S.Status = BaseDevice.EnumStatus.Bump) AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") = 0 And S.err = g_ERR_SUCCESS Then
+                        ElseIf (S.Status = BaseDevice.EnumStatus.Calibration Or S.Status = BaseDevice.EnumStatus.Bump) AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") = 0 And S.err = General.g_ERR_SUCCESS Then
 
                             If S.BalvePomp.Read = SDM.Station.EnumStatusYesNo.Yes Then
                                 If Now >= pumpOffEndTimeAir Then
                                     y = S.BalvePompWrite(SDM.Station.EnumStatusYesNo.No)
-                                    If Not y = g_ERR_SUCCESS Then
+                                    If Not y = General.g_ERR_SUCCESS Then
                                         ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                         WriteLogList(1, ErrMessage)
 
@@ -428,12 +428,12 @@ Partial Public Class frmMain
                 S = Cradle.Device
                 If Not S Is Nothing Then
                     Try
-                        If S.Status = BaseDevice.EnumStatus.Calibration AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") = 0 And S.err = g_ERR_SUCCESS Then
+                        If S.Status = BaseDevice.EnumStatus.Calibration AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") = 0 And S.err = General.g_ERR_SUCCESS Then
 
                             If S.BalvePomp.Read = SDM.Station.EnumStatusYesNo.Yes Then
                                 If Now >= pumpOffEndTimeAir Then
                                     y = S.BalvePompWrite(SDM.Station.EnumStatusYesNo.No)
-                                    If Not y = g_ERR_SUCCESS Then
+                                    If Not y = General.g_ERR_SUCCESS Then
                                         ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                         WriteLogList(1, ErrMessage)
 

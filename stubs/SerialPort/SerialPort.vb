@@ -1,4 +1,4 @@
-' Stand-in for System.IO.Ports.SerialPort (compiled into the program, MONO.md §4/§7): Mono's SerialPort
+' Stand-in for System.IO.Ports.SerialPort (compiled into the program): Mono's SerialPort
 ' cannot open a pseudo-terminal (its Open() does termios/modem ioctls that a pty refuses). This class
 ' opens the port name as a file path (the pty made by socat for the station stand-in, stubs/Station)
 ' and reads/writes it as a FileStream, no ioctl; the line settings are only kept. Only the members

@@ -1,4 +1,4 @@
-' Stand-in for a gas detector docked in the station (channel 02 of PROTOCOL.md): GX-Force, the Welretro
+' Stand-in for a gas detector docked in the station (channel 02 of the frames): GX-Force, the Welretro
 ' "-04" family, GW-3, and the older direct-linked GX-6100 / 9000Series / EAGLE3 (which answer the
 ' station's identification themselves, so DockingE2 makes a GhostSDM of them). Settings written are kept
 ' and read back; concentrations follow the cylinder gas fed by the station; zero/span calibration,
@@ -63,7 +63,7 @@ Public Class Detector
     Private m_PowerEvents As New List(Of KeyValuePair(Of Date, Boolean))
     Private m_Flash() As Byte
 
-    ' Pass characters of SZ,C / S2,C (PROTOCOL.md §2.9: contradictory in the code, so options).
+    ' Pass characters of SZ,C / S2,C (the program's checks of them disagree, so options).
     Public Shared ZeroPassChar As String = "1"
     Public Shared ZeroFailChar As String = "0"
     Public Shared SpanPassChar As String = "0"
@@ -460,7 +460,7 @@ Public Class Detector
         Return String.Join(",", parts.ToArray())
     End Function
 
-    ' Defaults for reads nobody has written yet, in the layout the program parses (PROTOCOL.md §2.4, App. A).
+    ' Defaults for reads nobody has written yet, in the layout the program's device classes parse.
     Private Function DefaultRead(ByVal cmd As String, ByVal param As String) As String
         Select Case cmd
             Case "A1", "A2", "A3", "AS", "AW", "SA" : Return PerSensor(Function(i) "       0")

@@ -2,7 +2,7 @@
 
 Partial Public Class Detector
     ' The EAGLE3's answer to a request, or Nothing where it answers as the GX-6100 family does
-    ' (PROTOCOL.md App. A, EAGLE3): 7 channels, a level is a range character then the value.
+    ' (as the program's EAGLE3 class parses it): 7 channels, a level is a range character then the value.
     Private Function EagleAnswer(ByVal req As Request) As String
         If req.SubCommand <> "R" Then Return Nothing
         Select Case req.Command

@@ -1,7 +1,7 @@
 ' Stand-in for a detector's log flash (part of Detector, see Detector.vb): the image that EP,R reads block by block.
 
 Partial Public Class Detector
-    ' The flash image: power on/off records at the start of the power area (PROTOCOL.md §2.7), for
+    ' The flash image: power on/off records at the start of the power area (where the device classes read them), for
     ' the GX-Force also trends, a snapshot and calibration history (AddGXForceRecords), the rest
     ' erased (0xFF). Rebuilt when the events change; log clear empties it.
     Private Function FlashImage() As Byte()

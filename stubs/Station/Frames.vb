@@ -1,5 +1,5 @@
 ' Stand-in for a docking station: the frame format of DockingE2's serial/LAN protocol
-' (PROTOCOL.md §1.2/§1.3): STX 00 ch K1K2 , S , data ETX sum EOT, sum = -(bytes STX..ETX) And &HFF.
+' (as BaseCommunication builds and checks them): STX 00 ch K1K2 , S , data ETX sum EOT, sum = -(bytes STX..ETX) And &HFF.
 ' Text is Latin-1 so every byte 0-255 is one character (binary log blocks included).
 Imports System.Text
 

@@ -1,8 +1,8 @@
 ' Stand-in for the GX-6100 family's own answers and log records (part of Detector, see Detector.vb).
 
 Partial Public Class Detector
-    ' GX-6100 family reads that the program splits on commas or reads digit by digit (PROTOCOL.md App. A,
-    ' GX6100/NineK/EAGLE3): 7 channels; a level is a range character then the value ("0" & "      0").
+    ' GX-6100 family reads that the program splits on commas or reads digit by digit (GX6100,
+    ' NineK and EAGLE3 classes): 7 channels; a level is a range character then the value ("0" & "      0").
     Private Function GhostRead(ByVal cmd As String, ByVal param As String) As String
         Const Level As String = "0      0"
         Select Case cmd

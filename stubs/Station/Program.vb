@@ -3,7 +3,7 @@
 ' (HKLM\SYSTEM\CurrentControlSet\Enum\USB\VID_10C4&PID_EA60\<instance>\Device Parameters\PortName in
 ' Mono's registry, MONO_REGISTRY_PATH; read back by stubs/System.Management), answers the serial protocol
 ' (Station.vb, Detector.vb) and the network search on TCP 127.0.0.1:1024, and removes the registry key
-' when it stops. Usage: see Usage() below and /work/brief/station_usage.md.
+' when it stops. Usage: see Usage() below and the README.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets

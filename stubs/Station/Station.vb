@@ -1,4 +1,4 @@
-' Stand-in for a docking station (SDM-BASE, channel 01 of PROTOCOL.md §2.1): identification, LEDs,
+' Stand-in for a docking station (SDM-BASE, channel 01 of the frames): identification, LEDs,
 ' pump/valve (BP), solenoids (SV), inlets (IC), cylinders (CY/CG/CZ), sensor use (LZ), settings kept and
 ' read back. Channel 02 is forwarded to the docked detector (Detector.vb). For a GhostSDM model
 ' (GX-6100, 9000Series, EAGLE3) there is no station: the detector answers the identification itself.
@@ -281,7 +281,7 @@ Public Class Station
         End Select
 
         ' Other station settings: a write is kept (indexed ones by their index) and echoed; a read returns
-        ' the last write, else a default in the read's layout (PROTOCOL.md §2.1).
+        ' the last write, else a default in the read's layout (as SDMBASE parses it).
         Dim indexed As Boolean = (cmd = "GL" OrElse cmd = "X1")
         Dim key2 As String = If(indexed, cmd & "," & p, cmd)
         If s = "W" Then

@@ -72,7 +72,7 @@ Public Class AdminJobTests
         Next
     End Sub
 
-    ' ---------------------------------------------------------------- job 23: Config
+    ' ---------------------------------------------------------------- Config
 
     ' The administrator password opens the configuration; a changed setting goes to the INI and a changed
     ' password to M_RIGHTUSE.
@@ -153,7 +153,7 @@ Public Class AdminJobTests
         Return Nothing
     End Function
 
-    ' ---------------------------------------------------------------- job 24: Cylinders
+    ' ---------------------------------------------------------------- Cylinders
 
     ' The common cylinder register: an edited part number is saved to CommonCylinder.ini after Yes.
     <Fact>
@@ -176,7 +176,7 @@ Public Class AdminJobTests
         Assert.Equal("PN-4711", cyl.Split(ControlChars.Tab)(1))
     End Sub
 
-    ' ---------------------------------------------------------------- job 25: Delete key
+    ' ---------------------------------------------------------------- Delete key
 
     ' A detector registered at an earlier docking: its IDS, model and PORT rows as the registration writes them.
     Private Sub StoreDevice(ByVal id As Integer, ByVal serial As String)
@@ -233,7 +233,7 @@ Public Class AdminJobTests
         Assert.True(Listed("DEL0000001"))
     End Sub
 
-    ' ---------------------------------------------------------------- job 26: F12
+    ' ---------------------------------------------------------------- F12
 
     ' F12 compacts the log database: the space of deleted rows is given back, the rows kept stay.
     <Fact>
@@ -258,7 +258,7 @@ Public Class AdminJobTests
         Assert.Equal("BULK1", Scalar(g_Setting.DataLocation, "SELECT SERIALNO FROM IDS WHERE ID = 1001"))
     End Sub
 
-    ' ---------------------------------------------------------------- job 27: certificate
+    ' ---------------------------------------------------------------- certificate
 
     ' The Certificate button of a passed calibration record opens frmCertificate filled from the record.
     <Fact>
@@ -305,7 +305,7 @@ Public Class AdminJobTests
         Assert.Equal("20.9", shown("txtGas2Zero_after"))
     End Sub
 
-    ' ---------------------------------------------------------------- job 22: station settings
+    ' ---------------------------------------------------------------- station settings
 
     Private Function Cradle() As SDMBASE
         Return CType(g_Cradles.CradleByPort(m_Station.PortName), SDMBASE)

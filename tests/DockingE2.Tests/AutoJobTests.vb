@@ -4,8 +4,8 @@ Imports DockingE2
 
 ''' <summary>
 ''' The jobs the program runs by itself or from the main list's context menu, against the station stand-in:
-''' auto power-off of idle detectors (job 4), automatic bump test and calibration when due (job 6), the load-test loop (job 10),
-''' log download (job 12) and power-off of empty stations (job 21).
+''' auto power-off of idle detectors, automatic bump test and calibration when due, the load-test loop,
+''' log download and power-off of empty stations.
 ''' </summary>
 Public Class AutoJobTests
     Implements IDisposable
@@ -71,7 +71,7 @@ Public Class AutoJobTests
         m_Answers.Add(Answer("MessageBoxForm", "OK"))
     End Sub
 
-    ' Job 4: a docked detector that stays idle past WaitingTimeForAutoPowerOff is switched off and dropped.
+    ' Auto power-off: a docked detector that stays idle past WaitingTimeForAutoPowerOff is switched off and dropped.
     <Fact>
     Public Sub IdleDetectorIsPoweredOff()
         Start("GXForce")
@@ -81,7 +81,7 @@ Public Class AutoJobTests
         Assert.True(WaitFor(Function() Cradle() IsNot Nothing AndAlso Docked() Is Nothing, 10), "still listed")
     End Sub
 
-    ' Job 12: Download on the detector's row dumps its flash to the log folder and stores the records.
+    ' Log download: Download on the detector's row dumps its flash to the log folder and stores the records.
     <Fact>
     Public Sub DownloadFromContextMenu()
         Start("GXForce")
@@ -96,7 +96,7 @@ Public Class AutoJobTests
         Assert.True(WaitFor(Function() Docked().Status = BaseDevice.EnumStatus.Standby, 10))
     End Sub
 
-    ' Job 12 on docking: with MustReadLogs the docking pass downloads the logs by itself.
+    ' Log download on docking: with MustReadLogs the docking pass downloads the logs by itself.
     <Fact>
     Public Sub DownloadOnDocking()
         Start("GXForce")
@@ -106,7 +106,7 @@ Public Class AutoJobTests
         Assert.True(Logged("Message088", "SIM0000001"))
     End Sub
 
-    ' Job 21: Power OFF on an empty station's row switches the station off and drops it from the list.
+    ' Empty station power-off: Power OFF on an empty station's row switches the station off and drops it from the list.
     <Fact>
     Public Sub EmptyStationIsPoweredOff()
         Start("none")
@@ -124,7 +124,7 @@ Public Class AutoJobTests
         Return Docked() IsNot Nothing AndAlso Docked().Status = status AndAlso g_MainForm.EnableComCheck
     End Function
 
-    ' Job 6: a detector whose last bump (its PORT dates) is older than its bump interval is bump-tested by itself
+    ' Automatic bump test: a detector whose last bump (its PORT dates) is older than its bump interval is bump-tested by itself
     ' once WaitingTimeForAutoProcess has passed, with no click. With the alarm check after the bump off, the run
     ' ends in BumpSuccess (with it on, the detector ends in AlarmCheckSuccess and is powered off 15 s later).
     <Fact>
@@ -139,7 +139,7 @@ Public Class AutoJobTests
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP"))
     End Sub
 
-    ' Job 6: likewise a detector whose last calibration is older than its calibration interval is calibrated.
+    ' Automatic calibration: likewise a detector whose last calibration is older than its calibration interval is calibrated.
     <Fact>
     Public Sub DueCalibrationRunsByItself()
         Start("GXForce", "--last-test", "40")
@@ -152,7 +152,7 @@ Public Class AutoJobTests
         Assert.True(Count("SELECT COUNT(*) FROM CLATESTHIST") > 0, "no calibration record")
     End Sub
 
-    ' Job 10: with g_LoadTestInterval > 0 and alternating, one Bump click runs a bump test, then a calibration of
+    ' Load-test loop: with g_LoadTestInterval > 0 and alternating, one Bump click runs a bump test, then a calibration of
     ' the same detector, and so on until Cancel.
     <Fact>
     Public Sub LoadTestAlternatesBumpAndCalibration()

@@ -101,7 +101,7 @@ Friend Class Dialogs
 
 End Class
 
-''' <summary>Jobs 14-20 and 28-31: the device list, the detector's settings window, the history browser, the file
+''' <summary>The device list, the detector's settings window, the history browser, the file
 ''' import and the network search, run from the main window against the station stand-in with a docked GX-Force.</summary>
 Public Class BrowseJobTests
     Implements IDisposable
@@ -176,7 +176,7 @@ Public Class BrowseJobTests
         Return g_MainForm.OwnedForms.OfType(Of frmDeviceGXForce).Where(Function(f) Not f.IsDisposed).ToArray()
     End Function
 
-    ' Job 14: the list shows the docked detector; the view buttons switch the view, F5 and the "connected only"
+    ' Device list: it shows the docked detector; the view buttons switch the view, F5 and the "connected only"
     ' box refill it (an undocked detector stays listed only without the box), a column click sorts it, the
     ' context menu offers the device commands for an idle detector.
     <Fact>
@@ -211,7 +211,7 @@ Public Class BrowseJobTests
         Assert.Equal("", m_Dialogs.Errors)
     End Sub
 
-    ' Job 15: the list is saved as CSV, copied to the clipboard and printed (to the printer if one is installed).
+    ' Device list export: the list is saved as CSV, copied to the clipboard and printed (to the printer if one is installed).
     <Fact>
     Public Sub DeviceListExport()
         SelectDocked()
@@ -237,7 +237,7 @@ Public Class BrowseJobTests
         End If
     End Sub
 
-    ' Job 16: double-click, Enter and Open show the detector's stored settings; the password is asked once and
+    ' Viewing settings: double-click, Enter and Open show the detector's stored settings; the password is asked once and
     ' the window is reused for the same serial.
     <Fact>
     Public Sub DeviceWindowOpensByDoubleClickEnterAndOpen()
@@ -256,7 +256,7 @@ Public Class BrowseJobTests
         Assert.Equal("", m_Dialogs.Errors)
     End Sub
 
-    ' Job 17: Edit opens the window in edit mode; a new station ID and CO warning level pass the window's checks
+    ' Editing settings: Edit opens the window in edit mode; a new station ID and CO warning level pass the window's checks
     ' against the gas table, are written to the detector, read back and stored in the database.
     <Fact>
     Public Sub EditWritesSettings()
@@ -276,7 +276,7 @@ Public Class BrowseJobTests
         Assert.Equal(30.0, CDbl(Scalar("SELECT P.WARNING4 FROM PORT P, IDS I WHERE P.ID = I.ID AND I.SERIALNO LIKE '" & SERIAL & "%'")))
     End Sub
 
-    ' Job 17, comment only: a changed memo is stored in IDS without writing to the detector.
+    ' Editing settings, comment only: a changed memo is stored in IDS without writing to the detector.
     <Fact>
     Public Sub EditMemoOnlyStoresComment()
         SelectDocked()
@@ -291,7 +291,7 @@ Public Class BrowseJobTests
         Assert.Contains("checked by test", CStr(Scalar("SELECT [NOTE] FROM IDS WHERE SERIALNO LIKE '" & SERIAL & "%'")))
     End Sub
 
-    ' Job 18: the station-ID list is read from the detector, exported as CSV and imported back; a name the
+    ' Station-ID list: it is read from the detector, exported as CSV and imported back; a name the
     ' detector can't hold is marked red.
     <Fact>
     Public Sub StationAndUserListsReadExportImport()
@@ -318,7 +318,7 @@ Public Class BrowseJobTests
         Assert.Equal("", m_Dialogs.Errors)
     End Sub
 
-    ' Job 19: factory and alarm defaults are restored on the detector after a confirmation, and the window
+    ' Restore defaults: factory and alarm defaults are restored on the detector after a confirmation, and the window
     ' reads the settings back.
     <Fact>
     Public Sub RestoreFactoryAndAlarmDefaults()
@@ -345,7 +345,7 @@ Public Class BrowseJobTests
         Assert.Equal("", m_Dialogs.Errors)
     End Sub
 
-    ' Job 20: reload re-reads the detector after a confirmation, clear logs empties its log, power off switches it
+    ' Device commands: reload re-reads the detector after a confirmation, clear logs empties its log, power off switches it
     ' off and it leaves the station.
     <Fact>
     Public Sub ReloadClearLogsPowerOff()
@@ -366,7 +366,7 @@ Public Class BrowseJobTests
         Assert.Equal("", m_Dialogs.Errors)
     End Sub
 
-    ' Job 28: log lines go to the list and, with LogListSaveFile, to the day's log file; F1 dumps every docked
+    ' Log list: log lines go to the list and, with LogListSaveFile, to the day's log file; F1 dumps every docked
     ' detector's flash to log\<serial>_<model>.DAT.
     <Fact>
     Public Sub LogListLogFileAndFlashDump()
@@ -426,7 +426,7 @@ Public Class BrowseJobTests
         Return s
     End Function
 
-    ' Job 29: View Logs shows the detector's stored logs in the tree and list, a record's values in the detail
+    ' History browser: View Logs shows the detector's stored logs in the tree and list, a record's values in the detail
     ' view; the list saves as CSV and copies; deleting asks the password and removes the record.
     <Fact>
     Public Sub HistoryBrowserShowsSavesAndDeletes()
@@ -462,7 +462,7 @@ Public Class BrowseJobTests
         Assert.True(Count("SELECT COUNT(*) FROM POWER_EVENT") + Count("SELECT COUNT(*) FROM LOG_HEAD") < stored, "nothing deleted")
     End Sub
 
-    ' Job 29 with a test record: a bump test run from the main window is listed under its serial's "Bump test"
+    ' History browser with a test record: a bump test run from the main window is listed under its serial's "Bump test"
     ' node; its detail view shows the record's serial number, and the list saves as CSV.
     <Fact>
     Public Sub HistoryBrowserShowsBumpTest()
@@ -513,7 +513,7 @@ Public Class BrowseJobTests
         End If
     End Sub
 
-    ' Job 30: a detector's flash dump (F1) saved as "<model> <serial>.DAT" in a folder is listed by Import and
+    ' File import: a detector's flash dump (F1) saved as "<model> <serial>.DAT" in a folder is listed by Import and
     ' read into the database.
     <Fact>
     Public Sub ImportReadsDatDump()
@@ -550,7 +550,7 @@ Public Class BrowseJobTests
 
 End Class
 
-''' <summary>Job 31: the network search from the history browser finds the stand-in's LAN side on 127.0.0.1:1024.
+''' <summary>The network search from the history browser finds the stand-in's LAN side on 127.0.0.1:1024.
 ''' It also tries every address of the machine's own /24 subnets, so it runs only where the machine has nothing
 ''' but loopback (a network namespace, as CI runs the tests).</summary>
 Public Class NetworkSearchTests

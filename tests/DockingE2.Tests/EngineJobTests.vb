@@ -5,9 +5,8 @@ Imports System.Net.Sockets
 Imports DockingE2
 
 ''' <summary>
-''' The test engine run from the main window against the station stand-in with a docked GX-Force: calibration
-''' (job 5), bump test (job 7), sensor/cylinder choice (job 8), alarm check (job 9), result window and mail (job 11),
-''' cancel (job 13). Each test docks the detector afresh: about 30 s, then the test itself.
+''' The test engine run from the main window against the station stand-in with a docked GX-Force: calibration,
+''' bump test, sensor/cylinder choice, alarm check, result window and mail, cancel. Each test docks the detector afresh: about 30 s, then the test itself.
 ''' </summary>
 Public Class EngineJobTests
     Implements IDisposable
@@ -123,7 +122,7 @@ Public Class EngineJobTests
         Return rows.ToArray()
     End Function
 
-    ' Job 5: a manual calibration zeroes in air and spans every sensor with cylinder 1, then (setting
+    ' Manual calibration: it zeroes in air and spans every sensor with cylinder 1, then (setting
     ' AlarmCheckAfterCalibration, on by default) checks the alarms. Each sensor's latest calibration is kept
     ' (CLATESTHIST: before and after values, after = the cylinder's concentration) and the result window shows
     ' both passes.
@@ -139,7 +138,7 @@ Public Class EngineJobTests
         Assert.Equal(4, Count("SELECT COUNT(*) FROM CLATESTHIST WHERE CAL_AFTER > CAL_BEFORE"))
     End Sub
 
-    ' Job 7: a manual bump test passes with the gas of cylinder 1: one BUMP row, every sensor judged a pass; then
+    ' Manual bump test: it passes with the gas of cylinder 1: one BUMP row, every sensor judged a pass; then
     ' (setting AlarmCheckAfterBump, on by default) the alarm check runs. The result window shows both passes.
     <Fact>
     Public Sub BumpTestPasses()
@@ -165,7 +164,7 @@ Public Class EngineJobTests
         Assert.Equal(0, Count("SELECT COUNT(*) FROM CLATESTHIST WHERE CAL_AFTER > CAL_BEFORE"))
     End Sub
 
-    ' Job 8: after the sensor page, frmSelectLZ shows the cylinder sequence the station planned: cylinder 1 (MIX4)
+    ' Sensor and cylinder choice: after the sensor page, frmSelectLZ shows the cylinder sequence the station planned: cylinder 1 (MIX4)
     ' on gas inlet 1 for all four sensors. Cancel leaves the detector idle and runs no test.
     <Fact>
     Public Sub SelectLZShowsCylinderAndCancelRunsNoTest()
@@ -198,7 +197,7 @@ Public Class EngineJobTests
         Assert.Equal(0, Count("SELECT COUNT(*) FROM BUMP"))
     End Sub
 
-    ' Job 9: the alarm check sees the station's photo sensors and microphone rise while the detector's LEDs and
+    ' Alarm check: it sees the station's photo sensors and microphone rise while the detector's LEDs and
     ' buzzer are on; it passes and is recorded.
     <Fact>
     Public Sub AlarmCheckPasses()
@@ -209,7 +208,7 @@ Public Class EngineJobTests
         Assert.Equal({"SIM0000001 PASS"}, ResultRows(2))
     End Sub
 
-    ' Job 11: with mail on, the result of each detector goes to the mail server of the settings.
+    ' Result mail: with mail on, the result of each detector goes to the mail server of the settings.
     <Fact>
     Public Sub ResultIsMailed()
         Using smtp As New SmtpListener
@@ -229,7 +228,7 @@ Public Class EngineJobTests
         End Using
     End Sub
 
-    ' Job 13: Cancel during a bump test stops it; the main window returns to standby and no pass is recorded.
+    ' Cancel: Cancel during a bump test stops it; the main window returns to standby and no pass is recorded.
     <Fact>
     Public Sub CancelStopsRunningBump()
         StartDocked()

@@ -1,7 +1,7 @@
 Imports DockingE2
 
-''' <summary>Jobs 3, 12 and 15 for the other detector models: a -04 model (Welretro) and a GW-3 in a station, and the
-''' direct-linked GX-6100 / 9000Series / EAGLE3 that the program makes a GhostSDM of (job 32).</summary>
+''' <summary>Docking, log download and the device list for the other detector models: a -04 model (Welretro) and a GW-3 in a station, and the
+''' direct-linked GX-6100 / 9000Series / EAGLE3 that the program makes a GhostSDM of.</summary>
 Public Class ModelJobTests
     Implements IDisposable
 
@@ -9,7 +9,7 @@ Public Class ModelJobTests
 
     Public Sub New()
         StartMain()
-        ' Job 12 runs on docking only when the settings ask for it.
+        ' The log download runs on docking only when the settings ask for it.
         g_Setting.MustReadLogs = True
     End Sub
 
@@ -64,7 +64,7 @@ Public Class ModelJobTests
         End Try
     End Function
 
-    ' Jobs 3, 12, 15: a CO-04 (Welretro family) in an SDM-04 station.
+    ' Docking, download, list: a CO-04 (Welretro family) in an SDM-04 station.
     <Fact>
     Public Sub WelretroIsRegisteredReadAndShown()
         Dock("CO-04", "CO-04", "WELRETRO")
@@ -75,7 +75,7 @@ Public Class ModelJobTests
         Assert.StartsWith("CO", CStr(win.dgvSensor.Rows(0).Cells(0).Value))
     End Sub
 
-    ' Jobs 3, 12, 15: a GW-3(CO) in an SDM-GW3 station.
+    ' Docking, download, list: a GW-3(CO) in an SDM-GW3 station.
     <Fact>
     Public Sub GW3IsRegisteredReadAndShown()
         Dock("GW3", "GW-3(CO)", "GW3")
@@ -86,7 +86,7 @@ Public Class ModelJobTests
         Assert.StartsWith("CO", CStr(win.dgvSensor.Rows(0).Cells(0).Value))
     End Sub
 
-    ' Jobs 32, 12: a GX-6100 answers the identification itself; the program makes a GhostSDM, registers the detector,
+    ' Direct-linked detector, download: a GX-6100 answers the identification itself; the program makes a GhostSDM, registers the detector,
     ' stores its settings (gas table with units) and downloads its logs: the power on/off events and the last bump
     ' test (the detector's own record: six gas groups, the first four judged a pass), each under a LOG_HEAD row.
     ' (A 9000Series takes the same path: its NineK object reports the model GX-6100, so a GX6100 object serves it.)
@@ -99,7 +99,7 @@ Public Class ModelJobTests
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 2 AND GAS4JUDGE = 2 AND GAS6NAME = 'NH3'"))
     End Sub
 
-    ' Job 32: a docked EAGLE3 answers the identification itself; the program makes a GhostSDM, registers the
+    ' Direct-linked detector: a docked EAGLE3 answers the identification itself; the program makes a GhostSDM, registers the
     ' detector, stores its settings (IDS, PORT with its gas table, EAGLE3) and downloads its logs.
     <Fact>
     Public Sub EAGLE3IsRegisteredReadAndDownloaded()

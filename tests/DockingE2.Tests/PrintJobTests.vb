@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Linq
 Imports DockingE2
 
-''' <summary>Job 29, Print: the history browser's list printed with its Print button to a CUPS-PDF queue, the
+''' <summary>History browser, Print: the history browser's list printed with its Print button to a CUPS-PDF queue, the
 ''' default printer (README, Printing), and the PDF's pages read back as images.</summary>
 Public Class PrintJobTests
     Implements IDisposable

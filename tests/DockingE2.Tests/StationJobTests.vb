@@ -23,7 +23,7 @@ Public Class StationJobTests
         Return Nothing
     End Function
 
-    ' Jobs 1-3: the main window finds the station on its port, then registers the docked detector in the database.
+    ' Start, port scan, docking: the main window finds the station on its port, then registers the docked detector in the database.
     <Fact>
     Public Sub StationIsFoundAndDockedDetectorIsRegistered()
         Assert.True(WaitFor(Function() g_Cradles.CradleByPort(m_Station.PortName) IsNot Nothing, 30), "station not found")
@@ -32,7 +32,7 @@ Public Class StationJobTests
         Assert.True(Count("SELECT COUNT(*) FROM GXFORCE") > 0)
     End Sub
 
-    ' Job 2: when the station goes away, its port is dropped from the list.
+    ' Port scan: when the station goes away, its port is dropped from the list.
     <Fact>
     Public Sub StationThatGoesAwayIsRemoved()
         Assert.True(WaitFor(Function() g_Cradles.CradleByPort(m_Station.PortName) IsNot Nothing, 30))

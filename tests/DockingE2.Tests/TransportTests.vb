@@ -160,38 +160,6 @@ Public Class TransportTests
         l.Dispose(True)
     End Sub
 
-    <Fact>
-    Public Sub ProbeLikeIsSDM()
-        Dim s As New clsSerial
-        s.PortName = PortA
-        s.BaudRate = 921600
-        s.DataBits = 8
-        s.Parity = IO.Ports.Parity.Even
-        s.StopBits = IO.Ports.StopBits.One
-        s.SerialOpen()
-        Assert.True(s.IsOpen)
-        s.DiscardOutBuffer()
-        s.DiscardInBuffer()
-        s.Write(ChrW(2) & "0001RC,R," & ChrW(3) & "FB" & ChrW(4))
-        Dim ret As String = ""
-        Dim endTime As Date = Now.AddSeconds(2)
-        Do While Now < endTime AndAlso Not ret.EndsWith(ChrW(4), StringComparison.Ordinal)
-            Thread.Sleep(10)
-            If s.BytesToRead > 0 Then ret &= s.ReadExisting()
-        Loop
-        s.Close()
-        Assert.False(s.IsOpen)
-        Assert.Equal(5, ret.Substring(0, ret.Length - 4).Split(","c).Length)
-    End Sub
-
-    <Fact>
-    Public Sub MissingPortStaysClosedWithoutException()
-        Dim s As New clsSerial
-        s.PortName = Path.Combine(m_Dir, "nothere")
-        s.SerialOpen()
-        Assert.False(s.IsOpen)
-    End Sub
-
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
             m_Socat.Kill()

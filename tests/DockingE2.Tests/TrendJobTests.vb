@@ -2,7 +2,7 @@ Imports System.Linq
 Imports System.Reflection
 Imports DockingE2
 
-''' <summary>Job 29 with downloaded logs: a docked GX-Force's flash (interval and alarm trend, snapshot) is
+''' <summary>The history browser with downloaded logs: a docked GX-Force's flash (interval and alarm trend, snapshot) is
 ''' downloaded on docking; in View Logs a double-click on the interval trend draws it in frmTrend and one on the
 ''' snapshot shows its values in frmSnap.</summary>
 Public Class TrendJobTests
