@@ -237,13 +237,13 @@ Public MustInherit Class BaseCommunication
 
     ''' <summary>
     ''' In DEBUG log mode, appends one line to the port's command log of the day
-    ''' (log\SDM-PC3&lt;port&gt;Command&lt;yyyyMMdd&gt;.log), as isSDM and SendCommandTCP do. Logging
-    ''' failures are ignored.
+    ''' (log\SDM-PC3&lt;port&gt;Command&lt;yyyyMMdd&gt;.log, the port's file name: COM3, or ttyPC of a
+    ''' device path), as isSDM and SendCommandTCP do. Logging failures are ignored.
     ''' </summary>
     Private Sub WriteCommandLog(ByVal mark As String, ByVal text As String)
         Try
             If g_AppLog.Mode <> AppLog.EnumLogMode.DEBUG Then Exit Sub
-            Dim logPath As String = StartupDirectory & "\log\SDM-PC3" & m_PortName & "Command" & Format(Now, "s").Substring(0, 10).Replace("-", "") & ".log"
+            Dim logPath As String = StartupDirectory & "\log\SDM-PC3" & System.IO.Path.GetFileName(m_PortName) & "Command" & Format(Now, "s").Substring(0, 10).Replace("-", "") & ".log"
             Dim fs As New System.IO.FileStream(logPath, System.IO.FileMode.Append)
             Dim sw As New System.IO.StreamWriter(fs, System.Text.Encoding.Default)
             sw.WriteLine(Format(Now, "HH:mm:ss.ff") & mark & text)

@@ -24,7 +24,7 @@ Partial Public Class GW3
         sSql = sSql & " And UserID='" & g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "'"
         sSql = sSql & " And StationID ='" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "'"
         Select Case typ
-            Case HeaderTypeEnums.enumHeadAlarm
+            Case HeaderTypeEnums.enumHeadBasic
             Case HeaderTypeEnums.enumHeadAlarmTrend
                 sSql = sSql & " And Dates=#" & Format(GasBase.Dates, LocaleDateFormat) & "#"
                 If GasBase.Sampling = 0 Then

@@ -126,7 +126,7 @@ Partial Public Class GX6100
             nStr = nStr & "'" & g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "',"
             nStr = nStr & "'" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
             nStr = nStr & "'" & g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
-            ' These Types values must stay in step with the Bump case in CheckDuplicate.
+            ' These Types values must stay in step with the Interval case in CheckDuplicate.
             If GasBase.Sampling = 0 Then
                 nStr = nStr & CStr(1) & ","
             Else
@@ -230,10 +230,10 @@ Partial Public Class GX6100
         nSql = nSql & " And UserID='" & g_ClsOther.ChkNullsQuotes(Me.GasBase.UserID, 16) & "'"
         nSql = nSql & " And StationID ='" & g_ClsOther.ChkNullsQuotes(Me.GasBase.StationID, 16) & "'"
         Select Case typ
-            ' Select Case does not fall through, so Calibration, LOW, Man and Interval add no
-            ' filter at all.
+            ' Select Case does not fall through, so Calibration, LOW and Man add no filter and the
+            ' second Interval case is never reached.
             Case HeaderTypeEnums.enumHeadCalibration
-            Case HeaderTypeEnums.enumHeadBump
+            Case HeaderTypeEnums.enumHeadInterval
                 nSql = nSql & " And Dates=#" & Format(GasBase.Dates, LocaleDateFormat) & "#"
                 If GasBase.Sampling = 0 Then
                     nSql = nSql & " And Types=" & 1 & ";"

@@ -201,7 +201,7 @@ Partial Class LogHeader
         Me.pnlPrint.Controls.Add(Me.btnPrint)
         Me.pnlPrint.Controls.Add(Me.btnCertificate)
         Me.pnlPrint.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.pnlPrint.Location = New System.Drawing.Point(562, 2)
+        Me.pnlPrint.Location = New System.Drawing.Point(562, 28)
         Me.pnlPrint.Name = "pnlPrint"
         Me.pnlPrint.Size = New System.Drawing.Size(194, 26)
         Me.pnlPrint.TabIndex = 10

@@ -168,7 +168,8 @@ Public Class LogHeader
     ''' Opens the calibration certificate of the record shown (enabled by frmLog for a passed
     ''' calibration), filled from it: model, serial, station, user, date, judgements, and per sensor
     ''' the cells of the sensor list in frmLog's order (gas(range), span before, after, result,
-    ''' warning, alarm, alarm H, zero applied, before, after, result, applied gas).
+    ''' warning, alarm, alarm H, zero applied, before, after, result, applied gas). Its Print button
+    ''' (OK) prints it.
     ''' </summary>
     Private Sub btnCertificate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCertificate.Click
         Dim frm As New frmCertificate
@@ -186,8 +187,67 @@ Public Class LogHeader
                 frm.Controls.Find("txtGas" & i & boxes(c - 1), True)(0).Text = cells(c).Text
             Next
         Next
-        frm.ShowDialog()
+        ' The certificate is drawn as shown while the window is still open: closed, its boxes count as hidden.
+        Dim shown As Bitmap = Nothing
+        AddHandler frm.FormClosing, Sub() If frm.DialogResult = DialogResult.OK Then shown = DrawShown(frm.pnlBase)
+        If frm.ShowDialog() = DialogResult.OK Then PrintCertificate(shown)
         frm.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' The control as shown, with its visible controls on it. Mono's DrawToBitmap draws a control
+    ''' without its children, so each is drawn in its place, back to front.
+    ''' </summary>
+    Private Shared Function DrawShown(ByVal ctl As Control) As Bitmap
+        Dim bmp As New Bitmap(ctl.Width, ctl.Height)
+        ctl.DrawToBitmap(bmp, New Rectangle(0, 0, ctl.Width, ctl.Height))
+        Using g As Graphics = Graphics.FromImage(bmp)
+            For i As Integer = ctl.Controls.Count - 1 To 0 Step -1
+                Dim c As Control = ctl.Controls(i)
+                If c.Visible AndAlso c.Width > 0 AndAlso c.Height > 0 Then
+                    Using part As Bitmap = DrawShown(c)
+                        g.DrawImage(part, c.Left, c.Top)
+                    End Using
+                End If
+            Next
+        End Using
+        Return bmp
+    End Function
+
+    ''' <summary>
+    ''' Prints the certificate image on one landscape page, scaled to the margins, to the printer of
+    ''' the settings or the default printer.
+    ''' </summary>
+    Private Sub PrintCertificate(ByVal bmp As Bitmap)
+        Try
+            Dim pr As New BitmapPrintDocument
+            If g_ClsOther.ExistPrinter(g_Setting.Printer) Then
+                pr.PrinterSettings.PrinterName = g_Setting.Printer
+            End If
+            pr.DefaultPageSettings.Landscape = True
+            AddHandler pr.PrintPage, Sub(s As Object, e As System.Drawing.Printing.PrintPageEventArgs)
+                                         Dim area As Rectangle = e.MarginBounds
+                                         Dim k As Single = Math.Min(CSng(area.Width / bmp.Width), CSng(area.Height / bmp.Height))
+                                         e.Graphics.DrawImage(bmp, area.Left, area.Top, bmp.Width * k, bmp.Height * k)
+                                     End Sub
+            pr.Print()
+            pr.Dispose()
+            bmp.Dispose()
+        Catch ex As Exception
+            g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
+            MessageBox.Show(g_ClsAppMessage.GetMessage("Message000"), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Mono lays out no hidden control: pnlPrint, hidden while the header is docked in frmLog and
+    ''' scaled to the font, keeps its design place, past the right edge. When it is shown it is put
+    ''' back at the right edge, in front of the date box that it may cover in a narrow window.
+    ''' </summary>
+    Private Sub pnlPrint_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlPrint.VisibleChanged
+        If Not pnlPrint.Visible Then Return
+        pnlPrint.Left = ClientSize.Width - pnlPrint.Width - 4
+        pnlPrint.BringToFront()
     End Sub
 
     Private Sub pr_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)

@@ -126,7 +126,7 @@ Partial Public Class NineK
             tSql = tSql & "'" & g_ClsOther.ChkNullsQuotes(GasBase.StationID, 16) & "',"
             tSql = tSql & "'" & g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "',"
             ' This Sampling-to-Types mapping (0 to 1, else 9) must stay the same as the
-            ' calibration branch of CheckDuplicate.
+            ' interval branch of CheckDuplicate.
             If GasBase.Sampling = 0 Then
                 tSql = tSql & 1 & ","
             Else
@@ -221,7 +221,7 @@ Partial Public Class NineK
         mError = False
         CheckDuplicate = 0
         ' Model, serial, user and station are always compared. The cases below add Dates and/or
-        ' Types, and the interval type falls to Case Else, which adds nothing.
+        ' Types; a type with no case (the alarm check) falls to Case Else, which adds nothing.
         tmpSql = "Select SEQNO From Log_Head Where "
         tmpSql = tmpSql & " Model='" & Replace(Model, "'", "''") & "'"
         tmpSql = tmpSql & " And SerialNo='" & g_ClsOther.ChkNulls(GasBase.SerialNo, 20) & "'"
@@ -231,7 +231,7 @@ Partial Public Class NineK
         Select Case typ
             Case HeaderTypeEnums.enumHeadInstrument
                 'do nothing
-            Case HeaderTypeEnums.enumHeadCalibration
+            Case HeaderTypeEnums.enumHeadInterval
                 tmpSql = tmpSql & " And Dates=#" & Format(GasBase.Dates, LocaleDateFormat) & "#"
                 If GasBase.Sampling = 0 Then
                     tmpSql = tmpSql & " And Types=" & 1 & ";"
@@ -243,7 +243,7 @@ Partial Public Class NineK
                 tmpSql = tmpSql & " And Dates=#" & Format(GasBase.Dates, LocaleDateFormat) & "#"
                 'minute-interval sampling header
                 tmpSql = tmpSql & " And Types=" & 2 & ";"
-            Case HeaderTypeEnums.enumHeadAlarmEvent
+            Case HeaderTypeEnums.enumHeadHistory
                 tmpSql = tmpSql & " And Types=" & 3 & ";"
             Case HeaderTypeEnums.enumHeadUserEvent
                 tmpSql = tmpSql & " And Types=" & 10 & ";"
@@ -251,7 +251,7 @@ Partial Public Class NineK
                 tmpSql = tmpSql & " And Types=" & 5 & ";"
             Case HeaderTypeEnums.enumSiteCalibration
                 tmpSql = tmpSql & " And Types=" & 6 & ";"
-            Case HeaderTypeEnums.enumHeadBumpTest
+            Case HeaderTypeEnums.enumHeadPower
                 tmpSql = tmpSql & " And Types=" & 7 & ";"
             Case HeaderTypeEnums.enumHeadMaintenance
                 tmpSql = tmpSql & " And Types=" & 14 & ";"

@@ -89,13 +89,13 @@ Partial Public Class frmLog
                     ' for the Access #...# literal.
                     l_Sql = l_Sql & " WHERE DATES >= #" & Format(New Date(l_RootFolderName.Substring(0, 4), l_RootFolderName.Substring(5, 2), 1), "s").Substring(0, 10) & "# AND DATES < #" & Format(New Date(l_RootFolderName.Substring(0, 4), l_RootFolderName.Substring(5, 2), 1).AddMonths(1), "s").Substring(0, 10) & "#"
                     l_Sql = l_Sql & " AND TYPES =" & 1
-                Case 7 'Power up
+                Case 7 'Sampling trend
                     l_Sql = "SELECT DISTINCT"
                     l_Sql = l_Sql & " SERIALNO, STATIONID, USERID, MODEL, DATES AS LOGDATE, DCOUNT, '' AS OPT2, SEQNO AS ID, [NAMES] AS LOGNO"
                     l_Sql = l_Sql & " FROM LOG_HEAD"
                     l_Sql = l_Sql & " WHERE DATES >= #" & Format(New Date(l_RootFolderName.Substring(0, 4), l_RootFolderName.Substring(5, 2), 1), "s").Substring(0, 10) & "# AND DATES < #" & Format(New Date(l_RootFolderName.Substring(0, 4), l_RootFolderName.Substring(5, 2), 1).AddMonths(1), "s").Substring(0, 10) & "#"
                     l_Sql = l_Sql & " AND TYPES =" & 9
-                Case 8 'Power down
+                Case 8 'Snapshot
                     l_Sql = "SELECT DISTINCT"
                     l_Sql = l_Sql & " SERIALNO, STATIONID, USERID, MODEL, DATES AS LOGDATE, DCOUNT, '' AS OPT2, SEQNO AS ID, [NAMES] AS LOGNO"
                     l_Sql = l_Sql & " FROM LOG_HEAD"

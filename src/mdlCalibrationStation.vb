@@ -88,13 +88,15 @@ Public Module mdlCalibrationStation
     ''' LOG_HEAD header types. The values are the TYPES numbers stored in LOG_HEAD (1 interval,
     ''' 9 interval with sampling, 2 alarm trend, 3 calibration history, 5 alarm events,
     ''' 6 trouble, 7 power, 10 bump test, 11 snapshot, 13 leak snapshot, 14 setting change,
-    ''' 15 alarm check); the models' own names for a header are aliases of its number.
+    ''' 15 alarm check); the models' own names for a header are aliases of its number: a name
+    ''' takes the number of the record its model's CheckDuplicate looks for under it, and one that
+    ''' looks for none takes a number no record is written with.
     ''' </summary>
     Public Enum HeaderTypeEnums
         enumHeadBasic = 0
         enumHeadInstrument = 0
+        enumHeadCalibration = 0
         enumHeadInterval = 1
-        enumHeadCalibration = 1
         enumHeadAlarmTrend = 1
         enumHeadAlarm = 2
         enumHeadAlarmEvntCt = 2

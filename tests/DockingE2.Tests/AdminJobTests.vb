@@ -305,6 +305,43 @@ Public Class AdminJobTests
         Assert.Equal("20.9", shown("txtGas2Zero_after"))
     End Sub
 
+    ' Print (OK) on the certificate prints it as shown to the default printer (CUPS-PDF, README, Printing).
+    <Fact>
+    Public Sub CertificatePrintsOnOk()
+        m_Dir = Boot.Start()
+        g_Setting.LastCertificateType = "en-US"
+        Dim outDir As String = File.ReadAllLines("/etc/cups/cups-pdf.conf").First(Function(l) l.StartsWith("Out ")).Substring(4).Trim()
+        Dim before() As String = Directory.GetFiles(outDir, "*.pdf")
+        Dim host As New Form With {.Width = 900, .Height = 400}
+        Dim lhd As New LogHeader With {.Dock = DockStyle.Fill}
+        host.Controls.Add(lhd)
+        host.Show()
+        lhd.txtSerialNo.Text = "SIM0000001" : lhd.Model = "GX-Force" : lhd.LogType = 0 : lhd.GeneralJudge = "PASS" : lhd.CalDate = #3/4/2026 10:20:00 AM#
+        lhd.pnlPrint.Visible = True : lhd.btnCertificate.Enabled = True
+        lhd.lvwSensor.Columns.Add("Gas")
+        lhd.lvwSensor.Items.Add(New ListViewItem(New String() {"CH4(100%LEL)", "45", "50", "PASS"}))
+        Auto("frmCertificate", Sub(f) DirectCast(f, frmCertificate).Button1.PerformClick())
+        lhd.btnCertificate.PerformClick()
+        host.Dispose()
+        Dim pdf As String = Nothing
+        Assert.True(WaitFor(Function()
+                                pdf = Directory.GetFiles(outDir, "*.pdf").Except(before).FirstOrDefault()
+                                Return pdf IsNot Nothing AndAlso File.GetLastWriteTime(pdf) < Now.AddSeconds(-2)
+                            End Function, 60), "nothing printed")
+        ' The page carries the certificate's boxes and texts, not just its background.
+        Dim png As String = Path.Combine(m_Dir, "cert")
+        Process.Start(New ProcessStartInfo("pdftoppm", "-r 100 -png -singlefile """ & pdf & """ """ & png & """") With {.UseShellExecute = False}).WaitForExit()
+        Using bmp As New System.Drawing.Bitmap(png & ".png")
+            Dim dark As Integer = 0
+            For y As Integer = 0 To bmp.Height - 1
+                For x As Integer = 0 To bmp.Width - 1
+                    If bmp.GetPixel(x, y).GetBrightness() < 0.6 Then dark += 1
+                Next
+            Next
+            Assert.True(dark > 1000, "blank certificate: " & dark)
+        End Using
+    End Sub
+
     ' ---------------------------------------------------------------- job 22: station settings
 
     Private Function Cradle() As SDMBASE

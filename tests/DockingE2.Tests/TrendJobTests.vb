@@ -3,8 +3,8 @@ Imports System.Reflection
 Imports DockingE2
 
 ''' <summary>Job 29 with downloaded logs: a docked GX-Force's flash (interval and alarm trend, snapshot) is
-''' downloaded on docking; in View Logs a double-click on the interval trend draws it in frmTrend and one on the
-''' snapshot shows its values in frmSnap.</summary>
+''' downloaded on docking; View Logs lists each record under the type that names it, a double-click on the interval
+''' trend draws it in frmTrend and one on the snapshot shows its values in frmSnap.</summary>
 Public Class TrendJobTests
     Implements IDisposable
 
@@ -60,6 +60,30 @@ Public Class TrendJobTests
         g_MainForm.btnViewLogs.PerformClick()
         Assert.True(WaitFor(Function() Owned(Of frmLog)() IsNot Nothing AndAlso Owned(Of frmLog)().Visible, 20), "no log window")
         Dim frm As frmLog = Owned(Of frmLog)()
+
+        ' Each record is listed under the type that names it: its name (LOG_HEAD NAMES, the list's last column)
+        ' starts iv, al or ss.
+        Dim kinds As New Dictionary(Of String, String) From {{"iv", "interval trend"}, {"al", "alarm trend"}, {"ss", "snapshot"}}
+        Dim listedUnder As New Dictionary(Of String, String)
+        Dim leaves As New List(Of TreeNode)
+        Dim walk As Action(Of TreeNodeCollection) = Sub(nodes)
+                                                        For Each n As TreeNode In nodes
+                                                            If n.Nodes.Count = 0 Then leaves.Add(n) Else walk(n.Nodes)
+                                                        Next
+                                                    End Sub
+        walk(frm.tvwHistory.Nodes)
+        For Each leaf As TreeNode In leaves
+            frm.tvwHistory.SelectedNode = leaf
+            Application.DoEvents()
+            For Each item As ListViewItem In frm.lvwHistory.Items
+                Dim stem As String = Left(item.SubItems(item.SubItems.Count - 1).Text, 2).ToLower()
+                If kinds.ContainsKey(stem) Then listedUnder(stem) = leaf.Text
+            Next
+        Next
+        For Each kind As KeyValuePair(Of String, String) In kinds
+            Assert.True(listedUnder.ContainsKey(kind.Key), kind.Value & " not listed")
+            Assert.Equal(kind.Value, listedUnder(kind.Key).ToLower())
+        Next
 
         OpenRecord(frm, "String061")
         Dim trend As frmTrend = Owned(Of frmTrend)()
