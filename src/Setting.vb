@@ -1951,7 +1951,7 @@ Public Class Setting
         End Set
     End Property
 
-    <LocalCategoryAttribute("String505"), DefaultValue(False), LocalDescriptionAttribute("Message548")> _
+    <LocalCategoryAttribute("String505"), DefaultValue(False), LocalDescriptionAttribute("Message549")> _
     Public Property MustReadLogs() As Boolean
         Get
             Return m_MustReadLogs
