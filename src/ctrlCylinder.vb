@@ -154,7 +154,7 @@ Public Class ctrlCylinder
 
     Private Sub CylinderSetting()
         Dim i As Integer, j As Integer
-        Dim aCylinder(15 + 1) As String
+        Dim aCylinder(15 + 1) As Object
         Dim XX As String
         Dim strPartNo As String = "", strSerialno As String = "", strYYYMMDD As String = "", strAirFlush As String = "", strAirPurge As String = "", strBumpGasSuction As String = "", strCalGasSuction As String = "", strGasResidenceTime As String = ""
         Dim ms As String = ""
@@ -190,8 +190,9 @@ Public Class ctrlCylinder
 
                 ' Element order must match the grid columns: 0 number, 1 name, 2 part no, 3 serial
                 ' no, 4 date, 5 usable, 6 real gas, 7 to 12 timings, 13 SH, 14 and 15 the SH upper
-                ' and lower limits. The handlers rely on these column numbers.
-                aCylinder = New String() {XX, .CylinderName, .PNo, .SNo, .YYYMMDD, .valid, .RealGas, strAirFlush, strAirPurge, strBumpGasSuction, strCalGasSuction, .GasRetentionSuction, .GasResidenceTime, .SH, .SHupperlimit, .SHunderlimit}
+                ' and lower limits. The handlers rely on these column numbers. The check box columns
+                ' get Booleans (Mono ticks no text "True"), the others text.
+                aCylinder = New Object() {XX, .CylinderName, .PNo, .SNo, CStr(.YYYMMDD), .valid, .RealGas, strAirFlush, strAirPurge, strBumpGasSuction, strCalGasSuction, CStr(.GasRetentionSuction), CStr(.GasResidenceTime), .SH, .SHupperlimit, .SHunderlimit}
 
                 dgvCylinder.Rows.Add(aCylinder)
 

@@ -176,6 +176,30 @@ Public Class AdminJobTests
         Assert.Equal("PN-4711", cyl.Split(ControlChars.Tab)(1))
     End Sub
 
+    ' A cylinder stored as usable shows ticked in the register and is still usable after an edit and OK.
+    <Fact>
+    Public Sub CylindersShowsAndKeepsUsableCylinder()
+        m_Dir = StartMain()
+        Dim c As SDMBASE.StructureCylinder = g_Setting.CommonCylinder(0)
+        c.valid = True
+        g_Setting.CommonCylinder(0) = c
+        Auto("MessageBoxForm", Sub(f) Press(f, "Yes"))
+        g_MainForm.btnCylinders.PerformClick()
+        Dim frm As frmCylinderGas = Nothing
+        Assert.True(WaitFor(Function()
+                                frm = Application.OpenForms.OfType(Of frmCylinderGas).FirstOrDefault()
+                                Return frm IsNot Nothing AndAlso frm.Visible
+                            End Function, 20), "no cylinder window")
+        Dim grid As DataGridView = frm.CtrlCylinder.dgvCylinder
+        Assert.Equal(Of Object)(True, grid.Item(5, 0).FormattedValue)
+        grid.CurrentCell = grid.Item(2, 0)
+        grid.Item(2, 0).Value = "PN-4712"
+        Press(frm, "OK")
+        Assert.True(WaitFor(Function() frm.IsDisposed OrElse Not frm.Visible, 10), "the cylinder window stayed open")
+        Assert.True(g_Setting.CommonCylinder(0).valid)
+        Assert.Equal("True", Ini("Cylinder", "1", m_Dir & "\CommonCylinder.ini").Split(ControlChars.Tab)(4))
+    End Sub
+
     ' ---------------------------------------------------------------- job 25: Delete key
 
     ' A detector registered at an earlier docking: its IDS, model and PORT rows as the registration writes them.
