@@ -155,10 +155,14 @@ Public Class AdminJobTests
 
     ' ---------------------------------------------------------------- Cylinders
 
-    ' The common cylinder register: an edited part number is saved to CommonCylinder.ini after Yes.
+    ' The common cylinder register: an edited part number is saved to CommonCylinder.ini after Yes; a cylinder
+    ' stored as usable shows ticked and stays usable.
     <Fact>
     Public Sub CylindersSavesEditedCylinderToCommonCylinderIni()
         m_Dir = StartMain()
+        Dim c As SDMBASE.StructureCylinder = g_Setting.CommonCylinder(1)
+        c.valid = True
+        g_Setting.CommonCylinder(1) = c
         Auto("MessageBoxForm", Sub(f) Press(f, "Yes"))
         g_MainForm.btnCylinders.PerformClick()
         Dim frm As frmCylinderGas = Nothing
@@ -167,6 +171,7 @@ Public Class AdminJobTests
                                 Return frm IsNot Nothing AndAlso frm.Visible
                             End Function, 20), "no cylinder window")
         Dim grid As DataGridView = frm.CtrlCylinder.dgvCylinder
+        Assert.Equal(Of Object)(True, grid.Item(5, 1).FormattedValue)
         grid.CurrentCell = grid.Item(2, 1)
         grid.Item(2, 1).Value = "PN-4711"
         Press(frm, "OK")
@@ -174,6 +179,8 @@ Public Class AdminJobTests
         Assert.Equal("PN-4711", g_Setting.CommonCylinder(1).PNo)
         Dim cyl As String = Ini("Cylinder", "2", m_Dir & "\CommonCylinder.ini")
         Assert.Equal("PN-4711", cyl.Split(ControlChars.Tab)(1))
+        Assert.True(g_Setting.CommonCylinder(1).valid)
+        Assert.Equal("True", cyl.Split(ControlChars.Tab)(4))
     End Sub
 
     ' ---------------------------------------------------------------- Delete key
