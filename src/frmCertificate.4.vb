@@ -24,6 +24,8 @@ Partial Public Class frmCertificate
 
         ' en-US and any other saved value, which selects rdoJapn, call pointChange with the same
         ' arguments. Only pt-BR passes them swapped.
+        ' The designer checks rdoBZR before the boxes are filled; cleared here, pt-BR too is switched to below.
+        rdoBZR.Checked = False
         If g_Setting.LastCertificateType = "en-US" Then
             rdoEng.Checked = True
             pointChange(",", ".")
