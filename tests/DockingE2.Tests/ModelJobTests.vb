@@ -41,8 +41,8 @@ Public Class ModelJobTests
         Return Docked(model)
     End Function
 
-    ''' <summary>Double-clicks (Open) the detector's row in the main list and answers the password prompt.</summary>
-    Private Function OpenDeviceWindow(Of T As Form)() As T
+    ''' <summary>Opens (with edit: Edits) the detector's row in the main list and answers the password prompt.</summary>
+    Private Function OpenDeviceWindow(Of T As Form)(Optional ByVal edit As Boolean = False) As T
         Assert.True(WaitFor(Function()
                                 For Each item As ListViewItem In g_MainForm.lvwDevice.Items
                                     item.Selected = (Trim(item.SubItems(g_MainForm.chdSerialNo.Index).Text) = "SIM0000001")
@@ -52,7 +52,7 @@ Public Class ModelJobTests
                             End Function, 30), "no row in the list")
         Dim answer As Timer = Ui.Answer("frmPassword", "OK")
         Try
-            g_MainForm.mniOpen.PerformClick()
+            If edit Then g_MainForm.mniEdit.PerformClick() Else g_MainForm.mniOpen.PerformClick()
             Dim win As T = Nothing
             Assert.True(WaitFor(Function()
                                     win = Application.OpenForms.OfType(Of T)().FirstOrDefault()
@@ -73,6 +73,23 @@ Public Class ModelJobTests
         Assert.Equal("SIM0000001", Trim(win.txtHeaderSerialNo.Text))
         Assert.Equal("CO-04", win.txtHeaderModel.Text)
         Assert.StartsWith("CO", CStr(win.dgvSensor.Rows(0).Cells(0).Value))
+    End Sub
+
+    ' Job 17 for a CO-04: a new sampling interval is written to the detector (its second, empty sensor slot goes
+    ' out as the eight-wide no-value field the detector echoes) and stored in IDS.
+    <Fact>
+    Public Sub WelretroEditWritesSamplingInterval()
+        Dock("CO-04", "CO-04", "WELRETRO")
+        Dim trend As String = "SELECT TREND_CYCLE FROM IDS WHERE SERIALNO LIKE 'SIM0000001%' AND MODEL = 'CO-04'"
+        Assert.Equal(30, Count(trend))
+        Dim win As frmDeviceWelretro = OpenDeviceWindow(Of frmDeviceWelretro)(True)
+        Assert.True(WaitFor(Function() win.btnOK.Enabled, 20), "no edit window")
+        win.nudSamInterval.Value = 10
+        Using yes As Timer = Ui.Answer("MessageBoxForm", "Yes")
+            win.btnOK.PerformClick()
+            Assert.True(WaitFor(Function() win.IsDisposed, 90), "window not closed")
+        End Using
+        Assert.Equal(10, Count(trend))
     End Sub
 
     ' Jobs 3, 12, 15: a GW-3(CO) in an SDM-GW3 station.
