@@ -196,7 +196,7 @@ Partial Public Class frmDeviceGW3
                         Application.DoEvents()
                     End While
 
-                    m_ID = g_deviceID - 1
+                    Device.getAllParameter()
                     initSensor()
                     ToEditMode()
                 End If

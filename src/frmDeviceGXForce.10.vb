@@ -196,7 +196,7 @@ Partial Public Class frmDeviceGXForce
                     Threading.Thread.Sleep(10)
                     Application.DoEvents()
                 Loop
-                m_ID = g_deviceID - 1
+                _Device.getAllParameter()
 
                 initSensor()
 

@@ -218,7 +218,7 @@ Partial Public Class frmDeviceWelretro
                     End If
                 Loop
 
-                m_ID = g_deviceID - 1
+                dev.getAllParameter()
                 initSensor()
                 ToEditMode()
             End If

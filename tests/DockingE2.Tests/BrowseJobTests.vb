@@ -345,6 +345,28 @@ Public Class BrowseJobTests
         Assert.Equal("", m_Dialogs.Errors)
     End Sub
 
+    ' Job 19 with a second detector stored after this one: the alarm reset reads this detector back and the
+    ' sensor page still shows its own sensors.
+    <Fact>
+    Public Sub ResetAlarmShowsOwnSensors()
+        SelectDocked()
+        Using other As New StationStandIn("CO-04", "--serial", "SIM0000002", "--station-serial", "SDMSIM0002")
+            Assert.True(WaitFor(Function() Count("SELECT COUNT(*) FROM IDS WHERE SERIALNO LIKE 'SIM0000002%' AND TYPE = 0") > 0, 90), "second detector not stored")
+            SelectDocked()
+            g_MainForm.mniEdit.PerformClick()
+            Assert.True(WaitFor(Function() DeviceForms().Length = 1 AndAlso DeviceForms()(0).btnOK.Enabled, 20), "no edit window")
+            Dim frm As frmDeviceGXForce = DeviceForms()(0)
+            Dim gas As String = CStr(frm.dgvSensor("SensorFullName", 0).Value)
+            frm.tabInstrument.SelectedTab = frm.tpgSensorSetting
+            Application.DoEvents()
+            frm.btnResetAlarm.Focus()
+            frm.btnResetAlarm.PerformClick()
+            Assert.True(m_Dialogs.Shown("Message661"), "reset not confirmed")
+            Assert.Equal(gas, CStr(frm.dgvSensor("SensorFullName", 0).Value))
+            Assert.Equal("", m_Dialogs.Errors)
+        End Using
+    End Sub
+
     ' Job 20: reload re-reads the detector after a confirmation, clear logs empties its log, power off switches it
     ' off and it leaves the station.
     <Fact>
