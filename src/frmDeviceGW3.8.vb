@@ -141,7 +141,7 @@ Partial Public Class frmDeviceGW3
 
     End Sub
 
-    Private Sub dgvSensor_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub dgvSensor_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvSensor.CellBeginEdit
         ' A cell painted in the row header colour is locked, so its edit is cancelled. The same
         ' colour test hides the drop-down overlays.
         If (dgvSensor(e.ColumnIndex, e.RowIndex).Style.BackColor = dgvSensor.RowHeadersDefaultCellStyle.BackColor) Then
@@ -150,14 +150,14 @@ Partial Public Class frmDeviceGW3
         End If
     End Sub
 
-    Private Sub dgvSensor_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvSensor_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvSensor.CellEndEdit
         ' Recolours the alarm cells after every edit so a red mark clears once the values agree
         ' again.
         AlarmCheck()
         m_IsModify = True
     End Sub
 
-    Private Sub dgvSensor_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dgvSensor_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvSensor.CurrentCellChanged
         If dgvSensor.ReadOnly = True Then Exit Sub
         If sender.CurrentCell Is Nothing Then Exit Sub
         ' Columns 0, 6, 12 and 13 are edited through a ComboBox laid over the cell. Each branch
@@ -278,7 +278,7 @@ Partial Public Class frmDeviceGW3
         End If
     End Function
 
-    Private Sub dgvSensor_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs)
+    Private Sub dgvSensor_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgvSensor.EditingControlShowing
         If e.Control Is Nothing Then
             Return
         End If

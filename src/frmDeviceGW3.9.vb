@@ -157,7 +157,7 @@ Partial Public Class frmDeviceGW3
 
     End Sub
 
-    Private Sub cmbCalGrp_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbCalGrp_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbCalGrp.Leave
         ' The cell is written and m_IsModify is set only when the text really changed.
         If Me.dgvSensor.Item(Me.mCol, Me.mRow).Value <> Me.cmbCalGrp.Text Then
             m_IsModify = True
@@ -166,7 +166,7 @@ Partial Public Class frmDeviceGW3
         Me.cmbCalGrp.Visible = False
     End Sub
 
-    Private Sub cmbSensorOnOff_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbSensorOnOff_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSensorOnOff.Leave
         If Me.dgvSensor.Item(Me.mCol, Me.mRow).Value <> Me.cmbSensorOnOff.Text Then
             m_IsModify = True
             Me.dgvSensor.Item(Me.mCol, Me.mRow).Value = Me.cmbSensorOnOff.Text
@@ -310,7 +310,7 @@ Partial Public Class frmDeviceGW3
 
     End Sub
 
-    Private Sub dtpBattery_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dtpBattery_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpBattery.ValueChanged
 
         If Not m_DoneFormLoad Then Exit Sub
         If m_DoNotExec Then Exit Sub
