@@ -724,7 +724,7 @@ Public MustInherit Class BaseCradle
             End If
             ' Format "s" gives yyyy-MM-ddTHH:mm:ss. The first 10 characters without dashes give
             ' yyyyMMdd, so port COM3 writes to SDM-PC3COM3Commandyyyymmdd.log.
-            Dim logFilePath As String = StartupDirectory & "\log\SDM-PC3" & Me.PortName & "Command" & _
+            Dim logFilePath As String = StartupDirectory & "\log\SDM-PC3" & IO.Path.GetFileName(Me.PortName) & "Command" & _
                 Format(Now(), "s").Substring(0, 10).Replace("-", "") & ".log"
 
             ' Append creates the file if it does not exist and adds to the end if it does.

@@ -2269,7 +2269,7 @@ NextOneExit:
             End If
             ' Format "s" gives yyyy-MM-ddTHH:mm:ss. Its first 10 characters with the dashes
             ' removed give an 8-digit yyyyMMdd stamp, so each day starts a new file.
-            fpath = StartupDirectory & "\log\SDM-PC3" & Cradle.PortName & "Command" & Format(Now, "s").Substring(0, 10).Replace("-", "") & ".log"
+            fpath = StartupDirectory & "\log\SDM-PC3" & IO.Path.GetFileName(Cradle.PortName) & "Command" & Format(Now, "s").Substring(0, 10).Replace("-", "") & ".log"
             fStream = New FileStream(fpath, FileMode.Append)
             ' Encoding.Default is the system ANSI code page.
             srWriter = New StreamWriter(fStream, System.Text.Encoding.Default)

@@ -77,12 +77,12 @@ Public Class ClsOther
     ''' (fewer when that does not fit), right-aligned in length characters, so 20.9 with point 1
     ''' and length 8 gives "    20.9" and a cylinder's 50 with point 4 and length 5 gives
     ''' "50.00". A marker, the "no reading" value &amp;HDDDD (56797) that a reply of asterisks
-    ''' gives, or a value whose whole part does not fit gives length asterisks ("*****" for length
-    ''' 5, "********" for length 8). withPoint is True in every caller.
+    ''' gives, or a value whose whole part does not fit gives "*****". withPoint is True in every
+    ''' caller.
     ''' </summary>
     Public Function GasValueAtFormatSendPoint(ByVal withPoint As Boolean, ByVal value As Single, ByVal point As Integer, ByVal length As Integer) As String
         If IsMarker(value) OrElse value = &HDDDD Then
-            Return New String("*"c, length)
+            Return "*****"
         End If
         For p As Integer = Math.Max(point, 0) To 0 Step -1
             Dim s As String = value.ToString(GasValueFormat(p), Globalization.CultureInfo.InvariantCulture)
@@ -90,7 +90,7 @@ Public Class ClsOther
                 Return s.PadLeft(length)
             End If
         Next
-        Return New String("*"c, length)
+        Return "*****"
     End Function
 
     ''' <summary>

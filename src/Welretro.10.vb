@@ -47,7 +47,7 @@ Partial Public Class Welretro
                     ' Only sensors whose formatted value is not the asterisk placeholder are
                     ' marked Yes, so mail data is filled only for sensors that really carry a
                     ' value.
-                    If str = "********" Then
+                    If str = "*****" Then
                         'NOP
                     Else
                         m_SDMMailBump(i).Yes = True

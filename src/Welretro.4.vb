@@ -807,10 +807,10 @@ Partial Public Class Welretro
                 Else
                     writeValue = g_ClsOther.GasValueAtFormatSendPoint(True, sensorValue(Assign), m_Point.Read.Point(Assign), 8)
                     prevStr = prevStr & Delimita & writeValue
-                    ' Only a formatted value other than "********" marks the sensor for mail and
+                    ' Only a formatted value other than "*****" marks the sensor for mail and
                     ' records the applied value. These flags are set while the frame is built, so
                     ' they stay set even if the send below fails.
-                    If writeValue = "********" Then
+                    If writeValue = "*****" Then
                     Else
                         m_SDMMailCal(Assign).Yes = True
                         m_SDMCal(Assign).Applied = sensorValue(Assign)

@@ -441,6 +441,10 @@ Public Class Detector
             AndAlso (Kind = DetectorKind.GXForce OrElse s = "W" OrElse req.Param.Length <= 2)
         Dim storeKey As String = If(indexed, cmd & "," & req.Param, cmd)
         If s = "W" Then
+            ' A -04 detector keeps its auto-calibration values in 8-wide fields: a no-value field is "********".
+            If Kind = DetectorKind.Welretro AndAlso cmd = "SA" Then
+                data = String.Join(",", Array.ConvertAll(data.Split(","c), Function(f) If(f <> "" AndAlso f.Trim("*"c) = "", New String("*"c, 8), f)))
+            End If
             m_Store(storeKey) = data
             Return data
         End If

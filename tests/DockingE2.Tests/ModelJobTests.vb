@@ -76,7 +76,7 @@ Public Class ModelJobTests
     End Sub
 
     ' Editing settings of a CO-04: a new sampling interval is written to the detector (its second, empty sensor slot goes
-    ' out as the eight-wide no-value field the detector echoes) and stored in IDS.
+    ' out as a no-value field, which the detector keeps and echoes eight wide) and stored in IDS.
     <Fact>
     Public Sub WelretroEditWritesSamplingInterval()
         Dock("CO-04", "CO-04", "WELRETRO")
