@@ -265,10 +265,11 @@ Namespace General
             enumGasSelect = 4
         End Enum
 
+        ''' <summary>A failed settings write of a detector window: -1 the detector did not answer, -2 another detector is docked, -3 a parameter.</summary>
         Public Enum ENM_WRITE
-            WRITE_DEVICE_SERIALNO_ERROR = 1
-            WRITE_DEVICE_MODEL_ERROR = 2
-            WRITE_DEVICE_PARAM_ERROR = 3
+            WRITE_DEVICE_SERIALNO_ERROR = -1
+            WRITE_DEVICE_MODEL_ERROR = -2
+            WRITE_DEVICE_PARAM_ERROR = -3
         End Enum
 
         Public Enum LogMode
