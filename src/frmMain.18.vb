@@ -360,6 +360,16 @@ Partial Public Class frmMain
     Private Sub CheckDeviceWin_(ByVal serialNo As String, ByVal Model As String)
     End Sub
 
+    ''' <summary>
+    ''' The owned windows, without message boxes: under Mono each message box becomes an owned form of
+    ''' the main window and stays one after it closes (under Windows a message box is no owned form).
+    ''' </summary>
+    Public Shadows ReadOnly Property OwnedForms() As Form()
+        Get
+            Return Array.FindAll(MyBase.OwnedForms, Function(f) f.GetType().DeclaringType IsNot GetType(MessageBox))
+        End Get
+    End Property
+
     Private Sub EnableMenuCheck()
         ' An empty OwnedForms array has an upper bound of -1, so menus are re-enabled only when no
         ' owned form is open.

@@ -229,6 +229,38 @@ Public Class EngineJobTests
         End Using
     End Sub
 
+    ' A closed message box counts as no open window: after "Select a device first." Calibration opens the sensor
+    ' choice; while View Logs is open it refuses. The window runs in Application.Run, as Sub Main runs it: under
+    ' Mono each message box then becomes an owned form of the main window.
+    <Fact>
+    Public Sub CalibrationStartsAfterMessageBox()
+        StartDocked()
+        Dim seen As New List(Of String)
+        m_Answers.Add(OnForm("MessageBoxForm", Sub(f)
+                                                   seen.Add("box")
+                                                   Press(f, "OK")
+                                               End Sub))
+        m_Answers.Add(OnForm("frmSelectLZ", Sub(f)
+                                                seen.Add("lz")
+                                                Press(f, "Cancel")
+                                            End Sub))
+        Dim context As New ApplicationContext(g_MainForm)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               t.Stop()
+                               g_MainForm.btnCalibration.PerformClick()
+                               g_MainForm.lvwDevice.Items(0).Selected = True
+                               g_MainForm.btnCalibration.PerformClick()
+                               g_MainForm.btnViewLogs.PerformClick()
+                               g_MainForm.btnCalibration.PerformClick()
+                               context.ExitThread()
+                           End Sub
+        m_Answers.Add(t)
+        t.Start()
+        Application.Run(context)
+        Assert.Equal({"box", "lz", "box"}, seen)
+    End Sub
+
     ' Job 13: Cancel during a bump test stops it; the main window returns to standby and no pass is recorded.
     <Fact>
     Public Sub CancelStopsRunningBump()
