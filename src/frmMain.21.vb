@@ -169,7 +169,7 @@ Partial Public Class frmMain
         dummyStartDt = Now
         result = True
         Try
-            StartAlarmCheckProcess(#1/1/1900#)
+            StartAlarmCheckProcess(dummyStartDt)
             RefreshDeviceListStatus()
         Catch ex1 As ThreadAbortException
         Catch ex As Exception
