@@ -297,7 +297,7 @@ Public Module mdlCalibrationStation
     ''' <summary>
     ''' Creates the globals in the order frmMain needs them and runs the main window.
     ''' </summary>
-    Public Sub Main()
+    Public Sub Main(ByVal args() As String)
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
 
@@ -320,8 +320,19 @@ Public Module mdlCalibrationStation
         g_Setting.CommonCylinderRead()
 
         g_Cradles = New Cradles
+        ReadLoadTestOptions(args)
         g_MainForm = New frmMain
         Application.Run(g_MainForm)
+    End Sub
+
+    ''' <summary>
+    ''' The load-test options of the command line: /LoadTest n repeats each manual bump test or calibration
+    ''' n seconds after the last one ended, until Cancel; with /Alternately bump test and calibration take turns.
+    ''' </summary>
+    Public Sub ReadLoadTestOptions(ByVal args() As String)
+        Dim i As Integer = Array.IndexOf(args, "/LoadTest")
+        If i >= 0 Then g_LoadTestInterval = CInt(args(i + 1))
+        g_LoadTestAlternately = Array.IndexOf(args, "/Alternately") >= 0
     End Sub
 
 #End Region

@@ -152,6 +152,32 @@ Public Class AutoJobTests
         Assert.True(Count("SELECT COUNT(*) FROM CLATESTHIST") > 0, "no calibration record")
     End Sub
 
+    ' Job 10 from the command line: with /LoadTest 1, one Bump click runs a bump test and a second after it has
+    ' ended another one, until Cancel.
+    <Fact>
+    Public Sub LoadTestOptionRepeatsBump()
+        Start("GXForce")
+        UseSampleCylinders()
+        WaitDocked()
+        ' As below: the cradle's polling put off, so the port scan alone reads the station's registry key.
+        g_Setting.InquiryInterval = 3600
+        WaitFor(Function() False, 3)
+        g_Setting.AlarmCheckAfterBump = False
+        ReadLoadTestOptions({"/LoadTest", "1"})
+        SelectRow(g_MainForm.chdSerialNo, "SIM0000001")
+        m_Answers.Add(Answer("frmSelectLZ", "Next"))
+        m_Answers.Add(Answer("frmSelectLZ", "OK"))
+        g_MainForm.btnBump.PerformClick()
+        Dim look As Date = Now
+        Assert.True(WaitFor(Function()
+                                If Now < look Then Return False
+                                look = Now.AddSeconds(2)
+                                Return Count("SELECT COUNT(*) FROM BUMP") >= 2
+                            End Function, 300), "no second bump")
+        g_MainForm.btnCancel.PerformClick()
+        Assert.True(WaitFor(Function() g_MainForm.EnableComCheck, 120), "not stopped")
+    End Sub
+
     ' Job 10: with g_LoadTestInterval > 0 and alternating, one Bump click runs a bump test, then a calibration of
     ' the same detector, and so on until Cancel.
     <Fact>
