@@ -546,7 +546,7 @@ Partial Public Class frmMain
                     If g_check Then
                         Dim i As Integer
                         For i = 0 To g_Cradles.Count - 1
-                            filName = StartupDirectory & "\log\SDM-PC3" & g_Cradles(i).PortName & "Command" & Format(Now, "s").Substring(0, 10).Replace("-", "") & ".log"
+                            filName = StartupDirectory & "\log\SDM-PC3" & IO.Path.GetFileName(g_Cradles(i).PortName) & "Command" & Format(Now, "s").Substring(0, 10).Replace("-", "") & ".log"
                             fsLog = New FileStream(filName, FileMode.Append)
                             stmLog = New StreamWriter(fsLog, Encoding.Default)
                             stmLog.WriteLine(Format(Now, "HH:mm:ss.ff") & " @ " & logText)

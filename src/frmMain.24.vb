@@ -149,7 +149,7 @@ Partial Public Class frmMain
             Try
                 ' Format "s" starts with yyyy-MM-dd, so the first 10 characters without dashes
                 ' give yyyyMMdd: one log file per port per day.
-                Dim Path As String = StartupDirectory & "\log\SDM-PC3" & PortName & "Command" & Format(Now, "s").Substring(0, 10).Replace("-", "") & ".log"
+                Dim Path As String = StartupDirectory & "\log\SDM-PC3" & IO.Path.GetFileName(PortName) & "Command" & Format(Now, "s").Substring(0, 10).Replace("-", "") & ".log"
 
                 fs = New System.IO.FileStream(Path, IO.FileMode.Append)
                 Dim sr As New System.IO.StreamWriter(fs, System.Text.Encoding.Default)

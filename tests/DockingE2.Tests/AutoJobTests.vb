@@ -152,7 +152,7 @@ Public Class AutoJobTests
         Assert.True(Count("SELECT COUNT(*) FROM CLATESTHIST") > 0, "no calibration record")
     End Sub
 
-    ' Load-test loop: with g_LoadTestInterval > 0 and alternating, one Bump click runs a bump test, then a calibration of
+    ' Load-test loop: started with /LoadTest 1 /Alternately, one Bump click runs a bump test, then a calibration of
     ' the same detector, and so on until Cancel.
     <Fact>
     Public Sub LoadTestAlternatesBumpAndCalibration()
@@ -166,8 +166,7 @@ Public Class AutoJobTests
         WaitFor(Function() False, 3)
         g_Setting.AlarmCheckAfterBump = False
         g_Setting.AlarmCheckAfterCalibration = False
-        g_LoadTestInterval = 1
-        g_LoadTestAlternately = True
+        ReadLoadTestOptions({"/LoadTest", "1", "/Alternately"})
         SelectRow(g_MainForm.chdSerialNo, "SIM0000001")
         m_Answers.Add(Answer("frmSelectLZ", "Next"))
         m_Answers.Add(Answer("frmSelectLZ", "OK"))
