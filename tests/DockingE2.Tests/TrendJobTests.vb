@@ -28,16 +28,22 @@ Public Class TrendJobTests
         Return g_MainForm.OwnedForms.OfType(Of T).FirstOrDefault(Function(f) Not f.IsDisposed)
     End Function
 
-    ''' <summary>Selects the tree leaf of the record type (String061 interval trend, String070 snapshot) and
-    ''' double-clicks its first record.</summary>
-    Private Sub OpenRecord(ByVal frm As frmLog, ByVal typeName As String)
-        Dim leaves As New List(Of TreeNode)
+    ' The history tree's leaves, the record types.
+    Private Function TypeLeaves(ByVal frm As frmLog) As List(Of TreeNode)
+        Dim found As New List(Of TreeNode)
         Dim walk As Action(Of TreeNodeCollection) = Sub(nodes)
                                                         For Each n As TreeNode In nodes
-                                                            If n.Nodes.Count = 0 Then leaves.Add(n) Else walk(n.Nodes)
+                                                            If n.Nodes.Count = 0 Then found.Add(n) Else walk(n.Nodes)
                                                         Next
                                                     End Sub
         walk(frm.tvwHistory.Nodes)
+        Return found
+    End Function
+
+    ''' <summary>Selects the tree leaf of the record type (String061 interval trend, String070 snapshot) and
+    ''' double-clicks its first record.</summary>
+    Private Sub OpenRecord(ByVal frm As frmLog, ByVal typeName As String)
+        Dim leaves As List(Of TreeNode) = TypeLeaves(frm)
         Dim leaf As TreeNode = leaves.FirstOrDefault(Function(n) n.Text = g_ClsAppMessage.GetMessage(typeName))
         Assert.True(leaf IsNot Nothing, "no node " & typeName & ": " & String.Join("; ", leaves.Select(Function(n) n.FullPath)))
         frm.tvwHistory.SelectedNode = leaf
@@ -65,13 +71,7 @@ Public Class TrendJobTests
         ' starts iv, al or ss.
         Dim kinds As New Dictionary(Of String, String) From {{"iv", "interval trend"}, {"al", "alarm trend"}, {"ss", "snapshot"}}
         Dim listedUnder As New Dictionary(Of String, String)
-        Dim leaves As New List(Of TreeNode)
-        Dim walk As Action(Of TreeNodeCollection) = Sub(nodes)
-                                                        For Each n As TreeNode In nodes
-                                                            If n.Nodes.Count = 0 Then leaves.Add(n) Else walk(n.Nodes)
-                                                        Next
-                                                    End Sub
-        walk(frm.tvwHistory.Nodes)
+        Dim leaves As List(Of TreeNode) = TypeLeaves(frm)
         For Each leaf As TreeNode In leaves
             frm.tvwHistory.SelectedNode = leaf
             Application.DoEvents()
