@@ -147,15 +147,22 @@ Public Class LogHeader
     ''' settings or the default printer).
     ''' </summary>
     Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
-        Try
-            If MessageBox.Show(g_ClsAppMessage.GetMessage("Message037"), Application.ProductName, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = DialogResult.Cancel Then Return
+        If MessageBox.Show(g_ClsAppMessage.GetMessage("Message037"), Application.ProductName, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = DialogResult.Cancel Then Return
+        PrintLandscape(AddressOf pr_PrintPage)
+    End Sub
 
+    ''' <summary>
+    ''' Prints one landscape page drawn by page, to the printer of the settings or the default
+    ''' printer; an error is logged and reported.
+    ''' </summary>
+    Private Sub PrintLandscape(ByVal page As System.Drawing.Printing.PrintPageEventHandler)
+        Try
             Dim pr As New BitmapPrintDocument
             If g_ClsOther.ExistPrinter(g_Setting.Printer) Then
                 pr.PrinterSettings.PrinterName = g_Setting.Printer
             End If
             pr.DefaultPageSettings.Landscape = True
-            AddHandler pr.PrintPage, AddressOf pr_PrintPage
+            AddHandler pr.PrintPage, page
             pr.Print()
             pr.Dispose()
         Catch ex As Exception
@@ -215,28 +222,15 @@ Public Class LogHeader
     End Function
 
     ''' <summary>
-    ''' Prints the certificate image on one landscape page, scaled to the margins, to the printer of
-    ''' the settings or the default printer.
+    ''' Prints the certificate image on one landscape page, scaled to the margins.
     ''' </summary>
     Private Sub PrintCertificate(ByVal bmp As Bitmap)
-        Try
-            Dim pr As New BitmapPrintDocument
-            If g_ClsOther.ExistPrinter(g_Setting.Printer) Then
-                pr.PrinterSettings.PrinterName = g_Setting.Printer
-            End If
-            pr.DefaultPageSettings.Landscape = True
-            AddHandler pr.PrintPage, Sub(s As Object, e As System.Drawing.Printing.PrintPageEventArgs)
-                                         Dim area As Rectangle = e.MarginBounds
-                                         Dim k As Single = Math.Min(CSng(area.Width / bmp.Width), CSng(area.Height / bmp.Height))
-                                         e.Graphics.DrawImage(bmp, area.Left, area.Top, bmp.Width * k, bmp.Height * k)
-                                     End Sub
-            pr.Print()
-            pr.Dispose()
-            bmp.Dispose()
-        Catch ex As Exception
-            g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
-            MessageBox.Show(g_ClsAppMessage.GetMessage("Message000"), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
-        End Try
+        PrintLandscape(Sub(s As Object, e As System.Drawing.Printing.PrintPageEventArgs)
+                           Dim area As Rectangle = e.MarginBounds
+                           Dim k As Single = Math.Min(CSng(area.Width / bmp.Width), CSng(area.Height / bmp.Height))
+                           e.Graphics.DrawImage(bmp, area.Left, area.Top, bmp.Width * k, bmp.Height * k)
+                       End Sub)
+        bmp.Dispose()
     End Sub
 
     ''' <summary>
