@@ -25,7 +25,7 @@ Partial Public Class frmMain
         DISCHARGE = 8
         ALARM_CHECK = 9
         AUTOCAL = 10
-        BUMPTEST = 11
+        BUMPTEST = BUMP
     End Enum
 
     'Check sub structure

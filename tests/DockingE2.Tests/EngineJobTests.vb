@@ -140,11 +140,24 @@ Public Class EngineJobTests
 
     ' Manual bump test: it passes with the gas of cylinder 1: one BUMP row, every sensor judged a pass; then
     ' (setting AlarmCheckAfterBump, on by default) the alarm check runs. The result window shows both passes.
+    ' While the gas flows the status label says so and Settings and Cylinders are off; afterwards Standby, on.
     <Fact>
     Public Sub BumpTestPasses()
         StartDocked()
         SelectAndAnswer()
+        Dim during As String = Nothing
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim dev As BaseDevice = Docked()
+                               If during Is Nothing AndAlso dev IsNot Nothing AndAlso dev.Status = BaseDevice.EnumStatus.Bump Then
+                                   during = g_MainForm.lblStatus.Text & " " & g_MainForm.btnConfig.Enabled & " " & g_MainForm.btnCylinders.Enabled
+                               End If
+                           End Sub
+        m_Answers.Add(t)
+        t.Start()
         RunTest(g_MainForm.btnBump, 0, 180)
+        Assert.Equal(g_ClsAppMessage.GetMessage("Message104") & " False False", during)
+        Assert.Equal(g_ClsAppMessage.GetMessage("Message101") & " True True", g_MainForm.lblStatus.Text & " " & g_MainForm.btnConfig.Enabled & " " & g_MainForm.btnCylinders.Enabled)
         Assert.Equal({"SIM0000001 PASS"}, ResultRows(0))
         Assert.Equal({"SIM0000001 PASS"}, ResultRows(2))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP"))
