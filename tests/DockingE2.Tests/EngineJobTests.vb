@@ -145,19 +145,20 @@ Public Class EngineJobTests
     Public Sub BumpTestPasses()
         StartDocked()
         SelectAndAnswer()
+        Dim shown As Func(Of String) = Function() g_MainForm.lblStatus.Text & " " & g_MainForm.btnConfig.Enabled & " " & g_MainForm.btnCylinders.Enabled
         Dim during As String = Nothing
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                Dim dev As BaseDevice = Docked()
                                If during Is Nothing AndAlso dev IsNot Nothing AndAlso dev.Status = BaseDevice.EnumStatus.Bump Then
-                                   during = g_MainForm.lblStatus.Text & " " & g_MainForm.btnConfig.Enabled & " " & g_MainForm.btnCylinders.Enabled
+                                   during = shown()
                                End If
                            End Sub
         m_Answers.Add(t)
         t.Start()
         RunTest(g_MainForm.btnBump, 0, 180)
         Assert.Equal(g_ClsAppMessage.GetMessage("Message104") & " False False", during)
-        Assert.Equal(g_ClsAppMessage.GetMessage("Message101") & " True True", g_MainForm.lblStatus.Text & " " & g_MainForm.btnConfig.Enabled & " " & g_MainForm.btnCylinders.Enabled)
+        Assert.Equal(g_ClsAppMessage.GetMessage("Message101") & " True True", shown())
         Assert.Equal({"SIM0000001 PASS"}, ResultRows(0))
         Assert.Equal({"SIM0000001 PASS"}, ResultRows(2))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP"))
