@@ -1905,7 +1905,7 @@ Public MustInherit Class BaseDevice
             ' the marker and read up to the slot just below the last.
             sp = search_EEEE(fno, CType(IntervalSectorSp, Integer), adrsSt + CType(IntervalSectorSz, Integer) - 1)
             If sp = -1 Then     'not found EEEE blank
-                sp = 0
+                sp = CType(IntervalSectorSp, Integer)
             End If
             eSec = adr - CType(IntervalSectorSz, Integer)
             rec_type = 1
