@@ -141,7 +141,7 @@ Public Class Cradles
         Dim Cradle As BaseCradle
         Dim i As Integer
         Try
-            For i = 0 To List.Count - 1
+            For i = List.Count - 1 To 0 Step -1
                 Cradle = List(i)
                 If Cradle.CommPort = port Then
                     If Not Cradle.Device Is Nothing Then
