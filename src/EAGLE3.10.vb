@@ -634,7 +634,7 @@ L_EXIT:
             End If
 
             If datResult.Substring(10, 1) = Chr(&H6) Then
-                m_DataLogClear.Complete = False
+                m_DataLogClear.Complete = True
 
             End If
 
@@ -866,7 +866,7 @@ L_EXIT:
 
             Dim CMDs2 As String = "PK"
             Dim PMs2 As String = "W"
-            Dim DatMs2 As String = Hex(dat)
+            Dim DatMs2 As String = dat
             Dim datResult As String = ""
 
             rtnCode = MakeCmdStrAndSendCmdStr(CMDs2, PMs2, DatMs2, Chr(&H4), datResult, 10, "02")
@@ -905,7 +905,7 @@ L_EXIT:
     Public Function OGRead() As Integer
         Try
 
-            m_BLE = 0
+            m_OG.R = 0
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA
 
             Dim rtnCode As Integer
