@@ -101,7 +101,7 @@ Partial Public Class EAGLE3
                 tmpGasLists(CHlook).Warning = -101
             Else
                 I = g_ClsOther.code2ppm(vData(st + 16) * 256 + vData(st + 17))
-                tmpGasLists(CHlook).Warning = I / 10 ^ GasLists(CHlook).Points
+                tmpGasLists(CHlook).Warning = I / 10 ^ tmpGasLists(CHlook).Points
             End If
 
             If vData(st + 18) = &HDD And vData(st + 19) = &HDD Then
@@ -112,7 +112,7 @@ Partial Public Class EAGLE3
                 tmpGasLists(CHlook).Alarm = -101
             Else
                 I = g_ClsOther.code2ppm(vData(st + 18) * 256 + vData(st + 19))
-                tmpGasLists(CHlook).Alarm = I / 10 ^ GasLists(CHlook).Points
+                tmpGasLists(CHlook).Alarm = I / 10 ^ tmpGasLists(CHlook).Points
             End If
 
             If vData(st + 20) = &HDD And vData(st + 21) = &HDD Then
@@ -123,7 +123,7 @@ Partial Public Class EAGLE3
                 tmpGasLists(CHlook).Stel = -101
             Else
                 I = g_ClsOther.code2ppm(vData(st + 20) * 256 + vData(st + 21))
-                tmpGasLists(CHlook).Stel = I / 10 ^ GasLists(CHlook).Points
+                tmpGasLists(CHlook).Stel = I / 10 ^ tmpGasLists(CHlook).Points
             End If
 
             If vData(st + 22) = &HDD And vData(st + 23) = &HDD Then
@@ -134,7 +134,7 @@ Partial Public Class EAGLE3
                 tmpGasLists(CHlook).Twa = -101
             Else
                 I = g_ClsOther.code2ppm(vData(st + 22) * 256 + vData(st + 23))
-                tmpGasLists(CHlook).Twa = I / 10 ^ GasLists(CHlook).Points
+                tmpGasLists(CHlook).Twa = I / 10 ^ tmpGasLists(CHlook).Points
             End If
 
             ' Ratio is kept only for %LEL channels. Every other unit gets -10253, whatever the
@@ -154,7 +154,7 @@ Partial Public Class EAGLE3
                 tmpGasLists(CHlook).AlarmH = -101
             Else
                 I = g_ClsOther.code2ppm(vData(st + 26) * 256 + vData(st + 27))
-                tmpGasLists(CHlook).AlarmH = I / 10 ^ GasLists(CHlook).Points
+                tmpGasLists(CHlook).AlarmH = I / 10 ^ tmpGasLists(CHlook).Points
             End If
 
             tmpGasLists(CHlook).Enabled = True
@@ -217,6 +217,7 @@ Partial Public Class EAGLE3
         st = st + 1
         If CHAlarm Then
             tmpGasBase.SDMSerialNo = IIf(Trim(logStr(vData, st, 20)) = "", "--------------------", logStr(vData, st, 20))
+            st = st + 20
         End If
 
         ' Each sensor range record is 6 bytes long, with a lead byte of &HA to &HF for channels 0
