@@ -421,6 +421,8 @@ L1:
                     cnt = vData(st) - &H60
                 Case &H66
                     Exit Do
+                Case Else
+                    Exit Do
             End Select
             ' Bit 0 of byte 19 makes Max negative and bit 1 makes Min negative. Avr is never
             ' negated.
@@ -470,7 +472,7 @@ L1:
                 If GasLists(cnt).FullScale = 100000 And p1 = 34564 Then p1 = GasLists(cnt).FullScale + GasLists(cnt).Digit
                 GasLists(cnt).Min = p1 / 10 ^ GasLists(cnt).Points * Cnt3
             End If
-            If Not (vData(st + 13) = &HDD And vData(st + 13) = &HDD) Then
+            If Not (vData(st + 13) = &HDD And vData(st + 14) = &HDD) Then
                 GasLists(cnt).MinDate = logDate(vData, st + 13)
             Else
                 GasLists(cnt).MinDate = #1/1/1900 12:00:00 AM#
@@ -531,7 +533,7 @@ L1:
         Dim i As Integer
         mDataCount = 0
 
-        For i = 0 To UBound(GasDatas) - 1
+        For i = 0 To UBound(GasDatas)
             GasDatas(i).SeqNo = 0
             GasDatas(i).Events = 0
             GasDatas(i).GasNo = 0
