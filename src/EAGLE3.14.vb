@@ -23,7 +23,7 @@ Partial Public Class EAGLE3
         Dim ii As Integer
 
         mSettingCnt = 0
-        For ii = 0 To UBound(SettingDatas) - 1
+        For ii = 0 To UBound(SettingDatas)
             SettingDatas(ii).SeqNo = 0
             SettingDatas(ii).ChangeDate = #1/1/1900#
             SettingDatas(ii).Pno = 0
@@ -41,7 +41,7 @@ Partial Public Class EAGLE3
         ' mCount is the number of valid records. Setting it to 0 before the loop means the records
         ' are treated as empty even before their fields are reset.
         mCount = 0
-        For ii = 0 To UBound(GasDataHist) - 1
+        For ii = 0 To UBound(GasDataHist, 2) - 1
             For jj = 0 To 5
                 GasDataHist(jj, ii).SeqNo = -1        'Initialize SeqNo
                 GasDataHist(jj, ii).After = -101
