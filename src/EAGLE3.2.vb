@@ -183,6 +183,9 @@ Partial Public Class EAGLE3
         Else
             Ret = GetBinDump2(mBinDumpPath, sp, ep, 0)
         End If
+        If Ret = False Then
+            Exit Function
+        End If
 
         EventTypeData = True
 
@@ -872,6 +875,6 @@ Partial Public Class EAGLE3
 
     Public Overloads Overrides Function BalvePompWrite(ByVal value As Integer) As Integer
         ' The second value is always passed as 0.
-        BalvePompWrite(value, 0)
+        Return BalvePompWrite(value, 0)
     End Function
 End Class
