@@ -175,7 +175,7 @@ Partial Public Class EAGLE3
     Private Function ch2port(ByVal ch As Short) As Short
         Dim port As Short = -1
         If ch > m_SensorCmdCount - 1 Then
-            Exit Function
+            Return port
         End If
         If m_name.Read.Data(ch) <> "---" Then port = ch
         Return port
