@@ -152,8 +152,8 @@ Partial Public Class EAGLE3
         Get
             Dim flgEnd As Boolean = False
             Dim ret As Integer = 0
-            ' The scan stops at UBound - 1, so the last column of the row is never compared.
-            For k = 0 To UBound(LIData, 2) - 1
+            ' The scan covers every column of the row, up to and including UBound.
+            For k = 0 To UBound(LIData, 2)
                 If AllGasData.Read.GasName(GasIndex) = LIData(GasIndex, k).Name Then
                     ' FullScale is compared with exact equality and no tolerance, so a value that
                     ' differs only by rounding finds no match.
