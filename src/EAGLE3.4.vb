@@ -113,8 +113,8 @@ Partial Public Class EAGLE3
                 m_GasCombination.Read.Sensor(idx - 1) = idx
                 m_name.Read.Data(idx - 1) = Mid(dat, 4, 10).Trim
                 m_FullScale.Read.Data(idx - 1) = g_ClsOther.CheckToGasValuePoint(True, Mid(dat, 14, 8), m_Point.Read.Point(idx - 1))
-                m_digit.Read.Data(idx - 1) = g_ClsOther.CheckToGasValuePoint(True, Mid(dat, 22, 8), m_Point.Read.Point(idx - 1))
-                m_unit.Read.Data(idx - 1) = g_ClsOther.StrUnitCode(Mid(dat, 30, 4).Trim)
+                m_digit.Read.Data(idx - 1) = g_ClsOther.CheckToGasValuePoint(True, Mid(dat, 30, 8), m_Point.Read.Point(idx - 1))
+                m_unit.Read.Data(idx - 1) = g_ClsOther.StrUnitCode(Mid(dat, 46, 4).Trim)
                 m_SensorType.Read.Type(idx - 1) = 0
 
             Next
@@ -143,16 +143,16 @@ Partial Public Class EAGLE3
             Dim dat2 As String
             Dim intTableNo As Integer
 
+            m_CommTimeOut = g_Setting.TimeOutA 'MUST -----------<<20160921_再転送機能対応>>
+            ret = Me.MakeCmdStrAndSendCmdStr("GJ", "W", dat, ChrW(4), data, 10, "02")
+            If ret <> 0 Then Return ret
+
             ' ReDim without Preserve clears these four arrays to SensorCmdCount entries. GasName3
             ' and the point arrays keep their current size.
             ReDim m_AllGasData.Read.GasName(SensorCmdCount - 1)
             ReDim m_AllGasData.Read.Unit(SensorCmdCount - 1)
             ReDim m_AllGasData.Read.FullScale(SensorCmdCount - 1)
             ReDim m_AllGasData.Read.Digit(SensorCmdCount - 1)
-
-            m_CommTimeOut = g_Setting.TimeOutA 'MUST -----------<<20160921_再転送機能対応>>
-            ret = Me.MakeCmdStrAndSendCmdStr("GJ", "W", dat, ChrW(4), data, 10, "02")
-            If ret <> 0 Then Return ret
 
             For idx As Integer = 1 To SensorCmdCount
                 ' The reply holds one two-digit hex table number per sensor at a 3-character
