@@ -79,7 +79,6 @@ RET:
             Dim retArray As String()
             Dim cmd As String, arg As String, status As Integer, dat As String
             Dim operatorCode As String
-            m_IRAir = 0
             m_CommTimeOut = g_Setting.TimeOutA
             cmd = "UG"
             operatorCode = "R"
@@ -117,18 +116,17 @@ RET:
             Dim cmd As String, arg As String, status As Integer, dat As String
             Dim operatorCode As String
             Dim op As String
-            m_IRAir = 0
             m_CommTimeOut = g_Setting.TimeOutA
             cmd = "UG"
-            operatorCode = "R"
+            operatorCode = "W"
             arg = ""
             op = ""
-            ' Comma-joins the channel values currently held in m_UG. op is empty on the first
+            ' Comma-joins the channel values passed in lst. op is empty on the first
             ' pass, so there is no leading comma: {1,0,2} becomes "1,0,2".
-            For i As Integer = 0 To m_UG.R.Ch.Length - 1
+            For i As Integer = 0 To lst.Length - 1
                 arg &= op
                 op = ","
-                arg &= m_UG.R.Ch(i)
+                arg &= lst(i)
             Next
             dat = ""
             status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
@@ -622,7 +620,7 @@ RET:
             arg = ""
             ret = ""
             Dim op As String = ""
-            For index = 0 To SensorCmdCount - 0
+            For index = 0 To SensorCmdCount - 1
                 arg &= op & sensorPlusOne(index)
                 op = ","
             Next
@@ -643,8 +641,8 @@ RET:
                 End If
                 cnt += 1
             Loop
-            For index = 0 To SensorCmd7Count
-                m_ZeroSuppress.Data(index) = CInt(ret.Substring(10 + index, 1))
+            For index = 0 To SensorCmd7Count - 1
+                m_ZeroSuppress.Data(index) = CInt(Split(ret.Substring(10, arg.Length), ",")(index))
             Next
             ZeroSuppressWrite = 0
         Catch ex As Exception
@@ -705,7 +703,7 @@ RET:
                 GoTo RET
             End If
             For index = 0 To SensorCmd7Count - 1
-                m_ZeroFollower.Read.Sensor(index) = CInt(ret.Substring(10 + index, 1))
+                m_ZeroFollower.Read.Sensor(index) = CInt(Split(ret.Substring(10, arg.Length), ",")(index))
             Next
             ZeroFollowerWrite = 0
         Catch ex As Exception
