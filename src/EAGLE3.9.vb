@@ -481,7 +481,7 @@ Partial Public Class EAGLE3
 
 
             For i = 0 To SensorCmd7Count - 1
-                m_CalGroup(i) = CInt(rcvData.Substring(10 + i, 1))
+                m_CalGroup(i) = CInt(rcvData.Substring(10 + i * 2, 1))
             Next
 
             Return 0
@@ -677,6 +677,7 @@ Partial Public Class EAGLE3
         Dim i As Integer
         Dim dat As String
         Dim Tmp As String
+        Dim applied(SensorCmdCount - 1) As Boolean
 
         Try
             m_CommTimeOut = g_Setting.TimeOutA
@@ -700,8 +701,7 @@ Partial Public Class EAGLE3
                     ' as applied.
                     If tmpData = "*****" Then '2009.5.13 : For Cal : "*" for No Save Data
                     Else
-                        m_SDMMailCal(i).Yes = True
-                        m_SDMCal(i).Applied = sensorValue(i)
+                        applied(i) = True
                     End If
                 End If
 
@@ -717,6 +717,13 @@ Partial Public Class EAGLE3
             If ret <> 0 Then
                 Return ret
             End If
+
+            For i = 0 To SensorCmdCount - 1
+                If applied(i) Then
+                    m_SDMMailCal(i).Yes = True
+                    m_SDMCal(i).Applied = sensorValue(i)
+                End If
+            Next
 
 
             Return 0
