@@ -684,7 +684,7 @@ Partial Public Class EAGLE3
         Try
 
             '2007.07.04Ｆ========================================
-            m_KeySound.Read = 0
+            m_HB.Read = 0
             '===================================================
 
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA
