@@ -259,7 +259,7 @@ Partial Public Class EAGLE3
         ' Trend dump path: StartupDirectory\log\ followed by the cleaned serial number, "_", the
         ' model and the trend suffix.
         Dim filename As String = StartupDirectory & "\log\" & ValideName(SerialNo) + "_" + Model + m_TrendSuffix
-        DownloadLogs(filename)
+        Return DownloadLogs(filename)
     End Function
 
     ''' <summary>
@@ -696,6 +696,7 @@ Partial Public Class EAGLE3
                                 End If
                             Loop
                             FileClose(fnumk)
+                            fnumk = 0
                         Else
                             If NextOne(intervalsize, fnum, ep, a, pos, reccnt, readb) = False Then Exit While
                         End If
@@ -727,6 +728,7 @@ Label_Next1:
             logOleDB.RollbackSubTrans()
             Return -9
         Finally
+            If fnumk <> 0 Then FileClose(fnumk)
             FileClose(fnum)
         End Try
 
