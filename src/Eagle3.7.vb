@@ -19,7 +19,7 @@ Partial Public Class EAGLE3
             nRet = MakeCmdStrAndSendCmdStr(CmdPro, CmdMeth, CmdSend, CHAR_EOT, CmdReceive, 10, "02")
             ' Dropping the last four characters keeps the reply trailer out of the final
             ' comma-separated field.
-            CmdReceive = Mid(CmdReceive, 1, Len(CmdReceive) - 4)
+            If nRet = CommandResponseState.NoError Then CmdReceive = Mid(CmdReceive, 1, Len(CmdReceive) - 4)
 
             Dim Temp As Array = Split(CmdReceive, ",")
             If nRet <> CommandResponseState.NoError Then
@@ -342,7 +342,7 @@ Partial Public Class EAGLE3
             End If
 
             For CH = 0 To SensorCmd7Count - 1
-                m_SW.R.Ch(CH) = CByte(CInt(CmdReceive.Substring(10 + CH, 1)))
+                m_SW.R.Ch(CH) = CByte(CInt(Split(CmdReceive.Substring(10, CmdSend.Length), ",")(CH)))
             Next
 
             Return CommandResponseState.NoError
