@@ -100,7 +100,7 @@ Partial Public Class GW3
                     .Warning = -101                                                 'if = 0xFFFF warning is on, got peark
                 Else
                     vTemp = g_ClsOther.code2ppm(CInt(vData(st + 16) * 256 + vData(st + 16 + 1)))
-                    .Warning = vTemp / (10 ^ (GasLists(i).Points))
+                    .Warning = vTemp / (10 ^ (.Points))
                 End If
 
                 If vData(st + 18) = &HDD And vData(st + 18 + 1) = &HDD Then
@@ -111,7 +111,7 @@ Partial Public Class GW3
                     .Alarm = -101                                                   'if = 0xFFFF alarm is on, got peark
                 Else
                     vTemp = g_ClsOther.code2ppm(CInt(vData(st + 18) * 256 + vData(st + 18 + 1)))
-                    .Alarm = vTemp / (10 ^ (GasLists(i).Points))
+                    .Alarm = vTemp / (10 ^ (.Points))
                 End If
 
                 If vData(st + 20) = &HDD And vData(st + 20 + 1) = &HDD Then
@@ -122,7 +122,7 @@ Partial Public Class GW3
                     .Stel = -101                                                    'if = 0xFFFF stel is on, got peark
                 Else
                     vTemp = g_ClsOther.code2ppm(CInt(vData(st + 20) * 256 + vData(st + 20 + 1)))
-                    .Stel = vTemp / (10 ^ (GasLists(i).Points))
+                    .Stel = vTemp / (10 ^ (.Points))
                 End If
 
                 If vData(st + 22) = &HDD And vData(st + 22 + 1) = &HDD Then
@@ -133,7 +133,7 @@ Partial Public Class GW3
                     .Twa = -101                                                     'if = 0xFFFF twa is on, got peark
                 Else
                     vTemp = g_ClsOther.code2ppm(CInt(vData(st + 22) * 256 + vData(st + 22 + 1)))
-                    .Twa = vTemp / (10 ^ (GasLists(i).Points))
+                    .Twa = vTemp / (10 ^ (.Points))
                 End If
 
                 ' Ratio is decoded only for %LEL channels, so Units must be set before this. Other
@@ -153,7 +153,7 @@ Partial Public Class GW3
                     .AlarmH = -101                                                  'if = 0xFFFF alarm is on, got peark
                 Else
                     vTemp = g_ClsOther.code2ppm(CInt(vData(st + 26) * 256 + vData(st + 26 + 1)))
-                    .AlarmH = vTemp / (10 ^ (GasLists(i).Points))
+                    .AlarmH = vTemp / (10 ^ (.Points))
                 End If
 
                 .Enabled = True
@@ -226,8 +226,9 @@ DONE:
         st = st + 1
 
         If b_sdm Then
-            ' A 20-byte field. st is not advanced past it here.
+            ' A 20-byte field. st is advanced past it here.
             tmpGasBase.SDMSerialNo = IIf(Trim(logStr(vData, st, 20)) = "", "--------------------", logStr(vData, st, 20))
+            st = st + 20
         End If
 
         ' IR range records are 6 bytes. Tags &H0A to &H0F map to channels 0 to 5, with full scale
