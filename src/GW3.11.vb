@@ -468,7 +468,7 @@ usbRetErr:
                 End If
                 GasLists(z).Min = CSng(gg / (10 ^ GasLists(z).Points) * ff)
             End If
-            If Not (vData(st + 13) = &HDDS And vData(st + 13) = &HDDS) Then
+            If Not (vData(st + 13) = &HDDS And vData(st + 14) = &HDDS) Then
                 GasLists(z).MinDate = logDate(vData, st + 13)
             Else
                 GasLists(z).MinDate = #12/30/1899#
@@ -534,7 +534,7 @@ usbRetErr:
         Dim z As Integer
 
         mDataCount = 0
-        For z = 0 To UBound(GasDatas) - 1
+        For z = 0 To UBound(GasDatas)
             GasDatas(z).SeqNo = 0
             GasDatas(z).Events = 0
             GasDatas(z).GasNo = 0
