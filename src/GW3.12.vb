@@ -13,7 +13,7 @@ Partial Public Class GW3
         ' with 1/1/1900 as the empty date.
         mSettingCnt = 0
 
-        For cnts As Integer = 0 To UBound(SettingDatas) - 1
+        For cnts As Integer = 0 To UBound(SettingDatas)
             SettingDatas(cnts).SeqNo = 0
             SettingDatas(cnts).ChangeDate = #1/1/1900#
             SettingDatas(cnts).Pno = 0
@@ -26,7 +26,7 @@ Partial Public Class GW3
         mCount = 0
         Dim tch As Integer, i As Integer
 
-        For tch = 0 To UBound(GasDataHist, 1) - 1
+        For tch = 0 To UBound(GasDataHist, 2) - 1
             For i = 0 To 5
                 GasDataHist(i, tch).SeqNo = -1
                 GasDataHist(i, tch).After = -101
@@ -247,6 +247,7 @@ Partial Public Class GW3
 
             Next
         Catch ex As Exception
+            mCount = 0
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
         End Try
     End Sub
