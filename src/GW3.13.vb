@@ -281,7 +281,7 @@ Partial Public Class GW3
             sqlcmd = sqlcmd & "Gas3_IRHiFs, Gas3_IRHiChg, Gas3_IRHiPnt, Gas3_IRHiUnit "
             sqlcmd = sqlcmd & ") Values ("
             sqlcmd = sqlcmd & dataCount & ","
-            sqlcmd = sqlcmd & "'" & IIf(Len(GasBase.Names) > 0, GasBase.Names, " ") & "',"
+            sqlcmd = sqlcmd & "'" & IIf(Len(GasBase.Names) > 0, Replace(GasBase.Names, "'", "''"), " ") & "',"
             sqlcmd = sqlcmd & "#" & Format(GasBase.Dates, LocaleDateFormat) & "#,"
             sqlcmd = sqlcmd & "#" & Format(GasBase.Last, LocaleDateFormat) & "#,"
             sqlcmd = sqlcmd & "'" & g_ClsOther.ChkNullsQuotes(GasBase.UserID, 16) & "',"
@@ -354,7 +354,7 @@ Partial Public Class GW3
                         If ((tDatas(i) = &HFF)) Then
                             Exit Do
                         End If
-                        SetEventData(tDatas, i, logOleDB)
+                        If Not SetEventData(tDatas, i, logOleDB) Then Exit Do
                         If (i = LG_ALARM_EVENT_SZ) Then
                             Exit Do
                         End If
@@ -395,6 +395,7 @@ Partial Public Class GW3
 
             Return True
         Catch ex As Exception
+            g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbNewLine & ex.StackTrace)
             Return False
         End Try
     End Function
