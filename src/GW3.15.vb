@@ -203,13 +203,14 @@ Partial Public Class GW3
                     Do Until tmpData(sel) = &HFF Or tmpData(sel) <= 3
                         sel = sel + 6
                         If sel >= (LG_CALIBRATION_SZ - 1) Then
+                            sel = LG_CALIBRATION_SZ - 1
                             Exit Do
                         End If
                     Loop
                     GasBase.MinusBit = tmpData(sel)
 
                     Do Until tmpData(mLayer) = &HFF Or tmpData(mLayer) <= 3
-                        If Not SetCalData(tmpData, mLayer, logOleDB) OrElse mLayer = LG_CALIBRATION_SZ Then
+                        If Not SetCalData(tmpData, mLayer, logOleDB) OrElse mLayer > LG_CALIBRATION_SZ - 6 Then
                             Exit Do
                         End If
                     Loop
@@ -239,7 +240,11 @@ Partial Public Class GW3
         Catch ex As Exception
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
 
-            logOleDB.RollbackSubTrans()
+            If subtrans Then
+                logOleDB.RollbackSubTrans()
+            Else
+                logOleDB.RollbackTrans()
+            End If
             Return -9
         Finally
             FileClose(fnum)
