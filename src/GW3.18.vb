@@ -49,12 +49,14 @@ Partial Public Class GW3
             msg = g_ClsStringHandler.FormatMessage( _
                                     g_ClsAppMessage.GetMessage("Message573"), _
                                     Cradle.Address, "", "")
+            g_MainForm.WriteLogList(EnumLogLevel.INFO, msg)
         End If
         ret = Cradle.CradleLEDWrite(BaseCradle.EnumLED.BLINK_ORANGE, BaseCradle.EnumLEDPosition.BUMP)
         If ret <> 0 Then
             msg = g_ClsStringHandler.FormatMessage( _
                                     g_ClsAppMessage.GetMessage("Message573"), _
                                     Cradle.Address, "", "")
+            g_MainForm.WriteLogList(EnumLogLevel.INFO, msg)
         End If
         ' Station, user and serial are read first because the log-due check and the IDS lookup
         ' below use them.
@@ -63,18 +65,21 @@ Partial Public Class GW3
             msg = g_ClsStringHandler.FormatMessage( _
                                     g_ClsAppMessage.GetMessage("Message573"), _
                                     Cradle.Address, "", "")
+            g_MainForm.WriteLogList(EnumLogLevel.INFO, msg)
         End If
         ret = UserIDRead(True)
         If ret <> 0 Then
             msg = g_ClsStringHandler.FormatMessage( _
                                     g_ClsAppMessage.GetMessage("Message573"), _
                                     Cradle.Address, "", "")
+            g_MainForm.WriteLogList(EnumLogLevel.INFO, msg)
         End If
         ret = ManufactureNumberRead()
         If ret <> 0 Then
             msg = g_ClsStringHandler.FormatMessage( _
                                     g_ClsAppMessage.GetMessage("Message573"), _
                                     Cradle.Address, "", "")
+            g_MainForm.WriteLogList(EnumLogLevel.INFO, msg)
         Else
             ' datetimeTmp is set only when the serial number read succeeds.
             datetimeTmp = Now
@@ -102,6 +107,7 @@ Partial Public Class GW3
             msg = g_ClsStringHandler.FormatMessage( _
                                     g_ClsAppMessage.GetMessage("Message573"), _
                                     Cradle.Address, "", "")
+            g_MainForm.WriteLogList(EnumLogLevel.INFO, msg)
         End If
 
         ' Status returns to normal and the error count is cleared whatever the earlier reads
