@@ -214,8 +214,8 @@ Partial Public Class GW3
         ' yields the channel number itself.
         If Ch <= m_SensorCmdCount - 1 Then
             If m_name.Read.Data(Ch) <> "---" Then PortNo = Ch
-            ch2port = PortNo
         End If
+        ch2port = PortNo
     End Function
 
     Friend Overrides Sub InsertAlarmCheck(ByVal logOleDB As OleDbCon, ByVal cradle As String, ByVal calDatePc As Date, ByVal LEDResult As Integer, ByVal BuzzerResult As Integer, ByVal VibratorResult As Integer)
