@@ -235,6 +235,7 @@ Partial Public Class GW3
         Dim i As Integer = 0
         Dim j As Integer
         Dim res As Integer
+        Dim firstRes As Integer = 0
 
         ' Fills LIData rows 0 to SensorCount-1 and columns 1 to 29. Column 0 is never read, so
         ' LIData must be dimensioned to at least (SensorCount-1, 29).
@@ -244,13 +245,16 @@ Partial Public Class GW3
                 res = ReadGasTable(i, j)
 
                 ' Exit For leaves only the index loop, so the next sensor is still read.
-                If (res <> 0) Then Exit For
+                If (res <> 0) Then
+                    If firstRes = 0 Or firstRes = -6 Then firstRes = res
+                    Exit For
+                End If
 
             Next
         Next
-        ' This is the result of the last read attempted. An error on an earlier sensor is not
-        ' returned if a later sensor's reads all succeed.
-        Return res
+        ' This is the result of the first failed read other than -6 (a table ended by NAK), else
+        ' -6 when a table ended that way, or 0 when every read succeeds.
+        Return firstRes
 
     End Function
 
