@@ -215,6 +215,7 @@ Partial Public Class GW3
 			' index 0. A line with no separator throws here.
 			StationID.Read.List(i) = astr(1)
 			i = i + 1
+			If i = StationID.Read.List.Length Then Exit Do
 			Sstr = Mid(Sstr, r + 1)
 		Loop 
 	End Sub
