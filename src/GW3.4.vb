@@ -49,16 +49,16 @@ Partial Public Class GW3
             For i = 0 To SensorCmdCount - 1
                 Dim j As Integer
                 For j = 1 To 2
-                    ' Each value is 8 hex characters on a 9-character stride, so j = 1 reads
-                    ' offset 10 and j = 2 reads offset 19. The "&H" prefix is added so the text is
-                    ' converted as hexadecimal.
-                    tmp = sRcvData.Substring(10 + (j - 1) * 9, 8).Trim
-                    m_ZeroCalibration.Read.SensorValue(i * 2 + (j - 1)) = CSngComma("&H" & tmp)
+                    ' Each value is 8 hex characters on a 9-character stride, each sensor's block
+                    ' 27 characters, so j = 1 reads offset 10 + i * 27 and j = 2 reads offset
+                    ' 19 + i * 27. The "&H" prefix is added so the text is converted as hexadecimal.
+                    tmp = sRcvData.Substring(10 + i * 27 + (j - 1) * 9, 8).Trim
+                    m_ZeroCalibration.Read.SensorValue(i * 3 + (j - 1)) = CSngComma("&H" & tmp)
                 Next
-                j += 1
-                tmp = sRcvData.Substring(10 + (j - 1) * 9, 8).Trim
+                j = 3
+                tmp = sRcvData.Substring(10 + i * 27 + (j - 1) * 9, 8).Trim
                 If tmp.Substring(0, 1) = "+" Then tmp = tmp.Substring(1)
-                m_ZeroCalibration.Read.SensorValue(i * 2 + (j - 1)) = CSngComma(tmp)
+                m_ZeroCalibration.Read.SensorValue(i * 3 + (j - 1)) = CSngComma(tmp)
             Next
 
             ZeroCalibrationRead = eError.NONE
