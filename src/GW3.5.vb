@@ -565,7 +565,8 @@ Partial Public Class GW3
     ''' </summary>
     Public Function SetConfirmationBeepRead() As Integer
         Try
-            m_ConfirmationBeep.Read = 0
+            m_SetConfirmationBeep(0) = 0
+            m_SetConfirmationBeep(1) = 0
             m_CommTimeOut = g_Setting.TimeOutA
             Dim strHeader As String = "XB"
             Dim strLen As String
