@@ -625,7 +625,7 @@ Partial Public Class GW3
             ' Block indexes are inclusive, so the last one is FLASH_SIZE / IRDA_GETN - 1. If
             ' FLASH_SIZE were eight times IRDA_GETN, blocks 0 through 7 are read. The division
             ' yields a Double that CInt rounds. recsize 0 turns off the blank-record stop.
-            GetBinDump2(FilePath, 0, CInt(FLASH_SIZE / IRDA_GETN - 1), 0)
+            If Not GetBinDump2(FilePath, 0, CInt(FLASH_SIZE / IRDA_GETN - 1), 0) Then Return -9
 
             Return 0
         Catch exp As Exception
@@ -735,7 +735,7 @@ Partial Public Class GW3
         For j As Integer = 0 To IRDA_GETN - 1 Step recsize
             b第1号電極 = False
             For i As Integer = 0 To recsize - 1
-                If b(i) <> &HFF Then
+                If b(j + i) <> &HFF Then
                     b第1号電極 = True
                     Exit For
                 End If
@@ -770,7 +770,7 @@ Partial Public Class GW3
 
             If rtn <> 0 Then Return rtn
             If response.Substring(10, 1) = ACK Then
-                m_DataLogClear.Complete = Nothing
+                m_DataLogClear.Complete = True
             End If
             Return 0
 
