@@ -33,15 +33,15 @@ Partial Public Class GW3
             ' Index of the last IRDA_GETN block of the calibration sector, which holds the
             ' low-calibration flag.
             IDNoAddr = stSector + CalibrationSectorSz / IRDA_GETN - 1
-            GetBinDump2(FilePath, IDNoAddr, IDNoAddr, 0)
+            If Not GetBinDump2(FilePath, IDNoAddr, IDNoAddr, 0) Then Return -9
             Dim flgLowCal As Integer
             flgLowCal = inRecord(IDNoAddr * IRDA_GETN, LG_CALIBRATION_SZ, False)
             ' A flag of 1 means the calibration blocks are read with LG_CALIBRATION_SZ rather than
             ' 0.
             If flgLowCal = 1 Then
-                GetBinDump2(FilePath, stSector, IDNoAddr, LG_CALIBRATION_SZ)
+                If Not GetBinDump2(FilePath, stSector, IDNoAddr, LG_CALIBRATION_SZ) Then Return -9
             Else
-                GetBinDump2(FilePath, stSector, IDNoAddr, 0)
+                If Not GetBinDump2(FilePath, stSector, IDNoAddr, 0) Then Return -9
             End If
 
             ' String literals are interned, so every lock on this same literal serializes database
@@ -75,6 +75,7 @@ Partial Public Class GW3
                 logOleDB = Nothing
             End If
         End Try
+        FlashMemoryPartRead = errCode
 
     End Function
     'LOGA_POINTERS 
@@ -101,7 +102,8 @@ Partial Public Class GW3
             FileOpen(fno, fpath, OpenMode.Binary, OpenAccess.Read, , -1)
             fadr = IntervalSectorSp + m_LOGA_POINTER
             fadr += 32 'normal has 32byte hdr
-            FileGet(fno, fData, fadr + 1)
+            Dim hdrData(LOGA_POINTER_SIZE - 1) As Byte
+            FileGet(fno, hdrData, fadr + 1)
 
             ' Looks for any byte other than &HFF, stopping at the end of the interval area or one
             ' sector size past the pointer.
@@ -272,6 +274,7 @@ Partial Public Class GW3
                                 Dim fno3 As Integer
                                 fno3 = FreeFile()
                                 FileOpen(fno3, tFileName, OpenMode.Binary, OpenAccess.Write, , -1)
+                                Try
 
                                 cnt += 2
                                 Do While Not ((readData(cnt) = 238) And (readData(cnt + 1) = 238))
@@ -289,7 +292,9 @@ Partial Public Class GW3
                                     ' Keeps the form responsive during long scans.
                                     Application.DoEvents()
                                 Loop
+                                Finally
                                 FileClose(fno3)
+                                End Try
                             Else
                                 cnt += 2
                                 If Not nextEEEE(rec_type, fno, eSec, st, cnt, eData, readData, blankCnt) Then Exit Do
