@@ -405,14 +405,12 @@ Partial Public Class GW3
                 If returnValue = 0 Then
                     If retStr.Length < 10 Then              ' check header
                         returnValue = -4
-                    End If
-                    If retStr.Substring(0, 1) <> ChrW(2) Then
+                    ElseIf retStr.Substring(0, 1) <> ChrW(2) Then
                         returnValue = -4                            ' ヘッダがないことを最優先？
-                    End If
-                    ' The first 8 characters (STX, address "00", two-character channel,
-                    ' two-character command and the comma) must come back exactly, so a reply for
-                    ' another command or channel is a header error.
-                    If retStr.Substring(0, 8) <> cmdStr.Substring(0, 8) Then              ' HEADすら違う場合は致命的デバイス異常
+                        ' The first 8 characters (STX, address "00", two-character channel,
+                        ' two-character command and the comma) must come back exactly, so a reply for
+                        ' another command or channel is a header error.
+                    ElseIf retStr.Substring(0, 8) <> cmdStr.Substring(0, 8) Then              ' HEADすら違う場合は致命的デバイス異常
                         returnValue = -4
                     End If
 
