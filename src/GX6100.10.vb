@@ -245,7 +245,7 @@ Partial Public Class GX6100
 
     Public Function OGRead() As Integer
         Try
-            m_BLE = 0
+            m_OG.R = 0
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA
             Dim lRtn As Integer
             Dim szCmd As String = "OG"
@@ -369,7 +369,6 @@ Partial Public Class GX6100
     End Property
     Public Function ANRead() As Integer
         Try
-            m_BLE = 0
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA
             Dim lRtn As Integer
             Dim szCmd As String = "AN"
@@ -466,7 +465,7 @@ Partial Public Class GX6100
 
     Public Function EBRead() As Integer
         Try
-            m_BLE = 0
+            m_EB.R = 0
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA
             Dim lRtn As Integer
             Dim szCmd As String = "EB"
@@ -654,7 +653,7 @@ Partial Public Class GX6100
     End Function
     Public Function OHWrite(ByVal dat As Integer) As Integer
         Try
-            m_BuzzerSilence = 0
+            m_OH.R = 0
 
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA
 
