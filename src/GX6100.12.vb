@@ -90,7 +90,7 @@ Partial Public Class GX6100
                 tmpGasLists(tmpList).Warning = -101
             Else
                 ts = g_ClsOther.code2ppm(CLng(vData(st + 16)) * 256 + vData(st + 17))
-                tmpGasLists(tmpList).Warning = ts / (10 ^ GasLists(tmpList).Points)    ' Warnning
+                tmpGasLists(tmpList).Warning = ts / (10 ^ tmpGasLists(tmpList).Points)    ' Warnning
             End If
 
             If vData(st + 18) = &HDD And vData(st + 19) = &HDD Then
@@ -101,7 +101,7 @@ Partial Public Class GX6100
                 tmpGasLists(tmpList).Alarm = -101
             Else
                 ts = g_ClsOther.code2ppm(CLng(vData(st + 18)) * 256 + vData(st + 19))
-                tmpGasLists(tmpList).Alarm = ts / (10 ^ GasLists(tmpList).Points)    ' Alarm
+                tmpGasLists(tmpList).Alarm = ts / (10 ^ tmpGasLists(tmpList).Points)    ' Alarm
             End If
 
             If vData(st + 20) = &HDD And vData(st + 21) = &HDD Then
@@ -112,7 +112,7 @@ Partial Public Class GX6100
                 tmpGasLists(tmpList).Stel = -101
             Else
                 ts = g_ClsOther.code2ppm(CLng(vData(st + 20)) * 256 + vData(st + 21))
-                tmpGasLists(tmpList).Stel = ts / (10 ^ GasLists(tmpList).Points)    ' Stel
+                tmpGasLists(tmpList).Stel = ts / (10 ^ tmpGasLists(tmpList).Points)    ' Stel
             End If
 
 
@@ -124,7 +124,7 @@ Partial Public Class GX6100
                 tmpGasLists(tmpList).Twa = -101
             Else
                 ts = g_ClsOther.code2ppm(CLng(vData(st + 22)) * 256 + vData(st + 23))
-                tmpGasLists(tmpList).Twa = ts / (10 ^ GasLists(tmpList).Points)    ' Twa
+                tmpGasLists(tmpList).Twa = ts / (10 ^ tmpGasLists(tmpList).Points)    ' Twa
             End If
 
             ' Ratio is kept only for %LEL sensors. Every other unit gets -10253 even when bytes
@@ -144,7 +144,7 @@ Partial Public Class GX6100
                 tmpGasLists(tmpList).AlarmH = -101
             Else
                 ts = g_ClsOther.code2ppm(CLng(vData(st + 26)) * 256 + vData(st + 27))
-                tmpGasLists(tmpList).AlarmH = ts / (10 ^ GasLists(tmpList).Points)    ' AlarmH
+                tmpGasLists(tmpList).AlarmH = ts / (10 ^ tmpGasLists(tmpList).Points)    ' AlarmH
             End If
             tmpGasLists(tmpList).Enabled = True
             st = st + 28
@@ -213,6 +213,7 @@ Partial Public Class GX6100
         st = st + 1
         If msFile Then
             tmpGasBase.SDMSerialNo = IIf(Trim(logStr(vData, st, 20)) = "", "--------------------", logStr(vData, st, 20))
+            st = st + 20
         End If
         Do While True
             Select Case vData(st)
