@@ -518,7 +518,7 @@ L1:     If GasBase.Sampling = 1 Then GasBase.BarHole = True
         Dim X As Integer
         ' Resets the stored alarm-value count.
         mDataCount = 0
-        For X = 0 To UBound(GasDatas) - 1
+        For X = 0 To UBound(GasDatas)
             GasDatas(X).SeqNo = 0
             GasDatas(X).Events = 0
             GasDatas(X).GasNo = 0
