@@ -9,7 +9,7 @@ Partial Public Class GX6100
 	Private Sub ClearSettingBuffer()
         Dim i As Integer
 		mSettingCnt = 0
-		For i = 0 To UBound(SettingDatas) - 1
+		For i = 0 To UBound(SettingDatas)
 			With SettingDatas(i)
 				.SeqNo = 0
 				.ChangeDate = #1/1/1900#
@@ -27,7 +27,7 @@ Partial Public Class GX6100
         Dim i As Integer
         Dim g As Integer
 		mCount = 0
-		For i = 0 To UBound(GasDataHist) - 1
+		For i = 0 To UBound(GasDataHist, 2) - 1
 			For g = 0 To 5
 				With GasDataHist(g, i)
 					.SeqNo = -1
