@@ -948,9 +948,9 @@ Partial Public Class GX6100
                 ' download.
                 Dim interval As TimeSpan = datetimeArrive.Subtract(datetimeTmp)
                 g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, "E " & Now)
-                ' Only the minutes and seconds components are printed, and hours are dropped. For
-                ' example, 1 h 2 min 5 s prints as "02:05".
-                g_AppLog.WriteLine(AppLog.EnumLogMode.STANDARD, "Download DM->PC (" & Trim(SerialNo) & ") " & Format(interval.Minutes, "00") & ":" & Format(interval.Seconds, "00"))
+                ' The total minutes and the seconds are printed. For example, 1 h 2 min 5 s prints
+                ' as "62:05".
+                g_AppLog.WriteLine(AppLog.EnumLogMode.STANDARD, "Download DM->PC (" & Trim(SerialNo) & ") " & Format(Fix(interval.TotalMinutes), "00") & ":" & Format(interval.Seconds, "00"))
             End If
         Catch ex As ThreadAbortException
             ' AbortException
