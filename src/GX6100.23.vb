@@ -218,6 +218,7 @@ Partial Public Class GX6100 : Inherits BaseDevice
         strSqlQuery += logOleDB.Val2SqlStr(strtmp) & ","
 
         '------------
+        strtmp = ""
         strTab = ""
         For i = 0 To 2
             strtmp &= strTab & Me.cmdV1(i)
