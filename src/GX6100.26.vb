@@ -307,9 +307,8 @@ Partial Public Class GX6100
       Select Case True
         Case Else
           Dim i As Integer = 0, MaxNo As Integer = UBound(LIData, 2)
-          ' Only columns 0 through UBound-1 are compared, so the last column of the row is never
-          ' examined.
-          For count As Integer = 0 To MaxNo - 1
+          ' Columns 0 through UBound are compared, so every column of the row is examined.
+          For count As Integer = 0 To MaxNo
             ' A match needs the same name, an exactly equal Single full scale and the same unit.
             ' The first matching column wins.
             If AllGasData.Read.GasName(GasIndex) = LIData(GasIndex, count).Name Then
