@@ -475,7 +475,7 @@ Partial Public Class GX6100
             'Send
             Dim cmd As String = "PK"
             Dim tmp As String = "W"
-            Dim dat2 As String = Hex(dat)
+            Dim dat2 As String = dat
             Dim reply As String = ""
             'Receive
             Dim err = MakeCmdStrAndSendCmdStr(cmd, tmp, dat2, EndCodeEOT, reply, 10, "02")
@@ -551,9 +551,9 @@ Partial Public Class GX6100
                 Return err
             End If
 
-            ' The reply is parsed one digit per character from offset 10, without separators.
+            ' The reply echoes the comma-separated values from offset 10 and is split on the commas.
             For i As Integer = 0 To SensorCmd7Count - 1
-                m_ZeroFollower.Read.Sensor(i) = CInt(reply.Substring(10 + i, 1))
+                m_ZeroFollower.Read.Sensor(i) = CInt(Split(reply.Substring(10, dat.Length), ",")(i))
             Next
 
             Return DEFAULT_RTN
@@ -644,8 +644,9 @@ Partial Public Class GX6100
                 retryCount += 1
             Loop
 
-            For i As Integer = 0 To SensorCmd7Count       '2or3
-                m_ZeroSuppress.Data(i) = CInt(reply.Substring(10 + i, 1))
+            Dim echo() As String = Split(reply.Substring(10, dat.Length), ",")
+            For i As Integer = 0 To SensorCmd7Count - 1       '2or3
+                m_ZeroSuppress.Data(i) = CInt(echo(i))
             Next
 
             Return DEFAULT_RTN
