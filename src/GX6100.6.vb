@@ -251,7 +251,7 @@ Partial Public Class GX6100
             Loop
 
             For n = 0 To SensorCmd7Count - 1
-                m_CalGroup(n) = resp.Substring(10 + n, 1)
+                m_CalGroup(n) = resp.Substring(10 + n * 2, 1)
             Next
 
             Return 0
