@@ -260,14 +260,14 @@ Partial Public Class GX6100
         Try
             Dim ret As Integer
             Dim rs As String = ""
-            m_IRAir = 0
+            m_P7 = 0
             m_CommTimeOut = g_Setting.TimeOutA
             ret = MakeCmdStrAndSendCmdStr("P7", "R", "", ChrW(4), rs, 10, "02")
             If ret <> 0 Then Return ret
             ' Drops the last four characters of the reply so that only the value field remains
             ' after offset 10.
             rs = Mid(rs, 1, Len(rs) - 4)
-            m_P7 = rs.Substring(10)
+            m_P7 = Convert.ToUInt32(rs.Substring(10), 16)
             Return 0
         Catch ex As Exception
             Return -9
@@ -282,7 +282,7 @@ Partial Public Class GX6100
             ret = MakeCmdStrAndSendCmdStr("P7", "W", Hex(dat).PadLeft(8, "0"c), ChrW(4), rs, 10, "02")
             If ret <> 0 Then Return ret
             rs = Mid(rs, 1, Len(rs) - 4)
-            m_P7 = rs.Substring(10)
+            m_P7 = Convert.ToUInt32(rs.Substring(10), 16)
             Return 0
         Catch ex As Exception
             Return -9
@@ -307,7 +307,6 @@ Partial Public Class GX6100
             Dim rs As String
             Dim sp As String()
 
-            m_IRAir = 0
             m_CommTimeOut = g_Setting.TimeOutA
             cmd = "UG" : dat = "R" : rs = ""
             ret = MakeCmdStrAndSendCmdStr(cmd, dat, "", ChrW(4), rs, 10, "02")
@@ -333,18 +332,17 @@ Partial Public Class GX6100
             Dim sp As String()
             Dim b As String
 
-            m_IRAir = 0
             m_CommTimeOut = g_Setting.TimeOutA
             cmd = "UG" : dat = "" : b = ""
-            ' The payload is the current m_UG.R.Ch values joined by commas. Channels 1, 0 and 2
+            ' The payload is the lst values joined by commas. Channels 1, 0 and 2
             ' give "1,0,2".
-            For n As Integer = 0 To m_UG.R.Ch.Length - 1
+            For n As Integer = 0 To lst.Length - 1
                 dat &= b
                 b = ","
-                dat &= m_UG.R.Ch(n)
+                dat &= lst(n)
             Next
             rs = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, "R", dat, ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, "W", dat, ChrW(4), rs, 10, "02")
             If ret <> 0 Then Return ret
             rs = Mid(rs, 1, Len(rs) - 4)
             sp = Split(rs, ",")
