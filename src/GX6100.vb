@@ -384,11 +384,11 @@ Partial Public Class GX6100
 			End If
 			If ret = 0 Then
 				If retStr.Length < 10 Then ret = -4
-				If retStr.Substring(0, 1) <> ChrW(&H2S) Then ret = -4
+				If ret = 0 AndAlso retStr.Substring(0, 1) <> ChrW(&H2S) Then ret = -4
 				' The first 8 reply characters must echo STX, "00", the channel and a 2-character
 				' command with its comma. A reply to a different command or channel is therefore a
 				' header error.
-				If retStr.Substring(0, 8) <> sendStr.Substring(0, 8) Then ret = -4
+				If ret = 0 AndAlso retStr.Substring(0, 8) <> sendStr.Substring(0, 8) Then ret = -4
 			End If
 			If ret = 0 Then
 				If ChechSum(retStr) = False Then ret = -2
