@@ -9,7 +9,7 @@ Partial Public Class GX6100
     'downloading Logs
     Friend Overloads Function DownloadLogs(ByVal filename As String) As Integer
         ' Downloads the dump, then parses it into the database. Returns the dump read's code when
-        ' that fails, otherwise always 0 whatever ReadLog reports.
+        ' that fails, -9 when it throws, otherwise always 0 whatever ReadLog reports.
         Try
             Dim msg As String
             msg = mdlCalibrationStation.g_ClsStringHandler.FormatMessage(mdlCalibrationStation.g_ClsAppMessage.GetMessage("Message548"), Trim(SerialNo), "", "")
@@ -29,9 +29,11 @@ Partial Public Class GX6100
                 Cradle.EnablePolling = True
             End If
         Catch ex As Exception
-
+            mdlCalibrationStation.g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, ex.Message & ControlChars.CrLf & ex.StackTrace)
+            Downloaded = False
+            Return -9
         End Try
-        ' Runs even if the block above threw, since that exception is swallowed; polling stays
+        ' Runs only when the block above completed without an exception; polling stays
         ' enabled while parsing.
         ReadLog(filename)  'Enable polling is true
         Try
@@ -375,7 +377,7 @@ Partial Public Class GX6100
                 While True
                     ' Records begin with the marker EE EE; the byte four positions on gives the
                     ' record type.
-                    If bytes(idx) = &HEE And _
+                    If idx < UBound(bytes) AndAlso bytes(idx) = &HEE AndAlso _
                         bytes(idx + 1) = &HEE Then
 
                         Select Case bytes(idx + 4)
@@ -419,6 +421,7 @@ Partial Public Class GX6100
                                     filenumSD2 = FreeFile()
 
                                     FileOpen(filenumSD2, fpath2, OpenMode.Binary, OpenAccess.Write)
+                                    Try
 
                                     ' Skips the EE EE marker so the data loop starts at the first
                                     ' data byte.
@@ -434,7 +437,7 @@ Partial Public Class GX6100
                                         ' reaching an FF byte loads the next block before
                                         ' continuing.
                                         Call SetData(bytes, idx, logOleDB, filenumSD2)
-                                        If idx > UBound(bytes) Then
+                                        If idx >= UBound(bytes) Then
                                             If NextOne(findGasResult, fReader, IntvSectorEp, IntvRemainNumber, idx, IntvSectorSz, bytes) = False Then Exit While
                                         Else
                                             If bytes(idx) = &HFFUL Then
@@ -443,12 +446,14 @@ Partial Public Class GX6100
                                         End If
                                     End While
 
+                                    Finally
                                     Dim filenumSD(0) As Integer
                                     filenumSD(0) = filenumSD2
 
                                     ' FileClose takes a list of file numbers, hence the
                                     ' one-element array.
                                     FileClose(filenumSD)
+                                    End Try
                                 Else 'end of the paragraph: FFFFFF
                                     If NextOne(findGasResult, fReader, IntvSectorEp, IntvRemainNumber, idx, IntvSectorSz, bytes) = False Then Exit While
                                 End If
