@@ -406,6 +406,8 @@ errHandle:
                     vNo = CInt(vData(st) - &H60S)
                 Case &H66
                     Exit Do
+                Case Else
+                    Exit Do
             End Select
             ValMx = CInt(IIf((vData(st + 19) And &H1S) <> 0, -1, 1))
             ValMn = CInt(IIf((vData(st + 19) And &H2S) <> 0, -1, 1))
@@ -450,7 +452,7 @@ errHandle:
                 If GasLists(vNo).FullScale = 100000 And val = 34564 Then val = CInt(GasLists(vNo).FullScale + GasLists(vNo).Digit)
                 GasLists(vNo).Min = CSng(val / (10 ^ GasLists(vNo).Points) * ValMn)
             End If
-            If Not (vData(st + 13) = &HDD And vData(st + 13) = &HDD) Then
+            If Not (vData(st + 13) = &HDD And vData(st + 14) = &HDD) Then
                 GasLists(vNo).MinDate = logDate(vData, st + 13)
             Else
                 GasLists(vNo).MinDate = #1/1/1900#
@@ -485,6 +487,7 @@ errHandle:
                 End If
             Next
         End If
+        SetTrailer = True
     End Function
 
     Private Sub ClearIntervalBuffer()
@@ -504,7 +507,7 @@ errHandle:
     Private Sub ClearEventBuffer()
         Dim j As Integer
         mDataCount = 0
-        For j = 0 To UBound(GasDatas) - 1
+        For j = 0 To UBound(GasDatas)
             GasDatas(j).SeqNo = 0
             GasDatas(j).Events = TypeEvents.NoAction
             GasDatas(j).GasNo = 0
