@@ -18,7 +18,7 @@ Partial Public Class GXForce
         ' mSettingCnt = 0 marks the buffer empty. The stale values below are only defaults.
         mSettingCnt = 0
 
-        For i As Integer = 0 To UBound(SettingDatas) - 1
+        For i As Integer = 0 To UBound(SettingDatas)
             SettingDatas(i).SeqNo = 0
             SettingDatas(i).ChangeDate = New Date(599266080000000000)
             SettingDatas(i).Pno = 0
@@ -32,7 +32,7 @@ Partial Public Class GXForce
         ' The count is reset before the fields, so the entries count as unused even if the loop
         ' below fails.
         mCount = 0
-        For j As Integer = 0 To UBound(GasDataHist) - 1
+        For j As Integer = 0 To UBound(GasDataHist, 2) - 1
             For i As Integer = 0 To 5
                 With GasDataHist(i, j)
                     .SeqNo = -1
