@@ -176,7 +176,7 @@ Partial Public Class GXForce
                     i = i + 2
                     ' Events are two-byte entries, and a 255 byte ends the record's list.
                     While (bufs(i) <> 255US)
-                        Call SetEventData(bufs, i, logOleDB)
+                        If Not SetEventData(bufs, i, logOleDB) Then Exit While
                         ' Stops once the index reaches the record size, so bufs(i) is never read
                         ' past the buffer.
                         If i = LG_ALARM_EVENT_SZ Then Exit While
@@ -231,6 +231,7 @@ Partial Public Class GXForce
             mDataCount += 1
             SetEventData = True
         Catch ex As Exception
+            g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message + vbCrLf + ex.StackTrace)
             SetEventData = False
         End Try
     End Function
