@@ -25,7 +25,7 @@ Partial Public Class GXForce
             ' cradle connection is checked. Work goes on only if that check returns 0 and the
             ' answer is not "NOTUSED"; any other outcome leaves through Exit Try. That skips
             ' the database update, the clock write and the log download, and still runs
-            ' Finally. No Return runs on that path, so the function gives back its default 0.
+            ' Finally. That path then returns -9 from the line after the outer Try.
             If iRet <> 0 Then
                 ErrorOccured = True
                 iRet = Cradle.DeviceConnectionConfirmRead()
@@ -980,18 +980,16 @@ Partial Public Class GXForce
             If intTmp = 1 Then
                 datetimeTmp = Now
                 g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, "S " & Now)
-                ' The download result is placed in iRet, but the method still returns 0
-                ' whatever that result is.
+                ' The download result is placed in iRet and returned by the method.
                 iRet = DownloadLogs()
-                ' Minutes is the minutes part of the TimeSpan, not the total. A run of 1 h 5
-                ' min 3 s is logged as 05:03.
+                ' Whole minutes from the total are logged, so a run of 1 h 5 min 3 s is
+                ' logged as 65:03.
                 tsTmp = Now.Subtract(datetimeTmp)
                 g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, "E " & Now)
-                g_AppLog.WriteLine(AppLog.EnumLogMode.INFO, "Download DM->PC (" & Trim(SerialNo) & ") " & Format(tsTmp.Minutes, "00") & ":" & Format(tsTmp.Seconds, "00"))
+                g_AppLog.WriteLine(AppLog.EnumLogMode.INFO, "Download DM->PC (" & Trim(SerialNo) & ") " & Format(Math.Floor(tsTmp.TotalMinutes), "00") & ":" & Format(tsTmp.Seconds, "00"))
             End If
-            ' Leaves the Try normally. Finally sets Standby, and the function returns its
-            ' default 0.
-            Exit Try
+            ' Leaves the Try normally. Finally sets Standby, and the function returns iRet.
+            Return iRet
         Catch exp As Threading.ThreadAbortException
             sTmp = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message571"), g_ClsAppMessage.GetMessage("String171"), "", "")
             g_MainForm.WriteLogList(1, sTmp)
@@ -1010,6 +1008,7 @@ Partial Public Class GXForce
             ' the reads, so the unit is never left in a busy status.
             Status = EnumStatus.Standby
         End Try
+        Return -9
     End Function
 
 #End Region 'Candidates for Download
