@@ -31,25 +31,25 @@ Partial Public Class GXForce
 
         'cradle CAL_LED is working -> Blink Orange
         RetVal = Cradle.CradleLEDWrite(BaseCradle.EnumLED.BLINK_ORANGE, BaseCradle.EnumLEDPosition.CAL)
-        If RetVal <> 0 Then MsgText = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), Cradle.Address, "", "")
+        If RetVal <> 0 Then MsgText = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), Cradle.Address, "", "") : g_MainForm.WriteLogList(1, MsgText)
 
 
         'cradle BUMP_LED is working -> Blink Orange
         RetVal = Cradle.CradleLEDWrite(BaseCradle.EnumLED.BLINK_ORANGE, BaseCradle.EnumLEDPosition.BUMP)
-        If RetVal <> 0 Then MsgText = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), Cradle.Address, "", "")
+        If RetVal <> 0 Then MsgText = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), Cradle.Address, "", "") : g_MainForm.WriteLogList(1, MsgText)
 
         'read station ID
         RetVal = StationIDRead(True)
-        If RetVal <> 0 Then MsgText = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), Cradle.Address, "", "")
+        If RetVal <> 0 Then MsgText = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), Cradle.Address, "", "") : g_MainForm.WriteLogList(1, MsgText)
 
         'read user ID
         RetVal = UserIDRead(True)
-        If RetVal <> 0 Then MsgText = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), Cradle.Address, "", "")
+        If RetVal <> 0 Then MsgText = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), Cradle.Address, "", "") : g_MainForm.WriteLogList(1, MsgText)
 
         'read manufacture
         RetVal = ManufactureNumberRead()
         ' datetimeTmp is stamped only when the manufacture number was read successfully.
-        If RetVal <> 0 Then MsgText = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), Cradle.Address, "", "") Else datetimeTmp = VB.Now
+        If RetVal <> 0 Then MsgText = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), Cradle.Address, "", "") : g_MainForm.WriteLogList(1, MsgText) Else datetimeTmp = VB.Now
 
         '****** Read Logs **************************************************
         If g_Setting.MustReadLogs = True Then
@@ -81,7 +81,7 @@ Partial Public Class GXForce
         End If
 
         RetVal = FlowValueThresholdRead()
-        If RetVal <> 0 Then MsgText = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), Cradle.Address, "", "")
+        If RetVal <> 0 Then MsgText = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), Cradle.Address, "", "") : g_MainForm.WriteLogList(1, MsgText)
 
         ' The cradle is marked normal and its error count cleared even if some of the reads above
         ' failed.
