@@ -166,7 +166,7 @@ Partial Public Class GXForce
     Private Function ch2port(ByVal ch As Int16) As Int16
         Dim Piport As Int16 = -1
         If ch > (Me.m_SensorCmdCount - 1) Then
-            Exit Function
+            Return Piport
         End If
         ' A channel named "---" maps to -1, meaning an unusable port. Any other channel maps to a
         ' port with its own number.
