@@ -46,7 +46,7 @@ Partial Public Class GXForce
             Dim tableNo As Integer = 0
             Dim i As Integer
 
-            For i = 0 To UBound(LIData, 2) - 1
+            For i = 0 To UBound(LIData, 2)
                 If AllGasData.Read.GasName(GasIndex) = LIData(GasIndex, i).Name Then
                     If AllGasData.Read.FullScale(GasIndex) = LIData(GasIndex, i).FullScale Then
                         If AllGasData.Read.Unit(GasIndex) = LIData(GasIndex, i).Unit Then
