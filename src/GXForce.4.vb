@@ -372,7 +372,8 @@ Partial Public Class GXForce
         Dim retry As Integer
 
         Try
-            m_ConfirmationBeep.Read = 0
+            m_SetConfirmationBeep(0) = 0
+            m_SetConfirmationBeep(1) = 0
             m_CommTimeOut = g_Setting.TimeOutA
             Cmd = "XB"
             CmdSub = "R"
@@ -382,8 +383,8 @@ Partial Public Class GXForce
             retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
-            ' The array needs at least two elements; a shorter one throws and ends as -9 after the
-            ' command has already been sent.
+            ' The array needs at least two elements; a shorter one throws and ends as -9 before the
+            ' command is sent.
             m_SetConfirmationBeep(0) = CInt(RespDataStr.Substring(10, 1))
             ' Offset 10 is the type, offset 11 the separator and offsets 12–13 the seconds in hex,
             ' so "1,1E" reads back as 1 and 30.
