@@ -489,7 +489,7 @@ Partial Public Class GXForce
         Dim ext As Integer = 0
         For j As Integer = 0 To IRDA_GETN - 1 Step recsize
             tmpAry = False '1.108
-            For i As Integer = 0 To recsize - 1
+            For i As Integer = j To Math.Min(j + recsize, IRDA_GETN) - 1
                 If DumpBinData(i) <> &HFF Then
                     tmpAry = True
                     Exit For
