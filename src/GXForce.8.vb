@@ -519,7 +519,7 @@ Partial Public Class GXForce
     Friend Overrides Function DownloadLogs() As Integer
         Dim Filename As String
         Filename = StartupDirectory & "\log\" & ValideName(SerialNo) & "_" & Model & m_TrendSuffix
-        DownloadLogs(Filename)
+        Return DownloadLogs(Filename)
     End Function
     Friend Overloads Function DownloadLogs(ByVal filename As String) As Integer
         Dim Text As String
