@@ -127,6 +127,7 @@ Partial Public Class GXForce
                                     End If
                                 Loop
                                 FileClose(sg)
+                                sg = 0
 
                             Else
                                 If Not NextOne(a, ff, pe, st1, lpVdata, oneSector, Vdata) Then
@@ -179,6 +180,7 @@ Partial Public Class GXForce
         Finally
             ' Runs on every exit, including the early one.
             FileClose(ff)
+            If sg <> 0 Then FileClose(sg)
 
         End Try
     End Function
@@ -262,7 +264,7 @@ Partial Public Class GXForce
                         tmpGasLists(id).Warning = -101
                     Else
                         num = g_ClsOther.code2ppm((vData(st + 16) * 256 + vData(st + 17)))
-                        tmpGasLists(id).Warning = num / (10 ^ GasLists(id).Points)
+                        tmpGasLists(id).Warning = num / (10 ^ tmpGasLists(id).Points)
                     End If
                 End If
 
@@ -278,7 +280,7 @@ Partial Public Class GXForce
                         tmpGasLists(id).Alarm = -101
                     Else
                         num = g_ClsOther.code2ppm((vData(st + 18) * 256 + vData(st + 19)))
-                        tmpGasLists(id).Alarm = num / (10 ^ GasLists(id).Points)
+                        tmpGasLists(id).Alarm = num / (10 ^ tmpGasLists(id).Points)
                     End If
                 End If
 
@@ -294,7 +296,7 @@ Partial Public Class GXForce
                         tmpGasLists(id).Stel = -101
                     Else
                         num = g_ClsOther.code2ppm((vData(st + 20) * 256 + vData(st + 21)))
-                        tmpGasLists(id).Stel = num / (10 ^ GasLists(id).Points)
+                        tmpGasLists(id).Stel = num / (10 ^ tmpGasLists(id).Points)
                     End If
                 End If
 
@@ -310,7 +312,7 @@ Partial Public Class GXForce
 
                     Else
                         num = g_ClsOther.code2ppm((vData(st + 22) * 256 + vData(st + 23)))
-                        tmpGasLists(id).Twa = num / (10 ^ GasLists(id).Points)
+                        tmpGasLists(id).Twa = num / (10 ^ tmpGasLists(id).Points)
                     End If
                 End If
 
@@ -336,7 +338,7 @@ Partial Public Class GXForce
 
                     Else
                         num = g_ClsOther.code2ppm((vData(st + 26) * 256 + vData(st + 27)))
-                        tmpGasLists(id).AlarmH = num / (10 ^ GasLists(id).Points)
+                        tmpGasLists(id).AlarmH = num / (10 ^ tmpGasLists(id).Points)
                     End If
                 End If
 
@@ -408,6 +410,7 @@ Partial Public Class GXForce
 
         If GetHeader Then
             tmpGasBase.SDMSerialNo = IIf(Trim(logStr(vData, st, 20)) = "", "--------------------", logStr(vData, st, 20))
+            st = st + 20
 
         End If
 
