@@ -276,6 +276,7 @@ Partial Public Class GXForce
                 ' After a failed read the connection is checked. If the device still answers and
                 ' is in use, the loop moves on to the next table without retrying the failed one.
                 If rtn <> 0 Then
+                    GasTable = rtn
                     'エラーリトライ
                     rtn = Cradle.DeviceConnectionConfirmRead
                     If rtn <> 0 _
