@@ -231,10 +231,12 @@ Public Class GhostSDM
 
                             Try
                                 g_MainForm.RefreshDeviceList()
-                                ' Exceptions from the download are swallowed without logging;
-                                ' only EnablePolling is restored.
+                                ' Exceptions from the download are logged, the status returns
+                                ' to Standby and EnablePolling is restored.
                                 Me.Device.DownloadLogs()
                             Catch ex As Exception
+                                g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
+                                If Not Me.Device Is Nothing Then Me.Device.Status = BaseDevice.EnumStatus.Standby
                             Finally
                                 Me.EnablePolling = True
                             End Try
@@ -315,6 +317,8 @@ Public Class GhostSDM
                                     Threading.Thread.Sleep(1000)
                                 End While
                             Catch ex As Exception
+                                g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
+                                If Not Me.Device Is Nothing Then Me.Device.Status = BaseDevice.EnumStatus.Standby
                             Finally
                                 Me.EnablePolling = True
                             End Try
@@ -476,8 +480,8 @@ Public Class GhostSDM
                             tm = Now
                             ts = tm.Subtract(TempDeviceOld.datetimeTmp)
 
-                            ' ts.Minutes ignores hours, so 1 h 5 min 3 s is logged as "05:03".
-                            g_AppLog.WriteLine(AppLog.EnumLogMode.DETAIL, "Download (" & TempDeviceOld.SerialNo & ") " & Format(ts.Minutes, "00") & ":" & Format(ts.Seconds, "00"))
+                            ' The total minutes are logged, so 1 h 5 min 3 s is logged as "65:03".
+                            g_AppLog.WriteLine(AppLog.EnumLogMode.DETAIL, "Download (" & TempDeviceOld.SerialNo & ") " & Format(Fix(ts.TotalMinutes), "00") & ":" & Format(ts.Seconds, "00"))
 
                             retVal = TempDeviceOld.BalvePompWrite(0)
 
@@ -595,11 +599,12 @@ Public Class GhostSDM
 
             Try
 
-                Dim searcher As New System.Management.ManagementObjectSearcher(serchStr, query)
+                Using searcher As New System.Management.ManagementObjectSearcher(serchStr, query)
+                Using results As System.Management.ManagementObjectCollection = searcher.Get()
 
                 ' クエリの実行結果を取得
                 ' "Dependent"に要素が格納されている
-                For Each mobj In searcher.Get()
+                For Each mobj In results
                     ' Dependent holds the device's WMI object path; uppercasing makes the ID
                     ' search case-insensitive.
                     strDeviceInstanceId = CType(mobj("Dependent"), String).ToUpper()
@@ -641,6 +646,8 @@ Public Class GhostSDM
                         End If
                     End If
                 Next
+                End Using
+                End Using
 
             Catch ex As System.UnauthorizedAccessException
                 g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, "Catch UnauthorizedAccessException")
