@@ -241,7 +241,7 @@ Partial Public Class NineK
         Dim strCmdData As String
 
         Try
-            m_BLE = 0
+            m_OG = Nothing
             m_CommTimeOut = g_Setting.TimeOutA
             strCmd = "OG"
             strCmdData = ""
@@ -370,7 +370,7 @@ Partial Public Class NineK
         Dim aCmds As Array
 
         Try
-            m_BLE = 0
+            m_AN.PanicOnOff = 0
             m_CommTimeOut = g_Setting.TimeOutA
             strCmd = "AN"
             strCmdData = ""
@@ -472,7 +472,7 @@ Partial Public Class NineK
         Dim strCmdData As String
 
         Try
-            m_BLE = 0
+            m_EB = Nothing
             m_CommTimeOut = g_Setting.TimeOutA
             strCmd = "EB"
             strCmdData = ""
@@ -677,7 +677,7 @@ Partial Public Class NineK
         Dim strCmdData As String
 
         Try
-            m_BuzzerSilence = 0
+            m_OH = Nothing
             m_CommTimeOut = g_Setting.TimeOutA
             strCmd = "OH"
             strCmdData = CStr(dat)
