@@ -369,7 +369,7 @@ Partial Public Class NineK
             Do
                 ' Two bytes of 238 mark the start of a record, and the byte at offset 4 gives its
                 ' type.
-                If b(idx) = 238 And b(idx + 1) = 238 Then
+                If idx < UBound(b) AndAlso b(idx) = 238 AndAlso b(idx + 1) = 238 Then
                     trg = b(idx + 4)
 
                     ' Types 0 and 64 start a new record. Any record still pending is inserted
@@ -430,7 +430,7 @@ Partial Public Class NineK
                                     ' Past the end of the buffer, NextOne supplies the next chunk.
                                     ' A byte of 255 is read as blank flash and is also skipped
                                     ' through NextOne.
-                                    If idx > UBound(b) Then
+                                    If idx >= UBound(b) Then
                                         If Not NextOne(retry, fnum, fSize, adrStartLint, idx, retval, b) Then
                                             Exit Do
                                         End If
@@ -442,6 +442,7 @@ Partial Public Class NineK
                                     End If
                                 Loop Until False
                                 FileClose(FileNum)
+                                FileNum = 0
                             Else
                                 If Not NextOne(retry, fnum, fSize, adrStartLint, idx, retval, b) Then
                                     Exit Do
@@ -483,6 +484,9 @@ Partial Public Class NineK
             logOleDB.RollbackSubTrans()
             Return -9
         Finally
+            If FileNum <> 0 Then
+                FileClose(FileNum)
+            End If
             FileClose(fnum)
         End Try
 
