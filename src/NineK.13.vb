@@ -99,7 +99,7 @@ Partial Public Class NineK
 				tmpGasLists(Idx).Warning = -101 'sNoAvail
 			Else
 				tmpVal = g_ClsOther.code2ppm(CDbl(vData(st + 16)) * 256 + vData(st + 17))
-				tmpGasLists(Idx).Warning = CSng(tmpVal / (10 ^ GasLists(Idx).Points))
+				tmpGasLists(Idx).Warning = CSng(tmpVal / (10 ^ tmpGasLists(Idx).Points))
 			End If
 			If vData(st + 18) = &HDD And vData(st + 19) = &HDD Then
 				tmpGasLists(Idx).Alarm = -10253
@@ -109,7 +109,7 @@ Partial Public Class NineK
 				tmpGasLists(Idx).Alarm = -101 'sNoAvail
 			Else
 				tmpVal = g_ClsOther.code2ppm(CDbl(vData(st + 18)) * 256 + vData(st + 19))
-				tmpGasLists(Idx).Alarm = CSng(tmpVal / (10 ^ GasLists(Idx).Points))
+				tmpGasLists(Idx).Alarm = CSng(tmpVal / (10 ^ tmpGasLists(Idx).Points))
 			End If
 			
 			If vData(st + 20) = &HDD And vData(st + 21) = &HDD Then
@@ -120,7 +120,7 @@ Partial Public Class NineK
 				tmpGasLists(Idx).Stel = -101 'sNoAvail
 			Else
 				tmpVal = g_ClsOther.code2ppm(CDbl(vData(st + 20)) * 256 + vData(st + 21))
-				tmpGasLists(Idx).Stel = CSng(tmpVal / (10 ^ GasLists(Idx).Points))
+				tmpGasLists(Idx).Stel = CSng(tmpVal / (10 ^ tmpGasLists(Idx).Points))
 			End If
 			If vData(st + 22) = &HDD And vData(st + 23) = &HDD Then
 				tmpGasLists(Idx).Twa = -10253
@@ -130,7 +130,7 @@ Partial Public Class NineK
 				tmpGasLists(Idx).Twa = -101 'sNoAvail
 			Else
 				tmpVal = g_ClsOther.code2ppm(CDbl(vData(st + 22)) * 256 + vData(st + 23))
-				tmpGasLists(Idx).Twa = CSng(tmpVal / (10 ^ GasLists(Idx).Points))
+				tmpGasLists(Idx).Twa = CSng(tmpVal / (10 ^ tmpGasLists(Idx).Points))
 			End If
 			
 			' Ratio is read only for %LEL gases; every other unit gets -10253 whatever the bytes
@@ -152,7 +152,7 @@ Partial Public Class NineK
 				tmpGasLists(Idx).AlarmH = -101 'sNoAvail
 			Else
 				tmpVal = g_ClsOther.code2ppm(CDbl(vData(st + 26)) * 256 + vData(st + 27))
-				tmpGasLists(Idx).AlarmH = CSng(tmpVal / (10 ^ GasLists(Idx).Points))
+				tmpGasLists(Idx).AlarmH = CSng(tmpVal / (10 ^ tmpGasLists(Idx).Points))
 			End If
 			tmpGasLists(Idx).Enabled = True
 			st = st + 28
@@ -215,6 +215,7 @@ Partial Public Class NineK
 		st += 1
 		If isSdmSampling Then
 			tmpGasBase.SDMSerialNo = IIf(Trim(logStr(vData, st, 20)) = "", "--------------------", logStr(vData, st, 20))
+			st += 20
 		End If
 		
 		' Optional IR blocks: tags &HA to &HF map to gases 0 to 5, six bytes each.
