@@ -440,7 +440,7 @@ L1:
                         .Min = (wVal / 10 ^ .Points) * Min
                 End Select         'MinValue
 
-                If Not (vData(st + 13) = &HDD And vData(st + 13) = &HDD) Then
+                If Not (vData(st + 13) = &HDD And vData(st + 14) = &HDD) Then
                     .MinDate = logDate(vData, st + 13)
                 Else
                     .MinDate = New Date(1900, 1, 1)
@@ -521,7 +521,7 @@ L1:
     Private Sub ClearEventBuffer()
         Dim x As Integer
         mDataCount = 0
-        For x = 0 To UBound(GasDatas) - 1
+        For x = 0 To UBound(GasDatas)
             GasDatas(x).SeqNo = 0
             GasDatas(x).Events = 0
             GasDatas(x).GasNo = 0
