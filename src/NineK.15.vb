@@ -18,7 +18,7 @@ Partial Public Class NineK
     ''' </summary>
     Private Sub ClearSettingBuffer()
         mSettingCnt = 0
-        For i As Integer = 0 To UBound(SettingDatas) - 1
+        For i As Integer = 0 To UBound(SettingDatas)
             SettingDatas(i).SeqNo = 0
             SettingDatas(i).ChangeDate = DEFAULT_DATE     '変更時の日付
             ' The parameter number is stored as the string "0".
@@ -31,7 +31,7 @@ Partial Public Class NineK
 
         ' A count of 0 marks the history as empty until setHistBuffer sets it to 1.
         mCount = 0
-        For GasCnt = 0 To UBound(GasDataHist, 1) - 1
+        For GasCnt = 0 To UBound(GasDataHist, 2) - 1
             For j As Integer = 0 To 5
                 GasDataHist(j, GasCnt).SeqNo = -1
                 GasDataHist(j, GasCnt).After = IGNORE_DATA
@@ -267,9 +267,10 @@ Partial Public Class NineK
                 GasDataHist(GasCnt, 0).IR_Hi_Unit = ""    '単位
             Next
         Catch ex As Exception
-            ' The exception is logged and not rethrown. The history may be partly filled while
-            ' mCount is already 1.
+            ' The exception is logged and not rethrown. The history is cleared again, so mCount is
+            ' 0 and no partly filled entry remains.
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
+            ClearHistBuffer()
         End Try
     End Sub
 
