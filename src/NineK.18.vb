@@ -225,7 +225,11 @@ Partial Public Class NineK
 
         Catch ex As Exception
             g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, ex.Message & vbNewLine & ex.StackTrace)
-            logOleDB.RollbackSubTrans()
+            If subtrans Then
+                logOleDB.RollbackSubTrans()
+            Else
+                logOleDB.RollbackTrans()
+            End If
             Return BaseDevice.enumResultsSet.ERR_SETUP_FILE
         Finally
             FileClose(fNo)
