@@ -693,7 +693,7 @@ Partial Public Class NineK
     End Function
     Public Overrides Function BalvePompWrite(ByVal value As Integer) As Integer
         ' The single-argument form sends LoHi 0.
-        BalvePompWrite(value, 0)
+        Return BalvePompWrite(value, 0)
     End Function
     Public Overrides Function BalvePompWrite(ByVal value As Integer, ByVal LoHi As Integer) As Integer
         Dim ret As Integer
@@ -876,8 +876,8 @@ Partial Public Class NineK
     End Function
 
     ''' <summary>
-    ''' Reads one event area, blocks sp to ep, made of lgSz-byte records. Returns False only when
-    ''' reading the last block fails, and True whenever that first read succeeds.
+    ''' Reads one event area, blocks sp to ep, made of lgSz-byte records. Returns False when
+    ''' a block read fails, and True when every read succeeds.
     ''' </summary>
     Private Function EventTypeData(ByVal sp As Integer, ByVal ep As Integer, ByVal lgSz As Integer) As Boolean
         Dim result As Boolean = False
@@ -895,10 +895,11 @@ Partial Public Class NineK
         Dim irtemp As Integer = inRecord(ep * IRDA_GETN, lgSz, False)
         If irtemp = 1 Then
             '完全未満（データの最終読み出し中にイベントが発生した）
-            GetBinDump2(mBinDumpPath, sp, ep, lgSz)
+            ret = GetBinDump2(mBinDumpPath, sp, ep, lgSz)
         Else
-            GetBinDump2(mBinDumpPath, sp, ep)
+            ret = GetBinDump2(mBinDumpPath, sp, ep)
         End If
+        If ret = False Then Return False
 
         '読み込み終了
         result = True
