@@ -265,7 +265,7 @@ Partial Public Class NineK
         Dim port As Short = -1
 
         If ch > m_SensorCmdCount - 1 Then
-            Return Nothing
+            Return -1
         Else
             If m_name.Read.Data(ch) <> "---" Then
                 port = ch
