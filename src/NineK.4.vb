@@ -298,7 +298,7 @@ Partial Public Class NineK
             m_CommTimeOut = g_Setting.TimeOutA
             Dim cmd As String = "PK"
             Dim r As String = "W"
-            Dim send As String = Hex(dat)
+            Dim send As String = dat
             Dim rcv As String = ""
             Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
             If ret <> 0 Then Return ret
@@ -340,15 +340,15 @@ Partial Public Class NineK
             Dim hantei As String = ""
             Dim comma As String = ""
             For i As Integer = 0 To SensorCmd7Count - 1
-                ' The values go out comma-separated, for example "1,0,1". The reply returns one
-                ' digit per sensor with no commas, starting at character 10.
+                ' The values go out comma-separated, for example "1,0,1". The reply echoes the
+                ' same comma-separated text, starting at character 10.
                 send &= comma & sensorPlusOne(i)
                 comma = ","
             Next
             Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, w, send, Chr(4), rcv, 10, "02")
             If ret <> 0 Then Return ret
             For i As Integer = 0 To SensorCmd7Count - 1
-                m_ZeroFollower.Read.Sensor(i) = CInt(rcv.Substring(10 + i, 1))
+                m_ZeroFollower.Read.Sensor(i) = CInt(rcv.Substring(10, send.Length).Split(","c)(i))
             Next
             Return 0
         Catch ex As Exception
@@ -367,7 +367,7 @@ Partial Public Class NineK
             Dim rcv As String = ""
             Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
             If ret <> 0 Then Return ret
-            For i As Integer = 0 To SensorCmd7Count
+            For i As Integer = 0 To SensorCmd7Count - 1
                 m_ZeroSuppress.Data(i) = CInt(rcv.Substring(10 + i, 1))
             Next
             Return 0
@@ -386,7 +386,7 @@ Partial Public Class NineK
             Dim rcv As String = ""
             Dim hantei As String = ""
             Dim comma As String = ""
-            For i As Integer = 0 To SensorCmdCount
+            For i As Integer = 0 To SensorCmd7Count - 1
                 send &= comma & sensorPlusOne(i)
                 comma = ","
             Next
@@ -404,8 +404,8 @@ Partial Public Class NineK
                 If cnt > g_Setting.MaxRetry Then Return -5
                 cnt += 1
             Loop
-            For i As Integer = 0 To SensorCmd7Count
-                m_ZeroSuppress.Data(i) = CInt(rcv.Substring(10 + i, 1))
+            For i As Integer = 0 To SensorCmd7Count - 1
+                m_ZeroSuppress.Data(i) = CInt(rcv.Substring(10, send.Length).Split(","c)(i))
             Next
             Return 0
         Catch ex As Exception
