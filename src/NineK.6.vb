@@ -502,7 +502,7 @@ Partial Public Class NineK
 
             For i = 0 To SensorCmd7Count - 1
 
-                m_CalGroup(i) = CInt(response_data.Substring(10 + i, 1))
+                m_CalGroup(i) = CInt(response_data.Substring(10, request_data.Length).Split(","c)(i))
 
             Next
 
