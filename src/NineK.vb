@@ -459,11 +459,9 @@ Partial Public Class NineK
                 ' check runs only while errStatus is still 0.
                 If retStr.Length < 10 Then
                     errStatus = -4
-                End If
-                If retStr.Substring(0, 1) <> STX Then
+                ElseIf retStr.Substring(0, 1) <> STX Then
                     errStatus = -4
-                End If
-                If retStr.Substring(0, 8) <> cmdstr.Substring(0, 8) Then
+                ElseIf retStr.Substring(0, 8) <> cmdstr.Substring(0, 8) Then
                     errStatus = -4
                 End If
             End If
