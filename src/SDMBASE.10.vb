@@ -57,7 +57,7 @@ Partial Public Class SDMBASE
 
             Ret = CylinderOrderCtrl("Z")
 
-            If Ret <> 0 Then Result = False
+            If Ret <> 0 Then m_PrepareResult = False : Return False
             Ret = CylinderOrderRead()
             If Ret <> 0 Then m_PrepareResult = False : Return False
 
