@@ -74,11 +74,13 @@ Partial Public Class SDMBASE
                                     g_MainForm.WriteLogList(1, lstrMessage)
                                 End If
 
-                                ' Exceptions from the download are dropped, and polling is
+                                ' Exceptions from the download are logged, and polling is
                                 ' turned back on in Finally whatever the outcome.
                                 Device.DownloadLogs()
 
                             Catch exp As Exception
+                                g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, exp.Message & ControlChars.NewLine & exp.StackTrace)
+                                If Not Device Is Nothing Then Device.Status = BaseDevice.EnumStatus.Standby
                             Finally
                                 'Enable SDMA Communication
                                 EnablePolling = True
@@ -241,6 +243,8 @@ Partial Public Class SDMBASE
                                     End If
                                 End While
                             Catch exp As Exception
+                                g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, exp.Message & ControlChars.NewLine & exp.StackTrace)
+                                If Not Device Is Nothing Then Device.Status = BaseDevice.EnumStatus.Standby
                             Finally
                                 'Enable SDMA Communication
                                 EnablePolling = True
@@ -252,6 +256,7 @@ Partial Public Class SDMBASE
                             Try
                                 blnResult = PrepareCZY()
                             Catch exp As Exception
+                                g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, exp.Message & ControlChars.NewLine & exp.StackTrace)
                             End Try
                         End If
                     Else
@@ -274,10 +279,13 @@ Partial Public Class SDMBASE
                                 End If
 
                                 CradleStatus = EnumStatus.STS_NORMAL
-                                ' Leaves the loop whether or not the power-off command
-                                ' succeeded, so polling for this cradle ends here; this and an
+                                ' Leaves the loop only when the power-off command succeeded,
+                                ' so polling for this cradle ends here; this and an
                                 ' exception reaching the outer handler are the only ways out.
-                                Exit While
+                                If lintErrCode = EnumError.NO_ERR Then
+                                    Exit While
+                                End If
+                                EnablePolling = True
                             Catch exp As Exception
                                 g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, exp.Message & ControlChars.NewLine & exp.StackTrace)
                             End Try
