@@ -1072,6 +1072,10 @@ Partial Public Class SDMBASE
             Dim ret As Integer
 
             ret = MakeCmdStrAndSendCmdStr(cmdStr, "R", "", CONTROLCODE.EOT, resData, "01")
+            If ret <> CMDEXECRESULT.SUCCESS Then
+                'cradle communication not successful
+                Return ret
+            End If
             ' Only the single character at index 10 is taken, so the count is one digit.
             ' m_SolenoidCount stays at the 0 set above unless IsNumericComma accepts that
             ' character.
