@@ -362,7 +362,7 @@ Partial Public Class SDMBASE
         For I = 0 To Device.IRDA_GETN - 1 Step recsize
             FindFULLData = False
             For idx = 0 To recsize - 1
-                If rByteData(idx) <> &HFFS Then
+                If rByteData(I + idx) <> &HFFS Then
                     FindFULLData = True
                     Exit For
                 End If
@@ -426,6 +426,12 @@ Partial Public Class SDMBASE
             SDMLogRead = 0
         Catch exp
             SDMLogRead = -9
+        Finally
+            If SW IsNot Nothing Then
+                SW.Close()
+            ElseIf FS IsNot Nothing Then
+                FS.Close()
+            End If
         End Try
     End Function
 
