@@ -398,9 +398,9 @@ Partial Public Class SDMBASE
 
             Return retVar
         Catch ex As Exception
-            ' After a logged exception, the function ends without a Return and yields the Single
-            ' default of 0, not 1.
+            ' After a logged exception, the function returns the neutral factor 1.
             g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, ex.StackTrace)
+            Return 1
         End Try
 
 
