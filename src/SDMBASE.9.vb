@@ -312,7 +312,9 @@ Partial Public Class SDMBASE
             End If
 
 
-            strA = Split(Value.Substring(10), ",")
+            Value = Value.Substring(10)
+            Value = Mid(Value, 1, Len(Value) - 4)
+            strA = Split(Value, ",")
             m_notice.Bump.OnOff = IIf(strA(0) = "1", True, False)
             m_notice.Bump.RemainingDays = strA(1)
             m_notice.Calibration.OnOff = IIf(strA(2) = "1", True, False)
