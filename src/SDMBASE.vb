@@ -371,8 +371,12 @@ Partial Public Class SDMBASE
             End If
         Catch ex As UnauthorizedAccessException
             g_AppLog.WriteLine(DockingE2.General.AppLog.EnumLogMode.RELEASE, "ReOpen fail A" & ipStr)
+            If Socket IsNot Nothing Then Socket.Close()
+            Socket = Nothing
         Catch ex As Exception
             g_AppLog.WriteLine(DockingE2.General.AppLog.EnumLogMode.RELEASE, "ReOpen fail B " & ipStr)
+            If Socket IsNot Nothing Then Socket.Close()
+            Socket = Nothing
         End Try
     End Sub
 
@@ -397,9 +401,9 @@ Partial Public Class SDMBASE
         Dim recvTime As Date
 
         Try
-            ' A failed connect is only logged by SocketOpen. Socket may then be set but
-            ' unconnected, and Send below throws outside any Try.
+            ' A failed connect is only logged by SocketOpen, which then leaves Socket as Nothing.
             If Socket Is Nothing Then SocketOpen()
+            If Socket Is Nothing Then Return -9
         Catch ex As Exception
             g_AppLog.WriteLine(DockingE2.General.AppLog.EnumLogMode.RELEASE, ex.Message & ControlChars.NewLine & ex.StackTrace)
             Return -9
@@ -430,8 +434,7 @@ Partial Public Class SDMBASE
                 fs = Nothing
             Catch ex As Exception
                 g_AppLog.WriteLine(DockingE2.General.AppLog.EnumLogMode.RELEASE, ex.Message & ControlChars.NewLine & ex.StackTrace)
-                ' A logging failure returns -9 even though the command was already sent.
-                Return -9
+                ' A logging failure does not stop the reply from being read.
             End Try
         End If
 
@@ -442,7 +445,7 @@ Partial Public Class SDMBASE
             recvStr = String.Empty
             retStr = ""
             ' Reads until the reply ends in ETB (&H17) or EOT (&H4), or the time limit passes.
-            ' Receive blocks, so the limit is checked only between reads. Running out of time
+            ' Each read waits only until the limit. Running out of time
             ' still returns 0 with a partial reply, which the caller's length and header checks
             ' then reject.
             Do While Now < timeLimit
@@ -451,6 +454,7 @@ Partial Public Class SDMBASE
                     Exit Do
                 End If
                 Threading.Thread.Sleep(10)
+                If Not Socket.Poll(CInt(Math.Max(0, (timeLimit - Now).TotalMilliseconds) * 1000), System.Net.Sockets.SelectMode.SelectRead) Then Exit Do
                 recvLen = Socket.Receive(buffer, buffer.Length, System.Net.Sockets.SocketFlags.None)
                 Debug.Print(CStr(recvLen))
                 recvStr = System.Text.Encoding.ASCII.GetString(buffer, 0, recvLen)
