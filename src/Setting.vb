@@ -1022,6 +1022,7 @@ Public Class Setting
                     ' 設定ファイルの存在チェック
                     If System.IO.File.Exists(sSettingFileName) = False Then
                         MakeCylinderListFile()
+                        WriteIniFile()
                         WriteSetting = 0 : Exit Function
                     End If
 
