@@ -466,7 +466,7 @@ Partial Public Class Welretro
         ' log\<serial>_<model><suffix> under the startup directory.
         Dim strSerialNO As String = modTrendFile.ValideName(Me.SerialNo)
         Dim filename As String = StartupDirectory & "\log\" & strSerialNO & "_" & Model & m_TrendSuffix
-        DownloadLogs(filename)
+        Return DownloadLogs(filename)
     End Function
 
 
