@@ -41,6 +41,7 @@ Partial Public Class Welretro
                     opendb = New General.OleDbCon((g_Setting.DataLocation), "<DB_PASSWORD>", 1000, 10)
                     drFound = False
                     readResult = CalibrationHistoryFileRead(cradle, calDatePc, opendb, FilePath, drFound)
+                    FlashMemoryPartRead = readResult
                 Catch ex As Threading.ThreadAbortException
                     g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, "FlashMemoryPartRead 1")
                     g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, ex.Message & vbNewLine & ex.StackTrace)
@@ -175,6 +176,7 @@ Partial Public Class Welretro
                                 Loop
 
                                 FileClose(hfileT)
+                                hfileT = 0
                             Else
                                 If Not NextOne(scnt, hfile, addr2, searchAdr, idx, len, Data) Then Exit Do
                             End If
@@ -208,6 +210,7 @@ Partial Public Class Welretro
         Finally
             ' The dump file is closed on every path, including the early exit.
             FileClose(hfile)
+            If hfileT <> 0 Then FileClose(hfileT)
         End Try
     End Function
     '''-----------------------------------------------------------------------------------
@@ -243,7 +246,7 @@ Partial Public Class Welretro
                     id = vData(st) - 66
                     tmpGasBase.Sampling = 1
                     aH = True
-                Case &H20, &H21, &H22, &H23, &H24, &H25
+                Case &H22, &H23, &H24, &H25, &H26, &H27
                     id = vData(st) - 34
                 Case Else
                     Exit While
@@ -293,7 +296,7 @@ Partial Public Class Welretro
                 tmpGasLists(id).Warning = -101
             Else
                 tmpV = g_ClsOther.code2ppm(vData(st + 16) * 256 + vData(st + 17))
-                tmpGasLists(id).Warning = tmpV / (Math.Pow(10, GasLists(id).Points))
+                tmpGasLists(id).Warning = tmpV / (Math.Pow(10, tmpGasLists(id).Points))
             End If
 
             If vData(st + 18) = &HDD And vData(st + 19) = &HDD Then
@@ -304,7 +307,7 @@ Partial Public Class Welretro
                 tmpGasLists(id).Alarm = -101
             Else
                 tmpV = g_ClsOther.code2ppm(vData(st + 18) * 256 + vData(st + 19))
-                tmpGasLists(id).Alarm = tmpV / (Math.Pow(10, GasLists(id).Points))
+                tmpGasLists(id).Alarm = tmpV / (Math.Pow(10, tmpGasLists(id).Points))
             End If
 
             If vData(st + 20) = &HDD And vData(st + 21) = &HDD Then
@@ -315,7 +318,7 @@ Partial Public Class Welretro
                 tmpGasLists(id).Stel = -101
             Else
                 tmpV = g_ClsOther.code2ppm(vData(st + 20) * 256 + vData(st + 21))
-                tmpGasLists(id).Stel = tmpV / (Math.Pow(10, GasLists(id).Points))
+                tmpGasLists(id).Stel = tmpV / (Math.Pow(10, tmpGasLists(id).Points))
             End If
 
             If vData(st + 22) = &HDD And vData(st + 23) = &HDD Then
@@ -326,7 +329,7 @@ Partial Public Class Welretro
                 tmpGasLists(id).Twa = -101
             Else
                 tmpV = g_ClsOther.code2ppm(vData(st + 22) * 256 + vData(st + 23))
-                tmpGasLists(id).Twa = tmpV / (Math.Pow(10, GasLists(id).Points))
+                tmpGasLists(id).Twa = tmpV / (Math.Pow(10, tmpGasLists(id).Points))
             End If
 
             ' Ratio is only decoded for %LEL channels and otherwise stored as -121. The FE FE and
@@ -346,7 +349,7 @@ Partial Public Class Welretro
                 tmpGasLists(id).AlarmH = -101
             Else
                 tmpV = g_ClsOther.code2ppm(vData(st + 26) * 256 + vData(st + 27))
-                tmpGasLists(id).AlarmH = tmpV / (Math.Pow(10, GasLists(id).Points))
+                tmpGasLists(id).AlarmH = tmpV / (Math.Pow(10, tmpGasLists(id).Points))
             End If
 
             tmpGasLists(id).Enabled = True
@@ -410,6 +413,7 @@ Partial Public Class Welretro
         st = st + 1
         If aH Then
             tmpGasBase.SDMSerialNo = IIf(Trim(logStr(vData, st, 20)) = "", "--------------------", logStr(vData, st, 20))
+            st = st + 20
         End If
         ' IR entries are tagged 0A–0F for channels 0–5 and take 6 bytes each: full scale, change
         ' value, then a format byte laid out like the channel one.
