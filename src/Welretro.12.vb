@@ -589,7 +589,7 @@ LogInterval_SetTrailer_Next:
         Dim index As Integer
 
         mDataCount = 0
-        For index = 0 To UBound(GasDatas) - 1
+        For index = 0 To UBound(GasDatas)
             GasDatas(index).SeqNo = 0
             GasDatas(index).Events = 0
             GasDatas(index).GasNo = 0
