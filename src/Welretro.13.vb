@@ -13,7 +13,7 @@ Partial Public Class Welretro
         ' A zero count makes the buffer read as empty whatever the entries still hold.
         mSettingCnt = 0
 
-        For ch = 0 To UBound(SettingDatas) - 1
+        For ch = 0 To UBound(SettingDatas)
             SettingDatas(ch).SeqNo = 0
             SettingDatas(ch).ChangeDate = #1/1/1900#
             SettingDatas(ch).Pno = 0
@@ -29,7 +29,7 @@ Partial Public Class Welretro
         ' -101 marks an unset numeric field and 1900-01-01 an unset date throughout this class;
         ' SeqNo uses -1 instead.
         mCount = 0
-        For gNo = 0 To UBound(GasDataHist) - 1
+        For gNo = 0 To UBound(GasDataHist, 2) - 1
             For ps = 0 To 5
                 GasDataHist(ps, gNo).SeqNo = -1
                 GasDataHist(ps, gNo).After = -101
@@ -243,13 +243,13 @@ Partial Public Class Welretro
         ' A gas with no port leaves the buffer unchanged. Only row 0 is written.
         If port <> -1 Then
             ' 校正後の値を設定する
-            GasDataHist(port, 0).After = after_result
+            GasDataHist(gasNo, 0).After = after_result
 
             ' 校正前の濃度を設定する
-            GasDataHist(port, 0).Before = before_concentration
+            GasDataHist(gasNo, 0).Before = before_concentration
 
             ' 判定
-            GasDataHist(port, 0).BumpJudge = CInt(judge)
+            GasDataHist(gasNo, 0).BumpJudge = CInt(judge)
         End If
     End Sub
 
