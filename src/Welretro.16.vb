@@ -306,6 +306,9 @@ Partial Public Class Welretro
             g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, ex.Message + vbCrLf + ex.StackTrace)
 
             logOleDB.RollbackSubTrans()
+            If subtrans = False Then
+                logOleDB.RollbackTrans()
+            End If
 
             ' -9 tells the caller it failed; 0 means success.
             Return -9
