@@ -935,6 +935,7 @@ Partial Public Class Welretro
                         ' -9 marks a failure of the database block itself. The outer handler
                         ' uses -10 for other exceptions.
                         ret = -9
+                        getAllParameter = ret
                         ' Exit Function still runs the Finally below, which disconnects.
                         ' Leaving the SyncLock releases the lock.
                         Exit Function
@@ -969,11 +970,11 @@ Partial Public Class Welretro
                 Dim span As TimeSpan = Now.Subtract(datetimeTmp)
                 g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, "E " & Now)
 
-                ' Only the Minutes and Seconds components of the span are printed. A download
-                ' of 1 h 5 min 7 s appears as 05:07.
+                ' The total minutes and the Seconds component of the span are printed. A download
+                ' of 1 h 5 min 7 s appears as 65:07.
                 g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, "Download DM->PC (" _
                     & Trim(SerialNo) & ") " _
-                    & Format(span.Minutes(), "00") _
+                    & Format(Fix(span.TotalMinutes), "00") _
                     & ":" & Format(span.Seconds(), "00"))
 
             End If
