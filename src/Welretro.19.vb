@@ -55,17 +55,18 @@ Partial Public Class Welretro
         ret = Cradle.CradleLEDWrite(BaseCradle.EnumLED.BLINK_ORANGE, BaseCradle.EnumLEDPosition.CAL)
         ' ret is an Integer, so comparing it with False means any nonzero return code counts as a
         ' failure.
-        If ret <> False Then strDetectMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(Cradle.Address))
+        If ret <> False Then strDetectMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(Cradle.Address)) : g_MainForm.WriteLogList(1, strDetectMessage)
 
         ret = Cradle.CradleLEDWrite(BaseCradle.EnumLED.BLINK_ORANGE, BaseCradle.EnumLEDPosition.BUMP)
-        If ret <> False Then strDetectMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(Cradle.Address))
+        If ret <> False Then strDetectMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(Cradle.Address)) : g_MainForm.WriteLogList(1, strDetectMessage)
         ret = StationIDRead(True)
-        If ret <> False Then strDetectMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(Cradle.Address))
+        If ret <> False Then strDetectMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(Cradle.Address)) : g_MainForm.WriteLogList(1, strDetectMessage)
         ret = UserIDRead(True)
-        If ret <> False Then strDetectMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(Cradle.Address))
+        If ret <> False Then strDetectMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(Cradle.Address)) : g_MainForm.WriteLogList(1, strDetectMessage)
         ret = ManufactureNumberRead()
         If ret <> False Then
             strDetectMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(Cradle.Address))
+            g_MainForm.WriteLogList(1, strDetectMessage)
         Else
             ' datetimeTmp is stamped only when the manufacture number read returned 0.
             datetimeTmp = Now()
@@ -95,7 +96,7 @@ Partial Public Class Welretro
 
 
         ret = Cradle.FlowValueThresholdRead()
-        If ret <> False Then strDetectMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(Cradle.Address))
+        If ret <> False Then strDetectMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(Cradle.Address)) : g_MainForm.WriteLogList(1, strDetectMessage)
 
         ' The cradle error state is cleared only after all the reads above have run, whatever
         ' their return codes were.
