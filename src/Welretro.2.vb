@@ -260,6 +260,7 @@ Partial Public Class Welretro
     ''' </summary>
     Friend Function GasTable() As Integer
         Dim ret As Integer
+        Dim firstRet As Integer = 0
         Dim i, j As Integer
 
         For i = 0 To Me.SensorCount - 1
@@ -268,12 +269,15 @@ Partial Public Class Welretro
             For j = 1 To 29
                 ret = ReadGasTable(i, j)
                 ' Exit For leaves only the inner loop, so the next sensor is still read, and
-                ' the returned code is that of the last read made.
-                If ret <> 0 Then Exit For
+                ' the code of the first failed read is returned.
+                If ret <> 0 Then
+                    If firstRet = 0 Then firstRet = ret
+                    Exit For
+                End If
             Next
         Next
 
-        Return ret
+        Return firstRet
     End Function
 #End Region
 
