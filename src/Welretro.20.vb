@@ -165,7 +165,7 @@ Partial Public Class Welretro
 
     Private Function ch2port(ByVal ch As Short) As Short
         Dim port As Short = -1
-        If ch > m_SensorCmdCount - 1 Then Exit Function
+        If ch > m_SensorCmdCount - 1 Then Return port
         ' For a channel inside the sensor count, a name of "---" gives -1. Any other name maps
         ' the channel to the same number as its port.
         If m_name.Read.Data(ch) <> "---" Then
@@ -340,7 +340,7 @@ Partial Public Class Welretro
             Sense = 2
         End If
 
-        For i = 0 To UBound(LIData, 2) - 1
+        For i = 0 To UBound(LIData, 2)
             ' InStr returns a 1-based position, or 0 when the text is absent. Any occurrence
             ' of CO-H2 counts, not only an exact name.
             If InStr(LIData(Sense, i).Name, "CO-H2") Then
@@ -362,7 +362,7 @@ Partial Public Class Welretro
         Dim i As Integer
 
         GetTableNByName = 1
-        For i = 0 To UBound(LIData, 2) - 1
+        For i = 0 To UBound(LIData, 2)
             If GasName = LIData(GasIndex, i).Name AndAlso
                     AllGasData.Read.FullScale(GasIndex) = LIData(GasIndex, i).FullScale AndAlso
                     AllGasData.Read.Unit(GasIndex) = LIData(GasIndex, i).Unit Then
@@ -381,7 +381,7 @@ Partial Public Class Welretro
         Get
             Dim bExit As Boolean = False
             GetTableNo = 0
-            For i As Integer = 0 To UBound(LIData, 2) - 1
+            For i As Integer = 0 To UBound(LIData, 2)
                 If AllGasData.Read.GasName(GasIndex) = LIData(GasIndex, i).Name AndAlso
                  AllGasData.Read.FullScale(GasIndex) = LIData(GasIndex, i).FullScale AndAlso
                  AllGasData.Read.Unit(GasIndex) = LIData(GasIndex, i).Unit Then
