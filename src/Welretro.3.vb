@@ -50,8 +50,8 @@ Partial Public Class Welretro
     End Function
 
     ''' <summary>
-    ''' Reads every point from "@" (64) to "J" (74), eleven in all. resultCode is overwritten on
-    ''' each pass, so only the last point's code is returned and an earlier failure is not reported.
+    ''' Reads every point from "@" (64) to "J" (74), eleven in all. The first nonzero code ends
+    ''' the reads and is returned.
     ''' </summary>
     Friend Function CurveData() As Integer
         Dim ii As Integer
@@ -60,6 +60,9 @@ Partial Public Class Welretro
 
         For ii = Asc("@") To Asc("J")
             resultCode = ReadCurveData(ii)
+            If resultCode <> 0 Then
+                Return resultCode
+            End If
         Next
 
 
