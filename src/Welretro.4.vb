@@ -691,19 +691,19 @@ Partial Public Class Welretro
             End If
             For cnt = 0 To SensorCmdCount - 1
                 For Assign = 1 To 2
-                    item = ReadData.Substring(10 + ((Assign - 1) * 9), 8).Trim
+                    item = ReadData.Substring(10 + (cnt * 27) + ((Assign - 1) * 9), 8).Trim
                     ' The first two fields are prefixed with "&H" before conversion, so they are
                     ' taken as hexadecimal text. The third field below is taken as a signed
                     ' decimal with any leading "+" removed.
-                    m_ZeroCalibration.Read.SensorValue(cnt * 2 + Assign - 1) = CSngComma("&H" & item)
+                    m_ZeroCalibration.Read.SensorValue(cnt * 3 + Assign - 1) = CSngComma("&H" & item)
                 Next Assign
                 ' The third field of each sensor is read after the inner loop ends, when Assign is
                 ' 3.
-                item = ReadData.Substring(10 + ((Assign - 1) * 9), 8).Trim
+                item = ReadData.Substring(10 + (cnt * 27) + ((Assign - 1) * 9), 8).Trim
                 If item.Substring(0, 1) = "+" Then
                     item = item.Substring(1)
                 End If
-                m_ZeroCalibration.Read.SensorValue(cnt * 2 + Assign - 1) = CSngComma(item)
+                m_ZeroCalibration.Read.SensorValue(cnt * 3 + Assign - 1) = CSngComma(item)
             Next cnt
             Return 0
         Catch ex As Exception
