@@ -714,7 +714,8 @@ Partial Public Class Welretro
     End Property
     Public Function SetConfirmationBeepRead() As Integer
         Try
-            m_ConfirmationBeep.Read = 0
+            m_SetConfirmationBeep(0) = 0
+            m_SetConfirmationBeep(1) = 0
             m_CommTimeOut = g_Setting.TimeOutA
 
             Dim CMD As String = "XB"
