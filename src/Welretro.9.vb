@@ -525,7 +525,7 @@ Partial Public Class Welretro
             Dim findD As Boolean = False
             For i As Integer = 0 To recsize - 1
                 ' A record counts as empty only when every one of its recsize bytes is &HFF.
-                If b(i) <> &HFF Then
+                If b(r + i) <> &HFF Then
                     findD = True
                     Exit For
                 End If
@@ -563,7 +563,7 @@ Partial Public Class Welretro
             retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             If retStrRead.Substring(10, 1) = Chr(6) Then
-                m_DataLogClear.Complete = False
+                m_DataLogClear.Complete = True
             End If
             ret = 0
         Catch ex As Exception
