@@ -206,6 +206,7 @@ Partial Public Class Welretro
     m_lastinterval.SerialNo = ""
 
     For cnt2 = 0 To 1
+    For cnt1 = 0 To 30
       LIData(cnt2, cnt1).Name3 = "***"
       LIData(cnt2, cnt1).Name = "**********"
       ' -101 is the same value AllGasDataRead stores for the full scale and resolution of an
@@ -228,6 +229,7 @@ Partial Public Class Welretro
       LIData(cnt2, cnt1).TWAHiLimit = -101
       LIData(cnt2, cnt1).CalLoLimit = -101
       LIData(cnt2, cnt1).CalHiLimit = -101
+    Next
     Next
 
     For cnt1 = 0 To LP_IsobutaneNO.Length - 1
@@ -344,14 +346,12 @@ Partial Public Class Welretro
       If ret = 0 Then
         If retStr.Length < 10 Then
           ret = -4
-        End If
-        If retStr.Substring(0, 1) <> STX Then
+        ElseIf retStr.Substring(0, 1) <> STX Then
           ret = -4
-        End If
         ' The header check compares the first eight characters: STX, device id "00", the channel
         ' and a two-letter command with its comma. The reply must echo the same device, channel
         ' and command, or it is treated as a header error (-4).
-        If retStr.Substring(0, 8) <> cmdStr.Substring(0, 8) Then
+        ElseIf retStr.Substring(0, 8) <> cmdStr.Substring(0, 8) Then
           ret = -4
         End If
       End If
@@ -444,7 +444,7 @@ Partial Public Class Welretro
         Return ret
       End If
       If i > 1 Then
-        mdlCalibrationStation.g_MainForm.WriteLogList(2, "#" & chnl & " [ " & cmd & " " & subcmd & " (" & i & ") ]")
+        mdlCalibrationStation.g_MainForm.WriteLogList(2, "#" & Cradle.CommPort & " [ " & cmd & " " & subcmd & " (" & i & ") ]")
       End If
 
       mdlCalibrationStation.g_MainForm.SetPortSignal = True
