@@ -265,6 +265,10 @@ Public Class ctrlCylinder
             End If
 
             cmbICbase.SelectedIndex = sdm.Inlet(3)
+            m_Inlet(0) = cmbICgas1.SelectedIndex
+            m_Inlet(1) = cmbICgas2.SelectedIndex
+            m_Inlet(2) = cmbICgas3.SelectedIndex
+            m_Inlet(3) = cmbICbase.SelectedIndex
         Else
             ' In the common branch, m_Inlet is loaded from the common settings before the lists
             ' are set.
@@ -332,9 +336,11 @@ Public Class ctrlCylinder
         Index = dgvCylinder.CurrentRow.Index
         Dim ValueString As String = IIf(dgvCylinder.Item(e.ColumnIndex, e.RowIndex).Value Is DBNull.Value, "", dgvCylinder.Item(e.ColumnIndex, e.RowIndex).Value)
 
+        If e.ColumnIndex >= 7 AndAlso e.ColumnIndex <= 10 AndAlso ValueString = g_ClsAppMessage.GetMessage("String544") Then ValueString = "0"
+
         ValueTar = m_Cylinder(Index)
 
-        ' Any conversion failure, such as CInt on the not-entered text or on an empty string, goes
+        ' Any conversion failure, such as CInt on an empty string, goes
         ' to the catch and leaves m_Cylinder(Index) unchanged, yet m_IsModify below is still set.
         Try
             Select Case e.ColumnIndex
@@ -520,6 +526,7 @@ Public Class ctrlCylinder
                     ValueTar.unit = dgvGas.Item(e.ColumnIndex, e.RowIndex).Value
 
                 Case 4  '允差
+                    If ValueString = g_ClsAppMessage.GetMessage("String544") Then ValueString = "0"
                     ValueInt = CInt(ValueString)
                     ' An allowance of 0 means not set; otherwise it must be 10 to 50.
                     If ValueInt <> 0 And Not (ValueInt >= 10 AndAlso ValueInt <= 50) Then
@@ -603,6 +610,8 @@ Public Class ctrlCylinder
                 Case Else
 
             End Select
+            RemoveHandler editControl.KeyPress, AddressOf Me.GasCheckKey
+            RemoveHandler editControl.Validating, AddressOf Me.dgvGas_Validating
             AddHandler editControl.KeyPress, AddressOf Me.GasCheckKey
             AddHandler editControl.Validating, AddressOf Me.dgvGas_Validating
         End If
@@ -676,7 +685,7 @@ Public Class ctrlCylinder
                 ' IsMatch takes the bracketed list as the input and the typed character as the
                 ' pattern, so this tests whether that character occurs in the list. "." is escaped
                 ' first so that it matches only a literal dot.
-                If System.Text.RegularExpressions.Regex.IsMatch("[" & strSingle & "]", strKey) Or KeyAsc = 8 Then
+                If (InStr(strSingle, e.KeyChar) > 0 AndAlso System.Text.RegularExpressions.Regex.IsMatch("[" & strSingle & "]", strKey)) Or KeyAsc = 8 Then
                     If Len(sender.text) > 9 And KeyAsc <> 8 Then
                         e.KeyChar = ""
                         e.Handled = True
@@ -696,7 +705,7 @@ Public Class ctrlCylinder
                 strKey = e.KeyChar
                 If strKey = "." Then strKey = System.Text.RegularExpressions.Regex.Escape(".")
 
-                If System.Text.RegularExpressions.Regex.IsMatch("[" & strSingle & "]", strKey) Or KeyAsc = 8 Then
+                If (InStr(strSingle, e.KeyChar) > 0 AndAlso System.Text.RegularExpressions.Regex.IsMatch("[" & strSingle & "]", strKey)) Or KeyAsc = 8 Then
                     ' Allowance text is limited to 3 digits.
                     If Len(sender.text) > 2 And KeyAsc <> 8 Then
                         e.KeyChar = ""
@@ -821,6 +830,8 @@ Public Class ctrlCylinder
 
                 Case Else
             End Select
+            RemoveHandler editControl.KeyPress, AddressOf CylinderCheckKey
+            RemoveHandler editControl.Validating, AddressOf dgvCylinder_Validating
             AddHandler editControl.KeyPress, AddressOf CylinderCheckKey
             AddHandler editControl.Validating, AddressOf dgvCylinder_Validating
         End If
@@ -927,7 +938,7 @@ Public Class ctrlCylinder
                 If strKey = "." Then strKey = System.Text.RegularExpressions.Regex.Escape(".")
 
 
-                If InStr(strSingle, strKey) > 0 AndAlso Not System.Text.RegularExpressions.Regex.IsMatch("[" & strSingle & "]", strKey) Then
+                If Not (InStr(strSingle, strKey) > 0 AndAlso System.Text.RegularExpressions.Regex.IsMatch("[" & strSingle & "]", strKey)) AndAlso KeyAsc <> 8 Then
                     e.KeyChar = ""
                     e.Handled = True
                     Beep()
@@ -1032,7 +1043,9 @@ Public Class ctrlCylinder
         dgvCylinder.Item(0, mRow).Value = mRow + 1
 
         If dgvCylinder.Item(4, dgvCylinder.RowCount - 1).Value Is Nothing Then
-            dgvCylinder.Item(4, dgvCylinder.RowCount - 1).Value = False
+            m_DoNotExec = True
+            dgvCylinder.Item(4, dgvCylinder.RowCount - 1).Value = DBNull.Value
+            m_DoNotExec = False
         End If
     End Sub
 
@@ -1153,7 +1166,7 @@ Public Class ctrlCylinder
 
                 ' A named cylinder with no date gets today's date, so the expiry check below has a
                 ' value to colour.
-                If dgvCylinder.Item(4, mRow).Value Is DBNull.Value Then
+                If dgvCylinder.Item(4, mRow).Value Is DBNull.Value OrElse Trim(dgvCylinder.Item(4, mRow).Value & "") = "" Then
                     '設定使用日Cylinder log Date
                     dgvCylinder.Item(4, mRow).Value = Format(Today(), "Short Date")
                 End If
