@@ -125,7 +125,7 @@ Partial Public Class frmCertificate
 
         ' After every switch, the 8 pt menu font overwrites any font given to txt1st to txt3rd by
         ' fontall.
-        Dim smallFont As System.Drawing.Font = New Font(SystemInformation.MenuFont.Name, 8, FontStyle.Regular)
+        Static smallFont As System.Drawing.Font = New Font(SystemInformation.MenuFont.Name, 8, FontStyle.Regular)
         txt1st.Font = smallFont
         txt2nd.Font = smallFont
         txt3rd.Font = smallFont
