@@ -510,7 +510,7 @@ Partial Public Class frmCertificate
     ''' certificate.
     ''' </summary>
     Private Sub btnCylinder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCylinder.Click
-        Dim Gascylinder As New frmCylinderGas
+        Using Gascylinder As New frmCylinderGas
         Dim GasPartnumber As String
         Dim gasbestbefore As String
         Dim BestBeforeDate As Date
@@ -550,6 +550,7 @@ Partial Public Class frmCertificate
             & Format(BestBeforeDate, "d ""de"" MMMM ""de"" yyyy")
             Thread.CurrentThread.CurrentCulture = New CultureInfo(curCul)
         Next i
+        End Using
 
     End Sub
 
