@@ -102,6 +102,7 @@ Public Class frmCylinderGas
         m_IsModify = False
         CtrlCylinder.IsModify = False
 
+        DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
 
     End Sub
