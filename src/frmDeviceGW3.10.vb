@@ -44,7 +44,8 @@ Partial Public Class frmDeviceGW3
         OFD.RestoreDirectory = True
 
         If OFD.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-            Dim F As StreamReader = IO.File.OpenText(OFD.FileName)
+            Dim F As StreamReader = New StreamReader(OFD.FileName, System.Text.Encoding.Default)
+            Try
             ' The grid and combo are emptied before reading, so the file replaces the list rather
             ' than adding to it.
             dgvUser.Rows.Clear()
@@ -55,6 +56,7 @@ Partial Public Class frmDeviceGW3
                 If line Is Nothing Then Exit Do
 
                 token = line.Split(separator())
+                If token.Length < 2 Then Continue Do
                 dgvUser.Rows.Add()
                 ' Column 0 is renumbered from 1 here, so the file's first field on each line is
                 ' discarded.
@@ -71,7 +73,9 @@ Partial Public Class frmDeviceGW3
                 ' Stops after 128 rows even if the file has more lines.
                 If r > 127 Then Exit Do
             Loop
-            F.Close()
+            Finally
+                F.Close()
+            End Try
             Dim OnlyDisplay As Boolean = True
             Dim Quotes As Boolean = True
             For i = 0 To dgvUser.Rows.Count - 1
@@ -100,7 +104,7 @@ Partial Public Class frmDeviceGW3
         Dim OnlyDisplay As Boolean = True
         Dim Quotes As Boolean = True
         'Check valid character
-        Str = Strings.Left(sender.Item(ColIndex, RowIndex).Value, 16)
+        Str = sender.Item(ColIndex, RowIndex).Value
 
         If Not checkE2string(Str, OnlyDisplay, Quotes) Then
             sender.Item(ColIndex, RowIndex).Style.BackColor = Color.Red
@@ -151,6 +155,7 @@ Partial Public Class frmDeviceGW3
             Exit Sub
         Else
             Me.Cursor = Cursors.WaitCursor
+            Try
 
             Device = DirectCast(g_Cradles.DeviceBySerialNo(txtHeaderSerialNo.Text, txtHeaderModel.Text), GW3)
             ' Only a return of 0 leads to writing EEPROM, waiting and rereading the parameters;
@@ -170,7 +175,11 @@ Partial Public Class frmDeviceGW3
             End If
 
             ToEditMode()
-            Me.Cursor = Cursors.Default
+            Catch ex As Exception
+                MsgBox(ex.Message)
+            Finally
+                Me.Cursor = Cursors.Default
+            End Try
         End If
     End Sub
 
@@ -201,6 +210,7 @@ Partial Public Class frmDeviceGW3
                     ToEditMode()
                 End If
             Catch ex As Exception
+                MsgBox(ex.Message)
             Finally
                 ' Runs even if the restore fails or throws, so the cursor is always reset and the
                 ' device list refreshed.
