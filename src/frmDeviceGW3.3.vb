@@ -40,9 +40,9 @@ Partial Public Class frmDeviceGW3
         RefreshDevice()
 
         initSensor()
-        ' Needs row 0 and column 1 to exist. If initSensor left the grid empty, this throws
-        ' out of Load.
-        dgvSensor.CurrentCell = dgvSensor(1, 0)
+        ' Needs row 0 and column 1 to exist. If initSensor left the grid empty, no cell is
+        ' selected.
+        If dgvSensor.Rows.Count > 0 Then dgvSensor.CurrentCell = dgvSensor(1, 0)
 
         Me.Icon = New Icon(Application.StartupPath + "\bmp\GW3.ico")
 
