@@ -249,7 +249,13 @@ Partial Public Class frmDeviceGW3
             '測定中かもしれないので、パネルの表示は行わずに
             'ポーリングがきれいに終了するまで待つ（強制end)
             oCradle.Cradle.EnablePolling = False
-            InsertCommentLog()
+            m_SaveDevice = oCradle
+            If InsertCommentLog() <> 0 Then
+                mesg = g_ClsAppMessage.GetMessage("Message567")
+                MessageBox.Show(mesg, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                oCradle.Cradle.EnablePolling = True
+                Return
+            End If
 
             ' The write itself is deferred to tmrSave so the waiting form can appear before the UI
             ' thread blocks.
@@ -305,6 +311,8 @@ Partial Public Class frmDeviceGW3
 
     End Function
 
+    Private m_SaveDevice As BaseDevice
+
     Private Sub tmrSave_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrSave.Tick
         Try
             Dim mesg As String
@@ -322,7 +330,9 @@ Partial Public Class frmDeviceGW3
 
             '!!＊＊＊＊ 20100316 追加　datetime problem 
             '測定終了から自動OFFタイマーをスタートする
-            oCradle.AutoPowerOffTime = Now.AddSeconds(g_Setting.WaitingTimeForAutoPowerOff)
+            If oCradle IsNot Nothing Then
+                oCradle.AutoPowerOffTime = Now.AddSeconds(g_Setting.WaitingTimeForAutoPowerOff)
+            End If
 
             If ret <> 0 Then
                 ' Each known write error code maps to its own message.
@@ -350,7 +360,7 @@ Partial Public Class frmDeviceGW3
             m_IsModify = False
             m_IsModifyComment = False
 
-            oCradle.Cradle.EnablePolling = True
+            m_SaveDevice.Cradle.EnablePolling = True
 
             Me.Close()
         Catch oExcept As Exception
