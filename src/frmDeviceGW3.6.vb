@@ -72,7 +72,7 @@ Partial Public Class frmDeviceGW3
                     alarm_array(j) = -121
                 End If
             Next
-            dev.FirstAlarmWrite(alarm_array)
+            ret = dev.FirstAlarmWrite(alarm_array)
             If ret <> 0 Then
                 Return -1
             End If
@@ -85,7 +85,7 @@ Partial Public Class frmDeviceGW3
                     alarm_array(j) = -121
                 End If
             Next
-            dev.SecondAlarmWrite(alarm_array)
+            ret = dev.SecondAlarmWrite(alarm_array)
             If ret <> 0 Then
                 Return -1
             End If
@@ -98,7 +98,7 @@ Partial Public Class frmDeviceGW3
                     alarm_array(j) = -121
                 End If
             Next
-            dev.ThirdAlarmWrite(alarm_array)
+            ret = dev.ThirdAlarmWrite(alarm_array)
             If ret <> 0 Then
                 Return -1
             End If
@@ -111,7 +111,7 @@ Partial Public Class frmDeviceGW3
                     alarm_array(j) = -121
                 End If
             Next
-            dev.STELAlarmWrite(alarm_array)
+            ret = dev.STELAlarmWrite(alarm_array)
             If ret <> 0 Then
                 Return -1
             End If
@@ -124,7 +124,7 @@ Partial Public Class frmDeviceGW3
                     alarm_array(j) = -121
                 End If
             Next
-            dev.TWAAlarmWrite(alarm_array)
+            ret = dev.TWAAlarmWrite(alarm_array)
             If ret <> 0 Then
                 Return -1
             End If
@@ -607,6 +607,7 @@ Partial Public Class frmDeviceGW3
             Return 0
         Catch ex As Exception
             g_AppLog.WriteLine(AppLog.EnumLogMode.Release, ex.Message & vbCrLf & ex.StackTrace)
+            Return -1
         Finally
             ' log_obj is Nothing until the database step starts. Early returns therefore skip
             ' Disconnect, and every later path reaches it.
