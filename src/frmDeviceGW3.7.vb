@@ -107,6 +107,7 @@ Partial Public Class frmDeviceGW3
         dlg.Message2 = message
         dlg.CloseSecond = 10
         dlg.ShowDialog(Me)
+        dlg.Dispose()
         ' The flags are cleared so the form closes with no pending edits recorded.
         m_IsModify = False
         m_IsModifyComment = False
