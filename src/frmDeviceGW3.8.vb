@@ -113,7 +113,7 @@ Partial Public Class frmDeviceGW3
                     Case 6
                         ' The calibration group is checked against the letters A to E offered by
                         ' cmbCalGrp.
-                        If InStr("ABCDE", strData) Then
+                        If Len(strData) = 1 AndAlso InStr("ABCDE", strData) > 0 Then
                             sender.text = strData
                         Else
                             e.Cancel = True
