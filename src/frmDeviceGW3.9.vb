@@ -410,7 +410,7 @@ Partial Public Class frmDeviceGW3
 
     Private Sub btnStationExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStationExport.Click
         Dim a As String
-        Dim sd As SaveFileDialog = New SaveFileDialog()
+        Using sd As SaveFileDialog = New SaveFileDialog()
         Dim fs As FileStream
         Dim sr1 As System.IO.StreamWriter
         Dim i As Integer
@@ -435,10 +435,11 @@ Partial Public Class frmDeviceGW3
             MsgBox("Export Complete")
 
         End If
+        End Using
     End Sub
 
     Private Sub btnStationImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStationImport.Click
-        Dim fd As OpenFileDialog = New OpenFileDialog()
+        Using fd As OpenFileDialog = New OpenFileDialog()
         Dim tmp As String
         Dim tmpS() As String
         Dim sr1 As System.IO.StreamReader
@@ -450,7 +451,8 @@ Partial Public Class frmDeviceGW3
         fd.RestoreDirectory = True
 
         If fd.ShowDialog() = DialogResult.OK Then
-            sr1 = System.IO.File.OpenText(fd.FileName)
+            sr1 = New System.IO.StreamReader(fd.FileName, System.Text.Encoding.Default)
+            Try
 
             dgvStation.Rows.Clear()
             cmbStationID.Items.Clear()
@@ -461,6 +463,7 @@ Partial Public Class frmDeviceGW3
                 If tmp Is Nothing Then Exit Do
 
                 tmpS = tmp.Split(CChar(separator()))
+                If tmpS.Length < 2 Then Continue Do
 
                 dgvStation.Rows.Add()
                 ' The number in the file is discarded and rows are renumbered from 1.
@@ -477,7 +480,9 @@ Partial Public Class frmDeviceGW3
                 If i > 127 Then Exit Do
             Loop
 
-            sr1.Close()
+            Finally
+                sr1.Close()
+            End Try
             Dim m_valS As Boolean = True
             Dim m_valE As Boolean = True
 
@@ -498,6 +503,7 @@ Partial Public Class frmDeviceGW3
             m_IsModify = True
             m_StationIDRead = True
         End If
+        End Using
     End Sub
 
 #End Region ' Member Functions
