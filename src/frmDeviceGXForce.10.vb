@@ -6,7 +6,7 @@ Partial Public Class frmDeviceGXForce
         Dim file As System.IO.FileStream
         Dim m_CSV As StreamWriter
 
-        Dim sfDialog As New SaveFileDialog
+        Using sfDialog As New SaveFileDialog
         Dim i As Integer
         Dim szLine As String
 
@@ -30,12 +30,13 @@ Partial Public Class frmDeviceGXForce
             MsgBox("Export Complete")
         End If
 
+        End Using
     End Sub
 
     Private Sub btnUserImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUserImport.Click
         Dim sLine As String
         Dim arrayStr1() As String
-        Dim oFile As OpenFileDialog = New OpenFileDialog
+        Using oFile As OpenFileDialog = New OpenFileDialog
         Dim stmRdr As StreamReader
         oFile.InitialDirectory = StartupDirectory
         oFile.Filter = "All files (*.*)|*.*|Comma separated (*.csv)|*.csv"
@@ -43,19 +44,21 @@ Partial Public Class frmDeviceGXForce
         oFile.RestoreDirectory = True
 
         If oFile.ShowDialog() = DialogResult.OK Then
-            stmRdr = File.OpenText(oFile.FileName)
+            stmRdr = New StreamReader(oFile.FileName, System.Text.Encoding.Default)
 
             dgvUser.Rows.Clear()
             cmbUserID.Items.Clear()
 
             Dim i As Integer = 0
             Dim j As Integer
+            Try
             While True
                 ' Column 0 of each line is ignored and rows are renumbered from 1, so the file's
                 ' own numbering has no effect.
                 sLine = stmRdr.ReadLine
                 If sLine Is Nothing Then Exit While
                 arrayStr1 = sLine.Split(separator)
+                If arrayStr1.Length < 2 Then Continue While
 
                 dgvUser.Rows.Add()
                 dgvUser.Item(0, i).Value = i + 1
@@ -72,7 +75,9 @@ Partial Public Class frmDeviceGXForce
                 ' At most 128 lines are loaded (rows 0 to 127); the rest of the file is not read.
                 If i > 127 Then Exit While
             End While
+            Finally
             stmRdr.Close()
+            End Try
 
             'validity check
             Dim onlyDisplay As Boolean = True
@@ -95,13 +100,14 @@ Partial Public Class frmDeviceGXForce
             m_IsModify = True
             m_UserIDRead = True
         End If
+        End Using
     End Sub
 
     Private Sub dgvStationUser_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvUser.CellEndEdit, dgvStation.CellEndEdit
         Dim s As String
 
-        ' Only the first 16 characters are checked.
-        s = Strings.Left(sender.Item(e.ColumnIndex, e.RowIndex).Value, 16)
+        ' The whole value is checked, including its length.
+        s = sender.Item(e.ColumnIndex, e.RowIndex).Value
         Dim onlyDisplay = True
         Dim quotes = True
         If Not checkE2string(s, onlyDisplay, quotes) Then
@@ -119,6 +125,9 @@ Partial Public Class frmDeviceGXForce
     Private Sub dgvStationUser_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgvUser.EditingControlShowing, dgvStation.EditingControlShowing
         If sender.CurrentCell.ColumnIndex = 1 And e.Control IsNot Nothing Then
             Dim tbx As TextBox = CType(e.Control, TextBox)
+            RemoveHandler tbx.KeyPress, AddressOf StationUserChrCheck
+            RemoveHandler tbx.TextChanged, AddressOf lblSpaceCountUpdate
+            RemoveHandler tbx.LostFocus, AddressOf lblSpaceCountClear
             AddHandler tbx.KeyPress, AddressOf StationUserChrCheck
             AddHandler tbx.TextChanged, AddressOf lblSpaceCountUpdate
             AddHandler tbx.LostFocus, AddressOf lblSpaceCountClear
@@ -203,8 +212,9 @@ Partial Public Class frmDeviceGXForce
                 ToEditMode()
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         Finally
-            ' Any exception is swallowed, but the cursor is always restored and the device list
+            ' Any exception is reported, and the cursor is always restored and the device list
             ' refreshed.
             Me.Cursor = Cursors.Default
 
