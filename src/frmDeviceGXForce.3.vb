@@ -61,8 +61,8 @@ Partial Public Class frmDeviceGXForce
         '---------------------------------------------------------------------------
         Call initSensor()
         Call HCAlias(m_HcIndex)
-        ' Needs at least one grid row from initSensor; with an empty grid this index throws.
-        dgvSensor.CurrentCell = dgvSensor(1, 0)
+        ' Needs at least one grid row from initSensor, so it is skipped when the grid is empty.
+        If dgvSensor.Rows.Count > 0 Then dgvSensor.CurrentCell = dgvSensor(1, 0)
 
         Me.Icon = New Icon(Application.StartupPath & "\bmp\GX-Force.ico")
         ' The window title is the device serial number.
