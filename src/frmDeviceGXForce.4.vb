@@ -380,6 +380,7 @@ Partial Public Class frmDeviceGXForce
                 chkLongEnagy.Visible = False
             Else
                 'long energy   
+                chkLongEnagy.Visible = True
                 chkLongEnagy.Checked = CInt(ds.GetValue(ds.GetOrdinal("GT")))
             End If
 
@@ -546,6 +547,7 @@ Partial Public Class frmDeviceGXForce
             LP_IsobutaneNo(d) = gxf.LP_IsobutaneNO(d)
         Next d
 
+        d = 1
         Do While InStr(Sstr, vbNewLine)
             i = InStr(Sstr, vbNewLine)
             buf = Mid(Sstr, 1, i - 1)
