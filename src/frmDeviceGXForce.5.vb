@@ -512,10 +512,16 @@ Partial Public Class frmDeviceGXForce
             Cursor.Current = Cursors.WaitCursor
             ' Polling stays off for the whole write. tmrSave_Tick turns it back on afterwards.
             dev.Cradle.EnablePolling = False
+            m_SaveDevice = dev
 
             'Insert CommentLog
             '----------------------------------------------------------------------
-            InsertCommentLog()
+            If InsertCommentLog() <> 0 Then
+                msg = g_ClsAppMessage.GetMessage("Message567")
+                MessageBox.Show(msg, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                dev.Cradle.EnablePolling = True
+                Exit Sub
+            End If
 
             '----------------------------------------------------------------------
             '書き込み中
@@ -581,14 +587,17 @@ Partial Public Class frmDeviceGXForce
     '----------------------------------------------------------------------
     'データを書き込み
     '----------------------------------------------------------------------
+    Private m_SaveDevice As BaseDevice
+
     Private Sub tmrSave_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrSave.Tick
+        Dim dev As BaseDevice = Nothing
         Try
 
             ' The timer is stopped first so the write runs once per OK press, even if the write
             ' takes longer than the interval.
             tmrSave.Enabled = False
 
-            Dim dev As BaseDevice = g_Cradles.DeviceBySerialNo(txtHeaderSerialNo.Text, txtHeaderModel.Text)
+            dev = g_Cradles.DeviceBySerialNo(txtHeaderSerialNo.Text, txtHeaderModel.Text)
             Dim msg As String
 
             msg = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message082"), Trim(txtHeaderSerialNo.Text), "", "")
@@ -599,7 +608,9 @@ Partial Public Class frmDeviceGXForce
 
             ' The auto power-off deadline restarts from now, so the detector stays on for
             ' WaitingTimeForAutoPowerOff seconds after the write.
-            dev.AutoPowerOffTime = Now.AddSeconds(g_Setting.WaitingTimeForAutoPowerOff)
+            If dev IsNot Nothing Then
+                dev.AutoPowerOffTime = Now.AddSeconds(g_Setting.WaitingTimeForAutoPowerOff)
+            End If
 
             If Not intResult = 0 Then
                 ' Results -1, -2 and -3 each have their own error message.
@@ -631,11 +642,18 @@ Partial Public Class frmDeviceGXForce
             m_IsModify = False
             m_IsModifyComment = False
             ' Turns back on the polling that btnOK_Click switched off before the write.
-            dev.Cradle.EnablePolling = True
+            m_SaveDevice.Cradle.EnablePolling = True
             Me.Close()
 
         Catch ex As Exception
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
+
+            If m_fmWaiting IsNot Nothing Then
+                m_fmWaiting.Dispose()
+            End If
+            If m_SaveDevice IsNot Nothing Then
+                m_SaveDevice.Cradle.EnablePolling = True
+            End If
 
             Dim strMessage As String = g_ClsAppMessage.GetMessage("Message000")
             MessageBox.Show(strMessage, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
