@@ -650,6 +650,9 @@ Partial Public Class frmDeviceGXForce
                     System.Windows.Forms.Application.DoEvents()
                 Loop Until Now > adtLogReadTo
 
+                ' From here on, a failure counts as a database failure.
+                res_code = -9
+
                 ' Locks on an interned string literal. Any SyncLock elsewhere in the process on
                 ' the same literal text waits on this one.
                 SyncLock "<db-password>"
@@ -716,6 +719,9 @@ Partial Public Class frmDeviceGXForce
 
             Catch ex As Exception
                 g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
+                If res_code = 0 Then
+                    res_code = -1
+                End If
             Finally
                 If Not cDB Is Nothing Then
                     cDB.Disconnect()
