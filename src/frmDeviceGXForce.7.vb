@@ -137,6 +137,7 @@ Partial Public Class frmDeviceGXForce
         frmTimingEjectMsg.CloseSecond = 10
 
         Call frmTimingEjectMsg.ShowDialog(Me)
+        frmTimingEjectMsg.Dispose()
 
         ' Both flags are cleared so the form closes with nothing pending. The edits are not
         ' written anywhere.
@@ -409,16 +410,17 @@ Partial Public Class frmDeviceGXForce
 
     Private Sub nudCalInterval_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles nudCalInterval.Validating, nudNoticeInterval.Validating
         Dim strErrMsg As String
-        If g_ClsOther.IsAlphaNumeric(nudCalInterval.Text, 4) = 0 Then
+        Dim nudTarget As NumericUpDown = CType(sender, NumericUpDown)
+        If g_ClsOther.IsAlphaNumeric(nudTarget.Text, 4) = 0 Then
             strErrMsg = g_ClsAppMessage.GetMessage("Message073")
             MessageBox.Show(strErrMsg, Application.ProductName, _
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
-            nudCalInterval.Text = nudCalInterval.Minimum
+            nudTarget.Text = nudTarget.Minimum
             e.Cancel = True
-        ElseIf CInt(nudCalInterval.Text) < nudCalInterval.Minimum Then
-            nudCalInterval.Text = nudCalInterval.Minimum
-        ElseIf CInt(nudCalInterval.Text) > nudCalInterval.Maximum Then
-            nudCalInterval.Text = nudCalInterval.Maximum
+        ElseIf CInt(nudTarget.Text) < nudTarget.Minimum Then
+            nudTarget.Text = nudTarget.Minimum
+        ElseIf CInt(nudTarget.Text) > nudTarget.Maximum Then
+            nudTarget.Text = nudTarget.Maximum
         End If
 
     End Sub
