@@ -112,7 +112,7 @@ Partial Public Class frmDeviceGXForce
                         sender.Text = "*****"
                     End If
                 ElseIf iCol = 6 Then
-                    If InStr("ABCDE", NewValue) <> 0 Then
+                    If Len(NewValue) = 1 AndAlso InStr("ABCDE", NewValue) <> 0 Then
                         sender.Text = NewValue
                     Else
                         e.Cancel = True
@@ -330,6 +330,7 @@ Partial Public Class frmDeviceGXForce
             d = e.Control
             ' The editing control is treated as a TextBox; its Validating event runs the range and
             ' format checks for the grid.
+            RemoveHandler d.Validating, AddressOf dgvSensor_Validating
             AddHandler d.Validating, AddressOf dgvSensor_Validating
         End If
     End Sub
