@@ -389,7 +389,7 @@ Partial Public Class frmDeviceGXForce
             m_StationIDRead = True
         Catch ex As Exception
             g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, ex.Message & vbNewLine & ex.StackTrace)
-            Db.RollbackTrans()
+            If Db IsNot Nothing Then Db.RollbackTrans()
         Finally
 
             If Db IsNot Nothing Then
@@ -432,7 +432,7 @@ Partial Public Class frmDeviceGXForce
 
         Catch ex As Exception
             g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, ex.Message & vbNewLine & ex.StackTrace)
-            Db.RollbackTrans()
+            If Db IsNot Nothing Then Db.RollbackTrans()
         Finally
 
             If Db IsNot Nothing Then
@@ -451,7 +451,7 @@ Partial Public Class frmDeviceGXForce
     '-----------------------------------------------------------------------------
     Private Sub btnStationExport_Click(sender As Object, e As EventArgs) Handles btnStationExport.Click
         Dim sDate As String
-        Dim dlg = New SaveFileDialog
+        Using dlg = New SaveFileDialog
         dlg.InitialDirectory = StartupDirectory
         dlg.Filter = "All files (*.*)|*.*|Comma separated (*.csv)|*.csv"
         dlg.FilterIndex = 2
@@ -471,6 +471,7 @@ Partial Public Class frmDeviceGXForce
             MsgBox("Export Complete")
         End If
 
+        End Using
     End Sub
 
     '-----------------------------------------------------------------------------
@@ -482,7 +483,7 @@ Partial Public Class frmDeviceGXForce
         Dim sDate As String
         Dim sVal() As String
 
-        Dim dlg = New OpenFileDialog
+        Using dlg = New OpenFileDialog
         dlg.InitialDirectory = StartupDirectory
         dlg.Filter = "All files (*.*)|*.*|Comma separated (*.csv)|*.csv"
         dlg.FilterIndex = 2
@@ -490,7 +491,8 @@ Partial Public Class frmDeviceGXForce
 
         If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Dim fs As StreamReader = _
-            System.IO.File.OpenText(dlg.FileName)
+            New StreamReader(dlg.FileName, System.Text.Encoding.Default)
+            Try
             dgvStation.Rows.Clear()
             cmbStationID.Items.Clear()
 
@@ -498,11 +500,12 @@ Partial Public Class frmDeviceGXForce
             Do While True
                 sDate = fs.ReadLine
                 If sDate Is Nothing Then Exit Do
-                ' Field 0 of each line is dropped and rows are renumbered from 1. Every line needs
-                ' at least one separator, or sVal(1) throws. Fields after the second are joined
+                ' Field 0 of each line is dropped and rows are renumbered from 1. A line without
+                ' a separator is skipped. Fields after the second are joined
                 ' back with the separator, so a name that contains it survives a round trip. With
                 ' a comma separator, a first line "7,AB,C" becomes row 1 named "AB,C".
                 sVal = sDate.Split(separator())
+                If sVal.Length < 2 Then Continue Do
                 dgvStation.Rows.Add()
                 dgvStation.Item(0, i).Value = i + 1
                 dgvStation.Item(1, i).Value = sVal(1)             'Aug/24,2021
@@ -515,7 +518,9 @@ Partial Public Class frmDeviceGXForce
                 ' Import stops after 128 lines, and the rest of the file is not read.
                 If i > 127 Then Exit Do
             Loop
+            Finally
             fs.Close()
+            End Try
 
             For i = 0 To dgvStation.Rows.Count - 1
                 Const Alpha As Boolean = True
@@ -538,6 +543,7 @@ Partial Public Class frmDeviceGXForce
             m_StationIDRead = True
         End If
 
+        End Using
     End Sub
 
 #End Region
