@@ -39,8 +39,10 @@ Partial Public Class frmDeviceWelretro
 
         Call RefreshDevice()
         Call initSensor()
-        ' At least one row must exist here. Column 1 is Warning, the first value column.
-        dgvSensor.CurrentCell = dgvSensor.Item(1, 0)
+        ' The grid is empty when the sensor read failed. Column 1 is Warning, the first value column.
+        If dgvSensor.Rows.Count > 0 Then
+            dgvSensor.CurrentCell = dgvSensor.Item(1, 0)
+        End If
         Icon = New System.Drawing.Icon(Application.StartupPath & "\bmp\04.ico")
         Me.Text = Me.txtHeaderSerialNo.Text
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
