@@ -17,6 +17,8 @@ Partial Public Class frmDeviceWelretro
 
 	''待機中フォーム
 
+	Private m_SaveDevice As BaseDevice
+
 
 	''' <summary>
 	''' Stationデータの設定
@@ -441,8 +443,15 @@ Partial Public Class frmDeviceWelretro
                     ' Polling stays off for the whole write; tmrSave_Tick turns it back on after
                     ' the save and result message.
                     dev.Cradle.EnablePolling = False
+                    m_SaveDevice = dev
 
-                    InsertCommentLog()
+                    If Not InsertCommentLog() = 0 Then
+                        'コメントログの書き込みに失敗しました。
+                        msg = g_ClsAppMessage.GetMessage("Message567")
+                        MessageBox.Show(msg, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        dev.Cradle.EnablePolling = True
+                        Exit Sub
+                    End If
 
                     '待機中表示
                     m_fmWaiting = New frmWaiting
@@ -543,7 +552,7 @@ Partial Public Class frmDeviceWelretro
             m_fmWaiting.Dispose()
 
 			'電源OFFまでの時間更新
-            Device.AutoPowerOffTime = Now.AddSeconds(g_Setting.WaitingTimeForAutoPowerOff)
+            If Not Device Is Nothing Then Device.AutoPowerOffTime = Now.AddSeconds(g_Setting.WaitingTimeForAutoPowerOff)
 
             If Not Res = 0 Then
                 ' -1 means the device was unplugged during the write, -2 means it is measuring,
@@ -576,7 +585,7 @@ Partial Public Class frmDeviceWelretro
 			m_IsModifyComment = False
 			' Polling is turned back on after both success and error results before the form
 			' closes.
-			Device.Cradle.EnablePolling = True
+			m_SaveDevice.Cradle.EnablePolling = True
 
 			Me.Close()
 
