@@ -55,7 +55,7 @@ Partial Public Class frmDeviceWelretro
                         arrH(op) = -121
                     End If
                 Next
-                Call dev.FirstAlarmWrite(arrH)
+                intStatus = dev.FirstAlarmWrite(arrH)
                 If intStatus <> 0 Then Return -1
 
                 '       Alarm2
@@ -66,7 +66,7 @@ Partial Public Class frmDeviceWelretro
                         arrH(op) = -121
                     End If
                 Next
-                Call dev.SecondAlarmWrite(arrH)
+                intStatus = dev.SecondAlarmWrite(arrH)
                 If intStatus <> 0 Then Return -1
 
                 '       Alarm3
@@ -77,7 +77,7 @@ Partial Public Class frmDeviceWelretro
                         arrH(op) = -121
                     End If
                 Next
-                Call dev.ThirdAlarmWrite(arrH)
+                intStatus = dev.ThirdAlarmWrite(arrH)
                 If intStatus <> 0 Then Return -1
 
                 '       STEL
@@ -88,7 +88,7 @@ Partial Public Class frmDeviceWelretro
                         arrH(op) = -121
                     End If
                 Next
-                Call dev.STELAlarmWrite(arrH)
+                intStatus = dev.STELAlarmWrite(arrH)
                 If intStatus <> 0 Then Return -1
                 '       TWA
                 For op = 0 To SensorCount - 1
@@ -98,7 +98,7 @@ Partial Public Class frmDeviceWelretro
                         arrH(op) = -121
                     End If
                 Next
-                Call dev.TWAAlarmWrite(arrH)
+                intStatus = dev.TWAAlarmWrite(arrH)
                 If intStatus <> 0 Then Return -1
 
                 '       AutoCal
@@ -518,6 +518,7 @@ Partial Public Class frmDeviceWelretro
 
             Catch exp As Exception
                 g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, exp.Message & ControlChars.CrLf & exp.StackTrace)
+                Return -1
             Finally
                 ' db2 exists only after the database step has begun. Earlier exits have nothing to
                 ' disconnect.
