@@ -137,6 +137,7 @@ Partial Public Class frmDeviceWelretro
             .CloseSecond = 10
             .ShowDialog(Me)
         End With
+        frm.Dispose()
 
         ' Cleared before Close, so anything checking these flags while closing sees no pending
         ' edits.
@@ -419,20 +420,20 @@ Partial Public Class frmDeviceWelretro
         Dim strMessage As String
 
         '-- 正常に入力されているかどうかチェック
-        If g_ClsOther.IsAlphaNumeric(Me.nudCalInterval.Text, 4) = False Then
+        If g_ClsOther.IsAlphaNumeric(sender.Text, 4) = False Then
             strMessage = g_ClsAppMessage.GetMessage("Message073")
             Call MessageBox.Show(strMessage, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Me.nudCalInterval.Text = Me.nudCalInterval.Minimum
+            sender.Text = sender.Minimum
             e.Cancel = True
             Exit Sub
         End If
 
         ' Numbers out of range are clamped to Minimum or Maximum with no message and without
         ' cancelling.
-        If CInt(Me.nudCalInterval.Text) < Me.nudCalInterval.Minimum Then
-            Me.nudCalInterval.Text = Me.nudCalInterval.Minimum
-        ElseIf CInt(Me.nudCalInterval.Text) > Me.nudCalInterval.Maximum Then
-            Me.nudCalInterval.Text = Me.nudCalInterval.Maximum
+        If CInt(sender.Text) < sender.Minimum Then
+            sender.Text = sender.Minimum
+        ElseIf CInt(sender.Text) > sender.Maximum Then
+            sender.Text = sender.Maximum
         End If
     End Sub
 
