@@ -131,9 +131,9 @@ Partial Public Class frmDeviceWelretro
                     End If
                 Else
                     If mCol = 6 Then
-                        ' Column 6 accepts any text found inside "ABCDE", matched
-                        ' case-sensitively, so "B" passes and "F" or "b" is refused.
-                        If InStr("ABCDE", Wstr) <> 0 Then
+                        ' Column 6 accepts a single letter found inside "ABCDE", matched
+                        ' case-sensitively, so "B" passes and "F", "b" or "AB" is refused.
+                        If Len(Wstr) = 1 AndAlso InStr("ABCDE", Wstr) <> 0 Then
                             sender.text = Wstr
                         Else
                             e.Cancel = True
