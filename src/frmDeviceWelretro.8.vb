@@ -526,7 +526,7 @@ Partial Public Class frmDeviceWelretro
         Open.RestoreDirectory = True
         If Open.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             Dim sr As System.IO.StreamReader
-            sr = System.IO.File.OpenText(Open.FileName)
+            sr = New System.IO.StreamReader(Open.FileName, System.Text.Encoding.Default)
             dgvStation.Rows.Clear()
             cmbStationID.Items.Clear()
 
@@ -542,8 +542,11 @@ Partial Public Class frmDeviceWelretro
                 End If
                 ' The first field is dropped and the row number is rebuilt as i + 1. Any fields
                 ' after the second are joined back with the separator, so an ID that contains the
-                ' separator survives intact. A line without a separator throws on stArray(1).
+                ' separator survives intact. A line without a separator is skipped.
                 stArray = st.Split(separator)
+                If stArray.Length < 2 Then
+                    Continue Do
+                End If
                 dgvStation.Rows.Add()
                 dgvStation.Item(0, i).Value = i + 1
                 dgvStation.Item(1, i).Value = stArray(1)
