@@ -18,7 +18,7 @@ Partial Public Class frmDeviceWelretro
         Dim I, J As Integer
 
         '①ファイルOpen
-        Dim dlg As OpenFileDialog = New OpenFileDialog()
+        Using dlg As OpenFileDialog = New OpenFileDialog()
         dlg.InitialDirectory = StartupDirectory
         dlg.Filter = "All files (*.*)|*.*|Comma separated (*.csv)|*.csv"
         dlg.FilterIndex = 2
@@ -27,9 +27,10 @@ Partial Public Class frmDeviceWelretro
         If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
             Dim filereader As System.IO.StreamReader
-            ' File.OpenText reads the file as UTF-8; any character outside the allowed ASCII set
-            ' later fails checkE2string and the cell turns red.
-            filereader = System.IO.File.OpenText(dlg.FileName)
+            ' The file is read in the system ANSI code page the export writes; any character outside
+            ' the allowed ASCII set later fails checkE2string and the cell turns red.
+            filereader = New System.IO.StreamReader(dlg.FileName, System.Text.Encoding.Default)
+            Try
             ' The grid and the combo box are cleared first, so an import replaces the previous
             ' list instead of appending to it.
             dgvUser.Rows.Clear() 'AY923560	Welretro(Form1)セル遷移処理追加
@@ -44,11 +45,12 @@ Partial Public Class frmDeviceWelretro
                 Else
                     'csvのデータを分割
                     RName = strfilename.Split(CChar(separator))
+                    If RName.Length < 2 Then Continue Do
 
                     dgvUser.Rows.Add()
                     dgvUser(0, I).Value = I + 1
                     ' The first CSV field is dropped and the ID starts at field 1. A line without
-                    ' the separator has no RName(1) and throws IndexOutOfRangeException.
+                    ' the separator has no RName(1) and is skipped above.
                     dgvUser(1, I).Value = RName(1)
 
                     ' Fields 2 onward are joined back with the separator, so an ID that contains
@@ -66,7 +68,9 @@ Partial Public Class frmDeviceWelretro
                     Exit Do
                 End If
             Loop
+            Finally
             filereader.Close()
+            End Try
 
             '③(pwd24が1の場合、)ID,Name,PW表示禁止文字チェック/黄色表示
             Dim CheckBothQuotes As Boolean = True
@@ -90,6 +94,7 @@ Partial Public Class frmDeviceWelretro
             m_UserIDRead = True '// So that the user ID isn't reset when showing one item. N.B. もっとスマートな方法を思いつくまで、緊急避難的な措置です。 2009.09.12
 
         End If
+        End Using
     End Sub
 
     Private Sub dgvStationUser_CellEndEdit(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvUser.CellEndEdit, dgvStation.CellEndEdit
@@ -97,8 +102,8 @@ Partial Public Class frmDeviceWelretro
         Const Space1stOK As Boolean = True
         Dim strTmp As String
 
-        ' Only the first 16 characters are checked; the cell value itself is not truncated.
-        strTmp = Strings.Left(CType(sender.Item(e.ColumnIndex, e.RowIndex).Value, String), 16)
+        ' The whole cell value is checked; the cell value itself is not truncated.
+        strTmp = CType(sender.Item(e.ColumnIndex, e.RowIndex).Value, String)
 
         If checkE2string(strTmp, CheckBothQuotes, Space1stOK) = False Then 'OY124587	DT900一般情報特記対応一式 追加
             sender.Item(e.ColumnIndex, e.RowIndex).Style.BackColor = System.Drawing.Color.Red
@@ -194,7 +199,7 @@ Partial Public Class frmDeviceWelretro
         Dim Errorflg As Boolean = False
         Dim ClickTime As DateTime
 
-        ' The empty Catch discards any exception. No error reaches the user, and the Finally block
+        ' The Catch shows any exception to the user, and the Finally block
         ' still runs.
         Try
             '[Message 661]The current ETV setting of '* * * * * * ' will be returned to the default value. Is this OK? 
@@ -223,6 +228,7 @@ Partial Public Class frmDeviceWelretro
                 ToEditMode()
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         Finally
             Me.Cursor = Cursors.Default
             ' This also runs when the user cancels, because the Return at the prompt still passes
