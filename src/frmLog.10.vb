@@ -67,6 +67,7 @@ Partial Public Class frmLog
         Dim sModel As String = Trim(lvwHistory.SelectedItems(0).SubItems(4).Text)
 
         Dim oleDbConn As OleDbCon = Nothing
+        Dim bUpdating As Boolean = False
         Try
             oleDbConn = New OleDbCon(g_Setting.DataLocation, "YOUR_DB_PASSWORD", 1000, 10)
 
@@ -136,6 +137,7 @@ Partial Public Class frmLog
             lhdHeader.Humidity = CStr(oData.GetValue(oData.GetOrdinal("HUMIDITY")) / 100)
 
             lhdHeader.lvwSensor.BeginUpdate()
+            bUpdating = True
             lhdHeader.lvwSensor.Clear()
 
 
@@ -242,8 +244,10 @@ Partial Public Class frmLog
                 lhdHeader.AlarmJudge = "*****"
                 lhdHeader.BuzzerJudge = "*****"
             End If
+            rdCal.Close()
 
             lhdHeader.lvwSensor.EndUpdate()
+            bUpdating = False
             oData.Close()
             lhdHeader.btnPrint.Enabled = True
 
@@ -257,6 +261,9 @@ Partial Public Class frmLog
             Next nJdx
 
         Catch ex As Exception
+            If bUpdating Then
+                lhdHeader.lvwSensor.EndUpdate()
+            End If
             MsgBox(ex.StackTrace)
         Finally
             ' The connection is closed whether the load succeeded or failed.
