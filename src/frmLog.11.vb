@@ -924,7 +924,7 @@ Partial Public Class frmLog
                                 ' iALARMH
                                 '--------------------------------------------------------------------------------------------------------------------------
                                 sResult = g_ClsOther.GasValueAtFormat(CSng(reader.GetValue(iALARMH)), CInt(reader.GetValue(iPOINT)), g_ClsOther.catFS(CSng(reader.GetValue(iFULL)), iCOU), CSng(reader.GetValue(iIRHICHG)), CInt(reader.GetValue(iIRHIPNT)), CSng(reader.GetValue(iIRHIFS)), "", False)
-                                If IsNumericComma(sResult) Then sResult = sResult & g_ClsOther.UnitStr(-173, iCOU, CSng(reader.GetValue(iALARM)), CSng(reader.GetValue(iFULL)), CStr(reader.GetValue(iIRHIUNIT)), CStr(reader.GetValue(iUnit)), False)
+                                If IsNumericComma(sResult) Then sResult = sResult & g_ClsOther.UnitStr(-173, iCOU, CSng(reader.GetValue(iALARMH)), CSng(reader.GetValue(iFULL)), CStr(reader.GetValue(iIRHIUNIT)), CStr(reader.GetValue(iUnit)), False)
                                 lvwItem.SubItems.Add(sResult)
                                 '--------------------------------------------------------------------------------------------------------------------------
                                 ' iSTEL
@@ -1027,7 +1027,7 @@ Partial Public Class frmLog
                                 FileClose(iFileNo)
 
                                 sResult = g_ClsOther.CheckGasFullScale_(CStr(g_ClsOther.catData(-173, g_ClsOther.GasValueAtFormat(fTrendValue, CInt(reader.GetValue(iPOINT)), g_ClsOther.catFS(CSng(reader.GetValue(iFULL)), iCOU), CSng(reader.GetValue(iIRHICHG)), CInt(reader.GetValue(iIRHIPNT)), CSng(reader.GetValue(iIRHIFS)), "", False), iCOU, True)), g_ClsOther.catFS(CSng(reader.GetValue(iFULL)), iCOU), fUpperLimit)
-                                g_ClsOther.MinusOverCheck(sResult, fUpperLimit)
+                                sResult = CStr(g_ClsOther.MinusOverCheck(sResult, fUpperLimit))
                                 If IsNumericComma(sResult) Then sResult = sResult & g_ClsOther.UnitStr(-173, iCOU, fTrendValue, CSng(reader.GetValue(iFULL)), CStr(reader.GetValue(iIRHIUNIT)), CStr(reader.GetValue(iUnit)), False)
                                 lvwItem.SubItems.Add(sResult)
 
@@ -1040,7 +1040,7 @@ Partial Public Class frmLog
                                 lvwItem.SubItems.Add(sResult)
 
                                 sResult = g_ClsOther.GasValueAtFormat(CSng(reader.GetValue(iALARMH)), CInt(reader.GetValue(iPOINT)), g_ClsOther.catFS(CSng(reader.GetValue(iFULL)), iCOU), CSng(reader.GetValue(iIRHICHG)), CInt(reader.GetValue(iIRHIPNT)), CSng(reader.GetValue(iIRHIFS)), "", False)
-                                If IsNumericComma(sResult) Then sResult = sResult & g_ClsOther.UnitStr(-173, iCOU, CSng(reader.GetValue(iALARM)), CSng(reader.GetValue(iFULL)), CStr(reader.GetValue(iIRHIUNIT)), CStr(reader.GetValue(iUnit)), False)
+                                If IsNumericComma(sResult) Then sResult = sResult & g_ClsOther.UnitStr(-173, iCOU, CSng(reader.GetValue(iALARMH)), CSng(reader.GetValue(iFULL)), CStr(reader.GetValue(iIRHIUNIT)), CStr(reader.GetValue(iUnit)), False)
                                 lvwItem.SubItems.Add(sResult)
 
                                 sResult = g_ClsOther.GasValueAtFormat(CSng(reader.GetValue(iSTEL)), CInt(reader.GetValue(iPOINT)), g_ClsOther.catFS(CSng(reader.GetValue(iFULL)), iCOU), CSng(reader.GetValue(iIRHICHG)), CInt(reader.GetValue(iIRHIPNT)), CSng(reader.GetValue(iIRHIFS)), "", False)
