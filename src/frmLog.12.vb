@@ -401,7 +401,7 @@ Partial Public Class frmLog
                     If intLine2 > BodyLines - 1 And m_SRforPrint.Peek() > -1 Then
                         lngBodyLine = lngBodyLine + 3
                         lngBodyLine = lngBodyLine + 1
-                        intLine2 = 5
+                        intLine2 = 4
                         m_TotalPage = m_TotalPage + 1
                     End If
                 Loop
@@ -525,6 +525,14 @@ Partial Public Class frmLog
             Else
                 e.HasMorePages = False
             End If
+            fntTitle.Dispose()
+            fntHeader.Dispose()
+            fntBody.Dispose()
+            br1.Dispose()
+            blackpen.Dispose()
+            blackpen2.Dispose()
+            sf1.Dispose()
+            sf2.Dispose()
         Catch ex As Exception
             g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
             Dim strMessage As String = g_ClsAppMessage.GetMessage("Message000")
