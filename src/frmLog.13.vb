@@ -318,7 +318,7 @@ Partial Public Class frmLog
 
                         i = 7
                         Do
-                            If g_ClsStringHandler.DBNull2NA(dr.GetValue(i + 1)) = "FAIL" Then
+                            If g_ClsStringHandler.DBNull2NA(dr.GetValue(i + 2)) = "FAIL" Then
                                 li.SubItems.Add(g_ClsStringHandler.DBNull2NA((dr.GetValue(i) & "*")))
                             Else
                                 li.SubItems.Add(g_ClsStringHandler.DBNull2NA(dr.GetValue(i)))
