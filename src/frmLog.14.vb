@@ -25,6 +25,7 @@ Partial Public Class frmLog
         Dim frmR As New frmRead
 
         frmR.ShowDialog()
+        frmR.Dispose()
         ' The list is reloaded only when the dialog left g_isCancel False.
         If g_isCancel = False Then
             rdb_CheckedChanged(sender, e)
@@ -36,6 +37,7 @@ Partial Public Class frmLog
         Dim frmR As New frmNetwork
 
         frmR.ShowDialog()
+        frmR.Dispose()
         If g_isCancel = False Then
             rdb_CheckedChanged(sender, e)
         End If
@@ -469,6 +471,12 @@ Partial Public Class frmLog
                 e.HasMorePages = False
             End If
 
+            fntTitle.Dispose()
+            fntDate.Dispose()
+            brush.Dispose()
+            penLine1.Dispose()
+            penLine2.Dispose()
+
         Catch ex As Exception
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbNewLine & ex.StackTrace)
             Dim MSG As String = g_ClsAppMessage.GetMessage("Message000")
@@ -551,6 +559,10 @@ Partial Public Class frmLog
         ' the full margin width.
         posY = CInt(posY + fnt_CalTest.GetHeight(e.Graphics) * 2)
         e.Graphics.DrawLine(penLine1, e.MarginBounds.Left, posY, e.MarginBounds.Right, posY)
+
+        brush.Dispose()
+        penLine1.Dispose()
+        fntCalHead.Dispose()
 
     End Sub
 #End Region
@@ -721,6 +733,7 @@ Partial Public Class frmLog
                 drs = frm.ShowDialog()
                 ' Cancel ends without deleting, and Finally still re-enables polling.
                 If drs = Windows.Forms.DialogResult.Cancel Then
+                    frm.Dispose()
                     Exit Sub
                 ElseIf drs = Windows.Forms.DialogResult.Yes Then
                     isAdmin = True
