@@ -489,6 +489,7 @@ Partial Public Class frmLog
 						"# AND DATES < #" & _
 						Format(New DateTime(CInt(sMonth.Substring(0, 4)), CInt(sMonth.Substring(5, 2)), 1).AddMonths(1), "s").Substring(0, 10) & "#"
 
+						getTrendFolder(delOLEDBOpenConnection, sSql, varFiles)
 						delOLEDBOpenConnection.ExecuteSql(sSql)
 
 					Case 5
@@ -1123,9 +1124,9 @@ Partial Public Class frmLog
 				sSql = "DELETE"
 				sSql = sSql & " FROM ALARM_CHECK"
 				sSql = sSql & " WHERE "
-				sSql = sSql & " DATE_PC >= #" & _
+				sSql = sSql & " DATES >= #" & _
 					Format(New DateTime(CInt(sMonth.Substring(0, 4)), CInt(sMonth.Substring(5, 2)), 1), "s").Substring(0, 10) & _
-					"# AND DATE_PC < #" & _
+					"# AND DATES < #" & _
 					Format(New DateTime(CInt(sMonth.Substring(0, 4)), CInt(sMonth.Substring(5, 2)), 1).AddMonths(1), "s").Substring(0, 10) & "#"
 				
 				delOLEDBOpenConnection.ExecuteSql(sSql)
