@@ -81,7 +81,7 @@ Partial Public Class frmLog
 
             Dim blnIsClearAllData As Boolean
 
-            Dim dlg As frmPassword
+            Dim dlg As frmPassword = Nothing
             Dim ret As DialogResult
             Try
                 dlg = New frmPassword
@@ -109,6 +109,8 @@ Partial Public Class frmLog
                 strString = g_ClsAppMessage.GetMessage("Message000")
                 MessageBox.Show(strString, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
+            Finally
+                If dlg IsNot Nothing Then dlg.Dispose()
             End Try
         Finally
             ' Runs on every exit path once polling was stopped, including cancels and caught
