@@ -315,18 +315,23 @@ Partial Public Class frmLog
                         lsSql = "DELETE"
                         lsSql = lsSql & " FROM POWER_EVENT"
                         lsSql = lsSql & " WHERE RELNO IN (" & lsSeqList & ")"
+                        tmpOleDbCon.ExecuteSql(lsSql)
                         lsSql = "DELETE"
                         lsSql = lsSql & " FROM SNAPSHOT"
                         lsSql = lsSql & " WHERE RELNO IN (" & lsSeqList & ")"
+                        tmpOleDbCon.ExecuteSql(lsSql)
                         lsSql = "DELETE"
                         lsSql = lsSql & " FROM LEAK"
                         lsSql = lsSql & " WHERE RELNO IN (" & lsSeqList & ")"
+                        tmpOleDbCon.ExecuteSql(lsSql)
                         lsSql = "DELETE"
                         lsSql = lsSql & " FROM ALARM_CHECK"
                         lsSql = lsSql & " WHERE RELNO IN (" & lsSeqList & ")"
+                        tmpOleDbCon.ExecuteSql(lsSql)
                         lsSql = "DELETE"
                         lsSql = lsSql & " FROM SETTING_EVENT"
                         lsSql = lsSql & " WHERE RELNO IN (" & lsSeqList & ")"
+                        tmpOleDbCon.ExecuteSql(lsSql)
                     End If
                     ' With no filter checked, lsWhereClause is empty and this statement removes
                     ' every SDMRESULT row.
@@ -808,7 +813,7 @@ Partial Public Class frmLog
                     lsSql = "DELETE"
                     lsSql = lsSql & " FROM ALARM_CHECK"
                     lsSql = lsSql & " WHERE "
-                    lsSql = lsSql & " DATE_PC >= #" & Format(New Date(CInt(lsLogIds.Substring(0, 4)), CInt(lsLogIds.Substring(5, 2)), 1), "s").Substring(0, 10) & "# AND DATE_PC < #" & Format(New Date(CInt(lsLogIds.Substring(0, 4)), CInt(lsLogIds.Substring(5, 2)), 1).AddMonths(1), "s").Substring(0, 10) & "#"
+                    lsSql = lsSql & " DATES >= #" & Format(New Date(CInt(lsLogIds.Substring(0, 4)), CInt(lsLogIds.Substring(5, 2)), 1), "s").Substring(0, 10) & "# AND DATES < #" & Format(New Date(CInt(lsLogIds.Substring(0, 4)), CInt(lsLogIds.Substring(5, 2)), 1).AddMonths(1), "s").Substring(0, 10) & "#"
                     tmpOleDbCon.ExecuteSql(lsSql)
                     lsSql = "DELETE"
                     lsSql = lsSql & " FROM SDMRESULT"
