@@ -405,17 +405,18 @@ Partial Public Class frmLog
             End If
             sSql = sSql & ")"
 
-            ' ORDER BY repeats the SELECT column order so rows arrive already grouped. Nodes are
+            ' ORDER BY follows the tree-level column order, with MODEL last because it is not a
+            ' level, so rows arrive already grouped. Nodes are
             ' appended in read order, so this is also the display order. TYPE sorts by its number,
             ' not by its label.
-            sSql = sSql & " ORDER BY MODEL, "
+            sSql = sSql & " ORDER BY "
             If chkSerialNo.Checked Then sSql = sSql & " SERIALNO,"
             If chkStationID.Checked Then sSql = sSql & " STATIONID,"
             If chkUserID.Checked Then sSql = sSql & " USERID,"
             If rdbType.Checked Then
-                sSql = sSql & " TYPE, DATE_GROUP"
+                sSql = sSql & " TYPE, DATE_GROUP, MODEL"
             Else
-                sSql = sSql & " DATE_GROUP, TYPE"
+                sSql = sSql & " DATE_GROUP, TYPE, MODEL"
             End If
 
             orsView = ocnExpress.SelectSql(sSql)
