@@ -217,6 +217,7 @@ Partial Public Class frmLog
             m_DoNotExec = False
 
         Catch ex As Exception
+            m_DoNotExec = False
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
             Dim strMsg As String = g_ClsAppMessage.GetMessage("Message000")
             MessageBox.Show(strMsg, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -260,6 +261,7 @@ Partial Public Class frmLog
             End If
 
         Catch ex As Exception
+            m_DoNotExec = False
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
             Dim strMsg As String = g_ClsAppMessage.GetMessage("Message000")
             MessageBox.Show(strMsg, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
