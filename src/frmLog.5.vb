@@ -75,6 +75,7 @@ Partial Public Class frmLog
         End Select
 
         Dim l_OleDb As OleDbCon = Nothing
+        Dim l_inUpdate As Boolean = False
         Try
             l_OleDb = New OleDbCon(g_Setting.DataLocation, "DB_PASSWORD_PLACEHOLDER", 1000, 10)
             l_Sql = ""
@@ -330,6 +331,7 @@ Partial Public Class frmLog
             End Select
             l_Rs = l_OleDb.SelectSql(l_Sql)
             lvwHistory.BeginUpdate()
+            l_inUpdate = True
             lvwHistory.Clear()
             lvwHistory.Columns.Add(g_ClsAppMessage.GetMessage("String121"), 100, HorizontalAlignment.Left) 'No
             lvwHistory.Columns.Add(g_ClsAppMessage.GetMessage("String072"), 100, HorizontalAlignment.Left)
@@ -822,6 +824,7 @@ Partial Public Class frmLog
                 lvwHistory.Columns(6).Width = 0
             End If
             lvwHistory.EndUpdate()
+            l_inUpdate = False
             m_lastSelectedIndex = lvwHistory.Items.Count
             ' The header panel is hidden for alarm, setting-event and alarm-check lists.
             If l_type = 3 Or l_type = 10 Or l_type = LVM_HISTORY_ID_COL Then
@@ -833,6 +836,9 @@ Partial Public Class frmLog
             MsgBox(ex.Message & vbCrLf & ex.StackTrace)
         Finally
             ' The connection is closed whether the load succeeded or threw an exception.
+            If l_inUpdate Then
+                lvwHistory.EndUpdate()
+            End If
             If Not l_OleDb Is Nothing Then
                 l_OleDb.Disconnect()
             End If
