@@ -250,6 +250,7 @@ Partial Public Class frmLog
                 Case 1 : sOpMode = "LED"
                 Case 2 : sOpMode = "BUZZER"
                 Case 3 : sOpMode = "LED+BUZZER"
+                Case Else : sOpMode = ""
             End Select
             chgDat(cnt) = g_ClsAppMessage.GetMessage("ChangeData04_35") & vbTab & sOpMode : cnt += 1
         End If
