@@ -126,7 +126,7 @@ Partial Public Class frmMain
                                         Err.Raise(vbObjectError + 513, , ErrMessage)
                                     End If
 
-                                    pumpOff = RemainAirRefresh(cylinderCnt, EnumStatus.CANCEL)
+                                    pumpOff = AirPumpRemains(cylinderCnt)
                                 Else
                                     ' Before the deadline the pump stays on, and pumpOff = True
                                     ' makes the last loop come back and switch it off.
@@ -340,7 +340,7 @@ Partial Public Class frmMain
                                         Err.Raise(vbObjectError + 513, , ErrMessage)
                                     End If
 
-                                    pumpOff = RemainAirRefresh(cylinderCnt, EnumStatus.CANCEL)
+                                    pumpOff = AirPumpRemains(cylinderCnt)
                                 Else
                                     pumpOff = True
                                 End If
@@ -355,9 +355,12 @@ Partial Public Class frmMain
                             S.ErrDescription = "6181:doCal() " & ex.Message
                             g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, ex.Message & vbNewLine & ex.StackTrace)
                         End If
-                        ' The count drops on any exception as well, so a device that keeps failing
-                        ' cannot hold the loop open.
-                        cnt -= 1
+                        ' The count drops when a counted device raises as well, so a device that
+                        ' keeps failing cannot hold the loop open.
+                        If S.booleanTmp Then
+                            S.booleanTmp = False
+                            cnt -= 1
+                        End If
                     End Try
                 End If
             Next
@@ -419,7 +422,7 @@ Partial Public Class frmMain
             Next
         Loop
 
-        ' Loops until RemainAirRefresh finds no pump still on. Before the air-flush deadline it
+        ' Loops until AirPumpRemains finds no pump still on. Before the air-flush deadline it
         ' keeps passing over the cradles without pausing.
         While pumpOff
 
@@ -428,7 +431,7 @@ Partial Public Class frmMain
                 S = Cradle.Device
                 If Not S Is Nothing Then
                     Try
-                        If S.Status = BaseDevice.EnumStatus.Calibration AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") = 0 And S.err = General.g_ERR_SUCCESS Then
+                        If (S.Status = BaseDevice.EnumStatus.Calibration Or S.Status = BaseDevice.EnumStatus.Bump) AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") = 0 And S.err = General.g_ERR_SUCCESS Then
 
                             If S.BalvePomp.Read = SDM.Station.EnumStatusYesNo.Yes Then
                                 If Now >= pumpOffEndTimeAir Then
@@ -441,7 +444,7 @@ Partial Public Class frmMain
                                         Err.Raise(vbObjectError + 513, , ErrMessage)
                                     End If
 
-                                    pumpOff = RemainAirRefresh(cylinderCnt, EnumStatus.CANCEL)
+                                    pumpOff = AirPumpRemains(cylinderCnt)
                                     ' Leave the pass once no pump remains, so the While test ends
                                     ' the loop.
                                     If Not pumpOff Then Exit For
@@ -452,6 +455,12 @@ Partial Public Class frmMain
                         End If
 
                     Catch ex As System.Exception
+                        If Err.Number <> vbObjectError + 513 Then
+                            S.err = -9
+                            S.ErrDescription = "6181:doCal() " & ex.Message
+                            g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, ex.Message & vbNewLine & ex.StackTrace)
+                        End If
+                        pumpOff = AirPumpRemains(cylinderCnt)
                     End Try
                 End If
             Next
@@ -487,6 +496,29 @@ Partial Public Class frmMain
 
         Return pumpOn
 
+    End Function
+
+    ''' <summary>
+    ''' Returns True while any calibrating or bump device without error and with no gas from this
+    ''' cylinder still has its pump on. Solenoid 1 is switched off only when none is left.
+    ''' </summary>
+    Private Function AirPumpRemains(ByVal cylinderCnt As Integer) As Boolean
+        Dim S As BaseDevice
+        Dim pumpOn As Boolean = False
+        For Each Cradle As BaseCradle In g_Cradles
+            S = Cradle.Device
+            If Not S Is Nothing Then
+                If (S.Status = BaseDevice.EnumStatus.Calibration Or S.Status = BaseDevice.EnumStatus.Bump) AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") = 0 And S.err = General.g_ERR_SUCCESS And S.BalvePomp.Read = SDM.Station.EnumStatusYesNo.Yes Then
+                    pumpOn = True
+                End If
+            End If
+        Next
+
+        If Not pumpOn Then
+            SolenoidSignal("sigSolenoid1", Signal.EnumSignal.OFF)
+        End If
+
+        Return pumpOn
     End Function
 
 End Class
