@@ -117,6 +117,7 @@ Partial Public Class frmMain
                                 End If
                         Next
                 Catch ex As Exception
+                        Throw
 
                 End Try
 
