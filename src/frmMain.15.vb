@@ -680,6 +680,7 @@ CYLINDER_SKIP2:
 
                         'Air Refreshが終わるまでバルブを止める
                         Do While blnFlow
+                            Dim waitValve As Boolean = False
                             For Each ch In g_Cradles
                                 c = ch.Device
                                 If Not c Is Nothing Then
@@ -687,6 +688,7 @@ CYLINDER_SKIP2:
                                         If c.Status = BaseDevice.EnumStatus.Bump AndAlso InStr(c.CylinderGasMap(cylinderCnt - 1), "1") = 0 _
                                             And (c.err = 0) Then
                                             If c.BalvePomp.Read = 1 Then
+                                                waitValve = True
                                                 If DateAndTime.Now >= strBefore Then
                                                     results = c.BalvePompWrite(0)
                                                     If results <> 0 Then
@@ -706,6 +708,9 @@ CYLINDER_SKIP2:
                                     End Try
                                 End If
                             Next
+                            If Not waitValve Then
+                                blnFlow = False
+                            End If
                         Loop
 
                         isFirstCylinder = False
@@ -945,6 +950,7 @@ CYLINDER_SKIP2:
                 End If
                 'エラーになったデバイスの履歴を登録する
                 Dbm = New OleDbCon(g_Setting.DataLocation, "<DB_PASSWORD>", 1000, 10)
+                Try
                 For Each ch In g_Cradles
                     c = ch.Device
                     ' Only devices that entered this run (IsSelected) get a history record.
@@ -966,12 +972,13 @@ CYLINDER_SKIP2:
                         End If
                     End If
                 Next
-
+                Finally
                 'データベースとの接続を解除
                 If Not Dbm Is Nothing Then
                     Dbm.Disconnect()
                     Dbm = Nothing
                 End If
+                End Try
             End Try
 
             '結果の管理を行う
