@@ -126,6 +126,7 @@ Partial Public Class frmMain
                 If intRet <> 0 Then
                     strErrMsg = g_ClsAppMessage.GetMessage("Message061")
                     WriteLogList(General.AppMessage.EnumMessageType.ERR, strErrMsg)
+                    dev.err = -5
                     Err.Raise(vbObjectError + 513, , strErrMsg)
                 End If
 
@@ -338,13 +339,16 @@ Partial Public Class frmMain
                                 strSQL &= " FROM PORT"
                                 strSQL &= "  WHERE ID = " & CStr(dev.ID)
                                 rdr = logOleDB.SelectSql(strSQL)
-                                ' If no PORT row exists for dev.ID, GetValue throws and the outer
-                                ' catch sets dev.err to -9.
-                                rdr.Read()
-                                dev.LastBump.Read.CalDate(i - 1) = g_ClsStringHandler.DBNull2InitialDate(rdr.GetValue(0))
-                                dev.LastBump.Read.Before(i - 1) = g_ClsStringHandler.DBNull2Zero(rdr.GetValue(1))
-                                dev.LastBump.Read.After(i - 1) = g_ClsStringHandler.DBNull2Zero(rdr.GetValue(2))
-                                rdr.Close()
+                                Try
+                                    ' If no PORT row exists for dev.ID, GetValue throws and the outer
+                                    ' catch sets dev.err to -9.
+                                    rdr.Read()
+                                    dev.LastBump.Read.CalDate(i - 1) = g_ClsStringHandler.DBNull2InitialDate(rdr.GetValue(0))
+                                    dev.LastBump.Read.Before(i - 1) = g_ClsStringHandler.DBNull2Zero(rdr.GetValue(1))
+                                    dev.LastBump.Read.After(i - 1) = g_ClsStringHandler.DBNull2Zero(rdr.GetValue(2))
+                                Finally
+                                    rdr.Close()
+                                End Try
                             End If
                         End If
                     End If
