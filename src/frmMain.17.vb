@@ -424,6 +424,7 @@ Partial Public Class frmMain
                             Next
                         End If
                     Catch ex As Exception
+                        g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
                     Finally
                     End Try
 
@@ -453,8 +454,9 @@ Partial Public Class frmMain
             Next
 
 
-            Dim wmi = New Management.ManagementObjectSearcher("root\CIMV2", "SELECT * FROM Win32_USBControllerDevice")
-            For Each node As Management.ManagementObject In wmi.Get
+            Using wmi = New Management.ManagementObjectSearcher("root\CIMV2", "SELECT * FROM Win32_USBControllerDevice")
+            Using nodes As Management.ManagementObjectCollection = wmi.Get
+            For Each node As Management.ManagementObject In nodes
                 'we could also try getting the device description but hey, we just want the port name
                 Dim commDevice As String = CType(node("Dependent"), String).ToUpper()
 
@@ -473,6 +475,7 @@ Partial Public Class frmMain
                 If Index <> 0 Then
                     Dim regKey As RegistryKey
                     regKey = Registry.LocalMachine.OpenSubKey(classKey)
+                    Using regKey
                     If Not regKey Is Nothing Then
                         Dim ValueDevice() As String = regKey.GetValueNames
 
@@ -530,10 +533,13 @@ Partial Public Class frmMain
                         regKey.Close()
 
                     End If
+                    End Using
 
                 End If
 
             Next
+            End Using
+            End Using
             ' Walks backwards so that removing a cradle does not shift the indexes still to be
             ' visited.
             For i = g_Cradles.Count - 1 To 0 Step -1
