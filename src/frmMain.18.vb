@@ -34,6 +34,7 @@ Partial Public Class frmMain
                             ' Polling is switched off on every cradle, not only on those taking
                             ' part.
                             X.EnablePolling = False
+                            X.booleanTmp = False
                             Dim objDevice As BaseDevice = X.Device
                             If objDevice IsNot Nothing Then
                                 If objDevice.Status = BaseDevice.EnumStatus.BumpStandby Then
@@ -72,6 +73,8 @@ Partial Public Class frmMain
                                         End If
                                         If strTmp <> "" Then
                                             objDevice.Status = BaseDevice.EnumStatus.Standby
+                                            intAutoProcNo -= 1
+                                            X0.booleanTmp = False
                                             Str = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message672"), strTmp, "", "")
                                             WriteLogList(1, Str)
                                             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, Str)
@@ -93,12 +96,17 @@ Partial Public Class frmMain
                             End If
                         Next
                         ' Waits with no timeout until every cradle counted above has cleared
-                        ' EnablePrepare. booleanTmp is cleared the first time a cradle is seen
-                        ' done, so each cradle lowers the count only once. The zero check sits
-                        ' inside the For, so the wait ends on the cradle that finishes last.
+                        ' EnablePrepare, or its device has left BumpStandby or been removed. booleanTmp
+                        ' is cleared the first time a cradle is seen done, so each cradle lowers the
+                        ' count only once. The zero check sits inside the For, so the wait ends on the
+                        ' cradle that finishes last.
                         Do
                             For i As Integer = 0 To g_Cradles.Count - 1
                                 Dim objDevice As BaseDevice = g_Cradles(i).Device
+                                If g_Cradles(i).booleanTmp AndAlso (objDevice Is Nothing OrElse objDevice.Status <> BaseDevice.EnumStatus.BumpStandby) Then
+                                    intAutoProcNo -= 1
+                                    g_Cradles(i).booleanTmp = False
+                                End If
                                 If objDevice IsNot Nothing Then
                                     If objDevice.Status = BaseDevice.EnumStatus.BumpStandby AndAlso g_Cradles(i).booleanTmp Then
                                         If g_Cradles(i).EnablePrepare = False Then
@@ -188,6 +196,7 @@ Partial Public Class frmMain
                             Dim intAutoProcNo As Integer = 0
                             For Each X As BaseCradle In g_Cradles
                                 X.EnablePolling = False
+                                X.booleanTmp = False
                                 Dim objDevice As BaseDevice = X.Device
                                 If objDevice IsNot Nothing Then
                                     If objDevice.Status = BaseDevice.EnumStatus.CalibrationStandby Then
@@ -215,6 +224,8 @@ Partial Public Class frmMain
                                             End If
                                             If strTmp <> "" Then
                                                 objDevice.Status = BaseDevice.EnumStatus.Standby
+                                                intAutoProcNo -= 1
+                                                X0.booleanTmp = False
                                                 Str = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message672"), strTmp, "", "")
                                                 WriteLogList(1, Str)
                                                 g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, Str)
@@ -236,6 +247,10 @@ Partial Public Class frmMain
                             Do
                                 For i As Integer = 0 To g_Cradles.Count - 1
                                     Dim objDevice As BaseDevice = g_Cradles(i).Device
+                                    If g_Cradles(i).booleanTmp AndAlso (objDevice Is Nothing OrElse objDevice.Status <> BaseDevice.EnumStatus.CalibrationStandby) Then
+                                        intAutoProcNo -= 1
+                                        g_Cradles(i).booleanTmp = False
+                                    End If
                                     If objDevice IsNot Nothing Then
                                         If objDevice.Status = BaseDevice.EnumStatus.CalibrationStandby AndAlso g_Cradles(i).booleanTmp Then
                                             If g_Cradles(i).EnablePrepare = False Then
