@@ -76,7 +76,7 @@ Partial Public Class frmMain
 
 		Try
 
-			Dim sdlgCsv As New SaveFileDialog()
+			Using sdlgCsv As New SaveFileDialog()
 			Dim msDeviceList As MemoryStream
 			Dim srStream As StreamReader
 			Dim fsCsv As FileStream
@@ -99,6 +99,7 @@ Partial Public Class frmMain
 			stmCsv = New StreamWriter(fsCsv, Encoding.Default)
 			stmCsv.Write(strDeviceList)
 			stmCsv.Close()
+			End Using
 
 		Catch ex As Exception
 			g_AppLog.WriteLine(AppLog.EnumLogMode.Release, ex.Message & vbNewLine & ex.StackTrace)
@@ -286,10 +287,10 @@ Partial Public Class frmMain
 				m_TotalPage = 1
 				Dim intCountRecord As Integer = 0
 				Dim intCountSkip As Integer = 0
-				' Each page reserves HDR_MODE + 1 = 3 rows for the title and page number, plus 1
-				' for the column names.
+				' Each page reserves HDR_MODE + 1 = 3 rows for the title and page number, plus 2
+				' for the column names and the rule.
 				intCountSkip += HDR_MODE + 1
-				intCountSkip += 1
+				intCountSkip += 2
 				Dim intRecord As Integer = intCountSkip
 				Do
 					strRecord = m_SRforPrint.ReadLine()
@@ -301,13 +302,13 @@ Partial Public Class frmMain
 					intRecord += 1
 					If intRecord > intMaxRecord - 1 And m_SRforPrint.Peek() > -1 Then
 						intCountSkip += HDR_MODE + 1
-						intCountSkip += 1
+						intCountSkip += 2
 						intRecord = 5
 						m_TotalPage += 1
 					End If
 				Loop
 				' This replaces the page count from the loop with a ceiling of all rows over rows
-				' per page. For example, 50 rows plus 8 header rows over 41 gives 1.41, so 2
+				' per page. For example, 50 rows plus 10 header rows over 41 gives 1.46, so 2
 				' pages.
 				m_TotalPage = CInt(-Int(-((intCountRecord + intCountSkip) / intMaxRecord)))
 				m_SRforPrint.BaseStream.Seek(0, SeekOrigin.Begin)
@@ -412,6 +413,16 @@ Partial Public Class frmMain
 			Else
 				e.HasMorePages = False
 			End If
+
+			fontRes.Dispose()
+			fontTitle.Dispose()
+			fontListView.Dispose()
+			blackBrush.Dispose()
+			pen.Dispose()
+			pen2.Dispose()
+			pen05.Dispose()
+			stfLeft.Dispose()
+			stfRight.Dispose()
 
 		Catch ex As Exception
 			g_AppLog.WriteLine(AppLog.EnumLogMode.Release, ex.Message & vbNewLine & ex.StackTrace)
@@ -691,6 +702,8 @@ Partial Public Class frmMain
             End If
 			frmE.btnOK.Text = btnText
 			frmE.Refresh()
+		Else
+			frmC.Dispose()
 		End If
 	End Sub
 
@@ -715,6 +728,8 @@ Partial Public Class frmMain
 			' The status form is closed through its OK handler, which is passed no sender or
 			' arguments.
 			frmE.btnOK_Click(Sender, e)
+		Else
+			frmC.Dispose()
 		End If
 	End Sub
 
