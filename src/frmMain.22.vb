@@ -2,9 +2,12 @@ Option Strict Off
 Option Explicit On
 Imports DockingE2.General
 Imports System.Threading
+Imports System.Collections.Generic
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
+
+    Private m_AlarmCheckResults As New Dictionary(Of BaseDevice, Integer())
 
 #Region "Operation Function-Alarm Check"
     Private Function ExecuteAlarmCheck(ByVal calDatePc As Date) As Integer
@@ -28,6 +31,7 @@ Partial Public Class frmMain
         ' the current time, so the date saved and mailed is the run time.
         Dim IsTestCalBump As Boolean = (calDatePc = #12/31/1899#)  ' Test Cal at Bump Day
         If IsTestCalBump = True Then calDatePc = dtNow
+        m_AlarmCheckResults.Clear()
 
         Try
             For Each devCra In g_Cradles
@@ -49,7 +53,7 @@ Partial Public Class frmMain
                         dev.AlarmCheckIsFail = False
                         rtnVal = dev.Cradle.CradleLEDWrite(BaseCradle.EnumLED.BLINK_ORANGE, BaseCradle.EnumLEDPosition.ALARM)
 
-                        If calDatePc = #12/31/1899# Then
+                        If IsTestCalBump Then
                             rtnVal = dev.Cradle.CradleLEDWrite(BaseCradle.EnumLED.OFF, BaseCradle.EnumLEDPosition.BUMP)
                             rtnVal = dev.Cradle.CradleLEDWrite(BaseCradle.EnumLED.OFF, BaseCradle.EnumLEDPosition.CAL)
                         End If
@@ -178,6 +182,7 @@ Partial Public Class frmMain
                                     dev.AlarmCheckIsFail = True
                                 End If
 
+                                m_AlarmCheckResults(dev) = New Integer() {Result1, Result2}
                                 dev.setHeaderBuffer()
                                 ' The row is written on the shared connection before LastStatus is
                                 ' set; AlarmCheckResult later copies LastStatus into Status.
@@ -213,6 +218,15 @@ Partial Public Class frmMain
                     Msg = g_ClsAppMessage.GetMessage("Message093")
                     WriteLogList(1, Msg)
                     CommandEnable(True)
+                    For Each devCra In g_Cradles
+                        dev = devCra.Device
+                        If dev IsNot Nothing Then
+                            If dev.Status = BaseDevice.EnumStatus.AlarmCheck Then
+                                dev.AlarmCheckEnd()
+                            End If
+                        End If
+                    Next
+                    Throw
                 End Try
             Finally
                 ' The connection is closed whether the loop finished, failed or was aborted.
@@ -222,7 +236,7 @@ Partial Public Class frmMain
                 End If
             End Try
             ' Result1 and Result2 are overwritten for each device, so the values passed here are
-            ' those of the last device checked.
+            ' those of the last device checked; each device's own results are kept in m_AlarmCheckResults.
             AlarmCheckResult(calDatePc, Result1, Result2, doneCheck)
             ShowResult(2)
 
@@ -314,7 +328,12 @@ Partial Public Class frmMain
 
                         If doneCheck Then
                             SDMResult = SDMResultFormHead(dev, calDatePc, "ALARM CHECK")
-                            SDMResult &= SDMResultFormAlarmCheck(LEDResult, BuzzerResult)
+                            Dim devResult() As Integer = Nothing
+                            If m_AlarmCheckResults.TryGetValue(dev, devResult) Then
+                                SDMResult &= SDMResultFormAlarmCheck(devResult(0), devResult(1))
+                            Else
+                                SDMResult &= SDMResultFormAlarmCheck(LEDResult, BuzzerResult)
+                            End If
                         End If
 
                         ' AlarmCheckIsFail decides the green or red light even when doneCheck is
