@@ -615,9 +615,11 @@ Partial Public Class frmMain
             m_COMCheckThread.Start()
 
         Catch ex As Exception
-            ' Any failure is only logged. The steps after the failing one are skipped, so the form
-            ' can open without the COM check running.
+            ' Any failure is logged and shown to the user. The steps after the failing one are
+            ' skipped, so the form can open without the COM check running.
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message() + vbCrLf + ex.StackTrace)
+            Cursor.Current = Cursors.Default
+            MessageBox.Show(g_ClsAppMessage.GetMessage("Message000"), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
