@@ -183,6 +183,7 @@ Partial Public Class frmMain
             ' Cancel restores polling before leaving. Yes selects power-saving mode, and any other
             ' result opens configuration without it.
             If Res = DialogResult.Cancel Then
+                frmPass.Dispose()
                 PollingEnable(True)
                 Exit Sub
             End If
@@ -317,16 +318,16 @@ Partial Public Class frmMain
 
 #Region "Re-Display listview"
     Public Sub RefreshDeviceList()
-        ' The lock stays held across Invoke, which waits until the refresh has finished on the UI
-        ' thread. Calls from worker threads and the UI thread are therefore serialized.
+        ' Calls from worker threads are passed to the UI thread before the lock is taken, and
+        ' Invoke waits until the refresh has finished there. The lock is taken only on the UI thread.
+        If Me.InvokeRequired Then
+            Me.Invoke(New DelegateNone(AddressOf RefreshDeviceList))
+            Exit Sub
+        End If
         SyncLock m_LockRefresh
             g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, "SyncLock start RefreshDeviceList ")
 
-            If Me.InvokeRequired Then
-                Me.Invoke(New DelegateNone(AddressOf RefreshDeviceList_))
-            Else
-                Call RefreshDeviceList_()
-            End If
+            Call RefreshDeviceList_()
 
             g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, "SyncLock end RefreshDeviceList ")
         End SyncLock
