@@ -92,6 +92,7 @@ Partial Public Class frmMain
             lvwDevice.EndUpdate()
             lvwDevice.Refresh()
         Catch ex As Exception
+            lvwDevice.EndUpdate()
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
 
             msg = g_ClsAppMessage.GetMessage("Message000")
@@ -252,6 +253,7 @@ Partial Public Class frmMain
                     pw_check.PasswordType = enumPasswordTypes.enumSDM
                     Dim ret As DialogResult = pw_check.ShowDialog()
                     If ret = Windows.Forms.DialogResult.Cancel Then
+                        pw_check.Dispose()
                         ' Cancelling returns from the whole method, so the remaining selected rows
                         ' are not opened.
                         Return
@@ -365,6 +367,7 @@ Partial Public Class frmMain
             ' Cancelling ends only this call. ShowDeviceForm moves on to the next selected row and
             ' asks again.
             If ret = Windows.Forms.DialogResult.Cancel Then
+                pw_check.Dispose()
                 Return
             End If
             pw_check.Dispose()
@@ -418,6 +421,7 @@ Partial Public Class frmMain
             Dim ret As DialogResult = pw_check.ShowDialog()
             Dim passwordType As enumPasswordTypes = pw_check.PasswordType
             If ret = Windows.Forms.DialogResult.Cancel Then
+                pw_check.Dispose()
                 Return
             End If
             pw_check.Dispose()
@@ -466,6 +470,7 @@ Partial Public Class frmMain
             Dim ret As DialogResult = pw_check.ShowDialog()
             Dim passwordType As enumPasswordTypes = pw_check.PasswordType
             If ret = Windows.Forms.DialogResult.Cancel Then
+                pw_check.Dispose()
                 Return
             End If
             pw_check.Dispose()
@@ -544,6 +549,7 @@ Partial Public Class frmMain
                 Dim pw_check As New frmPassword
                 Dim rlt As DialogResult = pw_check.ShowDialog()
                 If rlt = Windows.Forms.DialogResult.Cancel Then
+                    pw_check.Dispose()
                     Return
                 End If
                 Dim ckdelete As Boolean = False
