@@ -190,6 +190,25 @@ Partial Public Class frmMain
 
             If objIntReturn = Windows.Forms.DialogResult.Abort Then
 
+                For Each objItem In lvwDevice.SelectedItems
+                    device = g_Cradles.DeviceBySerialNo(CStr(objItem.SubItems.Item(chdSerialNo.Index).Text), CStr(objItem.SubItems.Item(chdModel.Index).Text))
+                    If Not device Is Nothing Then
+                        If device.Status = BaseDevice.EnumStatus.CalibrationStandby Then
+                            device.Status = device.intTmp
+                        End If
+                    End If
+                Next
+
+                RefreshDeviceListStatus()
+
+                Call PollingEnable(True)
+                m_EnableAutoProcess = True
+                EnableComCheck = True
+
+                For Each objCradle In g_Cradles
+                    objCradle.EnablePolling = True
+                Next
+
                 Exit Sub
 
             End If
