@@ -290,6 +290,7 @@ Partial Public Class frmMain
                                                 If ret <> 0 Then
                                                     strMsg = g_ClsAppMessage.GetMessage("Message061")
                                                     WriteLogList(1, strMsg)
+                                                    dev.err = -5
                                                     Err.Raise(-2147220991, Nothing, strMsg)
                                                 End If
                                                 Call SolenoidSignal("sigSolenoid1", Signal.EnumSignal.GREEN)
@@ -417,7 +418,7 @@ Partial Public Class frmMain
 
 
                                     Else
-                                        MsgBox("dev.err<> 0")
+                                        dev.debugCommanIn("dev.err<> 0")
                                     End If
                                 End If
                             End If
@@ -656,6 +657,7 @@ Partial Public Class frmMain
 
                 '<<v1.0.1.47>>
                 dbConDetail = New OleDbCon(g_Setting.DataLocation, "<DB_PASSWORD>", 1000, 10)
+                Try
                 For Each crdl In g_Cradles
 
                     dev = crdl.Device
@@ -672,11 +674,13 @@ Partial Public Class frmMain
                     End If
                 Next
 
+                Finally
                 '<<v1.0.1.47>>
                 If Not dbConDetail Is Nothing Then
                     dbConDetail.Disconnect()
                     dbConDetail = Nothing
                 End If
+                End Try
 
             End Try
 
