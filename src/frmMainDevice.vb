@@ -93,6 +93,7 @@ Partial Public Class frmMain
 
             Dim dlg As New frmSelectLZ
             MsgRet = dlg.ShowDialog
+            dlg.Dispose()
             If MsgRet = Windows.Forms.DialogResult.Cancel Then
                 Msg = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message571"), g_ClsAppMessage.GetMessage("String064"), "", "")
                 ' Cancelling raises an error on purpose, so the Catch block below undoes the
@@ -123,7 +124,22 @@ Partial Public Class frmMain
 
         If g_SHisDryGasZero <> -1 AndAlso InStr(g_Setting.LastGas, "CH4") > 0 AndAlso InStr(g_Setting.LastGas, "vol%") > 0 Then
             MsgRet = frmGas2Purge.ShowDialog()
-            If MsgRet = Windows.Forms.DialogResult.Abort Then Exit Sub
+            If MsgRet = Windows.Forms.DialogResult.Abort Then
+                For Each a In lvwDevice.SelectedItems
+                    dev = g_Cradles.DeviceBySerialNo(a.SubItems(chdSerialNo.Index).Text, a.SubItems(chdModel.Index).Text)
+                    If dev IsNot Nothing Then
+                        If dev.Status = GasDevice.EnumStatus.BumpStandby Then dev.Status = dev.intTmp
+                    End If
+                Next
+                RefreshDeviceListStatus()
+                m_EnableAutoProcess = True
+                EnableComCheck = True
+                For Each cra As GasCradle In g_Cradles
+                    cra.EnablePolling = True
+                Next
+                PollingEnable(True)
+                Exit Sub
+            End If
         End If
 
 
