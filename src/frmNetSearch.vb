@@ -97,7 +97,7 @@ Public Class frmNetSearch
                 If CountOnly = False Then
                     System.Threading.ThreadPool.QueueUserWorkItem(d, strIPs)
                 End If
-                restCnt = restCnt + 1  'ADD 2010.5.19 CDA Debug メソッド実行中回数保持
+                Interlocked.Increment(restCnt)  'ADD 2010.5.19 CDA Debug メソッド実行中回数保持
             Next
 
             'ローカルのサブネットからPingしたらいかんだろ
@@ -133,7 +133,7 @@ Public Class frmNetSearch
                         If CountOnly = False Then
                             System.Threading.ThreadPool.QueueUserWorkItem(d, ln)
                         End If
-                        restCnt = restCnt + 1  'ADD 2010.5.19 CDA Debug メソッド実行中回数保持
+                        Interlocked.Increment(restCnt)  'ADD 2010.5.19 CDA Debug メソッド実行中回数保持
                     End If
                 Next
             Next
@@ -156,7 +156,7 @@ Public Class frmNetSearch
                                 If CountOnly = False Then
                                     System.Threading.ThreadPool.QueueUserWorkItem(d, ln)
                                 End If
-                                restCnt = restCnt + 1  'ADD 2010.5.19 CDA Debug メソッド実行中回数保持
+                                Interlocked.Increment(restCnt)  'ADD 2010.5.19 CDA Debug メソッド実行中回数保持
                             End If
                         End If
                         b += CType(1, Byte)
@@ -179,17 +179,22 @@ Public Class frmNetSearch
                 If status = PingSdmStatus.IsSdm Then
                     ' Add returns the new index, at least 0, which ProgressChanged treats as a
                     ' find. foundIPs and foundINs share indexes.
-                    rc = foundIPs.Add(IP)
-                    foundINs.Add(iname)
+                    SyncLock foundIPs
+                        rc = foundIPs.Add(IP)
+                        foundINs.Add(iname)
+                    End SyncLock
                 End If
                 'SMSPがおるかおらんかログに
-                logs.Add(IP & " " & iname & " " & PingSdmMsg(status))
+                SyncLock logs
+                    logs.Add(IP & " " & iname & " " & PingSdmMsg(status))
+                End SyncLock
             End If
+        Catch ex As Exception
+            g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
+        Finally
             ' Progress is reported even after an abort or when no device answers, so restCnt still
             ' counts down to zero.
             BackgroundWorker1.ReportProgress(rc)
-        Catch ex As Exception
-            g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
         End Try
     End Sub
 
@@ -201,7 +206,7 @@ Public Class frmNetSearch
 
     Private Sub BackgroundWorker1_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker1.ProgressChanged
         Dim rc As Integer = e.ProgressPercentage
-        restCnt = restCnt - 1  'ADD 2010.5.19 CDA Debug メソッド実行中回数保持
+        Interlocked.Decrement(restCnt)  'ADD 2010.5.19 CDA Debug メソッド実行中回数保持
 
         ' After an abort the bar and the log stop, while restCnt and the found count keep
         ' updating.
@@ -209,10 +214,12 @@ Public Class frmNetSearch
             ProgressBar1.Value += 1
 
             ' Log lines are written in the order PingIP added them, resuming at logCnt.
-            While logs.Count > logCnt
-                g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, CType(logs(logCnt), String))
-                logCnt = logCnt + 1
-            End While
+            SyncLock logs
+                While logs.Count > logCnt
+                    g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, CType(logs(logCnt), String))
+                    logCnt = logCnt + 1
+                End While
+            End SyncLock
         End If
 
         If rc >= 0 Then
