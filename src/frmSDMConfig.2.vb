@@ -287,6 +287,7 @@ Partial Public Class frmSDMConfig
                         sTmp &= (.SHunderlimit).PadLeft(9)
 
                         iRet = myCradle.CylinderWrite(itmp + 1, sTmp)
+                        If iRet <> 0 Then vData = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), myCradle.Address, "", "")
                     End If
                 End With
             Next
@@ -309,7 +310,8 @@ Partial Public Class frmSDMConfig
 
                         sTmp &= "," & CStr(m_EditCylinderGas(iL, [iS]).allowance).PadLeft(3)
 
-                        myCradle.CylinderGasWrite(iL + 1, [iS] + 1, sTmp)
+                        iRet = myCradle.CylinderGasWrite(iL + 1, [iS] + 1, sTmp)
+                        If iRet <> 0 Then vData = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), myCradle.Address, "", "")
 
                     End If
                 Next
