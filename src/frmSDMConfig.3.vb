@@ -300,7 +300,7 @@ Partial Public Class frmSDMConfig
     Dim msg As String
 
     Try
-      Dim ofd As New OpenFileDialog
+      Using ofd As New OpenFileDialog
 
       ofd.FileName = ""
       ofd.CheckFileExists = True
@@ -319,6 +319,7 @@ Partial Public Class frmSDMConfig
       ' Set only when the whole read succeeds. If an exception occurs partway, the flag stays
       ' unchanged even though some controls may already hold imported values.
       m_IsModify = True
+      End Using
     Catch ex As Exception
       g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
       msg = g_ClsAppMessage.GetMessage("Message000")
