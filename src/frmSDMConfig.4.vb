@@ -13,7 +13,7 @@ Partial Public Class frmSDMConfig
 
     Private Sub btnExportSDMFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExportSDMFile.Click
         Try
-            Dim SaveFileDialog1 As New SaveFileDialog()
+            Using SaveFileDialog1 As New SaveFileDialog()
             SaveFileDialog1.FileName = ""
             SaveFileDialog1.OverwritePrompt = True
             SaveFileDialog1.Filter = "SDM files (*.sdm)|*.sdm"
@@ -24,6 +24,7 @@ Partial Public Class frmSDMConfig
             End If
 
             SDMfileWrite(SaveFileDialog1.FileName)
+            End Using
 
         Catch ex As Exception
             mdlCalibrationStation.g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
@@ -642,11 +643,13 @@ Partial Public Class frmSDMConfig
                 Case 4
                     ' An allowance showing the Auto caption starts its editor at "0", the stored
                     ' value for Auto.
-                    If dgvGas.Item(col, row).Value = Auto Then
+                    If Not dgvGas.Item(col, row).Value Is DBNull.Value AndAlso dgvGas.Item(col, row).Value = Auto Then
                         tb.Text = "0"
                     End If
                 Case Else
             End Select
+            RemoveHandler tb.KeyPress, AddressOf GasCheckKey
+            RemoveHandler tb.Validating, AddressOf dgvGas_Validating
             AddHandler tb.KeyPress, AddressOf GasCheckKey
             AddHandler tb.Validating, AddressOf dgvGas_Validating
         End If
