@@ -230,14 +230,16 @@ Partial Public Class frmSDMConfig
                     ' This reverses the rule in the validating handlers: a cell holding the
                     ' String544 text opens in the editor as "0", so a stored "0" always shows as
                     ' that text.
-                    If dgvCylinder(Col, Row).Value = msgStr Then
+                    If Not dgvCylinder(Col, Row).Value Is DBNull.Value AndAlso dgvCylinder(Col, Row).Value = msgStr Then
                         tb.Text = "0"
                     End If
 
             End Select
 
+            RemoveHandler tb.KeyPress, AddressOf CylinderCheckKey
             AddHandler tb.KeyPress, AddressOf CylinderCheckKey
 
+            RemoveHandler tb.Validating, AddressOf Me.dgvCylinder_Validating
             AddHandler tb.Validating, AddressOf Me.dgvCylinder_Validating
 
         End If
@@ -360,7 +362,7 @@ Partial Public Class frmSDMConfig
                 If h = "." Then          '入力許可コード
                     h = System.Text.RegularExpressions.Regex.Escape(".")
                 End If
-                If InStr(hChar, h) > 0 AndAlso Not System.Text.RegularExpressions.Regex.IsMatch("[" & hChar & "]", h) Then
+                If Not (InStr(hChar, h) > 0 AndAlso System.Text.RegularExpressions.Regex.IsMatch("[" & hChar & "]", h)) And Not KeyCode = 8 Then
                     e.KeyChar = Chr(0)
                     e.Handled = True
                     Beep()
