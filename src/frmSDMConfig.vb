@@ -259,6 +259,7 @@ Partial Public Class frmSDMConfig
         Dim tSDM As SDMBASE = tbas
 
         m_mailWrite.SendMail = tSDM.MailSetting.SendMail
+        m_mailWrite.OnlyFail = tSDM.MailSetting.OnlyFail
         m_mailWrite.ServerIP = tSDM.MailSetting.ServerIP
         m_mailWrite.TimeZone = tSDM.MailSetting.TimeZone
 
