@@ -110,21 +110,22 @@ Public Class frmSelectLZ
 
             For x = 0 To g_Cradles.Count - 1
                 dev = g_Cradles.Item(x).Device
+                g_Cradles.Item(x).booleanTmp = False
 
                 If dev IsNot Nothing Then
-                    If (m_type = 0 And dev.Status = BaseDevice.EnumStatus.CalibrationStandby) _
-                        Or (m_type = 1 And dev.Status = BaseDevice.EnumStatus.BumpStandby) Then
+                    If ((m_type = 0 And dev.Status = BaseDevice.EnumStatus.CalibrationStandby) _
+                        Or (m_type = 1 And dev.Status = BaseDevice.EnumStatus.BumpStandby)) _
+                        AndAlso TypeOf Me.pnlBase.Controls("lbl" & x) Is Label _
+                        AndAlso Me.pnlBase.Controls("lbl" & x).Tag Is dev Then
                         ' Clears all 12 positions so sensors beyond this device's count are sent
                         ' as 0. A device may have at most 12 sensors.
                         For y = 0 To 11
                             SensorCommand(y) = 0
                         Next y
                         For j = 0 To dev.GasCombination.Read.Sensor.Length - 1
-                            ' The row index i counts only the cradles that pass the status test
-                            ' above, in g_Cradles order. It matches the "chk{i}_{j}" names given
-                            ' in SensorCheckBox only while the same cradles are still in the same
-                            ' standby state.
-                            chk = DirectCast(Me.pnlBase.Controls("chk" & i & "_" & j), CheckBox)
+                            ' SensorCheckBox names the check boxes "chk{x}_{j}" by cradle index,
+                            ' and the row label tagged with this device confirms they belong to it.
+                            chk = DirectCast(Me.pnlBase.Controls("chk" & x & "_" & j), CheckBox)
 
                             ' Solenoid Power :1=ON, 0:OFF
                             SensorCommand(j) = IIf(chk.Checked, 1, 0)
@@ -148,6 +149,11 @@ Public Class frmSelectLZ
             While (True)
                 For x = 0 To g_Cradles.Count - 1
                     dev = g_Cradles.Item(x).Device
+                    If g_Cradles.Item(x).booleanTmp = True AndAlso (dev Is Nothing OrElse Not ((m_type = 0 And dev.Status = BaseDevice.EnumStatus.CalibrationStandby) _
+                        Or (m_type = 1 And dev.Status = BaseDevice.EnumStatus.BumpStandby))) Then
+                        i -= 1
+                        g_Cradles.Item(x).booleanTmp = False
+                    End If
                     If Not dev Is Nothing Then
                         ' A finished cradle has booleanTmp reset below, so it is counted down once
                         ' even though every pass of the For loop revisits it.
@@ -410,7 +416,8 @@ Nonbug:
                         Location.Y = lblHeight + (i * (CheckBoxSize.Height + 5))
                         lbl.Location = Location
                         lbl.TextAlign = ContentAlignment.MiddleLeft
-                        lbl.Name = "lbl" & i
+                        lbl.Name = "lbl" & cnt
+                        lbl.Tag = dev
                         Me.pnlBase.Controls.Add(lbl)
 
                         For j = 0 To dev.GasCombination.Read.Sensor.Length - 1
@@ -426,7 +433,7 @@ Nonbug:
                             Location.Y = lblHeight + (i * (CheckBoxSize.Height + 5))
                             chk.Location = Location
                             chk.TextAlign = ContentAlignment.MiddleLeft
-                            chk.Name = "chk" & i & "_" & j
+                            chk.Name = "chk" & cnt & "_" & j
                             Me.pnlBase.Controls.Add(chk)
                             ' A sensor slot with no gas combination is shown disabled and
                             ' unchecked, so it is sent as 0.
