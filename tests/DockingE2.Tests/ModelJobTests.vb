@@ -120,9 +120,12 @@ Public Class ModelJobTests
     ' detector, stores its settings (IDS, PORT with its gas table, EAGLE3) and downloads its logs.
     <Fact>
     Public Sub EAGLE3IsRegisteredReadAndDownloaded()
-        Dock("EAGLE3", "EAGLE3", "EAGLE3")
+        Dim dev As BaseDevice = Dock("EAGLE3", "EAGLE3", "EAGLE3")
         Assert.IsType(Of GhostSDM)(g_Cradles.CradleByPort(m_Station.PortName))
         Assert.True(Count("SELECT COUNT(*) FROM PORT WHERE GASNAME1 = 'CH4' AND GASNAME4 = 'CO' AND FULL_SCALE4 = 500 AND GASNAME6 = 'NH3'") > 0, "gas table not stored")
+        ' Each sensor's resolution and unit come from their own fields of the gas table (H2S: resolution 0.1, ppm).
+        Assert.Equal(0.1F, dev.Digit.Read.Data(2))
+        Assert.Equal(g_ClsOther.StrUnitCode("ppm"), CInt(dev.Unit.Read.Data(2)))
     End Sub
 
 End Class
