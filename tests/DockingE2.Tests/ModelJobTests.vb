@@ -114,6 +114,8 @@ Public Class ModelJobTests
         Assert.True(Count("SELECT COUNT(*) FROM PORT WHERE GASNAME1 = 'CH4' AND GASNAME4 = 'CO' AND UNIT4 = " & g_ClsOther.StrUnitCode("ppm")) > 0, "gas table not stored")
         Assert.True(Count("SELECT COUNT(*) FROM POWER_EVENT WHERE RELNO IN (SELECT SEQNO FROM LOG_HEAD WHERE MODEL = 'GX-6100')") > 0, "events not stored")
         Assert.Equal(1, Count("SELECT COUNT(*) FROM BUMP WHERE GAS1JUDGE = 2 AND GAS4JUDGE = 2 AND GAS6NAME = 'NH3'"))
+        ' The V1 column holds the three V1 values only, not the radio rule strings before them.
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM GX6100 WHERE V1 = '0" & vbTab & "0" & vbTab & "0'"))
     End Sub
 
     ' Direct-linked detector: a docked EAGLE3 answers the identification itself; the program makes a GhostSDM, registers the
