@@ -315,6 +315,10 @@ Public Class BrowseJobTests
         Assert.True(WaitFor(Function() frm.dgvStation.Rows.Count >= 2 AndAlso CStr(frm.dgvStation.Item(1, 0).Value) = "PLANT-A", 10), "not imported")
         Assert.Equal(Drawing.Color.White, frm.dgvStation.Item(1, 0).Style.BackColor)
         Assert.Equal(Drawing.Color.Red, frm.dgvStation.Item(1, 1).Style.BackColor)
+        ' A blank line in the file is skipped.
+        File.WriteAllLines(csv, New String() {"", "1" & separator() & "PLANT-B"})
+        frm.btnStationImport.PerformClick()
+        Assert.True(WaitFor(Function() frm.dgvStation.Rows.Count >= 1 AndAlso CStr(frm.dgvStation.Item(1, 0).Value) = "PLANT-B", 10), "blank line not skipped")
         Assert.Equal("", m_Dialogs.Errors)
     End Sub
 
