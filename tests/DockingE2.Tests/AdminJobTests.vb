@@ -444,6 +444,27 @@ Public Class AdminJobTests
         frm.btnCancelSDM.PerformClick()
     End Sub
 
+    ' Mail only on failure, set in the mail window, stays set on the station when other settings are saved later.
+    <Fact>
+    Public Sub StationSettingsKeepMailOnlyOnFailure()
+        StartWithStation()
+        Dim frm As frmSDMConfig = OpenStationSettings()
+        Auto("frmMail", Sub(f)
+                            Dim m As frmMail = DirectCast(f, frmMail)
+                            m.chkMailFuntion.Checked = True
+                            m.chkOnlyFAIL.Checked = True
+                            Press(f, "OK")
+                        End Sub)
+        ShowTab(frm.btnMail)
+        frm.btnMail.PerformClick()
+        SaveStationSettings(frm)
+        Assert.True(Cradle().MailSetting.OnlyFail)
+        frm = OpenStationSettings()
+        frm.nudBumpGas.Value = IIf(frm.nudBumpGas.Value + 5 > frm.nudBumpGas.Maximum, frm.nudBumpGas.Value - 5, frm.nudBumpGas.Value + 5)
+        SaveStationSettings(frm)
+        Assert.True(Cradle().MailSetting.OnlyFail)
+    End Sub
+
     ' Cancel leaves the station as it was (the edit is dropped after the OK to the question).
     <Fact>
     Public Sub StationSettingsCancelLeavesStationUnchanged()
