@@ -211,7 +211,7 @@ Partial Public Class EAGLE3
     Public Function EBRead() As Integer
         Try
 
-            m_BLE = 0
+            m_EB.R = 0
             m_CommTimeOut = g_Setting.TimeOutA
 
             Dim strCmd As String = "EB"
