@@ -240,12 +240,16 @@ Partial Public Class EAGLE3
             Else
                 logOleDB.CommitTrans()
             End If
-            ' The caller must check for -9. On any exception the nested transaction is rolled back
-            ' and the file is still closed.
+            ' The caller must check for -9. On any exception the transaction opened here is rolled
+            ' back and the file is still closed.
             Return 0       ' 0= ok, -9=err
         Catch ex As Exception
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
-            logOleDB.RollbackSubTrans()
+            If subtrans Then
+                logOleDB.RollbackSubTrans()
+            Else
+                logOleDB.RollbackTrans()
+            End If
             Return -9
         Finally
             FileClose(Fnum)
