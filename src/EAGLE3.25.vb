@@ -286,9 +286,8 @@ Partial Public Class EAGLE3
             GasIndex = 2
         End If
         Dim ii As Integer
-        ' The search covers indexes 0 to UBound - 1, so the entry at UBound(LIData, 2) is not
-        ' examined.
-        For ii = 0 To UBound(LIData, 2) - 1
+        ' The search covers indexes 0 to UBound, including the entry at UBound(LIData, 2).
+        For ii = 0 To UBound(LIData, 2)
             If InStr(LIData(GasIndex, ii).Name, "CO-H2") <> 0 Then
                 i = ii
                 Exit For
@@ -306,7 +305,7 @@ Partial Public Class EAGLE3
     Public Function GetTableNByName(ByVal GasIndex As Integer, ByVal GasName As String) As Integer
         Dim IndexNo As Integer = 1
         Dim ii As Integer
-        For ii = 0 To UBound(LIData, 2) - 1
+        For ii = 0 To UBound(LIData, 2)
             ' A name alone is not enough: the same gas name can appear with different full scales
             ' or units, so all three must agree.
             If GasName = LIData(GasIndex, ii).Name Then
