@@ -918,9 +918,9 @@ Partial Public Class EAGLE3
                 errRet = DownloadLogs()
                 Dim ts As TimeSpan = Now.Subtract(datetimeTmp)
                 g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, "E " & Now)
-                ' Only the minutes and seconds components are printed, so a download of 1 h 2 min
-                ' 5 s logs "02:05".
-                g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, "Download DM->PC (" & Trim(SerialNo) & ") " & Format(ts.Minutes, "00") & ":" & Format(ts.Seconds, "00"))
+                ' The total minutes and the seconds are printed, so a download of 1 h 2 min 5 s
+                ' logs "62:05".
+                g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, "Download DM->PC (" & Trim(SerialNo) & ") " & Format(Fix(ts.TotalMinutes), "00") & ":" & Format(ts.Seconds, "00"))
             End If
 
         Catch ex As System.Threading.ThreadAbortException
