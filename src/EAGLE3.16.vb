@@ -196,7 +196,7 @@ Partial Public Class EAGLE3
                         ' A 0xFF byte ends the event list within a block. Each event uses two
                         ' bytes: a gas code and an event code.
                         If vData(st) = &HFF Then Exit Do
-                        SetEventData(vData, st, logOleDB)
+                        If Not SetEventData(vData, st, logOleDB) Then Exit Do
                         If st = LG_ALARM_EVENT_SZ Then Exit Do
                     Loop
 
