@@ -454,6 +454,6 @@ Partial Public Class GX6100
         ' The log folder is StartupDirectory\log\<serial>_<model><suffix>, with the serial number
         ' passed through ValideName before it is used in the path.
         strFolder = StartupDirectory & "\log\" & ValideName(SerialNo) & "_" & Model & m_TrendSuffix
-        DownloadLogs(strFolder)
+        Return DownloadLogs(strFolder)
     End Function
 End Class
