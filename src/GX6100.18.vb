@@ -231,7 +231,11 @@ Partial Public Class GX6100
             Return 0
         Catch ex As Exception
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbNewLine & ex.StackTrace)
-            logOleDB.RollbackSubTrans()
+            If subtrans Then
+                logOleDB.RollbackSubTrans()
+            Else
+                logOleDB.RollbackTrans()
+            End If
             ' Returns 0 on success and -9 after rolling back.
             Return -9
         Finally
