@@ -264,9 +264,9 @@ Partial Public Class GX6100
         Else
             iArr = 2
         End If
-        ' The last index of the second dimension is never examined, and a result of 1 cannot be
-        ' told apart from "not found".
-        For ii = 0 To UBound(LIData, 2) - 1
+        ' Every index of the second dimension is examined, but a result of 1 cannot be told apart
+        ' from "not found".
+        For ii = 0 To UBound(LIData, 2)
             If InStr(LIData(iArr, ii).Name, "CO-H2") Then
                 iTablePareNo = ii
                 Exit For
@@ -281,7 +281,7 @@ Partial Public Class GX6100
     Public Function GetTableNByName(ByVal GasIndex As Integer, ByVal GasName As String) As Integer
         Dim ii As Integer, iTableN As Integer
         iTableN = 1
-        For ii = 0 To UBound(LIData, 2) - 1
+        For ii = 0 To UBound(LIData, 2)
             ' GasIndex selects both the LIData row and the AllGasData sensor, so the two must use
             ' the same numbering.
             If GasName = LIData(GasIndex, ii).Name Then
