@@ -95,7 +95,7 @@ Partial Public Class GX6100
             If Not ret = 0 Then Return ret
             ' The stored state is refreshed from the reply, not from the argument.
             For i = 0 To SensorCmd7Count - 1
-                m_SW.R.Ch(i) = CType(strRec.Substring(10 + i, 1), Integer)
+                m_SW.R.Ch(i) = CType(Split(strRec.Substring(10, strData.Length), ",")(i), Integer)
             Next
             Return 0
         Catch ex As Exception
