@@ -141,7 +141,7 @@ Partial Public Class GX6100
                     SetHeader(vDat, iCnt, logOleDB, HeaderTypeEnums.enumHeadAlarm)
                     iCnt += 2
                     While vDat(iCnt) <> &HFF
-                        SetEventData(vDat, iCnt, logOleDB)
+                        If Not SetEventData(vDat, iCnt, logOleDB) Then Exit While
                         If iCnt = LG_ALARM_EVENT_SZ Then Exit While
                     End While
                     If mDataCount > 0 Then
