@@ -530,7 +530,7 @@ Partial Public Class NineK
     End Function
     Friend Overrides Function DownloadLogs() As Integer
         Dim strPath As String = StartupDirectory & "\log\" & ValideName(SerialNo) & "_" & Model & m_TrendSuffix 'filename like SN_Model-T.dat
-        DownloadLogs(strPath)
+        Return DownloadLogs(strPath)
     End Function
 
 End Class
