@@ -39,7 +39,7 @@ Partial Public Class NineK
         For j = 0 To IRDA_GETN - 1 Step recsize
             exists = False
             For l = 0 To recsize - 1
-                If data(l) <> &HFF Then
+                If data(j + l) <> &HFF Then
                     exists = True
                     Exit For
                 End If
