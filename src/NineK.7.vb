@@ -306,7 +306,7 @@ Partial Public Class NineK
 
     Public Function CO2AirConcentrationRead() As Integer
         Try
-            m_IRAir = 0
+            m_P7 = 0
 
             m_CommTimeOut = g_Setting.TimeOutA
             Dim sCmd As String = "P7"
@@ -321,8 +321,8 @@ Partial Public Class NineK
             ' payload.
             sResp = Mid(sResp, 1, Len(sResp) - 4)
 
-            ' The payload is converted with CUInt, which reads the text as decimal.
-            m_P7 = CUInt(sResp.Substring(10))
+            ' The payload is converted from hex text.
+            m_P7 = Convert.ToUInt32(sResp.Substring(10), 16)
             CO2AirConcentrationRead = 0
 
         Catch ex As Exception
@@ -344,7 +344,7 @@ Partial Public Class NineK
             If nRet <> 0 Then Return nRet
             sResp = Mid(sResp, 1, Len(sResp) - 4)
 
-            m_P7 = CUInt(sResp.Substring(10))
+            m_P7 = Convert.ToUInt32(sResp.Substring(10), 16)
             CO2AirConcentrationWrite = 0
 
         Catch ex As Exception
@@ -363,7 +363,6 @@ Partial Public Class NineK
 
     Public Function PortChannelRead() As Integer
         Try
-            m_IRAir = 0
 
             m_CommTimeOut = g_Setting.TimeOutA
             Dim sCmd As String = "UG"
@@ -393,19 +392,18 @@ Partial Public Class NineK
 
     Public Function PortChannelWrite(ByVal lst() As Integer) As Integer
         Try
-            m_IRAir = 0
 
             m_CommTimeOut = g_Setting.TimeOutA
             Dim sCmd As String = "UG"
-            Dim sSubCmd As String = "R"
+            Dim sSubCmd As String = "W"
             Dim sData As String = ""
             Dim s As String = ""
-            ' Sends the cached m_UG.R.Ch values joined by commas, for example {1,0,2} becomes
-            ' "1,0,2". The reply then overwrites the same array.
-            For i As Integer = 0 To m_UG.R.Ch.Length - 1
+            ' Sends the lst values joined by commas, for example {1,0,2} becomes
+            ' "1,0,2". The reply then overwrites m_UG.R.Ch.
+            For i As Integer = 0 To lst.Length - 1
                 sData &= s
                 s = ","
-                sData &= m_UG.R.Ch(i)
+                sData &= lst(i)
             Next
 
             Dim nRet As Integer
