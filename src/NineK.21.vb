@@ -1190,7 +1190,7 @@ Partial Public Class NineK : Inherits BaseDevice
                 Ret = DownloadLogs()             'ログのダウンロードをコールするとツリーView 41 が更新されるため。。。
                 Dim ts As TimeSpan = Now.Subtract(datetimeTmp) '所要時間を求める（取扱注意）2007.09.27追加
                 g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, "E " & Now)
-                g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, "Download DM->PC (" & Trim(Me.SerialNo) & ") " & Format(ts.Minutes, "00") & ":" & Format(ts.Seconds, "00"))
+                g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, "Download DM->PC (" & Trim(Me.SerialNo) & ") " & Format(Fix(ts.TotalMinutes), "00") & ":" & Format(ts.Seconds, "00"))
 
             End If
 
