@@ -43,8 +43,8 @@ Partial Public Class NineK
             Dim mPara As String = "", mRead As String = ""
 
             Dim mhead As String = "", mkuguri As String = ""
-            ' Sent as comma-separated values, so {1,0,2} becomes "1,0,2". The reply below is read
-            ' as one digit per channel with no separators. sensorPlusOne needs at least
+            ' Sent as comma-separated values, so {1,0,2} becomes "1,0,2". The reply below echoes
+            ' the same comma-separated text. sensorPlusOne needs at least
             ' SensorCmd7Count entries, or the call returns -9.
             For i As Integer = 0 To SensorCmd7Count - 1
                 mPara &= mkuguri & sensorPlusOne(i)
@@ -61,7 +61,7 @@ Partial Public Class NineK
             End If
 
             For i As Integer = 0 To SensorCmd7Count - 1
-                m_SW.R.Ch(i) = CInt(mRead.Substring(10 + i, 1))
+                m_SW.R.Ch(i) = CInt(mRead.Substring(10, mPara.Length).Split(","c)(i))
             Next
 
             SWWrite = 0
@@ -431,7 +431,7 @@ Partial Public Class NineK
             End If
 
             For i As Integer = 0 To SensorCmd7Count - 1
-                m_BW.R.Ch(i) = CInt(mRead.Substring(10 + i, 1))
+                m_BW.R.Ch(i) = CInt(mRead.Substring(10, mPara.Length).Split(","c)(i))
             Next
 
             BWWrite = 0
