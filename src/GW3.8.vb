@@ -569,9 +569,9 @@ Partial Public Class GW3
     Friend Overrides Function DownloadLogs() As Integer
         Dim str As String
         ' The log file path is StartupDirectory\log\<ValideName(SerialNo)>_<Model><m_TrendSuffix>.
-        ' The overload's result is not passed on, so this function returns the default 0.
+        ' The overload's result is passed on to the caller.
         str = StartupDirectory & "\log\" & ValideName(SerialNo) & "_" & Model & m_TrendSuffix
-        DownloadLogs(str)
+        Return DownloadLogs(str)
     End Function   'abstruct method()
  
     Friend Overloads Function DownloadLogs(ByVal filename As String) As Integer
