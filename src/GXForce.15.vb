@@ -300,7 +300,11 @@ Partial Public Class GXForce
         Catch ex As Exception
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbNewLine & ex.StackTrace)
             ' Any error rolls back and returns -9. Success returns 0.
-            logOleDB.RollbackSubTrans()
+            If subtrans = True Then
+                logOleDB.RollbackSubTrans()
+            Else
+                logOleDB.RollbackTrans()
+            End If
             CalibrationHistoryFileRead = -9
         Finally
             ' The dump file is closed on both success and failure.
