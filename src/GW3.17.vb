@@ -540,9 +540,9 @@ Partial Public Class GW3
                 i = DownloadLogs() 'データログ・イベントログを取得する。
                 ts = Now.Subtract(datetimeTmp)
                 g_AppLog.WriteLine(General.AppLog.EnumLogMode.DEBUG, "E " & Now)
-                ' Only minutes and seconds are shown; ts.Minutes drops whole hours, so 1 h 2 min 5
-                ' s is logged as "02:05".
-                g_AppLog.WriteLine(General.AppLog.EnumLogMode.IMPORTANT, "Download DM->PC (" & Trim(SerialNo) & ") " & Format(ts.Minutes, "00") & ":" & Format(ts.Seconds, "00"))
+                ' The total minutes and the seconds are shown, so 1 h 2 min 5 s is logged as
+                ' "62:05".
+                g_AppLog.WriteLine(General.AppLog.EnumLogMode.IMPORTANT, "Download DM->PC (" & Trim(SerialNo) & ") " & Format(Fix(ts.TotalMinutes), "00") & ":" & Format(ts.Seconds, "00"))
             End If
 
 
