@@ -130,7 +130,7 @@ Partial Public Class SDMBASE
                         ComObj = Nothing
                         If (EnablePolling And gx.Status = BaseDevice.EnumStatus.Load) Then
                             Dim et As TimeSpan = Now.Subtract(gx.datetimeTmp)
-                            g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, "Download GX->DM (" & gx.SerialNo & ") " & Format(et.Minutes, "00") & ":" & Format(et.Seconds, "00"))
+                            g_AppLog.WriteLine(AppLog.EnumLogMode.DEBUG, "Download GX->DM (" & gx.SerialNo & ") " & Format(Fix(et.TotalMinutes), "00") & ":" & Format(et.Seconds, "00"))
 
                             ' The download starts only after this write succeeds. Otherwise the
                             ' poll goes to the error path.
