@@ -282,7 +282,7 @@ Partial Public Class NineK
 
     ''' <summary>
     ''' Scans column 3 of LIData when GasPare is 2, otherwise column 2. Returns the first row index
-    ''' from 0 to UBound-1 whose name contains "CO-H2", or 1 if no such row is found.
+    ''' from 0 to UBound whose name contains "CO-H2", or 1 if no such row is found.
     ''' </summary>
     Function GetTablePareNo(ByVal GasPare As Integer) As Integer
         GetTablePareNo = 1
@@ -293,7 +293,7 @@ Partial Public Class NineK
             CellNum = 2
         End If
 
-        For i As Integer = 0 To UBound(LIData, 2) - 1
+        For i As Integer = 0 To UBound(LIData, 2)
             ' InStr returns the match position, and any nonzero value counts as a hit.
             If InStr(LIData(CellNum, i).Name, "CO-H2") Then
                 GetTablePareNo = i
@@ -310,7 +310,7 @@ Partial Public Class NineK
     ''' </summary>
     Function GetTableNByName(ByVal GasIndex As Integer, ByVal GasName As String) As Integer
         GetTableNByName = 1
-        For GasTypeRow As Integer = 0 To UBound(LIData, 2) - 1
+        For GasTypeRow As Integer = 0 To UBound(LIData, 2)
             If GasName = LIData(GasIndex, GasTypeRow).Name Then
                 If AllGasData.Read.FullScale(GasIndex) = LIData(GasIndex, GasTypeRow).FullScale Then
                     If AllGasData.Read.Unit(GasIndex) = LIData(GasIndex, GasTypeRow).Unit Then
