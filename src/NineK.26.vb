@@ -288,7 +288,7 @@ Partial Public Class NineK
             ' device. Full scale is compared as an exact Single, so 100 and 100.0001 do not match.
             ' The first match wins when entries are duplicated. When nothing matches, 0 is
             ' returned, the same result as a match on entry 0.
-            For C = CT To UBound(LIData, 2) - 1
+            For C = CT To UBound(LIData, 2)
                 If AllGasData.Read.GasName(GasIndex) = LIData(GasIndex, C).Name AndAlso AllGasData.Read.FullScale(GasIndex) = LIData(GasIndex, C).FullScale AndAlso AllGasData.Read.Unit(GasIndex) = LIData(GasIndex, C).Unit Then
                     GasTableNo = C
                     FND = True
