@@ -276,7 +276,7 @@ Partial Public Class GXForce
     ''' <summary>
     ''' Returns the LIData entry index whose name contains "CO-H2". It searches row 3 when GasPare
     ''' is 2 and row 2 otherwise. When nothing matches it returns 1, which looks the same as a match
-    ''' at index 1. The loop stops before the last entry: with UBound 10 it checks 0 through 9.
+    ''' at index 1. The loop checks every entry, up to and including UBound.
     ''' </summary>
     Public Function GetTablePareNo(ByVal GasPare As Integer) As Integer
         Dim RetValue As Integer = 1
@@ -289,7 +289,7 @@ Partial Public Class GXForce
             MaxGas = 2
         End If
 
-        For ii = 0 To UBound(LIData, 2) - 1
+        For ii = 0 To UBound(LIData, 2)
             ' InStr returns 0 when the text is absent and compares case-sensitively by default.
             ' The first matching entry wins.
             If InStr(LIData(MaxGas, ii).Name, "CO-H2") <> 0 Then
@@ -303,12 +303,11 @@ Done:
 
     ''' <summary>
     ''' Returns the first entry in row GasIndex whose name, full scale and unit all equal the
-    ''' instrument's current values, or 1 when none match. As above, the last entry is never
-    ''' checked.
+    ''' instrument's current values, or 1 when none match.
     ''' </summary>
     Public Function GetTableNByName(ByVal GasIndex As Integer, ByVal GasName As String) As Integer
         Dim RetValue As Integer = 1
-        For ii As Integer = 0 To UBound(LIData, 2) - 1
+        For ii As Integer = 0 To UBound(LIData, 2)
             If GasName = LIData(GasIndex, ii).Name Then
                 If AllGasData.Read.FullScale(GasIndex) = LIData(GasIndex, ii).FullScale Then
                     If AllGasData.Read.Unit(GasIndex) = LIData(GasIndex, ii).Unit Then
