@@ -150,26 +150,8 @@ Partial Public Class frmMain
                 Err.Raise(vbObjectError + 513, , msg)
             End If
         Catch ex As Exception
-
-            For Each objItem In lvwDevice.SelectedItems
-                device = g_Cradles.DeviceBySerialNo(CStr(objItem.SubItems.Item(chdSerialNo.Index).Text), CStr(objItem.SubItems.Item(chdModel.Index).Text))
-                If Not device Is Nothing Then
-                    ' Only devices still in CalibrationStandby are reverted to their saved status.
-                    If device.Status = BaseDevice.EnumStatus.CalibrationStandby Then
-                        device.Status = device.intTmp
-                    End If
-                End If
-            Next
-
-            RefreshDeviceListStatus()
-
-            m_EnableAutoProcess = True
-            EnableComCheck = True
-
-            For Each objCradle In g_Cradles
-                objCradle.EnablePolling = True
-            Next
-
+            ' Only devices still in CalibrationStandby are reverted to their saved status.
+            RestoreSelectedStandby(BaseDevice.EnumStatus.CalibrationStandby)
             Exit Sub
         End Try
 
@@ -189,26 +171,8 @@ Partial Public Class frmMain
             objIntReturn = frmGas2Purge.ShowDialog
 
             If objIntReturn = Windows.Forms.DialogResult.Abort Then
-
-                For Each objItem In lvwDevice.SelectedItems
-                    device = g_Cradles.DeviceBySerialNo(CStr(objItem.SubItems.Item(chdSerialNo.Index).Text), CStr(objItem.SubItems.Item(chdModel.Index).Text))
-                    If Not device Is Nothing Then
-                        If device.Status = BaseDevice.EnumStatus.CalibrationStandby Then
-                            device.Status = device.intTmp
-                        End If
-                    End If
-                Next
-
-                RefreshDeviceListStatus()
-
+                RestoreSelectedStandby(BaseDevice.EnumStatus.CalibrationStandby)
                 Call PollingEnable(True)
-                m_EnableAutoProcess = True
-                EnableComCheck = True
-
-                For Each objCradle In g_Cradles
-                    objCradle.EnablePolling = True
-                Next
-
                 Exit Sub
 
             End If
@@ -461,6 +425,30 @@ Partial Public Class frmMain
             rdoDetails.Checked = True
             RefreshDeviceList()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Undoes a manual job's start: each selected device still in the given standby status gets its
+    ''' saved status back, and automatic processing, comm checks and every cradle's polling are on again.
+    ''' </summary>
+    Private Sub RestoreSelectedStandby(ByVal standby As BaseDevice.EnumStatus)
+        For Each objItem As ListViewItem In lvwDevice.SelectedItems
+            Dim device As BaseDevice = g_Cradles.DeviceBySerialNo(CStr(objItem.SubItems.Item(chdSerialNo.Index).Text), CStr(objItem.SubItems.Item(chdModel.Index).Text))
+            If Not device Is Nothing Then
+                If device.Status = standby Then
+                    device.Status = device.intTmp
+                End If
+            End If
+        Next
+
+        RefreshDeviceListStatus()
+
+        m_EnableAutoProcess = True
+        EnableComCheck = True
+
+        For Each objCradle As BaseCradle In g_Cradles
+            objCradle.EnablePolling = True
+        Next
     End Sub
 
 End Class

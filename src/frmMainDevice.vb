@@ -103,20 +103,9 @@ Partial Public Class frmMain
 
         Catch ex As Exception
             g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
-            For Each a In lvwDevice.SelectedItems
-                dev = g_Cradles.DeviceBySerialNo(a.SubItems(chdSerialNo.Index).Text, a.SubItems(chdModel.Index).Text)
-                If dev IsNot Nothing Then
-                    ' Only devices still in BumpStandby get their saved status back. Devices whose
-                    ' status has changed since are left alone.
-                    If dev.Status = GasDevice.EnumStatus.BumpStandby Then dev.Status = dev.intTmp
-                End If
-            Next
-            RefreshDeviceListStatus()
-            m_EnableAutoProcess = True
-            EnableComCheck = True
-            For Each cra As GasCradle In g_Cradles
-                cra.EnablePolling = True
-            Next
+            ' Only devices still in BumpStandby get their saved status back. Devices whose
+            ' status has changed since are left alone.
+            RestoreSelectedStandby(GasDevice.EnumStatus.BumpStandby)
             Exit Sub
         End Try
 
@@ -125,18 +114,7 @@ Partial Public Class frmMain
         If g_SHisDryGasZero <> -1 AndAlso InStr(g_Setting.LastGas, "CH4") > 0 AndAlso InStr(g_Setting.LastGas, "vol%") > 0 Then
             MsgRet = frmGas2Purge.ShowDialog()
             If MsgRet = Windows.Forms.DialogResult.Abort Then
-                For Each a In lvwDevice.SelectedItems
-                    dev = g_Cradles.DeviceBySerialNo(a.SubItems(chdSerialNo.Index).Text, a.SubItems(chdModel.Index).Text)
-                    If dev IsNot Nothing Then
-                        If dev.Status = GasDevice.EnumStatus.BumpStandby Then dev.Status = dev.intTmp
-                    End If
-                Next
-                RefreshDeviceListStatus()
-                m_EnableAutoProcess = True
-                EnableComCheck = True
-                For Each cra As GasCradle In g_Cradles
-                    cra.EnablePolling = True
-                Next
+                RestoreSelectedStandby(GasDevice.EnumStatus.BumpStandby)
                 PollingEnable(True)
                 Exit Sub
             End If
