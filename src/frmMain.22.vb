@@ -197,27 +197,14 @@ Partial Public Class frmMain
                         End If
                     Next
 
-                Catch ex As Threading.ThreadAbortException
-                    g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
-                    Msg = g_ClsAppMessage.GetMessage("Message093")
-                    WriteLogList(1, Msg)
-                    CommandEnable(True)
-
-                    ' ThreadAbortException is raised again when this catch block ends, so the
-                    ' outer handler still runs and reports results after these devices are ended.
-                    For Each devCra In g_Cradles
-                        dev = devCra.Device
-                        If dev IsNot Nothing Then
-                            If dev.Status = BaseDevice.EnumStatus.AlarmCheck Then
-                                dev.AlarmCheckEnd()
-                            End If
-                        End If
-                    Next
                 Catch ex As Exception
                     g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
                     Msg = g_ClsAppMessage.GetMessage("Message093")
                     WriteLogList(1, Msg)
                     CommandEnable(True)
+
+                    ' The exception (a thread abort too) is raised again after these devices are
+                    ' ended, so the outer handler still runs and reports results.
                     For Each devCra In g_Cradles
                         dev = devCra.Device
                         If dev IsNot Nothing Then
