@@ -261,6 +261,9 @@ Public Module mdlSMUSBVIEW
 
             Catch ex As Exception
                 g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message + Microsoft.VisualBasic.vbCrLf + ex.StackTrace)
+                If RCnt <> 0 Then
+                    FileClose(RCnt)
+                End If
 
             Finally
             End Try
@@ -282,6 +285,7 @@ Public Module mdlSMUSBVIEW
         Catch ex As Exception
             Debug.Print("address " & address & " " & bytes)
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message + Microsoft.VisualBasic.vbCrLf + ex.StackTrace)
+            Throw
 
         End Try
         Return flshData
@@ -690,9 +694,7 @@ Public Module mdlSMUSBVIEW
     End Function
     Public Sub SockSafeClose(ByRef objSck As TcpClient)
         If Not objSck Is Nothing Then
-            If objSck.Connected Then
-                objSck.Close()
-            End If
+            objSck.Close()
             ' objSck is ByRef, so the caller's variable is cleared too.
             objSck = Nothing
         End If

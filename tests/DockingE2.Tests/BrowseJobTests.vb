@@ -551,6 +551,40 @@ Public Class BrowseJobTests
         Assert.Equal("", m_Dialogs.Errors)
     End Sub
 
+    ' File import of a station result log (SDM-*.BIN) cut short inside its second record: the whole record is read
+    ' and the cut one left out. Once the file is copied again in full, Import reads the second record too.
+    <Fact>
+    Public Sub ImportReadsBinLeavingCutRecordOut()
+        Dim bin(2 * 1344 - 1) As Byte
+        For Each start As Integer In {0, 1344}
+            Text.Encoding.ASCII.GetBytes("GX-Force").CopyTo(bin, start + &H10)
+            Text.Encoding.ASCII.GetBytes(SERIAL).CopyTo(bin, start + &H1C)
+            ' 2026/12/1 or 2, 10:00:00; item 1 with two sensors.
+            bin(start + &H78) = 26 : bin(start + &H79) = 12 : bin(start + &H7A) = CByte(1 + start \ 1344) : bin(start + &H7B) = 10
+            bin(start + 126) = 1 : bin(start + 127) = 2
+            Text.Encoding.ASCII.GetBytes("O2").CopyTo(bin, start + 160)
+            Text.Encoding.ASCII.GetBytes("CH4").CopyTo(bin, start + 160 + 96)
+        Next
+        Dim folder As String = Path.Combine(m_Dir, "usb")
+        Directory.CreateDirectory(folder)
+        Dim binPath As String = Path.Combine(folder, "SDM-RESULT.BIN")
+        File.WriteAllBytes(binPath, bin.Take(1344 + 160 + 96 + 48).ToArray())
+        m_Dialogs.Actions("frmRead") = Sub(f)
+                                           Dim r As frmRead = CType(f, frmRead)
+                                           r.chkTXT.Checked = True
+                                           r.Dir1.Path = folder
+                                           r.chkAll.Checked = True
+                                           r.cmdRead.PerformClick()
+                                       End Sub
+        g_MainForm.btnViewLogs.PerformClick()
+        Assert.True(WaitFor(Function() LogForm() IsNot Nothing AndAlso LogForm().Visible, 20), "no log window")
+        LogForm().btnImport2.PerformClick()
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM SDMRESULT"))
+        File.WriteAllBytes(binPath, bin)
+        LogForm().btnImport2.PerformClick()
+        Assert.Equal(2, Count("SELECT COUNT(*) FROM SDMRESULT"))
+    End Sub
+
     ''' <summary>Dumps the docked detector's flash (F1), copies the dump into a folder as "model serial.DAT", opens
     ''' View Logs and reads the folder's files with Import; returns the files Import listed.</summary>
     Private Function ImportDump() As String()
