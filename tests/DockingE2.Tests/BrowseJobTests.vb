@@ -569,33 +569,31 @@ Public Class BrowseJobTests
         Directory.CreateDirectory(folder)
         Dim binPath As String = Path.Combine(folder, "SDM-RESULT.BIN")
         File.WriteAllBytes(binPath, bin.Take(1344 + 160 + 96 + 48).ToArray())
-        m_Dialogs.Actions("frmRead") = Sub(f)
-                                           Dim r As frmRead = CType(f, frmRead)
-                                           r.chkTXT.Checked = True
-                                           r.Dir1.Path = folder
-                                           r.chkAll.Checked = True
-                                           r.cmdRead.PerformClick()
-                                       End Sub
-        g_MainForm.btnViewLogs.PerformClick()
-        Assert.True(WaitFor(Function() LogForm() IsNot Nothing AndAlso LogForm().Visible, 20), "no log window")
-        LogForm().btnImport2.PerformClick()
+        ImportFolder(folder)
         Assert.Equal(1, Count("SELECT COUNT(*) FROM SDMRESULT"))
         File.WriteAllBytes(binPath, bin)
-        LogForm().btnImport2.PerformClick()
+        ImportFolder(folder)
         Assert.Equal(2, Count("SELECT COUNT(*) FROM SDMRESULT"))
     End Sub
 
-    ''' <summary>Dumps the docked detector's flash (F1), copies the dump into a folder as "model serial.DAT", opens
-    ''' View Logs and reads the folder's files with Import; returns the files Import listed.</summary>
+    ''' <summary>Dumps the docked detector's flash (F1), copies the dump into a folder as "model serial.DAT" and
+    ''' imports that folder; returns the files Import listed.</summary>
     Private Function ImportDump() As String()
         FlashDump()
         Dim dump As String = Directory.GetFiles(Path.Combine(m_Dir, "log"), "*.DAT").Single()
         Dim folder As String = Path.Combine(m_Dir, "usb")
         Directory.CreateDirectory(folder)
         File.Copy(dump, Path.Combine(folder, "GX-Force " & SERIAL & ".DAT"))
+        Return ImportFolder(folder)
+    End Function
+
+    ''' <summary>Opens View Logs and reads every station log (SDM-*.BIN) and detector dump (DAT) in the folder with
+    ''' Import; returns the files Import listed.</summary>
+    Private Function ImportFolder(ByVal folder As String) As String()
         Dim listed As New List(Of String)
         m_Dialogs.Actions("frmRead") = Sub(f)
                                            Dim r As frmRead = CType(f, frmRead)
+                                           r.chkTXT.Checked = True
                                            r.chkDAT.Checked = True
                                            r.Dir1.Path = folder
                                            listed.AddRange(r.List1.Items.Cast(Of Object).Select(Function(i) CStr(i)))
