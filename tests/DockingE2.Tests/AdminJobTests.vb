@@ -3,7 +3,7 @@ Imports System.Linq
 Imports System.Reflection
 Imports DockingE2
 
-''' <summary>The administration jobs of the main window (22-27), run as the user runs them.</summary>
+''' <summary>The administration jobs of the main window, run as the user runs them.</summary>
 Public Class AdminJobTests
     Implements IDisposable
 
