@@ -112,7 +112,7 @@ Public Class TransportTests
     End Sub
 
     <Fact>
-    Public Sub ChecksumIsTheOneIsSDMSends()
+    Public Sub ChecksumIsTheOneSDMSends()
         Dim l As New Link(PortA)
         Assert.Equal("FB", l.Sum(ChrW(2) & "0001RC,R," & ChrW(3)))
         Assert.Equal("97", l.Sum(ChrW(2) & "0001RC,R,SDM-BASE,SDM-GW3,GW-3" & ChrW(3)))
