@@ -283,13 +283,13 @@ Public Class Station
         ' Other station settings: a write is kept (indexed ones by their index) and echoed; a read returns
         ' the last write, else a default in the read's layout (as SDMBASE parses it).
         Dim indexed As Boolean = (cmd = "GL" OrElse cmd = "X1")
-        Dim key2 As String = If(indexed, cmd & "," & p, cmd)
+        Dim storeKey As String = If(indexed, cmd & "," & p, cmd)
         If s = "W" Then
-            m_Store(key2) = data
+            m_Store(storeKey) = data
             Return data
         End If
         If s = "R" Then
-            If m_Store.ContainsKey(key2) Then Return m_Store(key2)
+            If m_Store.ContainsKey(storeKey) Then Return m_Store(storeKey)
             Select Case cmd
                 Case "D0" : Return "0100,0100,0100,0100"
                 Case "PS", "PZ" : Return "0000"
