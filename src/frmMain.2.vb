@@ -1,9 +1,0 @@
-Imports System.Data.OleDb
-
-Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
-
-#Region " Windows Form Designer generated code "
-
-#End Region
-End Class
