@@ -689,14 +689,14 @@ Partial Public Class frmLog
                     mniDeleteTree.Enabled = True
                 End If
 
-                '##4953 PC3 [Modify]<< 15.Aug.2013
+                'PC3 [Modify]<< 15.Aug.2013
                 ' have no log data,doesn't allow to delete the node.
                 If tvwHistory.SelectedNode.ImageIndex = 2 And tvwHistory.SelectedNode.Nodes.Count = 1 Then
                     If tvwHistory.SelectedNode.Nodes(0).Text = g_ClsAppMessage.GetMessage("String066") Then 'No data !
                         mniDeleteTree.Enabled = False
                     End If
                 End If
-                '##4953 PC3 [Modify]>> 15.Aug.2013
+                'PC3 [Modify]>> 15.Aug.2013
             End If
         End If
     End Sub

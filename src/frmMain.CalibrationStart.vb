@@ -9,7 +9,7 @@ Imports DockingE2.MethodLeakage
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    ' ISSUE#4.016: Implement manual calibration.
+    ' Implement manual calibration.
     Private Sub ManualCalibration()
         Dim msg As String = "", strS As String = ""
 
@@ -20,8 +20,8 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        ' ISSUE#4.041. Allow user be possible to perform calibration for other devices when some GW3 battery is drained.
-        ' ISSUE#4.053. Dial up display is canceled prior to be checked cover status.
+        ' Allow user be possible to perform calibration for other devices when some GW3 battery is drained.
+        ' Dial up display is canceled prior to be checked cover status.
         Dim device As BaseDevice
         Dim Cradle As SDMBASE
         Dim objCradle As BaseCradle
@@ -106,14 +106,11 @@ Partial Public Class frmMain
             device = g_Cradles.DeviceBySerialNo(CStr(objItem.SubItems.Item(chdSerialNo.Index).Text), CStr(objItem.SubItems.Item(chdModel.Index).Text))
             If Not device Is Nothing Then
                 If canAction(device) Then
-                    ' ISSUE#802.
                     m_EnableAutoProcess = False
 
                     ' Keeps the previous status so the cancel path can put it back.
                     device.intTmp = device.Status
-                    ' ISSUE14.126.
                     device.Status = BaseDevice.EnumStatus.CalibrationStandby
-                    ' Issue 4.633.
                     manualProcess = True
                 Else
                     ' Deselects devices that cannot act, so the later loops over SelectedItems
@@ -157,7 +154,7 @@ Partial Public Class frmMain
 
         Call PollingEnable(False)
 
-        ' ISSUE#4.101. Add message for starting at manual calibration
+        ' Add message for starting at manual calibration
         Dim g_blnGascalibrate
         ' The purge prompt appears only when g_SHisDryGasZero is not -1 and the last gas text
         ' contains both "CH4" and "vol%".
@@ -220,7 +217,6 @@ Partial Public Class frmMain
                     startNow = Now.AddSeconds(g_LoadTestInterval)
                 End If
 
-                ' ISSUE#3.200-2.
                 If g_LoadTestInterval < 0 Then Exit While
 
                 ' After each run, the selected devices go back to CalibrationStandby so the list
@@ -229,7 +225,7 @@ Partial Public Class frmMain
                     doCal = False
 
                     Dim device As BaseDevice
-                    ' ISSUE#4.416. Display processing at CalFlow screen
+                    ' Display processing at CalFlow screen
                     For i = 1 To m_selectedDeviceIDAry.Count
                         device = g_Cradles.DeviceBySerialNo(m_selectedDeviceIDAry.Item(i - 1), m_selectedModelAry.Item(i - 1))
                         If Not device Is Nothing Then
@@ -317,13 +313,13 @@ Partial Public Class frmMain
                             If device.Status = BaseDevice.EnumStatus.Calibration Then
                                 device.Status = BaseDevice.EnumStatus.CalibrationError
                             End If
-                            ' ISSUE#4.387. Improve Device's Power-On Recovery Mechanism.
+                            ' Improve Device's Power-On Recovery Mechanism.
                             device.AutoPowerOffTime = Now.AddSeconds(g_Setting.WaitingTimeForAutoPowerOff)
                         End If
 
                     Next
                 Else
-                    ' ISSUE#4.633. Inspection and Calibration Flow Update
+                    ' Inspection and Calibration Flow Update
                     If g_Setting.WaitingTimeForAutoPowerOffAfterSuccess <> 0 Then
 
                         For Each cradle In g_Cradles
@@ -334,7 +330,7 @@ Partial Public Class frmMain
                                 ' AutoPowerOffTime unchanged.
                                 If device.Did And device.Status = BaseDevice.EnumStatus.CalibrationSuccess Then
 
-                                    ' Issue 4.634. When AlarmCheckAfterCalibration is activated
+                                    ' When AlarmCheckAfterCalibration is activated
                                     If Not g_Setting.AlarmCheckAfterCalibration Then
 
                                         device.AutoPowerOffTime = Now.AddSeconds(g_Setting.WaitingTimeForAutoPowerOffAfterSuccess)
@@ -362,7 +358,6 @@ Partial Public Class frmMain
                             device.Status = BaseDevice.EnumStatus.CalibrationFail Or
                             device.Status = BaseDevice.EnumStatus.CalibrationError Then
 
-                            ' ISSUE#4.185.
                             CType(cradle, SDMBASE).ReadCradle3()
 
                         End If
@@ -370,10 +365,10 @@ Partial Public Class frmMain
                     End If
                 Next
 
-                ' #4.607 - Dispatch Alarm-Check Standby
+                ' Dispatch Alarm-Check Standby
                 If g_Setting.AlarmCheckAfterCalibration Then
 
-                    ' ISSUE#4.416. Display processing at CalFlow screen
+                    ' Display processing at CalFlow screen
                     For i = 1 To m_selectedDeviceIDAry.Count
                         device = g_Cradles.DeviceBySerialNo(m_selectedDeviceIDAry.Item(i - 1), m_selectedModelAry.Item(i - 1))
                         If Not device Is Nothing Then

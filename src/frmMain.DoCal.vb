@@ -31,7 +31,7 @@ Partial Public Class frmMain
             valveOpenTime_Calibration_Air = datRow("AirFlush")
         End If
 
-        ' 20090402 (Job 3.10.289) - Modify for DBF time change < start >
+        ' 20090402 - Modify for DBF time change < start >
         valveOpenTime_Calibration = g_Setting.ValveOpenTimeCalibration
         ' A CalGasSuction of zero or less keeps the setting's default.
         If datRow.Item("CalGasSuction") > 0 Then
@@ -43,7 +43,7 @@ Partial Public Class frmMain
         ' the deadline is already past and the flow loop does not run.
         valveOpenTime_Calibration = valveOpenTime_Calibration - BaseTime
         valveOpenTime_Calibration_Air = valveOpenTime_Calibration_Air - BaseTime
-        ' 20090402 (Job 3.10.289) - Modify for DBF time change < end >
+        ' 20090402 - Modify for DBF time change < end >
 
         pumpOffEndTime = Now.AddSeconds(valveOpenTime_Calibration)
         pumpOffEndTimeAir = Now.AddSeconds(valveOpenTime_Calibration_Air)
@@ -322,9 +322,9 @@ Partial Public Class frmMain
 
                             Else 'No Sensor = -5
 
-                                ' 20090402 (Job 3.10.289) - Modify for DBF time change < start >
+                                ' 20090402 - Modify for DBF time change < start >
                                 Threading.Thread.Sleep(500) '0.5 sec
-                                ' 20090402 (Job 3.10.289) - Modify for DBF time change < end >
+                                ' 20090402 - Modify for DBF time change < end >
                             End If
 
                         ElseIf (S.Status = BaseDevice.EnumStatus.Calibration Or S.Status = BaseDevice.EnumStatus.Bump) AndAlso InStr(S.CylinderGasMap(cylinderCnt - 1), "1") = 0 And S.err = General.g_ERR_SUCCESS Then
