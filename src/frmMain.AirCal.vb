@@ -50,7 +50,7 @@ Partial Public Class frmMain
                 ' failures.
                 dev.Cradle.CradleErrorCount = 0
 
-                Dim seolminrun As Integer = 0
+                Dim secondsLeft As Integer = 0
                 ' retVal is reused to hold the longest time still left in a 40-second window from
                 ' StartTime. For example, a device started 15 s ago leaves 25 s. A window that has
                 ' already passed gives a negative value and never beats the starting 0.
@@ -60,9 +60,9 @@ Partial Public Class frmMain
                     Dim ts As TimeSpan = bumpEndTime.Subtract(Now)
                     ' With Option Strict Off the Double is rounded into the Integer, so 24.6 s
                     ' becomes 25.
-                    seolminrun = ts.TotalSeconds
-                    If seolminrun > retVal Then
-                        retVal = seolminrun
+                    secondsLeft = ts.TotalSeconds
+                    If secondsLeft > retVal Then
+                        retVal = secondsLeft
                     End If
                 End If
             End If

@@ -18,14 +18,14 @@ Partial Public Class frmMain
         ' -1. solenoid is a 1-based position in solenoidPtn; a "0" there rejects the entry, and a
         ' missing pattern accepts it.
         Dim pointer As Integer = -1
-        Dim Cradle00 As SDMBASE = device.Cradle
+        Dim cradle As SDMBASE = device.Cradle
 
         Dim i As Integer
-        For i = 0 To Cradle00.OrderCnt - 1
-            If Cradle00.Order(i).CylinderNo = CylinderNo Then
-                solenoid = Cradle00.Order(i).GASsolenoid
+        For i = 0 To cradle.OrderCnt - 1
+            If cradle.Order(i).CylinderNo = CylinderNo Then
+                solenoid = cradle.Order(i).GASsolenoid
                 If solenoid > 0 Then
-                    If (Cradle00.Order(i).solenoidPtn Is Nothing = False) AndAlso (Mid(Cradle00.Order(i).solenoidPtn, solenoid, 1) = 0) Then
+                    If (cradle.Order(i).solenoidPtn Is Nothing = False) AndAlso (Mid(cradle.Order(i).solenoidPtn, solenoid, 1) = 0) Then
                         ' A rejected entry sets solenoid to -1 and the search goes on. If no entry
                         ' has CylinderNo, solenoid keeps the caller's value.
                         solenoid = -1
@@ -37,7 +37,7 @@ Partial Public Class frmMain
                 Else
                     ' An entry without a solenoid number matches only when sol is empty or equals
                     ' its whole solenoidPtn.
-                    If sol <> "" AndAlso Cradle00.Order(i).solenoidPtn <> sol Then
+                    If sol <> "" AndAlso cradle.Order(i).solenoidPtn <> sol Then
                         solenoid = -1
                         pointer = -1
                     Else
@@ -60,7 +60,7 @@ Partial Public Class frmMain
         Dim strErrMsg As String
         Dim intRet As Integer
         Dim i As Integer
-        Dim Cradle00 As SDMBASE
+        Dim cradle As SDMBASE
         Dim Threshold As Single
         Dim gasTag As String
         Dim gasConc As Single
@@ -71,7 +71,7 @@ Partial Public Class frmMain
             ' CylinderGasMapOrg starts as zeros of the same length so each passing sensor can be
             ' copied in by position. cylinderCnt is 1-based.
             dev.CylinderGasMapOrg(cylinderCnt - 1) = "".PadLeft(Len(dev.CylinderGasMap(cylinderCnt - 1)), "0"c)
-            Cradle00 = dev.Cradle
+            cradle = dev.Cradle
 
             '/* 空気導入開始 */
             intRet = dev.NowDensityValueRead
@@ -95,7 +95,7 @@ Partial Public Class frmMain
                         ' decimal point and digit format, so it is compared at the same precision
                         ' as the cylinder value.
                         beforeConc = dev.NowDensityValue.Read.SensorValue(i - 1) / _
-                        Cradle00.getRangeFc(dev.Name.Read.Data(i - 1), _
+                        cradle.getRangeFc(dev.Name.Read.Data(i - 1), _
                         g_ClsOther.CodeUnitStr(dev.Unit.Read.Data(i - 1)), datRow(gasTag), _
                         dev.Cradle.Model)
                         beforeConc = g_ClsOther.TrancatePoint(beforeConc, dev.Point.Read.Point(i - 1))
@@ -181,14 +181,14 @@ Partial Public Class frmMain
         Dim gasConc As Single
         Dim beforeConc As Single
         Dim marginConc As Single, marginConc2 As Single
-        Dim Cradle00 As SDMBASE
+        Dim cradle As SDMBASE
         Dim strSQL As String
         Dim rdr As OleDbDataReader
 
         Try
             ' IsFail is reset on every call, while BumpIsFail carries over between calls.
             dev.IsFail = False
-            Cradle00 = dev.Cradle
+            cradle = dev.Cradle
 
             ' Neither branch runs while dev.err is nonzero or the status is not Bump; in that case
             ' only IsFail is changed.
@@ -242,7 +242,7 @@ Partial Public Class frmMain
                         Else
                             If g_Setting.FastBump = True Then
                                 beforeConc = dev.NowDensityValue.Read.SensorValue(i - 1) / _
-                                Cradle00.getRangeFc(dev.Name.Read.Data(i - 1), _
+                                cradle.getRangeFc(dev.Name.Read.Data(i - 1), _
                                 g_ClsOther.CodeUnitStr(dev.Unit.Read.Data(i - 1)), datRow(gasTag), _
                                 dev.Cradle.Model)
                                 beforeConc = g_ClsOther.TrancatePoint(beforeConc, dev.Point.Read.Point(i - 1))
@@ -295,7 +295,7 @@ Partial Public Class frmMain
                                 End If
                             Else
                                 beforeConc = dev.NowDensityValue.Read.SensorValue(i - 1) / _
-                                Cradle00.getRangeFc(dev.Name.Read.Data(i - 1), _
+                                cradle.getRangeFc(dev.Name.Read.Data(i - 1), _
                                 g_ClsOther.CodeUnitStr(dev.Unit.Read.Data(i - 1)), datRow(gasTag), _
                                 dev.Cradle.Model)
                                 beforeConc = g_ClsOther.TrancatePoint(beforeConc, dev.Point.Read.Point(i - 1))

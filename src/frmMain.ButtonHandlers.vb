@@ -212,8 +212,8 @@ Partial Public Class frmMain
             If frmC.ShowDialog = DialogResult.OK Then
                 If preWaitingTimeForAutoPowerOff <> g_Setting.WaitingTimeForAutoPowerOff Then
                     For Each cradle As BaseCradle In g_Cradles
-                        Dim dovecote As BaseDevice = cradle.Device()
-                        If Not dovecote Is Nothing Then dovecote.AutoPowerOffTime = Now.AddSeconds(g_Setting.WaitingTimeForAutoPowerOff)
+                        Dim device As BaseDevice = cradle.Device()
+                        If Not device Is Nothing Then device.AutoPowerOffTime = Now.AddSeconds(g_Setting.WaitingTimeForAutoPowerOff)
                     Next
                 End If
                 RefreshDeviceList()

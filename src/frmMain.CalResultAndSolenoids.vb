@@ -265,15 +265,15 @@ Partial Public Class frmMain
     Private Function SolenoidSignal_(ByVal Name As String, ByVal sig As Signal.EnumSignal) As Signal.EnumSignal
         Dim ctl As Signal = CType(mdlCalibrationStation.g_ClsOther.GetControlByName(pnlSolenoidSignal.Controls, Name), Signal)
         ' The previous state is kept so the caller can restore it.
-        Dim piv As Signal.EnumSignal = ctl.d
+        Dim previous As Signal.EnumSignal = ctl.d
         ctl.d = sig
-        Return piv
+        Return previous
     End Function
 
     '指定時間安定するまで待機する
     Public Sub stabirizeWait(ByVal sec As Integer)
         Dim dev As BaseDevice = Nothing
-        Dim ato As Integer
+        Dim adValue As Integer
         Dim endTime As Date = Now.AddSeconds(sec)
         ' The end time is checked only between full passes, and each pass sleeps one second per
         ' cradle. With 4 cradles and sec = 10, passes end at 4, 8 and 12 seconds, so the wait
@@ -286,7 +286,7 @@ Partial Public Class frmMain
                 If dev Is Nothing = False Then
                     Try
                         If dev.Status = BaseDevice.EnumStatus.Calibration Or dev.Status = BaseDevice.EnumStatus.Bump Then
-                            ato = dev.ADValueRead
+                            adValue = dev.ADValueRead
                         End If
                     Catch ex As Exception
                     End Try

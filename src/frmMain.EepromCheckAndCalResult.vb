@@ -20,9 +20,9 @@ Partial Public Class frmMain
         Dim msgText As String
 
         Try
-            Dim timeBill As Date
-            timeBill = Now.AddMinutes(1)
-            Do While Now < timeBill
+            Dim deadline As Date
+            deadline = Now.AddMinutes(1)
+            Do While Now < deadline
                 result = dev.CheckComplete("DW")
                 If result Then
                     Exit Do
@@ -34,7 +34,7 @@ Partial Public Class frmMain
             ' Only reached without confirmation after the deadline. Raising here marks the timeout
             ' with err -7, and the Catch below recognises this error number and skips overwriting
             ' it with -9.
-            If Now > timeBill Then
+            If Now > deadline Then
                 dev.err = -7
                 msgText = g_ClsAppMessage.GetMessage("Message576")
                 Err.Raise(vbObjectError + 513, , msgText)

@@ -465,11 +465,11 @@ Partial Public Class frmMain
                                 If Not c Is Nothing Then
                                     Try
                                         Dim solNo As Integer = 0
-                                        Dim sRDeceased As String = ""
+                                        Dim solPtn As String = ""
                                         ' Devices whose application check returns -1, or whose
                                         ' solenoid does not match this row, are left out of the
                                         ' measurement on this cylinder.
-                                        If isApplicationCylinder(c, CInt(drDef("CylinderIdx") + 1), solNo, sRDeceased) = -1 Then
+                                        If isApplicationCylinder(c, CInt(drDef("CylinderIdx") + 1), solNo, solPtn) = -1 Then
                                             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, "CylinderIdx+1=" & drDef("CylinderIdx") + 1)
                                             GoTo CYLINDER_SKIP1
                                         End If
@@ -592,8 +592,8 @@ CYLINDER_SKIP1:
                             c = ch.Device
                             If Not c Is Nothing Then
                                 Dim solNo As Integer = 0
-                                Dim sRDeceased As String = ""
-                                Select Case isApplicationCylinder(c, CInt(drDef("CylinderIdx") + 1), solNo, sRDeceased)
+                                Dim solPtn As String = ""
+                                Select Case isApplicationCylinder(c, CInt(drDef("CylinderIdx") + 1), solNo, solPtn)
                                     Case -1
                                         g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, "CylinderIdx+1=" & drDef("CylinderIdx") + 1)
                                         GoTo CYLINDER_SKIP2

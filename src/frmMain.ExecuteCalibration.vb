@@ -31,10 +31,10 @@ Partial Public Class frmMain
         calDatePc = Now
         Try
 
-            Dim TaskIdx As Integer
-            Dim MissionPtr As Integer
+            Dim solenoidNo As Integer
+            Dim valveNo As Integer
             Dim CradleNo As Integer
-            Dim teks22 As Integer
+            Dim cylinderNo As Integer
             Dim valveOpenTimeAirCalibration As Integer
             Dim valveOpenTimePurgeCalibration As Integer
             Dim valveOpenTimeAirCalibration2 As Integer
@@ -135,7 +135,7 @@ Partial Public Class frmMain
             valveOpenTimeAirCalibration = g_Setting.ValveOpenTimeAirCalibration
             valveOpenTimePurgeCalibration = g_Setting.ValveOpenTimePurgeCalibration
             setAirOpenTime(0, valveOpenTimeAirCalibration, 0, valveOpenTimePurgeCalibration)
-            TaskIdx = 0
+            solenoidNo = 0
             ''<<v1.0.1.47>>add eTIM DB
             Try
                 dbConDetail = New OleDbCon(g_Setting.DataLocation, "<DB_PASSWORD>", 1000, 10)
@@ -305,8 +305,8 @@ Partial Public Class frmMain
                         If g_InAutoProcess = False Then
                             ' [2006/10/27]
                             i1 = drowCal("SolenoidNo") - 2
-                            teks22 = drowCal("CylinderIdx") + 1
-                            If g_Setting.CommonInlet(i1) = 0 OrElse teks22 <> g_Setting.CommonInlet(i1) Then
+                            cylinderNo = drowCal("CylinderIdx") + 1
+                            If g_Setting.CommonInlet(i1) = 0 OrElse cylinderNo <> g_Setting.CommonInlet(i1) Then
 
                                 '<<v1.0.1.4>> change (end)
                                 ChangeGASPause(drowCal, seqIndex, cancelsource)
@@ -319,7 +319,7 @@ Partial Public Class frmMain
                             End If
                         End If
 
-                        TaskIdx = drowCal("SolenoidNo")
+                        solenoidNo = drowCal("SolenoidNo")
                         For Each crdl In g_Cradles
                             dev = crdl.Device
                             If dev Is Nothing = False Then
@@ -336,8 +336,8 @@ Partial Public Class frmMain
                                             ' Valve numbers run one below solenoid numbers, so
                                             ' solenoid 2 opens valve 1. Valve 0 is what a device
                                             ' gets when it stops using gas.
-                                            MissionPtr = CType(TaskIdx - 1, Integer)
-                                            ret = dev.Cradle.ElectromagneticValveControlWrite(MissionPtr)
+                                            valveNo = CType(solenoidNo - 1, Integer)
+                                            ret = dev.Cradle.ElectromagneticValveControlWrite(valveNo)
                                             If ret <> 0 Then
                                                 strMsg = g_ClsAppMessage.GetMessage("Message061")
                                                 WriteLogList(1, strMsg)
@@ -363,19 +363,19 @@ Partial Public Class frmMain
                         RemainAirRefresh(seqIndex, EnumStatus.CANCEL)
                         ' The other gas solenoid signals are turned off before the current one
                         ' goes green.
-                        If TaskIdx = 2 Then
+                        If solenoidNo = 2 Then
                             Call SolenoidSignal("sigSolenoid3", Signal.EnumSignal.OFF)
                             Call SolenoidSignal("sigSolenoid4", Signal.EnumSignal.OFF)
-                        ElseIf TaskIdx = 3 Then
+                        ElseIf solenoidNo = 3 Then
                             Call SolenoidSignal("sigSolenoid2", Signal.EnumSignal.OFF)
                             Call SolenoidSignal("sigSolenoid4", Signal.EnumSignal.OFF)
                             'DY-2009-028S3 [2010/10/27]
                             g_Setting.LastGas = drowCal("CylinderName")
-                        ElseIf TaskIdx = 4 Then
+                        ElseIf solenoidNo = 4 Then
                             Call SolenoidSignal("sigSolenoid2", Signal.EnumSignal.OFF)
                             Call SolenoidSignal("sigSolenoid3", Signal.EnumSignal.OFF)
                         End If
-                        Call SolenoidSignal("sigSolenoid" & CStr(TaskIdx), Signal.EnumSignal.GREEN)
+                        Call SolenoidSignal("sigSolenoid" & CStr(solenoidNo), Signal.EnumSignal.GREEN)
 
                         strMsg = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message084"), _
                                             drowCal("CylinderName"), _
@@ -426,11 +426,11 @@ Partial Public Class frmMain
                         If ret <> 0 Then Exit For
 
                     End If
-                    If TaskIdx = 2 Then
+                    If solenoidNo = 2 Then
                         BlnGas2 = True
-                    ElseIf TaskIdx = 3 Then
+                    ElseIf solenoidNo = 3 Then
                         BlnGas3 = True
-                    ElseIf TaskIdx = 4 Then
+                    ElseIf solenoidNo = 4 Then
                         BlnGas4 = True
                     End If
 

@@ -20,7 +20,7 @@ Partial Public Class frmMain
                         Dim time_1 As Date = Now
                         Dim airTemp As Date = time_1
                         Dim watchKeep As Boolean = False
-                        Dim balve As BaseDevice
+                        Dim device As BaseDevice
                         Dim openFlag As Boolean = False
                         Dim closeFlag As Boolean = False
                         watchKeep = False
@@ -41,20 +41,20 @@ Partial Public Class frmMain
                         ' Only units in Bump or Calibration are paused. Units in any other status
                         ' are left running as they are.
                         For Each Cradle As Object In g_Cradles
-                                balve = Cradle.Device
-                                If Not balve Is Nothing Then
-                                        If (balve.Status = BaseDevice.EnumStatus.Bump Or balve.Status = BaseDevice.EnumStatus.Calibration) Then
-                                                ret = balve.BalvePompWrite(0)
+                                device = Cradle.Device
+                                If Not device Is Nothing Then
+                                        If (device.Status = BaseDevice.EnumStatus.Bump Or device.Status = BaseDevice.EnumStatus.Calibration) Then
+                                                ret = device.BalvePompWrite(0)
                                                 If ret <> 0 Then
                                                         msg = g_ClsAppMessage.GetMessage("Message061")
 
                                                         WriteLogList(1, msg)
                                                         ' The unit's err is set to -5 only when its pump
                                                         ' write fails, not when the valve write fails.
-                                                        balve.err = -5
+                                                        device.err = -5
                                                         Err.Raise(vbObjectError + 513, , msg)
                                                 End If
-                                                ret = balve.Cradle.ElectromagneticValveControlWrite(0)
+                                                ret = device.Cradle.ElectromagneticValveControlWrite(0)
                                                 If ret <> 0 Then
                                                         msg = g_ClsAppMessage.GetMessage("Message061")
 
@@ -92,24 +92,24 @@ Partial Public Class frmMain
                         End If
                         '2007/04/16 end
                         For Each Cradle As Object In g_Cradles
-                                balve = Cradle.Device
-                                If Not balve Is Nothing Then
-                                        If (balve.Status = BaseDevice.EnumStatus.Bump Or balve.Status = BaseDevice.EnumStatus.Calibration) Then
+                                device = Cradle.Device
+                                If Not device Is Nothing Then
+                                        If (device.Status = BaseDevice.EnumStatus.Bump Or device.Status = BaseDevice.EnumStatus.Calibration) Then
                                                 ' Restart only units whose gas map marks the new
                                                 ' cylinder (index cylinderCnt - 1) or the one before
                                                 ' it (cylinderCnt - 2) with a "1". For example,
                                                 ' cylinderCnt 3 checks maps 2 and 1, and cylinderCnt
                                                 ' 1 checks only map 0. The cylinderCnt > 1 guard
                                                 ' keeps the index from going to -1.
-                                                If (Not (InStr(balve.CylinderGasMap(cylinderCnt - 1), "1") = 0) _
-                                                Or (cylinderCnt > 1 AndAlso Not (InStr(balve.CylinderGasMap(cylinderCnt - 2), "1") = 0))) Then
+                                                If (Not (InStr(device.CylinderGasMap(cylinderCnt - 1), "1") = 0) _
+                                                Or (cylinderCnt > 1 AndAlso Not (InStr(device.CylinderGasMap(cylinderCnt - 2), "1") = 0))) Then
 
-                                                        ret = balve.BalvePompWrite(1)
+                                                        ret = device.BalvePompWrite(1)
                                                         If ret <> 0 Then
                                                                 msg = g_ClsAppMessage.GetMessage("Message061")
 
                                                                 WriteLogList(1, msg)
-                                                                balve.err = -5
+                                                                device.err = -5
                                                                 Err.Raise(vbObjectError + 513, , msg)
                                                         End If
                                                 End If

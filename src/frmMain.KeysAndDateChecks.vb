@@ -286,13 +286,13 @@ Partial Public Class frmMain
             Dim BumpInterval As Integer = dev.BumpInterval.Read
             dev.Status = BaseDevice.EnumStatus.Standby
 
-            Dim AnLazyBumpDate As Date = LeastBumpDate(dev.SerialNo)
+            Dim lastBumpDate As Date = LeastBumpDate(dev.SerialNo)
             ' A #1/1/1900# result is treated as no recorded bump, and the last calibration date is
             ' used as the bump baseline instead.
-            If AnLazyBumpDate <> #1/1/1900# Then
+            If lastBumpDate <> #1/1/1900# Then
                 '最後のバンプテスト日+バンプ間隔 < 現在時刻
 
-                If g_Setting.AutoBumpTest = True AndAlso dev.AutoBumpProcDone = False AndAlso Now > AnLazyBumpDate.AddDays(BumpInterval) Then
+                If g_Setting.AutoBumpTest = True AndAlso dev.AutoBumpProcDone = False AndAlso Now > lastBumpDate.AddDays(BumpInterval) Then
                     ' The automatic run waits WaitingTimeForAutoProcess seconds after this moment.
                     m_AutoProcessTime = Now.AddSeconds(g_Setting.WaitingTimeForAutoProcess)
                     dev.Status = BaseDevice.EnumStatus.BumpStandby
@@ -302,8 +302,8 @@ Partial Public Class frmMain
                 End If
 
             Else
-                AnLazyBumpDate = LeastCalDate(dev.SerialNo)
-                If g_Setting.AutoBumpTest = True AndAlso dev.AutoBumpProcDone = False AndAlso Now > AnLazyBumpDate.AddDays(dev.BumpInterval.Read) Then
+                lastBumpDate = LeastCalDate(dev.SerialNo)
+                If g_Setting.AutoBumpTest = True AndAlso dev.AutoBumpProcDone = False AndAlso Now > lastBumpDate.AddDays(dev.BumpInterval.Read) Then
                     m_AutoProcessTime = Now.AddSeconds(g_Setting.WaitingTimeForAutoProcess)
                     dev.Status = BaseDevice.EnumStatus.BumpStandby
                     Ret = dev.Cradle.CradleLEDWrite(BaseCradle.EnumLED.BLINK_ORANGE, BaseCradle.EnumLEDPosition.BUMP)
@@ -324,16 +324,16 @@ Partial Public Class frmMain
     Private Sub CheckCalibrationDate(ByVal dev As BaseDevice, ByVal forAuto As Boolean)
         Dim Ret As Integer
         Const MaxNumberOfRecord As Integer = 1
-        Dim AnCalLazyDate As Date
+        Dim lastCalDate As Date
 
         ' This call is outside the Try, so its exceptions reach the caller.
-        AnCalLazyDate = LeastCalDate(dev.SerialNo)
+        lastCalDate = LeastCalDate(dev.SerialNo)
 
         Try
             If g_Setting.AutoCalibration = True AndAlso dev.AutoCalProcDone = False Then
                 ' AutoCalibrationEveryTime forces calibration regardless of the last date, but
                 ' only when forAuto is True.
-                If (Now > AnCalLazyDate.AddDays(dev.CalibrationInterval.Read) OrElse g_Setting.AutoCalibrationEveryTime = True) AndAlso forAuto = True Then
+                If (Now > lastCalDate.AddDays(dev.CalibrationInterval.Read) OrElse g_Setting.AutoCalibrationEveryTime = True) AndAlso forAuto = True Then
                     m_AutoProcessTime = Now.AddSeconds(g_Setting.WaitingTimeForAutoProcess)
                     dev.Status = BaseDevice.EnumStatus.CalibrationStandby
                     Ret = dev.Cradle.CradleLEDWrite(BaseCradle.EnumLED.BLINK_ORANGE, BaseCradle.EnumLEDPosition.CAL)

@@ -85,11 +85,11 @@ Partial Public Class frmMain
         bufBase = Nothing
         elm = 0
 
-        Dim fllw As Integer
+        Dim cradleIdx As Integer
 
-        For fllw = 0 To g_Cradles.Count - 1
-            bufBase = g_Cradles(fllw)
-            dev = g_Cradles(fllw).Device
+        For cradleIdx = 0 To g_Cradles.Count - 1
+            bufBase = g_Cradles(cradleIdx)
+            dev = g_Cradles(cradleIdx).Device
             If dev IsNot Nothing Then
                 If (type = 0 And dev.Status = BaseDevice.EnumStatus.CalibrationStandby) Or _
                   (type = 1 And dev.Status = BaseDevice.EnumStatus.BumpStandby) Then
@@ -149,7 +149,7 @@ Partial Public Class frmMain
                     Next i
                 End If
             End If
-        Next fllw
+        Next cradleIdx
 
         Dim colon As Integer
 
@@ -259,7 +259,7 @@ Partial Public Class frmMain
                 End If
             Next
 
-            Dim SingCno As Integer
+            Dim cylinderIdx As Integer
             Dim ptn As Integer
             Dim cyl As Integer
             Dim bfoldStat As Integer
@@ -280,20 +280,20 @@ Partial Public Class frmMain
                             'ループしているクレードルを処理対象にする(SCV-0213)
                             For ptn = 0 To bufBase.OrderCnt - 1
                                 If bufBase.Order(ptn).GASsolenoid = 0 Then
-                                    SingCno = bufBase.Order(ptn).CylinderNo - 1
+                                    cylinderIdx = bufBase.Order(ptn).CylinderNo - 1
                                     ' Skips the placeholder slots, which have CylinderNo 0.
-                                    If SingCno < 0 Then Continue For
+                                    If cylinderIdx < 0 Then Continue For
 
                                     If g_Cradles(fileno).SolenoidCount = 1 Then
                                         ' A cradle with one solenoid uses inlet 3 for pattern
                                         ' "001" and inlet 1 otherwise.
                                         i = IIf(bufBase.Order(ptn).solenoidPtn = "001", 3, 1)
                                     Else
-                                        If bufBase.isInAdsorbedGas(SingCno) = True Then
+                                        If bufBase.isInAdsorbedGas(cylinderIdx) = True Then
                                             '-- 吸着ガス対策 20120420
                                             i = 3
                                         Else
-                                            cyl = SingleUse(dev, SingCno + 1)
+                                            cyl = SingleUse(dev, cylinderIdx + 1)
                                             If cyl = -1 Then
                                                 '専用
                                                 i = NoAssignInlet(bufBase)
@@ -408,9 +408,9 @@ Partial Public Class frmMain
                                         Continue For
                                     End If
                                     For j = 0 To dev.SensorCmdCount - 1
-                                        Dim gaugrabak As BaseCommunication.StructureCommandResponse7
-                                        gaugrabak = dev.GasCombination
-                                        If gaugrabak.Read.Sensor(j) > 0 Then
+                                        Dim gasCombination As BaseCommunication.StructureCommandResponse7
+                                        gasCombination = dev.GasCombination
+                                        If gasCombination.Read.Sensor(j) > 0 Then
                                             ' i indexes the cradle's rebuilt order.
                                             ' CylinderGasMap(i) and dev(i, j) match this cylinder
                                             ' only because every waiting cradle was realigned to
