@@ -72,13 +72,13 @@ Partial Public Class frmLog
     Public Function Bin2Dec(ByVal binStr As String) As Integer
         Dim hexNum As Integer
         Dim cnt As Integer
-        Dim binLet As Integer
+        Dim binLen As Integer
 
         hexNum = 0
-        binLet = Len(binStr)
+        binLen = Len(binStr)
         ' Any character other than "1" counts as 0. Example: "110" gives 6, and an empty string
         ' gives 0. More than 31 significant digits overflows Integer and throws.
-        For cnt = 1 To binLet Step 1
+        For cnt = 1 To binLen Step 1
             hexNum = hexNum * 2
             If Mid(binStr, cnt, 1) = "1" Then
                 hexNum = hexNum + 1
@@ -285,7 +285,7 @@ Partial Public Class frmLog
         Dim SAMTYPE As Integer
         Dim objHistoryDetailTrend As frmTrend
         Dim objHistoryDetailSnap As frmSnap
-        Dim sosT As String
+        Dim osName As String
 
         Try
             nTemp = tvwHistory.SelectedNode
@@ -340,8 +340,8 @@ Partial Public Class frmLog
                     'open screenshot frame or mad frame
                     objHistoryDetailSnap = New frmSnap
 
-                    sosT = ""
-                    If g_ClsOther.getOs(sosT) Then
+                    osName = ""
+                    If g_ClsOther.getOs(osName) Then
                         g_MainForm.AddOwnedForm(objHistoryDetailSnap)
                     End If
 
@@ -372,8 +372,8 @@ Partial Public Class frmLog
                     Cursor.Current = Cursors.WaitCursor
 
                     objHistoryDetailTrend = New frmTrend
-                    sosT = ""
-                    If g_ClsOther.getOs(sosT) Then
+                    osName = ""
+                    If g_ClsOther.getOs(osName) Then
                         g_MainForm.AddOwnedForm(objHistoryDetailTrend)
                     End If
 

@@ -29,25 +29,25 @@ Partial Public Class frmSDMConfig
                 If cmbCylinder.SelectedIndex <> -1 AndAlso cmbCylinder.Items(cmbCylinder.SelectedIndex) = tmpText Then
                     dgvCylinder(2, mRow).Value = g_Setting.PartNo(cmbCylinder.SelectedIndex)
                     dgvCylinder(5, mRow).Value = True
-                    Dim errr As String = "need"
-                    Dim cmp As String = ""
-                    Dim cnc As String = ""
-                    Dim stock() As String = Split(tmpText, "/")
+                    Dim unit As String = "need"
+                    Dim chemical As String = ""
+                    Dim concentration As String = ""
+                    Dim gasTexts() As String = Split(tmpText, "/")
                     Dim CurName As String = ""
-                    For cp As Integer = 0 To stock.Length - 1
-                        g_ClsOther.PickupNumeric(stock(cp), cmp, cnc, errr)
-                        CurName = CurName & cmp & " "
+                    For cp As Integer = 0 To gasTexts.Length - 1
+                        g_ClsOther.PickupNumeric(gasTexts(cp), chemical, concentration, unit)
+                        CurName = CurName & chemical & " "
                         Dim tmpCyl As strCylinderGas
-                        tmpCyl.GasName = g_ClsOther.ChemicalFormula(Trim$(cmp))
-                        tmpCyl.concentration = CSng(Trim$(cnc))
-                        tmpCyl.unit = Trim$(errr)
+                        tmpCyl.GasName = g_ClsOther.ChemicalFormula(Trim$(chemical))
+                        tmpCyl.concentration = CSng(Trim$(concentration))
+                        tmpCyl.unit = Trim$(unit)
                         tmpCyl.allowance = 0
                         m_EditCylinderGas(tmpRow, cp) = tmpCyl
                         iGasCount += 1
                         ' Storage holds slots 0 to 5, so at most six gases are read.
                         If iGasCount > 5 Then Exit For
                     Next
-                    If iGasCount < 5 Then iGasCount = stock.Length
+                    If iGasCount < 5 Then iGasCount = gasTexts.Length
                     cmbCylinder.Text = Microsoft.VisualBasic.Left(CurName, 10)
                     dgvCylinder(mCol, mRow).Value = cmbCylinder.Text
                 Else
