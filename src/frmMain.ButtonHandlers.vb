@@ -254,7 +254,7 @@ Partial Public Class frmMain
 
             If Not found Then
                 Dim frm As New frmLog(frmLog.enumWhereFrom.MAIN, "", "")
-                g_MainForm.AddOwnedForm(CType(frm, Form))
+                g_MainForm.AddOwnedForm(frm)
                 frm.Show()
             Else
                 ' The existing log form is reused but reset to the main-window view with no serial

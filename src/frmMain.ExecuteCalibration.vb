@@ -336,7 +336,7 @@ Partial Public Class frmMain
                                             ' Valve numbers run one below solenoid numbers, so
                                             ' solenoid 2 opens valve 1. Valve 0 is what a device
                                             ' gets when it stops using gas.
-                                            valveNo = CType(solenoidNo - 1, Integer)
+                                            valveNo = solenoidNo - 1
                                             ret = dev.Cradle.ElectromagneticValveControlWrite(valveNo)
                                             If ret <> 0 Then
                                                 strMsg = g_ClsAppMessage.GetMessage("Message061")

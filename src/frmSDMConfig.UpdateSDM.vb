@@ -325,7 +325,7 @@ Partial Public Class frmSDMConfig
 
             '========================Language==========================
 
-            itmp = CInt(cmbLanguage.SelectedIndex)
+            itmp = cmbLanguage.SelectedIndex
             If itmp <> myCradle.Language Then
                 iRet = myCradle.LanguageWrite(itmp)
                 If iRet <> 0 Then vData = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), myCradle.Address, "", "")
@@ -343,7 +343,7 @@ Partial Public Class frmSDMConfig
             itmp = 0
             ' Inlets 0 to 3 are the three gas inlets and the base inlet. InletWrite numbers them 1
             ' to 4.
-            itmp1 = CInt(cmbICgas1.SelectedIndex)
+            itmp1 = cmbICgas1.SelectedIndex
             If itmp1 <> myCradle.Inlet(itmp) Then
                 iRet = myCradle.InletWrite(itmp + 1, itmp1)
                 If iRet <> 0 Then vData = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), myCradle.Address, "", "")
@@ -351,7 +351,7 @@ Partial Public Class frmSDMConfig
             End If
 
             itmp = 1
-            itmp1 = CInt(cmbICgas2.SelectedIndex)
+            itmp1 = cmbICgas2.SelectedIndex
             If itmp1 <> myCradle.Inlet(itmp) Then
                 iRet = myCradle.InletWrite(itmp + 1, itmp1)
                 If iRet <> 0 Then vData = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), myCradle.Address, "", "")
@@ -360,7 +360,7 @@ Partial Public Class frmSDMConfig
             End If
 
             itmp = 2
-            itmp1 = CInt(cmbICgas3.SelectedIndex)
+            itmp1 = cmbICgas3.SelectedIndex
             If itmp1 <> myCradle.Inlet(itmp) Then
                 iRet = myCradle.InletWrite(itmp + 1, itmp1)
                 If iRet <> 0 Then vData = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), myCradle.Address, "", "")
@@ -369,7 +369,7 @@ Partial Public Class frmSDMConfig
             End If
 
             itmp = 3
-            itmp1 = CInt(cmbICbase.SelectedIndex)
+            itmp1 = cmbICbase.SelectedIndex
             If itmp1 <> myCradle.Inlet(itmp) Then
                 iRet = myCradle.InletWrite(itmp + 1, itmp1)
                 If iRet <> 0 Then vData = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), myCradle.Address, "", "")
