@@ -222,7 +222,7 @@ Partial Public Class frmMain
                                 If Not errCode = 0 Then
                                     ErrText = g_ClsAppMessage.GetMessage("Message061")
                                     WriteLogList(EnumLogMode.DEBUG, ErrText)
-                                    dev.err = -5
+                                    dev.err = BaseDevice.Errors.DeviceNotResponding
                                     Err.Raise(vbObjectError + 513, , ErrText)
                                 End If
 
@@ -259,7 +259,7 @@ Partial Public Class frmMain
                                     If Not errCode = 0 Then
                                         ErrText = g_ClsAppMessage.GetMessage("Message061")
                                         WriteLogList(EnumLogMode.DEBUG, ErrText)
-                                        dev.err = -5
+                                        dev.err = BaseDevice.Errors.DeviceNotResponding
                                         Err.Raise(vbObjectError + 513, , ErrText)
                                     End If
                                     dev.NowDensityValueRead()

@@ -78,7 +78,7 @@ Partial Public Class frmMain
             If intRet <> 0 Then
                 strErrMsg = g_ClsAppMessage.GetMessage("Message061")
                 WriteLogList(General.AppMessage.EnumMessageType.ERR, strErrMsg)
-                dev.err = -5
+                dev.err = BaseDevice.Errors.DeviceNotResponding
                 Err.Raise(vbObjectError + 513, , strErrMsg)
             End If
 
@@ -126,7 +126,7 @@ Partial Public Class frmMain
                 If intRet <> 0 Then
                     strErrMsg = g_ClsAppMessage.GetMessage("Message061")
                     WriteLogList(General.AppMessage.EnumMessageType.ERR, strErrMsg)
-                    dev.err = -5
+                    dev.err = BaseDevice.Errors.DeviceNotResponding
                     Err.Raise(vbObjectError + 513, , strErrMsg)
                 End If
 
@@ -218,7 +218,7 @@ Partial Public Class frmMain
                 If intRet <> 0 Then
                     strErrMsg = g_ClsAppMessage.GetMessage("Message061")
                     WriteLogList(General.AppMessage.EnumMessageType.ERR, strErrMsg)
-                    dev.err = -5
+                    dev.err = BaseDevice.Errors.DeviceNotResponding
                     Err.Raise(vbObjectError + 513, , strErrMsg)
                 End If
 
@@ -289,7 +289,7 @@ Partial Public Class frmMain
                                     If intRet <> 0 Then
                                         strErrMsg = g_ClsAppMessage.GetMessage("Message061")
                                         WriteLogList(General.AppMessage.EnumMessageType.ERR, strErrMsg)
-                                        dev.err = -5
+                                        dev.err = BaseDevice.Errors.DeviceNotResponding
                                         Err.Raise(vbObjectError + 513, , strErrMsg)
                                     End If
                                 End If
@@ -381,7 +381,7 @@ Partial Public Class frmMain
                     If intRet <> 0 Then
                         strErrMsg = g_ClsAppMessage.GetMessage("Message061")
                         WriteLogList(General.AppMessage.EnumMessageType.ERR, strErrMsg)
-                        dev.err = -5
+                        dev.err = BaseDevice.Errors.DeviceNotResponding
                         Err.Raise(vbObjectError + 513, , strErrMsg)
                     End If
                 End If
@@ -399,7 +399,7 @@ Partial Public Class frmMain
                         If intRet <> 0 Then
                             strErrMsg = g_ClsAppMessage.GetMessage("Message061")
                             WriteLogList(General.AppMessage.EnumMessageType.ERR, strErrMsg)
-                            dev.err = -5
+                            dev.err = BaseDevice.Errors.DeviceNotResponding
                             Err.Raise(vbObjectError + 513, , strErrMsg)
                         End If
                         remain = RemainAirRefresh(cylinderCnt, EnumStatus.BUMP)

@@ -71,7 +71,7 @@ Partial Public Class frmMain
                                 ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                 WriteLogList(1, ErrMessage)
 
-                                S.err = -5
+                                S.err = BaseDevice.Errors.DeviceNotResponding
                                 ' Code vbObjectError + 513 marks an error already logged, with
                                 ' S.err already set. The Catch below leaves S.err as is for this
                                 ' code. A nonzero S.err drops the device from every later phase.
@@ -103,7 +103,7 @@ Partial Public Class frmMain
                                 ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                 WriteLogList(1, ErrMessage)
 
-                                S.err = -5
+                                S.err = BaseDevice.Errors.DeviceNotResponding
                                 Err.Raise(vbObjectError + 513, , ErrMessage)
                             Else
                                 SerialNoStr = S.SerialNo & " = "
@@ -122,7 +122,7 @@ Partial Public Class frmMain
                                         ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                         WriteLogList(1, ErrMessage)
 
-                                        S.err = -5
+                                        S.err = BaseDevice.Errors.DeviceNotResponding
                                         Err.Raise(vbObjectError + 513, , ErrMessage)
                                     End If
 
@@ -247,7 +247,7 @@ Partial Public Class frmMain
                                 ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                 WriteLogList(1, ErrMessage)
 
-                                S.err = -5
+                                S.err = BaseDevice.Errors.DeviceNotResponding
                                 Err.Raise(vbObjectError + 513, , ErrMessage)
                             End If
                         End If
@@ -291,7 +291,7 @@ Partial Public Class frmMain
                                     ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                     WriteLogList(1, ErrMessage)
 
-                                    S.err = -5
+                                    S.err = BaseDevice.Errors.DeviceNotResponding
                                     Err.Raise(vbObjectError + 513, , ErrMessage)
                                 End If
                                 itemChk = False
@@ -336,7 +336,7 @@ Partial Public Class frmMain
                                         ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                         WriteLogList(1, ErrMessage)
 
-                                        S.err = -5
+                                        S.err = BaseDevice.Errors.DeviceNotResponding
                                         Err.Raise(vbObjectError + 513, , ErrMessage)
                                     End If
 
@@ -397,7 +397,7 @@ Partial Public Class frmMain
                                         ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                         WriteLogList(1, ErrMessage)
 
-                                        S.err = -5
+                                        S.err = BaseDevice.Errors.DeviceNotResponding
                                         Err.Raise(vbObjectError + 513, , ErrMessage)
                                     End If
 
@@ -440,7 +440,7 @@ Partial Public Class frmMain
                                         ErrMessage = g_ClsAppMessage.GetMessage("Message061")
                                         WriteLogList(1, ErrMessage)
 
-                                        S.err = -5
+                                        S.err = BaseDevice.Errors.DeviceNotResponding
                                         Err.Raise(vbObjectError + 513, , ErrMessage)
                                     End If
 

@@ -156,7 +156,7 @@ Partial Public Class frmMain
                                 If results <> 0 Then
                                     sTmp = g_ClsAppMessage.GetMessage("Message061")
                                     WriteLogList(1, sTmp)
-                                    c.err = -5
+                                    c.err = BaseDevice.Errors.DeviceNotResponding
                                 End If
                             End If
                         End If
@@ -195,7 +195,7 @@ Partial Public Class frmMain
                             If results <> 0 Then
                                 sTmp = g_ClsAppMessage.GetMessage("Message061")
                                 WriteLogList(1, sTmp)
-                                c.err = -5
+                                c.err = BaseDevice.Errors.DeviceNotResponding
                             End If
                         End If
                     End If
@@ -251,7 +251,7 @@ Partial Public Class frmMain
                                                 If results <> 0 Then
                                                     sTmp = g_ClsAppMessage.GetMessage("Message061")
                                                     WriteLogList(1, sTmp)
-                                                    c.err = -5
+                                                    c.err = BaseDevice.Errors.DeviceNotResponding
                                                     Err.Raise(vbObjectError + 513, , sTmp)
                                                 End If
                                             End If
@@ -370,7 +370,7 @@ Partial Public Class frmMain
                                             If results <> 0 Then
                                                 sTmp = g_ClsAppMessage.GetMessage("Message061")
                                                 WriteLogList(1, sTmp)
-                                                c.err = -5
+                                                c.err = BaseDevice.Errors.DeviceNotResponding
                                                 Err.Raise(vbObjectError + 513, , sTmp)
                                             End If
 
@@ -486,7 +486,7 @@ Partial Public Class frmMain
                                             If results <> 0 Then
                                                 sTmp = g_ClsAppMessage.GetMessage("Message061")
                                                 WriteLogList(1, sTmp)
-                                                c.err = -5
+                                                c.err = BaseDevice.Errors.DeviceNotResponding
                                                 Err.Raise(vbObjectError + 513, , sTmp)
                                             End If
 
@@ -530,7 +530,7 @@ Partial Public Class frmMain
                                                             If results <> 0 Then
                                                                 sTmp = g_ClsAppMessage.GetMessage("Message061")
                                                                 WriteLogList(1, sTmp)
-                                                                c.err = -5
+                                                                c.err = BaseDevice.Errors.DeviceNotResponding
                                                                 Err.Raise(vbObjectError + 513, , sTmp)
                                                             End If
 
@@ -694,7 +694,7 @@ CYLINDER_SKIP2:
                                                     If results <> 0 Then
                                                         sTmp = g_ClsAppMessage.GetMessage("Message061")
                                                         WriteLogList(1, sTmp)
-                                                        c.err = -5
+                                                        c.err = BaseDevice.Errors.DeviceNotResponding
                                                         Err.Raise(vbObjectError + 513, , sTmp)
                                                     End If
                                                     blnFlow = RemainAirRefresh(cylinderCnt, EnumStatus.BUMP)
@@ -768,7 +768,7 @@ CYLINDER_SKIP2:
                             If results <> 0 Then
                                 sTmp = g_ClsAppMessage.GetMessage("Message061")
                                 WriteLogList(1, sTmp)
-                                c.err = -5
+                                c.err = BaseDevice.Errors.DeviceNotResponding
                                 Err.Raise(vbObjectError + 513, , sTmp)
                             End If
 

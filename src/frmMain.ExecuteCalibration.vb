@@ -153,7 +153,7 @@ Partial Public Class frmMain
                                 If ret <> 0 Then
                                     strMsg = g_ClsAppMessage.GetMessage("Message061")
                                     WriteLogList(1, strMsg)
-                                    dev.err = -5
+                                    dev.err = BaseDevice.Errors.DeviceNotResponding
                                 End If
 
                             End If
@@ -184,7 +184,7 @@ Partial Public Class frmMain
                             If ret <> 0 Then
                                 strMsg = g_ClsAppMessage.GetMessage("Message061")
                                 WriteLogList(1, strMsg)
-                                dev.err = -5
+                                dev.err = BaseDevice.Errors.DeviceNotResponding
                             End If
 
                         End If
@@ -223,7 +223,7 @@ Partial Public Class frmMain
                                             If ret <> 0 Then
                                                 strMsg = g_ClsAppMessage.GetMessage("Message061")
                                                 WriteLogList(1, strMsg)
-                                                dev.err = -5
+                                                dev.err = BaseDevice.Errors.DeviceNotResponding
                                                 ' This raise is caught just below, inside the same
                                                 ' device iteration. One device's pump failure
                                                 ' therefore only sets its err, and the loop goes on
@@ -290,7 +290,7 @@ Partial Public Class frmMain
                                                 If ret <> 0 Then
                                                     strMsg = g_ClsAppMessage.GetMessage("Message061")
                                                     WriteLogList(1, strMsg)
-                                                    dev.err = -5
+                                                    dev.err = BaseDevice.Errors.DeviceNotResponding
                                                     Err.Raise(-2147220991, Nothing, strMsg)
                                                 End If
                                                 Call SolenoidSignal("sigSolenoid1", Signal.EnumSignal.GREEN)
@@ -330,7 +330,7 @@ Partial Public Class frmMain
                                             If ret <> 0 Then
                                                 strMsg = g_ClsAppMessage.GetMessage("Message061")
                                                 WriteLogList(1, strMsg)
-                                                dev.err = -5
+                                                dev.err = BaseDevice.Errors.DeviceNotResponding
                                                 Err.Raise(-2147220991, Nothing, strMsg)
                                             End If
                                             ' Valve numbers run one below solenoid numbers, so
@@ -475,7 +475,7 @@ Partial Public Class frmMain
                             If ret <> 0 Then
                                 strMsg = g_ClsAppMessage.GetMessage("Message061")
                                 WriteLogList(1, strMsg)
-                                dev.err = -5
+                                dev.err = BaseDevice.Errors.DeviceNotResponding
                                 Err.Raise(-2147220991, Nothing, strMsg)
                             End If
                             If True Then

@@ -51,7 +51,7 @@ Partial Public Class frmMain
                                                         WriteLogList(1, msg)
                                                         ' The unit's err is set to -5 only when its pump
                                                         ' write fails, not when the valve write fails.
-                                                        device.err = -5
+                                                        device.err = BaseDevice.Errors.DeviceNotResponding
                                                         Err.Raise(vbObjectError + 513, , msg)
                                                 End If
                                                 ret = device.Cradle.ElectromagneticValveControlWrite(0)
@@ -109,7 +109,7 @@ Partial Public Class frmMain
                                                                 msg = g_ClsAppMessage.GetMessage("Message061")
 
                                                                 WriteLogList(1, msg)
-                                                                device.err = -5
+                                                                device.err = BaseDevice.Errors.DeviceNotResponding
                                                                 Err.Raise(vbObjectError + 513, , msg)
                                                         End If
                                                 End If
