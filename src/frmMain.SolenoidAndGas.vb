@@ -77,7 +77,7 @@ Partial Public Class frmMain
         Dim bufBase As SDMBASE
         Dim elm As Integer
         Dim elem As Integer
-        Dim fileno As Integer
+        Dim cradleNo As Integer
         Dim sol As Integer
 
         sCur = ""
@@ -271,9 +271,9 @@ Partial Public Class frmMain
             If g_InAutoProcess = False Then
                 '-- すべてのクレードルをループする。
                 bfoldStat = 0
-                For fileno = 0 To g_Cradles.Count - 1
-                    bufBase = g_Cradles(fileno)
-                    dev = g_Cradles(fileno).Device
+                For cradleNo = 0 To g_Cradles.Count - 1
+                    bufBase = g_Cradles(cradleNo)
+                    dev = g_Cradles(cradleNo).Device
                     If dev IsNot Nothing Then
                         If (type = 0 And dev.Status = BaseDevice.EnumStatus.CalibrationStandby) Or _
                            (type = 1 And dev.Status = BaseDevice.EnumStatus.BumpStandby) Then
@@ -284,7 +284,7 @@ Partial Public Class frmMain
                                     ' Skips the placeholder slots, which have CylinderNo 0.
                                     If cylinderIdx < 0 Then Continue For
 
-                                    If g_Cradles(fileno).SolenoidCount = 1 Then
+                                    If g_Cradles(cradleNo).SolenoidCount = 1 Then
                                         ' A cradle with one solenoid uses inlet 3 for pattern
                                         ' "001" and inlet 1 otherwise.
                                         i = IIf(bufBase.Order(ptn).solenoidPtn = "001", 3, 1)
@@ -305,7 +305,7 @@ Partial Public Class frmMain
                                                         ' The solenoid status at SolenoidCount + 3 is read
                                                         ' as the UV line state. When it is False, inlet 3 is
                                                         ' used.
-                                                        If bufBase(CType(g_Cradles.Item(fileno).SolenoidCount + 3, SDMBASE.solenoid_sts)) = False Then
+                                                        If bufBase(CType(g_Cradles.Item(cradleNo).SolenoidCount + 3, SDMBASE.solenoid_sts)) = False Then
                                                             '-- UVラインOFF時は 2->3とする
                                                             i = 3
                                                         Else
@@ -315,7 +315,7 @@ Partial Public Class frmMain
 
                                                 Else
                                                     If bfoldStat = 0 Then
-                                                        If bufBase(CType(g_Cradles.Item(fileno).SolenoidCount + 3, SDMBASE.solenoid_sts)) = False Then
+                                                        If bufBase(CType(g_Cradles.Item(cradleNo).SolenoidCount + 3, SDMBASE.solenoid_sts)) = False Then
                                                             '-- UVラインOFF時は 2->3とする
                                                             i = 3
                                                         End If
@@ -398,8 +398,8 @@ Partial Public Class frmMain
 
                         'シリンダーに対してサポートするクレードルをサーチ
                         'シリンダー個別のガスが検知対象か否かを記録する。
-                        For fileno = 0 To g_Cradles.Count - 1
-                            dev = g_Cradles(fileno).Device
+                        For cradleNo = 0 To g_Cradles.Count - 1
+                            dev = g_Cradles(cradleNo).Device
                             If dev IsNot Nothing Then
                                 If (type = 0 And dev.Status = BaseDevice.EnumStatus.CalibrationStandby) Or _
                                    (type = 1 And dev.Status = BaseDevice.EnumStatus.BumpStandby) Then
@@ -416,7 +416,7 @@ Partial Public Class frmMain
                                             ' only because every waiting cradle was realigned to
                                             ' the shared list above.
                                             If Mid(dev.CylinderGasMap(i), j + 1, 1) = "1" Then
-                                                bufBase = g_Cradles(fileno)
+                                                bufBase = g_Cradles(cradleNo)
                                                 Dim bufCylOrder As SDMBASE.CZdata
                                                 bufCylOrder = bufBase.CylinderOrder
                                                 CurCylName = Trim(bufCylOrder.Gas(j).Gasname)
@@ -548,12 +548,12 @@ Partial Public Class frmMain
     Friend Function getCylinderSolenoid(ByVal Cno As Integer, ByVal type As Integer, ByVal ptn As String) As Integer
 
         getCylinderSolenoid = 0
-        For fileno As Integer = 0 To g_Cradles.Count - 1
-            Dim dev As BaseDevice = g_Cradles(fileno).Device
+        For cradleNo As Integer = 0 To g_Cradles.Count - 1
+            Dim dev As BaseDevice = g_Cradles(cradleNo).Device
             If dev IsNot Nothing Then
                 If (type = 0 And dev.Status = BaseDevice.EnumStatus.CalibrationStandby) Or _
                    (type = 1 And dev.Status = BaseDevice.EnumStatus.BumpStandby) Then
-                    Dim bufBase As SDMBASE = g_Cradles(fileno)
+                    Dim bufBase As SDMBASE = g_Cradles(cradleNo)
                     For i As Integer = 0 To bufBase.OrderCnt - 1
                         If bufBase.Order(i).CylinderNo = Cno And bufBase.Order(i).solenoidPtn = ptn Then
                             ' The returned solenoid can still be 0 if assignment left this order
