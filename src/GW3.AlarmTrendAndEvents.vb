@@ -257,7 +257,7 @@ Partial Public Class GW3
                 dataStr = g_ClsStringHandler.GetMainFileName(g_Setting.DataLocation) & "_Trend\" & ValideName(Trim(GasBase.SerialNo)) & "\" & g_ClsOther.SwitchRL(GasBase.FolderID) & "\" & ValideName(GasBase.Names) & m_TrendSuffix
                 trendfid = FreeFile()
                 FileOpen(trendfid, dataStr, OpenMode.Binary, OpenAccess.Read)
-                GasBase.Dcount = LOF(trendfid) / 32 + CType(mEventCount, Long) - CType(mUnitEventCount, Long)
+                GasBase.Dcount = LOF(trendfid) / 32 + mEventCount - mUnitEventCount
                 FileClose(trendfid)
             End If
             temp = "SELECT MAX(SEQNO)+1"

@@ -610,7 +610,7 @@ Partial Public Class GX6100
                     ' Only the sector's first block is read and checked. When inRecord returns 2
                     ' or more, the first half is read in full. The second half is read until a
                     ' block fails the LG_ALARM_DATA_SZ check.
-                    If inRecord(CType(sb * IRDA_GETN, Integer), LG_ALARM_HEAD_SZ, True) >= 2 Then
+                    If inRecord(sb * IRDA_GETN, LG_ALARM_HEAD_SZ, True) >= 2 Then
                         ret = GetBinDump2(FilePath, sb + 1, mb)
                         If ret = False Then
                             Return -8
@@ -653,7 +653,7 @@ Partial Public Class GX6100
                 ' When the last block's check returns 2 or more, every block up to eb - 1 is read.
                 ' Otherwise reading stops at the first block that fails the IntervalSectorSz
                 ' check.
-                If inRecord(CType((eb) * IRDA_GETN, Integer), IRDA_GETN, False) >= 2 Then
+                If inRecord(eb * IRDA_GETN, IRDA_GETN, False) >= 2 Then
                     ret = GetBinDump2(FilePath, sb, eb - 1)
                 Else
                     ret = GetBinDump2(FilePath, sb, eb - 1, CInt(IntervalSectorSz))
@@ -729,7 +729,7 @@ Partial Public Class GX6100
             If retGet = False Then
                 Return r
             End If
-            Dim retIn As Integer = inRecord(CType(ep * IRDA_GETN, Integer), lgSz, False)
+            Dim retIn As Integer = inRecord(ep * IRDA_GETN, lgSz, False)
             ' The second read differs only in its third argument: lgSz when the check returns
             ' exactly 1, otherwise 0.
             If retIn = 1 Then
@@ -765,7 +765,7 @@ Partial Public Class GX6100
             ' > eb.
             Dim n As Long = sb
             Do
-                i = CType(IRDA_GETN * n, Long)
+                i = IRDA_GETN * n
 
                 ' The block number is sent as four upper-case hex digits: block 26 becomes "001A".
                 ' From block 65536 up, only the low four digits are sent.
