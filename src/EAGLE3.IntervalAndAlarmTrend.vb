@@ -58,8 +58,8 @@ Partial Public Class EAGLE3
 
                 SQLStr = "SELECT MAX(SEQNO)+1"
                 SQLStr = SQLStr & " FROM Log_Head"
-                Dim aaa = logOleDB.SelectSqlScalar(SQLStr)
-                If (aaa Is DBNull.Value) Then Sno = 1 Else Sno = aaa
+                Dim nextSeqNo = logOleDB.SelectSqlScalar(SQLStr)
+                If (nextSeqNo Is DBNull.Value) Then Sno = 1 Else Sno = nextSeqNo
 
                 SQLStr = "Insert Into Log_Head(SeqNo,[Names],Dates,[Last],UserID,StationID,SerialNo,Types,Model,RomNum,[Interval],Sampling,FolderID,Dcount,LunchBreak,LEL_lo,LEL_hi,ppm_lo,ppm_hi,vol_lo,vol_hi,A1H,"
                 SQLStr = SQLStr & "Gas1Name,Gas1Full,Gas1DESIT,Gas1Enable,Gas1Point,Gas1Unit,Gas1UpperLimit,"
@@ -126,8 +126,8 @@ Partial Public Class EAGLE3
 
                 SQLStr = "SELECT MAX(SEQNO)+1"
                 SQLStr = SQLStr & " FROM INTERVAL_EVENT"
-                aaa = logOleDB.SelectSqlScalar(SQLStr)
-                If (aaa Is DBNull.Value) Then Dcnt = 1 Else Dcnt = aaa
+                nextSeqNo = logOleDB.SelectSqlScalar(SQLStr)
+                If (nextSeqNo Is DBNull.Value) Then Dcnt = 1 Else Dcnt = nextSeqNo
 
 
                 'Insert Event
