@@ -11,7 +11,7 @@ Partial Public Class GW3
     ''' byte pairs, and typ 0, 1 and 3 choose the name prefix.
     ''' </summary>
     Public Function SetHeader(ByVal vData() As Byte, ByRef st As Integer, ByVal logOleDB As OleDbCon, ByVal typ As Integer) As Boolean
-        Dim zz As Integer
+        Dim slot As Integer
         Dim pEnb As Boolean
         Dim ggg As Integer
         Dim limit As Single
@@ -32,101 +32,101 @@ Partial Public Class GW3
         Do While True
             Select Case vData(st)
                 Case 2, 3, 4, 5, 6, 7
-                    zz = vData(st) - 2
+                    slot = vData(st) - 2
                     GasBase.Sampling = 0
                     flgHead = True
                 Case 66, 67, 68, 69, 70, 71
-                    zz = vData(st) - 66
+                    slot = vData(st) - 66
                     GasBase.Sampling = 1
                     pEnb = True
                 Case 34, 35, 36, 37, 38, 39
-                    zz = vData(st) - 34
+                    slot = vData(st) - 34
                 Case Else
                     Exit Do
             End Select
-            GasLists(zz).Names = Trim(logStr(vData, st + 1, 10))
+            GasLists(slot).Names = Trim(logStr(vData, st + 1, 10))
             ggg = vData(st + LOGA_POINTER_SIZE)
             ' The low nibble is the number of decimal places and the high nibble the unit code.
             ' For example, &H21 gives Points 1 and "ppm".
-            GasLists(zz).Points = (ggg And 1) + (ggg And 2) + (ggg And 4) + (ggg And 8)
+            GasLists(slot).Points = (ggg And 1) + (ggg And 2) + (ggg And 4) + (ggg And 8)
             ggg = CInt(IIf((ggg And &H10S) = &H10S, 1I, 0I) + IIf((ggg And &H20S) = &H20S, 2I, 0I) + _
                  IIf((ggg And &H40S) = &H40S, 4I, 0I) + IIf((ggg And &H80S) = &H80S, 8I, 0I))
             Select Case ggg
-                Case 0 : GasLists(zz).Units = "vol%"
-                Case 1 : GasLists(zz).Units = "%LEL"
-                Case 2 : GasLists(zz).Units = "ppm"
-                Case 3 : GasLists(zz).Units = "ppb"
-                Case 4 : GasLists(zz).Units = "%"
-                Case Else : GasLists(zz).Units = " "
+                Case 0 : GasLists(slot).Units = "vol%"
+                Case 1 : GasLists(slot).Units = "%LEL"
+                Case 2 : GasLists(slot).Units = "ppm"
+                Case 3 : GasLists(slot).Units = "ppb"
+                Case 4 : GasLists(slot).Units = "%"
+                Case Else : GasLists(slot).Units = " "
             End Select
             ggg = mdlCalibrationStation.g_ClsOther.code2ppm(CInt(vData(st + 11) * &H100L + vData(st + 12)))
             ' Codes pass through code2ppm and are then divided by 10^Points, so with Points 1 a
             ' converted 500 becomes 50.0. Digit is scaled without code2ppm.
-            GasLists(zz).FullScale = CSng(ggg / (10 ^ GasLists(zz).Points))
-            GasLists(zz).Digit = CSng(CInt(vData(st + 13) * &H100L + vData(st + 14)) / (10 ^ GasLists(zz).Points))
+            GasLists(slot).FullScale = CSng(ggg / (10 ^ GasLists(slot).Points))
+            GasLists(slot).Digit = CSng(CInt(vData(st + 13) * &H100L + vData(st + 14)) / (10 ^ GasLists(slot).Points))
             ' The pairs DD DD, FE FE and FF FF are stored as -121, -118 and -101 in place of a
             ' value.
             If vData(st + 16) = &HDDS And vData(st + 17) = &HDDS Then
-                GasLists(zz).Warning = -121S
+                GasLists(slot).Warning = -121S
             ElseIf vData(st + 16) = &HFES And vData(st + 17) = &HFES Then
-                GasLists(zz).Warning = -118S
+                GasLists(slot).Warning = -118S
             ElseIf vData(st + 16) = &HFFS And vData(st + 17) = &HFFS Then
-                GasLists(zz).Warning = -101S
+                GasLists(slot).Warning = -101S
             Else
                 ggg = mdlCalibrationStation.g_ClsOther.code2ppm(CInt(vData(st + 16) * &H100L + vData(st + 17)))
-                GasLists(zz).Warning = CSng(ggg / (10 ^ GasLists(zz).Points))
+                GasLists(slot).Warning = CSng(ggg / (10 ^ GasLists(slot).Points))
             End If
             If vData(st + 18) = &HDDS And vData(st + 19) = &HDDS Then
-                GasLists(zz).Alarm = -121S
+                GasLists(slot).Alarm = -121S
             ElseIf vData(st + 18) = &HFES And vData(st + 19) = &HFES Then
-                GasLists(zz).Alarm = -118S
+                GasLists(slot).Alarm = -118S
             ElseIf vData(st + 18) = &HFFS And vData(st + 19) = &HFFS Then
-                GasLists(zz).Alarm = -101S
+                GasLists(slot).Alarm = -101S
             Else
                 ggg = mdlCalibrationStation.g_ClsOther.code2ppm(CInt(vData(st + 18) * &H100L + vData(st + 19)))
-                GasLists(zz).Alarm = CSng(ggg / (10 ^ GasLists(zz).Points))
+                GasLists(slot).Alarm = CSng(ggg / (10 ^ GasLists(slot).Points))
             End If
             If vData(st + 20) = &HDDS And vData(st + 21) = &HDDS Then
-                GasLists(zz).Stel = -121S
+                GasLists(slot).Stel = -121S
             ElseIf vData(st + 20) = &HFES And vData(st + 21) = &HFES Then
-                GasLists(zz).Stel = -118S
+                GasLists(slot).Stel = -118S
             ElseIf vData(st + 20) = &HFFS And vData(st + 21) = &HFFS Then
-                GasLists(zz).Stel = -101S
+                GasLists(slot).Stel = -101S
             Else
                 ggg = mdlCalibrationStation.g_ClsOther.code2ppm(CInt(vData(st + 20) * &H100L + vData(st + 21)))
-                GasLists(zz).Stel = CSng(ggg / (10 ^ GasLists(zz).Points))
+                GasLists(slot).Stel = CSng(ggg / (10 ^ GasLists(slot).Points))
             End If
             If vData(st + 22) = &HDDS And vData(st + 23) = &HDDS Then
-                GasLists(zz).Twa = -121S
+                GasLists(slot).Twa = -121S
             ElseIf vData(st + 22) = &HFES And vData(st + 23) = &HFES Then
-                GasLists(zz).Twa = -118S
+                GasLists(slot).Twa = -118S
             ElseIf vData(st + 22) = &HFFS And vData(st + 23) = &HFFS Then
-                GasLists(zz).Twa = -101S
+                GasLists(slot).Twa = -101S
             Else
                 ggg = mdlCalibrationStation.g_ClsOther.code2ppm(CInt(vData(st + 22) * &H100L + vData(st + 23)))
-                GasLists(zz).Twa = CSng(ggg / (10 ^ GasLists(zz).Points))
+                GasLists(slot).Twa = CSng(ggg / (10 ^ GasLists(slot).Points))
             End If
             ' Ratio is read only for %LEL sensors and recognises only the DD DD pair; other units
             ' always get -121.
             If vData(st + 24) = &HDDS And vData(st + 25) = &HDDS Then
-                GasLists(zz).Ratio = -121S
-            ElseIf GasLists(zz).Units = "%LEL" Then
+                GasLists(slot).Ratio = -121S
+            ElseIf GasLists(slot).Units = "%LEL" Then
                 ggg = mdlCalibrationStation.g_ClsOther.code2ppm(CInt(vData(st + 24) * &H100L + vData(st + 25)))
-                GasLists(zz).Ratio = CSng(ggg / (10 ^ GasLists(zz).Points))
+                GasLists(slot).Ratio = CSng(ggg / (10 ^ GasLists(slot).Points))
             Else
-                GasLists(zz).Ratio = -121S
+                GasLists(slot).Ratio = -121S
             End If
             If vData(st + 26) = &HDDS And vData(st + 27) = &HDDS Then
-                GasLists(zz).AlarmH = -121S
+                GasLists(slot).AlarmH = -121S
             ElseIf vData(st + 26) = &HFES And vData(st + 27) = &HFES Then
-                GasLists(zz).AlarmH = -118S
+                GasLists(slot).AlarmH = -118S
             ElseIf vData(st + 26) = &HFFS And vData(st + 27) = &HFFS Then
-                GasLists(zz).AlarmH = -101S
+                GasLists(slot).AlarmH = -101S
             Else
                 ggg = mdlCalibrationStation.g_ClsOther.code2ppm(CInt(vData(st + 26) * &H100L + vData(st + 27)))
-                GasLists(zz).AlarmH = CSng(ggg / (10 ^ GasLists(zz).Points))
+                GasLists(slot).AlarmH = CSng(ggg / (10 ^ GasLists(slot).Points))
             End If
-            GasLists(zz).Enabled = True
+            GasLists(slot).Enabled = True
             st += 28
         Loop
 
@@ -191,13 +191,13 @@ Partial Public Class GW3
             ' EE or FF FF. Each enabled slot among 0 and 1 takes the next pair, so a disabled slot
             ' consumes no bytes.
             If Not ((vData(st) = &HEES And vData(st + 1) = &HEES) Or (vData(st) = &HFFS And vData(st + 1) = &HFFS)) Then
-                For zz = 0 To 1
-                    If GasLists(zz).Enabled = True Then
+                For slot = 0 To 1
+                    If GasLists(slot).Enabled = True Then
                         limit = mdlCalibrationStation.g_ClsOther.code2ppm(CInt(vData(st) * &H100L + vData(st + 1)))
-                        GasLists(zz).Upper_Limit = CSng(limit / 10 ^ GasLists(zz).Points)
+                        GasLists(slot).Upper_Limit = CSng(limit / 10 ^ GasLists(slot).Points)
                         st += 2
                     End If
-                Next zz
+                Next slot
             End If
         End If
         If pEnb = True Then
@@ -210,8 +210,8 @@ Partial Public Class GW3
         Do While True
             Select Case vData(st)
                 Case 10, 11, 12, 13, 14, 15
-                    zz = vData(st) - 10
-                    With GasLists(zz)
+                    slot = vData(st) - 10
+                    With GasLists(slot)
                         ggg = vData(st + 5)
                         .IR_Hi_Point = (ggg And 1) + (ggg And 2) + (ggg And 4) + (ggg And 8)
                         ggg = CInt(IIf((ggg And &H10S) = &H10S, 1I, 0I) + IIf((ggg And &H20S) = &H20S, 2I, 0I) + _
@@ -299,14 +299,14 @@ Partial Public Class GW3
     Public Function SetData(ByVal vData() As Byte, ByRef st As Integer, ByVal logOleDB As OleDbCon, ByVal Tfno As Integer) As Boolean
         Dim l As Integer
         Dim i As Integer
-        Dim asw As Single
+        Dim concentration As Single
         Dim ii As Integer
 
         Dim gg As Integer
 
         Dim num As Integer
 
-        Dim zz As Integer = ((vData(st + 2) And 1) + (vData(st + 2) And 2) + _
+        Dim slot As Integer = ((vData(st + 2) And 1) + (vData(st + 2) And 2) + _
                          (vData(st + 2) And 4) + (vData(st + 2) And 8))
 
         Dim ggg As Long
@@ -322,34 +322,34 @@ Partial Public Class GW3
             ' Bit 7 of the flag byte marks a concentration record. Its two-byte value is written
             ' vData(st + 3) times, each one Interval later, and a count of zero writes nothing.
             For l = 1 To vData(st + 3)
-                TimeCount(zz) += 1
+                TimeCount(slot) += 1
                 ' TimeCount is kept per sensor across calls, so each record's times continue from
                 ' the previous one. For example, with Interval 60 and TimeCount now 3, the time is
                 ' Dates + 180 s.
-                [cdate] = DateAdd("s", TimeCount(zz) * GasBase.Interval, GasBase.Dates)
+                [cdate] = DateAdd("s", TimeCount(slot) * GasBase.Interval, GasBase.Dates)
                 gg = isConcentration(vData(st), vData(st + 1))
                 If gg = 0 Then
                     i = mdlCalibrationStation.g_ClsOther.code2ppm(CInt(vData(st) * &H100L + vData(st + 1)))
-                    asw = CSng(i / (10 ^ GasLists(zz).Points))
+                    concentration = CSng(i / (10 ^ GasLists(slot).Points))
                     ' Only the exact flag &H92 (bit 7, bit 4, sensor 2) makes the value negative.
                     ' Values returned by isConcentration are never negated.
-                    If vData(st + 2) = &H92S Then asw = -1 * asw
+                    If vData(st + 2) = &H92S Then concentration = -1 * concentration
                 Else
-                    asw = gg
+                    concentration = gg
                 End If
-                modTrendFile.PutData(TimeCount(zz), Tfno, zz + 1, asw, [cdate])
+                modTrendFile.PutData(TimeCount(slot), Tfno, slot + 1, concentration, [cdate])
             Next
         Else
             ii = mdlCalibrationStation.g_ClsOther.CheckToEventValue(vData(st + 3))
 
             ' Sensor nibble 15 applies the event to every slot from 0 to m_SensorCmdCount - 1; any
             ' other value names one slot.
-            If zz = LOGA_POINTER_SIZE Then
+            If slot = LOGA_POINTER_SIZE Then
                 num = 0
                 gg = m_SensorCmdCount - 1
             Else
-                num = zz
-                gg = zz
+                num = slot
+                gg = slot
             End If
             For l = num To gg
                 If GasLists(l).Names <> "" Then
