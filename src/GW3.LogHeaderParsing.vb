@@ -63,7 +63,7 @@ Partial Public Class GW3
                 .Names = Trim(logStr(vData, st + 1, 10))
                 ' Low nibble of the byte is the number of decimal places. The high nibble picks
                 ' the unit, e.g. &H23 gives Points 3 and ppm.
-                Dim CAS_FullScale_1_bit0 As Int32 = CInt((vData(st + LOGA_POINTER_SIZE) And 1) + (vData(st + LOGA_POINTER_SIZE) And 2) + (vData(st + LOGA_POINTER_SIZE) And 4) + (vData(st + LOGA_POINTER_SIZE) And 8))
+                Dim CAS_FullScale_1_bit0 As Int32 = (vData(st + LOGA_POINTER_SIZE) And 1) + (vData(st + LOGA_POINTER_SIZE) And 2) + (vData(st + LOGA_POINTER_SIZE) And 4) + (vData(st + LOGA_POINTER_SIZE) And 8)
                 .Points = CAS_FullScale_1_bit0
 
                 'for unit
@@ -240,7 +240,7 @@ DONE:
                     i = vData(st) - &HA
 
                     With tmpGasLists(i)
-                        Dim CAS_FullScale_1_bit0 As Int32 = CInt((vData(st + 5) And 1) + (vData(st + 5) And 2) + (vData(st + 5) And 4) + (vData(st + 5) And 8))
+                        Dim CAS_FullScale_1_bit0 As Int32 = (vData(st + 5) And 1) + (vData(st + 5) And 2) + (vData(st + 5) And 4) + (vData(st + 5) And 8)
                         .IR_Hi_Point = CAS_FullScale_1_bit0
 
                         'for unit
