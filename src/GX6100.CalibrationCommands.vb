@@ -425,16 +425,16 @@ Partial Public Class GX6100
                     m_AllGasData.Read.GasName3(i - 1) = "---"
                     m_AllGasData.Read.GasName(i - 1) = "---"
                     m_AllGasData.Read.Unit(i - 1) = ""
-                    m_AllGasData.Read.FullScale(i - 1) = -101
-                    m_AllGasData.Read.Digit(i - 1) = -101
-                    m_AllGasData.Read.Type(i - 1) = -100
+                    m_AllGasData.Read.FullScale(i - 1) = DEFAULT_DATA_FLOAT
+                    m_AllGasData.Read.Digit(i - 1) = DEFAULT_DATA_FLOAT
+                    m_AllGasData.Read.Type(i - 1) = DEFAULT_DATA
                     m_GasCombination.Read.Sensor(i - 1) = 0
 
                     m_name.Read.Data(i - 1) = "---"
-                    m_FullScale.Read.Data(i - 1) = -101
-                    m_digit.Read.Data(i - 1) = -101
+                    m_FullScale.Read.Data(i - 1) = DEFAULT_DATA_FLOAT
+                    m_digit.Read.Data(i - 1) = DEFAULT_DATA_FLOAT
                     m_unit.Read.Data(i - 1) = 0
-                    m_SensorType.Read.Type(i - 1) = -100
+                    m_SensorType.Read.Type(i - 1) = DEFAULT_DATA
                 Else
                     ' Mid is 1-based, so positions 30 to 37 hold the (Hi) digit field. The point
                     ' position is taken from it before scaling the full scale and digit values.
