@@ -65,12 +65,12 @@ Partial Public Class SDMBASE
                                 ' An LED write failure is only logged; the operation goes on
                                 ' without it.
                                 If lintErrCode <> EnumError.NO_ERR Then
-                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(SerialNumber.Read))
+                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), SerialNumber.Read)
                                     g_MainForm.WriteLogList(1, lstrMessage)
                                 End If
                                 lintErrCode = CradleLEDWrite(EnumLED.BLINK_ORANGE, EnumLEDPosition.BUMP)
                                 If lintErrCode <> EnumError.NO_ERR Then
-                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(SerialNumber.Read))
+                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), SerialNumber.Read)
                                     g_MainForm.WriteLogList(1, lstrMessage)
                                 End If
 
@@ -112,12 +112,12 @@ Partial Public Class SDMBASE
                                     ' The message uses the cradle's own serial number, which
                                     ' is still available after Device has been cleared.
                                     If lintErrCode <> EnumError.NO_ERR Then
-                                        lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(SerialNumber.Read))
+                                        lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), SerialNumber.Read)
                                         g_MainForm.WriteLogList(1, lstrMessage)
                                     End If
                                     lintErrCode = CradleLEDWrite(EnumLED.OFF, EnumLEDPosition.BUMP)
                                     If lintErrCode <> EnumError.NO_ERR Then
-                                        lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(SerialNumber.Read))
+                                        lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), SerialNumber.Read)
                                         g_MainForm.WriteLogList(1, lstrMessage)
                                     End If
                                 End If
@@ -139,12 +139,12 @@ Partial Public Class SDMBASE
                                 'Set LED of SDMR to BLINK-ORANGE
                                 lintErrCode = CradleLEDWrite(EnumLED.BLINK_ORANGE, EnumLEDPosition.CAL)
                                 If lintErrCode <> EnumError.NO_ERR Then
-                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(SerialNumber.Read))
+                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), SerialNumber.Read)
                                     g_MainForm.WriteLogList(1, lstrMessage)
                                 End If
                                 lintErrCode = CradleLEDWrite(EnumLED.BLINK_ORANGE, EnumLEDPosition.BUMP)
                                 If lintErrCode <> EnumError.NO_ERR Then
-                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(SerialNumber.Read))
+                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), SerialNumber.Read)
                                     g_MainForm.WriteLogList(1, lstrMessage)
                                 End If
 
@@ -166,12 +166,12 @@ Partial Public Class SDMBASE
                                 'Set LED of SDMR to OFF
                                 lintErrCode = CradleLEDWrite(EnumLED.OFF, EnumLEDPosition.CAL)
                                 If lintErrCode <> EnumError.NO_ERR Then
-                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(SerialNumber.Read))
+                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), SerialNumber.Read)
                                     g_MainForm.WriteLogList(1, lstrMessage)
                                 End If
                                 lintErrCode = CradleLEDWrite(EnumLED.OFF, EnumLEDPosition.BUMP)
                                 If lintErrCode <> EnumError.NO_ERR Then
-                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(SerialNumber.Read))
+                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), SerialNumber.Read)
                                     g_MainForm.WriteLogList(1, lstrMessage)
                                 End If
 
@@ -187,12 +187,12 @@ Partial Public Class SDMBASE
                                 'Set LED of SDMR to BLINK-ORANGE
                                 lintErrCode = CradleLEDWrite(EnumLED.BLINK_ORANGE, EnumLEDPosition.CAL)
                                 If lintErrCode <> EnumError.NO_ERR Then
-                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(SerialNumber.Read))
+                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), SerialNumber.Read)
                                     g_MainForm.WriteLogList(1, lstrMessage)
                                 End If
                                 lintErrCode = CradleLEDWrite(EnumLED.BLINK_ORANGE, EnumLEDPosition.BUMP)
                                 If lintErrCode <> EnumError.NO_ERR Then
-                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(SerialNumber.Read))
+                                    lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), SerialNumber.Read)
                                     g_MainForm.WriteLogList(1, lstrMessage)
                                 End If
 
@@ -223,12 +223,12 @@ Partial Public Class SDMBASE
                                         'Set SDMA LED to ORANGE                                
                                         lintErrCode = CradleLEDWrite(EnumLED.ORANGE, EnumLEDPosition.CAL)
                                         If lintErrCode <> EnumError.NO_ERR Then
-                                            lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(SerialNumber.Read))
+                                            lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), SerialNumber.Read)
                                             g_MainForm.WriteLogList(1, lstrMessage)
                                         End If
                                         lintErrCode = CradleLEDWrite(EnumLED.ORANGE, EnumLEDPosition.BUMP)
                                         If lintErrCode <> EnumError.NO_ERR Then
-                                            lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), CStr(SerialNumber.Read))
+                                            lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message573"), SerialNumber.Read)
                                             g_MainForm.WriteLogList(1, lstrMessage)
                                         End If
                                     End If

@@ -180,7 +180,7 @@ Partial Public Class SDMBASE
         EnablePolling = True
         m_PollingThread = New Threading.Thread(AddressOf Polling)
         m_PollingThread.IsBackground = True
-        m_PollingThread.Name = "Polling" & CInt(m_Address)
+        m_PollingThread.Name = "Polling" & m_Address
         m_PollingThread.Start()
 
     End Sub
