@@ -712,7 +712,7 @@ Public MustInherit Class BaseCradle
 
 #End Region
 
-    Protected Shared m_Cnt As Integer = 0
+    Protected Shared m_CradlesCreated As Integer = 0
     ''' <summary>
     ''' This writes one command log per port per day. In RELEASE mode nothing is written. Any
     ''' failure, such as a missing log folder, is swallowed.

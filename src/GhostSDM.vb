@@ -14,10 +14,10 @@ Public Class GhostSDM
         ' The result is ignored here; the device object below is chosen from the device
         ' argument, not from the model this reads.
         DeviceConnectionConfirmRead()
-        m_Cnt += 1
-        ' m_Address is the negative of the incremented m_Cnt. A count of 0 before this gives
+        m_CradlesCreated += 1
+        ' m_Address is the negative of the incremented m_CradlesCreated. A count of 0 before this gives
         ' address -1 and a thread named "Polling-1".
-        m_Address = m_Cnt * (-1)
+        m_Address = m_CradlesCreated * (-1)
         m_SerialNumber.Read = "-"
         System.Diagnostics.Debug.Print(m_Address)
 

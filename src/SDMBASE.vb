@@ -169,7 +169,7 @@ Partial Public Class SDMBASE
         ReadCradle2()
         DateTimeWrite(Now)
 
-        m_Cnt += 1
+        m_CradlesCreated += 1
 
         '*************************************************************************
         'クレードルアクセス用スレッドを起動
