@@ -61,23 +61,22 @@ Partial Public Class SDMBASE
             Ret = CylinderOrderRead()
             If Ret <> 0 Then m_PrepareResult = False : Return False
 
-            Dim sz As CZdata = CylinderOrder
-            Dim strSensorOrder As String = sz.SensorOrder
+            Dim strSensorOrder As String = CylinderOrder.SensorOrder
             UseItRead()
-            Dim VL As Integer
+            Dim sensorNo As Integer
             m_applyAll = True
-            For VL = 1 To Device.SensorCount
+            For sensorNo = 1 To Device.SensorCount
                 ' A sensor with order digit 0 while its m_LZ entry is nonzero means not every
                 ' sensor is covered, so m_applyAll is cleared.
-                If Mid(strSensorOrder, VL, 1) = 0 And m_LZ(VL - 1) <> 0 Then
+                If Mid(strSensorOrder, sensorNo, 1) = 0 And m_LZ(sensorNo - 1) <> 0 Then
                     m_applyAll = False
                     Exit For
                 End If
             Next
 
-            Dim maybe As Integer
+            Dim stepNo As Integer
             Dim Addr As Integer
-            Dim strJk As String
+            Dim gasMap As String
             Dim OrderCnt As Integer = 0
             ' Twelve step slots; a hex order digit above C would index past slot 11 and throw, and
             ' the Catch logs it and the prepare returns False.
@@ -94,24 +93,24 @@ Partial Public Class SDMBASE
                 Next
             Next
             'SFのシリンダ指示を取り出す
-            For VL = 1 To Device.SensorCmdCount
+            For sensorNo = 1 To Device.SensorCmdCount
                 ' Each sensor has one hex digit in the order string: 0 means no cylinder, 1 to F
                 ' is the step number.
-                maybe = CInt("&H" & Mid(strSensorOrder, VL, 1))
-                If maybe <> 0 Then
+                stepNo = CInt("&H" & Mid(strSensorOrder, sensorNo, 1))
+                If stepNo <> 0 Then
                     ' OrderCnt ends as the highest step number, which sets the final size of
                     ' mOrder.
-                    OrderCnt = Math.Max(OrderCnt, maybe)
-                    Addr = maybe - 1
+                    OrderCnt = Math.Max(OrderCnt, stepNo)
+                    Addr = stepNo - 1
                     ' When several sensors share a step, the last sensor's cylinder number is
                     ' kept.
-                    mOrder(Addr).CylinderNo = CylinderOrder.Gas(VL - 1).cylinderNo
+                    mOrder(Addr).CylinderNo = CylinderOrder.Gas(sensorNo - 1).cylinderNo
 
-                    strJk = Device.CylinderGasMap(Addr)
+                    gasMap = Device.CylinderGasMap(Addr)
                     ' Example: sensor 3 with digit "2" sets character 3 of slot 1, giving
                     ' "001000000000".
-                    Device.CylinderGasMap(Addr) = Mid(strJk, 1, VL - 1) & "1" & Mid(strJk, VL + 1)
-                    Device(Addr, VL - 1) = CylinderOrder.Gas(VL - 1).concentration
+                    Device.CylinderGasMap(Addr) = Mid(gasMap, 1, sensorNo - 1) & "1" & Mid(gasMap, sensorNo + 1)
+                    Device(Addr, sensorNo - 1) = CylinderOrder.Gas(sensorNo - 1).concentration
                     ' Stays 0 when no enabled inlet holds this cylinder.
                     mOrder(Addr).GASsolenoid = 0
                     ' Example: solenoids 1 and 3 on gives "101".
@@ -124,7 +123,7 @@ Partial Public Class SDMBASE
                         ' The first enabled inlet whose configured cylinder matches wins, so
                         ' GASsolenoid is 1 to 3.
                         If Me(CType(intIdx + 4, solenoid_sts)) Then
-                            If Inlet(intIdx) = CylinderOrder.Gas(VL - 1).cylinderNo Then
+                            If Inlet(intIdx) = CylinderOrder.Gas(sensorNo - 1).cylinderNo Then
                                 mOrder(Addr).GASsolenoid = intIdx + 1
                                 Debug.Print(Device.SerialNumber.Read & " GAS" & mOrder(Addr).GASsolenoid)
                                 Exit For
@@ -224,20 +223,19 @@ Partial Public Class SDMBASE
             Ret = CylinderOrderRead()
             If Ret <> 0 Then m_PrepareResult = False : Return False
 
-            Dim sz As CZdata = CylinderOrder
-            Dim strSensorOrder As String = sz.SensorOrder
-            Dim VL As Integer
+            Dim strSensorOrder As String = CylinderOrder.SensorOrder
+            Dim sensorNo As Integer
             m_applyAll = True
-            For VL = 1 To Device.SensorCount
-                If Mid(strSensorOrder, VL, 1) = 0 And m_LZ(VL - 1) <> 0 Then
+            For sensorNo = 1 To Device.SensorCount
+                If Mid(strSensorOrder, sensorNo, 1) = 0 And m_LZ(sensorNo - 1) <> 0 Then
                     m_applyAll = False
                     Exit For
                 End If
             Next
 
-            Dim maybe As Integer
+            Dim stepNo As Integer
             Dim Addr As Integer
-            Dim strJk As String
+            Dim gasMap As String
             Dim OrderCnt As Integer = 0
             ReDim mOrder(11)
             Device.CylinderGasMapRedim(11)
@@ -250,22 +248,22 @@ Partial Public Class SDMBASE
                 Next
             Next
             'SFのシリンダ指示を取り出す
-            For VL = 1 To Device.SensorCmdCount
-                maybe = CInt("&H" & Mid(strSensorOrder, VL, 1))
-                If maybe <> 0 Then
-                    OrderCnt = Math.Max(OrderCnt, maybe)
-                    Addr = maybe - 1
-                    mOrder(Addr).CylinderNo = CylinderOrder.Gas(VL - 1).cylinderNo
+            For sensorNo = 1 To Device.SensorCmdCount
+                stepNo = CInt("&H" & Mid(strSensorOrder, sensorNo, 1))
+                If stepNo <> 0 Then
+                    OrderCnt = Math.Max(OrderCnt, stepNo)
+                    Addr = stepNo - 1
+                    mOrder(Addr).CylinderNo = CylinderOrder.Gas(sensorNo - 1).cylinderNo
 
-                    strJk = Device.CylinderGasMap(Addr)
-                    Device.CylinderGasMap(Addr) = Mid(strJk, 1, VL - 1) & "1" & Mid(strJk, VL + 1)
-                    Device(Addr, VL - 1) = CylinderOrder.Gas(VL - 1).concentration
+                    gasMap = Device.CylinderGasMap(Addr)
+                    Device.CylinderGasMap(Addr) = Mid(gasMap, 1, sensorNo - 1) & "1" & Mid(gasMap, sensorNo + 1)
+                    Device(Addr, sensorNo - 1) = CylinderOrder.Gas(sensorNo - 1).concentration
                     mOrder(Addr).GASsolenoid = 0
 
                     'シリンダNoのGasを取り出す
                     For intIdx = 0 To 2
                         If Me(CType(intIdx + 4, solenoid_sts)) Then
-                            If Inlet(intIdx) = CylinderOrder.Gas(VL - 1).cylinderNo Then
+                            If Inlet(intIdx) = CylinderOrder.Gas(sensorNo - 1).cylinderNo Then
                                 mOrder(Addr).GASsolenoid = intIdx + 1
                                 Exit For
                             End If
@@ -290,8 +288,6 @@ Partial Public Class SDMBASE
     End Function
     Friend Sub ReadCradle3()
 
-        Dim maybe As Integer = 0
-        Dim SD_pos As String = ""
         Try
             Dim VL As Integer
             Dim VL1 As Integer
