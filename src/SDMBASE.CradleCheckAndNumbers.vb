@@ -257,12 +257,11 @@ Partial Public Class SDMBASE
                 ' failed stays recorded instead of the connection query. If the read fails,
                 ' DeviceConnectionConfirm.Read stays Nothing, which VB compares as an empty
                 ' string, so the error count below still goes up.
-                Dim CodeString As String
-                CodeString = LastCommand
+                Dim savedCommand As String
+                savedCommand = LastCommand
                 Dim ret3 As Integer = DeviceConnectionConfirmRead()
-                Dim wk As StructureCommandResponse9 = DeviceConnectionConfirm
-                gx_model = wk.Read
-                LastCommand = CodeString
+                gx_model = DeviceConnectionConfirm.Read
+                LastCommand = savedCommand
 
                 If gx_model <> "NOTUSED" And gx_model <> "BUSY" Then
 

@@ -72,7 +72,7 @@ Partial Public Class SDMBASE
     End Function
     Public ReadOnly Property BackgroundWorkerSts() As DoWorkEventArgs
         Get
-            BackgroundWorkerSts = m_e
+            BackgroundWorkerSts = m_DoWorkArgs
         End Get
     End Property
     ''' <summary>

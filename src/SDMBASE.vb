@@ -23,7 +23,7 @@ Partial Public Class SDMBASE
 
     Friend m_TD As String
     Private m_solenoidSts As st_solenoidSTS
-    Friend m_e As System.ComponentModel.DoWorkEventArgs
+    Friend m_DoWorkArgs As System.ComponentModel.DoWorkEventArgs
     '***********************自動動作機能設定******************
     '自動動作機能 バンプスケジュール設定
     Protected m_AutoType As Integer                                 '自動設定機能･･･0:OFF/1:ON
