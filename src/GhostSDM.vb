@@ -620,13 +620,13 @@ Public Class GhostSDM
                     End If
 
                     If posDeviceInstanceId Then
-                        Dim key_HID_MAIN As Microsoft.Win32.RegistryKey = _
+                        Dim deviceParamsKey As Microsoft.Win32.RegistryKey = _
                         Microsoft.Win32.Registry.LocalMachine.OpenSubKey(strEnumRoot)
 
                         ' キーが存在するか確認する
-                        If key_HID_MAIN Is Nothing = False Then
+                        If deviceParamsKey Is Nothing = False Then
 
-                            Dim subkeys As String() = key_HID_MAIN.GetValueNames()
+                            Dim subkeys As String() = deviceParamsKey.GetValueNames()
 
 
                             Dim name As String
@@ -634,7 +634,7 @@ Public Class GhostSDM
                             ' enough.
                             For index = 0 To subkeys.GetUpperBound(0)
                                 If subkeys(index) = "PortName" Then
-                                    name = CType(key_HID_MAIN.GetValue(subkeys(index)), String)
+                                    name = CType(deviceParamsKey.GetValue(subkeys(index)), String)
                                     If Me.m_CommPort = name Then
                                         found = True
                                     End If
@@ -642,7 +642,7 @@ Public Class GhostSDM
 
                             Next
 
-                            key_HID_MAIN.Close()
+                            deviceParamsKey.Close()
                         End If
                     End If
                 Next
