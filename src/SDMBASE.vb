@@ -202,12 +202,12 @@ Partial Public Class SDMBASE
     Private Function CheckSum(ByVal cmdStr As String) As Boolean
 
         ' InStr is 1-based, so this length includes ETX itself. The sum covers STX through ETX.
-        Dim temp1 As String = cmdStr.Substring(0, InStr(cmdStr, ETX))
+        Dim summedText As String = cmdStr.Substring(0, InStr(cmdStr, ETX))
         ' The reply must end with the two sum characters plus exactly one terminator character.
         ' Any longer ending shifts this window.
-        Dim temp2 As String = cmdStr.Substring(cmdStr.Length - 3, 2)
+        Dim receivedSum As String = cmdStr.Substring(cmdStr.Length - 3, 2)
 
-        If CalculateSum(temp1) = temp2 Then
+        If CalculateSum(summedText) = receivedSum Then
             Return True
         Else
             Return False
