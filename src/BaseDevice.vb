@@ -356,7 +356,7 @@ Public MustInherit Class BaseDevice
     Friend MustOverride Sub InsertCalHist(ByVal logOleDB As General.OleDbCon, ByVal cradle As String, ByVal calDatePc As DateTime)
     Friend MustOverride Sub MakeCalErrHeader(ByVal dates As DateTime)
     Friend MustOverride Sub InsertBumpHist(ByVal logOleDB As General.OleDbCon, ByVal cradle As String, ByVal calDatePc As DateTime)
-    Friend MustOverride Sub setBumpBuffer(ByVal gasNo As Short, ByVal after_result As Single, ByVal defore_concentration As Single, ByVal judge As Single)
+    Friend MustOverride Sub setBumpBuffer(ByVal gasNo As Short, ByVal after_result As Single, ByVal before_concentration As Single, ByVal judge As Single)
     Friend MustOverride Sub setHistBuffer(ByVal dates As DateTime)
     Friend MustOverride Sub setHeaderBuffer()
     Friend MustOverride Function DownloadLogs() As Integer
