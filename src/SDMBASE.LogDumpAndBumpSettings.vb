@@ -251,7 +251,7 @@ Partial Public Class SDMBASE
         Dim dAddrs As Long
         Dim rByteData(Device.IRDA_GETN - 1) As Byte
         Dim answer As Integer
-        Dim reTDS() As String
+        Dim replyFields() As String
         Dim manipulation As String
         Dim ReceiveString As String
         Dim bSuccess As Boolean
@@ -261,7 +261,7 @@ Partial Public Class SDMBASE
 
 
         manipulation = "EL"
-        Dim hexStr As String = "R"
+        Dim subCmd As String = "R"
         Dim tmpAddr, tmpAddrString As String
         tmpAddrString = ""
         ReceiveString = ""
@@ -276,7 +276,7 @@ Partial Public Class SDMBASE
             dAddrs = Device.IRDA_GETN * (CDbl(tmpAddr) - 8192)
 
             tmpAddrString = Right("0000" & Hex(tmpAddr), 4)
-            answer = MakeCmdStrAndSendCmdStr(manipulation, hexStr, tmpAddrString, Chr(4), ReceiveString, "01")
+            answer = MakeCmdStrAndSendCmdStr(manipulation, subCmd, tmpAddrString, Chr(4), ReceiveString, "01")
 
             If answer <> 0 Then
                 bSuccess = False
@@ -288,16 +288,16 @@ Partial Public Class SDMBASE
             ReceiveString = Mid(ReceiveString, 1, Len(ReceiveString) - 4)
             ReceiveString = ReceiveString.Replace(Chr(6), ",")
 
-            reTDS = Split(ReceiveString, ",")
+            replyFields = Split(ReceiveString, ",")
 
-            If reTDS(0) = tmpAddrString Then
+            If replyFields(0) = tmpAddrString Then
 
-                Dim i2bit As Short = 0
+                Dim byteIndex As Short = 0
                 ' The data uses two hex digits per byte, so field 1 must hold at most 2 *
                 ' IRDA_GETN digits to fit rByteData.
-                For i As Integer = 1 To reTDS(1).Length Step 2
-                    rByteData(i2bit) = CByte("&H" & Mid(reTDS(1), i, 2))
-                    i2bit = CShort(i2bit + 1)
+                For i As Integer = 1 To replyFields(1).Length Step 2
+                    rByteData(byteIndex) = CByte("&H" & Mid(replyFields(1), i, 2))
+                    byteIndex = CShort(byteIndex + 1)
                 Next
 
 
@@ -387,7 +387,7 @@ Partial Public Class SDMBASE
     ''' </summary>
     Public Function SDMLogRead(ByVal FilePath As String) As Integer
         Dim exp As Exception
-        Dim manipulation, hexStr, answer_str As String
+        Dim manipulation, subCmd, answer_str As String
         Dim answer As Integer
         Dim FS As FileStream
         Dim SW As StreamWriter
@@ -398,7 +398,7 @@ Partial Public Class SDMBASE
         Try
             m_CommTimeOut = 5.0#                                       'Initialization
             manipulation = "SD"
-            hexStr = "R"
+            subCmd = "R"
             address = ""
             answer_str = ""
             sector = 0
@@ -406,7 +406,7 @@ Partial Public Class SDMBASE
             SW = New StreamWriter(FS, System.Text.Encoding.ASCII)
             Do
                 address = (Hex(sector)).PadLeft(4, CChar("0"))
-                answer = MakeCmdStrAndSendCmdStr(manipulation, hexStr, address, Chr(4), answer_str, "01")
+                answer = MakeCmdStrAndSendCmdStr(manipulation, subCmd, address, Chr(4), answer_str, "01")
                 If answer <> 0 Then
                     SDMLogRead = answer
                     Exit Function
@@ -441,17 +441,17 @@ Partial Public Class SDMBASE
     ''' </summary>
     Friend Function AlarmCheckThresholdRead() As Integer
         Dim exp As Exception
-        Dim manipulation, hexStr As String
+        Dim manipulation, subCmd As String
         Dim answer As Integer
         Dim retstr As String
         Try
             m_AlarmCheckThreshold = New StructureCommandResponse29
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA                                       'Initialization
             manipulation = "AL"
-            hexStr = "R"
+            subCmd = "R"
             retstr = ""
 
-            answer = MakeCmdStrAndSendCmdStr(manipulation, hexStr, retstr, Chr(4), retstr, "01")
+            answer = MakeCmdStrAndSendCmdStr(manipulation, subCmd, retstr, Chr(4), retstr, "01")
             If answer <> 0 Then
                 AlarmCheckThresholdRead = answer
                 Exit Function
@@ -468,19 +468,19 @@ Partial Public Class SDMBASE
 
     Friend Function AlarmCheckThresholdWrite(ByVal data1 As Integer, ByVal data2 As Integer, ByVal data3 As Integer) As Integer
         Dim exp As Exception
-        Dim manipulation, hexStr, answer_str As String
+        Dim manipulation, subCmd, answer_str As String
         Dim answer As Integer
         Dim cmdstr As String
         Try
             m_AlarmCheckThreshold = New StructureCommandResponse29
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA                        'Initialization
             manipulation = "AL"
-            hexStr = "W"
+            subCmd = "W"
             ' Each value goes as four hex digits, so 50 is sent as "0032". Values above 65535 or
             ' below zero produce more digits and shift the fields.
             cmdstr = Hex(data1).PadLeft(4, CChar("0")) & "," & Hex(data2).PadLeft(4, CChar("0")) & "," & Hex(data3).PadLeft(4, CChar("0"))
             answer_str = ""
-            answer = MakeCmdStrAndSendCmdStr(manipulation, hexStr, cmdstr, Chr(4), answer_str, "01")
+            answer = MakeCmdStrAndSendCmdStr(manipulation, subCmd, cmdstr, Chr(4), answer_str, "01")
             If answer <> 0 Then
                 AlarmCheckThresholdWrite = answer
                 Exit Function
@@ -511,17 +511,17 @@ Partial Public Class SDMBASE
 
     Friend Function AutoTypeRead() As Integer
         Dim exp As Exception
-        Dim manipulation, hexStr As String
+        Dim manipulation, subCmd As String
         Dim answer As Integer
         Dim retstr As String
         Try
             m_AutoType = 0
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA                                       'Initialization
             manipulation = "AS"
-            hexStr = "R"
+            subCmd = "R"
             retstr = ""
 
-            answer = MakeCmdStrAndSendCmdStr(manipulation, hexStr, retstr, Chr(4), retstr, "01")
+            answer = MakeCmdStrAndSendCmdStr(manipulation, subCmd, retstr, Chr(4), retstr, "01")
             If answer <> 0 Then
                 AutoTypeRead = answer
                 Exit Function
@@ -538,15 +538,15 @@ Partial Public Class SDMBASE
 
     Friend Function AutoTypeWrite(ByVal data As Integer) As Integer
         Dim exp As Exception
-        Dim manipulation, hexStr, answer_str As String
+        Dim manipulation, subCmd, answer_str As String
         Dim answer As Integer
         Try
             m_AutoType = 0
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA                                       'Initialization
             manipulation = "AS"
-            hexStr = "W"
+            subCmd = "W"
             answer_str = ""
-            answer = MakeCmdStrAndSendCmdStr(manipulation, hexStr, CStr(data), Chr(4), answer_str, "01")
+            answer = MakeCmdStrAndSendCmdStr(manipulation, subCmd, CStr(data), Chr(4), answer_str, "01")
             If answer <> 0 Then
                 AutoTypeWrite = answer
                 Exit Function
@@ -571,7 +571,7 @@ Partial Public Class SDMBASE
     End Property
     Friend Function AutoTimeRead() As Integer
         Dim exp As Exception
-        Dim manipulation, hexStr As String
+        Dim manipulation, subCmd As String
         Dim answer As Integer
         Dim resbuf As String
         Try
@@ -579,9 +579,9 @@ Partial Public Class SDMBASE
 
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA                                       'Initialization
             manipulation = "AT"
-            hexStr = "R"
+            subCmd = "R"
             resbuf = ""
-            answer = MakeCmdStrAndSendCmdStr(manipulation, hexStr, resbuf, Chr(4), resbuf, "01")
+            answer = MakeCmdStrAndSendCmdStr(manipulation, subCmd, resbuf, Chr(4), resbuf, "01")
             If answer <> 0 Then
                 AutoTimeRead = answer
                 Exit Function
@@ -599,19 +599,19 @@ Partial Public Class SDMBASE
     End Function
     Friend Function AutoTimeWrite(ByVal data1 As Integer, ByVal data2 As Integer) As Integer
         Dim exp As Exception
-        Dim manipulation, hexStr, manipulation_data, answer_str As String
+        Dim manipulation, subCmd, manipulation_data, answer_str As String
         Dim answer As Integer
         Try
             m_AutoTime = New StructureCommandResponse29
 
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA
             manipulation = "AT"
-            hexStr = "W"
+            subCmd = "W"
             ' Each value is padded to two digits, so 7 and 5 go as "07,05". Values above 99 do not
             ' fit the two-digit fields read back.
             manipulation_data = CStr(data1).PadLeft(2, "0"c) & "," & CStr(data2).PadLeft(2, "0"c)
             answer_str = ""
-            answer = MakeCmdStrAndSendCmdStr(manipulation, hexStr, manipulation_data, Chr(4), answer_str, "01")
+            answer = MakeCmdStrAndSendCmdStr(manipulation, subCmd, manipulation_data, Chr(4), answer_str, "01")
             If answer <> 0 Then
                 AutoTimeWrite = answer
                 Exit Function
@@ -636,7 +636,7 @@ Partial Public Class SDMBASE
     End Property
     Friend Function AutoWeeklyRead() As Integer
         Dim exp As Exception
-        Dim manipulation, hexStr As String
+        Dim manipulation, subCmd As String
         Dim answer As Integer
         Dim retstr As String
         Try
@@ -644,9 +644,9 @@ Partial Public Class SDMBASE
 
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA                                       'Initialization
             manipulation = "AW"
-            hexStr = "R"
+            subCmd = "R"
             retstr = ""
-            answer = MakeCmdStrAndSendCmdStr(manipulation, hexStr, retstr, Chr(4), retstr, "01")
+            answer = MakeCmdStrAndSendCmdStr(manipulation, subCmd, retstr, Chr(4), retstr, "01")
             If answer <> 0 Then
                 AutoWeeklyRead = answer
                 Exit Function
@@ -662,7 +662,7 @@ Partial Public Class SDMBASE
     End Function
     Friend Function AutoWeeklyWrite(ByVal data As String) As Integer
         Dim exp As Exception
-        Dim manipulation, answer_str, hexStr As String
+        Dim manipulation, answer_str, subCmd As String
         Dim answer As Integer
         Try
             ' The cache is cleared to Nothing first, so a failed write leaves Nothing.
@@ -670,9 +670,9 @@ Partial Public Class SDMBASE
 
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA                                       'Initialization
             manipulation = "AW"
-            hexStr = "W"
+            subCmd = "W"
             answer_str = ""
-            answer = MakeCmdStrAndSendCmdStr(manipulation, hexStr, data, Chr(4), answer_str, "01")
+            answer = MakeCmdStrAndSendCmdStr(manipulation, subCmd, data, Chr(4), answer_str, "01")
             If answer <> 0 Then
                 AutoWeeklyWrite = answer
                 Exit Function
@@ -763,7 +763,7 @@ Partial Public Class SDMBASE
     End Property
     Friend Function BumpSettingRead() As Integer
         Dim exp As Exception
-        Dim manipulation, hexStr, retstr As String
+        Dim manipulation, subCmd, retstr As String
         Dim answer As Integer
         Try
             ' All values are zeroed first, so a failed read leaves zeros.
@@ -779,9 +779,9 @@ Partial Public Class SDMBASE
 
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA                               'Initialization
             manipulation = "BU"
-            hexStr = "R"
+            subCmd = "R"
             retstr = ""
-            answer = MakeCmdStrAndSendCmdStr(manipulation, hexStr, retstr, Chr(4), retstr, "01")
+            answer = MakeCmdStrAndSendCmdStr(manipulation, subCmd, retstr, Chr(4), retstr, "01")
             If answer <> 0 Then
                 BumpSettingRead = answer
                 Exit Function
