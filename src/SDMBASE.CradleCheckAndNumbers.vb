@@ -388,13 +388,13 @@ Partial Public Class SDMBASE
             If m_IPuse = True Then
                 Cmd = "R2"
             End If
-            Dim Mod1 As String = "R"
+            Dim subCmd As String = "R"
             Dim DATA As String = ""
             Dim retDATA As String = ""
             Dim Empty As Boolean = False
 
             Do
-                ret = MakeCmdStrAndSendCmdStr(Cmd, Mod1, DATA, Chr(4), retDATA, "01")
+                ret = MakeCmdStrAndSendCmdStr(Cmd, subCmd, DATA, Chr(4), retDATA, "01")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -513,10 +513,10 @@ Partial Public Class SDMBASE
             m_SerialNumber.Read = Nothing
             m_CommTimeOut = g_Setting.TimeOutA
             Dim Cmd As String = "IN"
-            Dim Mod1 As String = "R"
+            Dim subCmd As String = "R"
             Dim DATA As String = "0"
             Dim retDATA As String = ""
-            ret = MakeCmdStrAndSendCmdStr(Cmd, Mod1, DATA, Chr(4), retDATA, "01")
+            ret = MakeCmdStrAndSendCmdStr(Cmd, subCmd, DATA, Chr(4), retDATA, "01")
             If ret <> 0 Then
                 Return ret
             End If
@@ -543,14 +543,14 @@ Partial Public Class SDMBASE
             Dim ret As Integer
             m_CommTimeOut = g_Setting.TimeOutA
             Dim Cmd As String = "IN"
-            Dim Mod1 As String = "W"
+            Dim subCmd As String = "W"
             Dim DATA As String = "0,"
             ' PadRight makes the field 20 characters but does not shorten a longer serial.
             DATA &= sno.PadRight(20)
             Dim retDATA As String = ""
             Dim Cnt As Integer = 1
             Do
-                ret = MakeCmdStrAndSendCmdStr(Cmd, Mod1, DATA, Chr(4), retDATA, "01")
+                ret = MakeCmdStrAndSendCmdStr(Cmd, subCmd, DATA, Chr(4), retDATA, "01")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -582,10 +582,10 @@ Partial Public Class SDMBASE
             m_ManufactureNumber.Read = Nothing
             m_CommTimeOut = g_Setting.TimeOutA
             Dim Cmd As String = "HN"
-            Dim Mod1 As String = "R"
+            Dim subCmd As String = "R"
             Dim DATA As String = "0"
             Dim retDATA As String = ""
-            ret = MakeCmdStrAndSendCmdStr(Cmd, Mod1, DATA, Chr(4), retDATA, "01")
+            ret = MakeCmdStrAndSendCmdStr(Cmd, subCmd, DATA, Chr(4), retDATA, "01")
             If ret <> 0 Then
                 Return ret
             End If
@@ -604,13 +604,13 @@ Partial Public Class SDMBASE
             Dim ret As Integer
             m_CommTimeOut = g_Setting.TimeOutA
             Dim Cmd As String = "HN"
-            Dim Mod1 As String = "W"
+            Dim subCmd As String = "W"
             Dim DATA As String = "0,"
             DATA &= sno.PadRight(20)
             Dim retDATA As String = ""
             Dim Cnt As Integer = 1
             Do
-                ret = MakeCmdStrAndSendCmdStr(Cmd, Mod1, DATA, Chr(4), retDATA, "01")
+                ret = MakeCmdStrAndSendCmdStr(Cmd, subCmd, DATA, Chr(4), retDATA, "01")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -638,10 +638,10 @@ Partial Public Class SDMBASE
             m_BalvePompCradle.Read = Nothing
             m_CommTimeOut = g_Setting.TimeOutA
             Dim Cmd As String = "BP"
-            Dim Mod1 As String = "R"
+            Dim subCmd As String = "R"
             Dim DATA As String = ""
             Dim retDATA As String = ""
-            ret = MakeCmdStrAndSendCmdStr(Cmd, Mod1, DATA, Chr(4), retDATA, "01")
+            ret = MakeCmdStrAndSendCmdStr(Cmd, subCmd, DATA, Chr(4), retDATA, "01")
             If ret <> 0 Then
                 Return ret
             End If
