@@ -505,7 +505,7 @@ Public MustInherit Class BaseCradle
     ''' </summary>
     Friend Sub AutoPowerOff(ByVal oldDev As BaseDevice)
         Dim logString As String
-        If g_Setting.WaitingTimeForAutoPowerOff > 0 Then '4.0L-1-5
+        If g_Setting.WaitingTimeForAutoPowerOff > 0 Then
             ' A result of <= 0 means the deadline is now or already past.
             If oldDev.IsAutoPowerOff AndAlso Date.Compare(oldDev.AutoPowerOffTime, Now()) <= 0 Then
                 If oldDev.Status = BaseDevice.EnumStatus.Standby Or _
