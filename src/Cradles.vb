@@ -45,9 +45,8 @@ Public Class Cradles
             Try
                 Dim Cradle As BaseCradle
                 For Each Cradle In List
-                    Dim sn As BaseCommunication.StructureCommandResponse9 = Cradle.SerialNumber
                     ' Compares against the Read field of the serial-number response.
-                    If sn.Read = serialNo Then
+                    If Cradle.SerialNumber.Read = serialNo Then
                         Return Cradle
                     End If
                 Next
