@@ -376,7 +376,6 @@ Public MustInherit Class BaseCradle
     ''' stopped. Every failed cradle command is raised as an error, which the caller must handle.
     ''' </summary>
     Friend Sub BatteryCheck(ByVal oldDev As BaseDevice)
-        Dim ItemCnt As Integer = 0
         Dim logString As String
         Dim ret As Integer = oldDev.ADValueRead()
 
