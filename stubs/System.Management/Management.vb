@@ -1,5 +1,5 @@
 ' Stand-in for System.Management (WMI): only the classes and members DockingE2 calls
-' (frmMain.17.vb GetCommPort, SDMBASE.3.vb and GhostSDM.vb ConfirmCommPort).
+' (frmMain.BumpResultAndComCheck.vb GetCommPort, SDMBASE.CradleCheckAndNumbers.vb and GhostSDM.vb ConfirmCommPort).
 ' "SELECT * FROM Win32_USBControllerDevice" is answered from the registry: one row per instance key
 ' HKLM\SYSTEM\CurrentControlSet\Enum\USB\<vid&pid>\<instance> (the station stand-in, stubs/Station,
 ' writes VID_10C4&PID_EA60\<instance>\Device Parameters\PortName there). Other queries return no rows.
