@@ -48,11 +48,11 @@ Partial Public Class GXForce
         sql &= "SD ,"
         sql &= "SM ,"
         ' G3 Add End 2016/2/18
-        sql &= "BK ," 'incfix 177 idx
+        sql &= "BK ,"
         sql &= "BJ ,"
         sql &= "BL ,"
         sql &= "MR ,"
-        sql &= "BU ," 'incfix 177 idx
+        sql &= "BU ,"
         ' G3 Add Start 2016/2/18
         sql &= "U0 ,"
         ' G3 Add End 2016/2/18
@@ -105,15 +105,15 @@ Partial Public Class GXForce
         sql &= logOleDB.Val2SqlStr(Me.Stealth(0) & vbTab & Me.Stealth(1)) & ","
         sql &= logOleDB.Val2SqlStr(Me.Buzzer) & ","
 
-        sql &= logOleDB.Val2SqlStr(Me.SetConfirmationBeep(0) & vbTab & Me.SetConfirmationBeep(1)) & "," ' incfix 177 idx
+        sql &= logOleDB.Val2SqlStr(Me.SetConfirmationBeep(0) & vbTab & Me.SetConfirmationBeep(1)) & ","
         sql &= logOleDB.Val2SqlStr(Me.NCItype) & ","
         sql &= logOleDB.Val2SqlStr(Me.NCIstatus) & ","
 
         sql &= logOleDB.Val2SqlStr(Me.CalibrationInterval.Read) & ","
-        sql &= logOleDB.Val2SqlStr(Me.CalibrationReminder.Read) & "," ' incfix 177 idx
+        sql &= logOleDB.Val2SqlStr(Me.CalibrationReminder.Read) & ","
         sql &= logOleDB.Val2SqlStr(Me.CalibrationPeriodCheckMethod.Read) & ","
         sql &= logOleDB.Val2SqlStr(Me.BumpInterval.Read) & ","
-        sql &= logOleDB.Val2SqlStr(Me.BumpReminder.Read) & "," ' incfix 177 idx
+        sql &= logOleDB.Val2SqlStr(Me.BumpReminder.Read) & ","
         sql &= logOleDB.Val2SqlStr(Me.BumpPeriodCheckMethod.Read) & ","
         sql &= logOleDB.Val2SqlStr(Me.Notice(0) & vbTab & _
                                    Me.Notice(1) & vbTab & _
@@ -135,8 +135,8 @@ Partial Public Class GXForce
         sql &= logOleDB.Val2SqlStr(Me.DispSetting.Read) & ","
         sql &= logOleDB.Val2SqlStr(Me.AutoZero.Read) & ","
         sql &= logOleDB.Val2SqlStr(Me.DemandZero) & ","
-        sql &= logOleDB.Val2SqlStr(CInt(Me.InitialGo(0)) & vbTab & CInt(Me.InitialGo(1))) & "," ' incfix 177 idx
-        sql &= logOleDB.Val2SqlStr(Me.PumpOffDisplay.Read) & "," ' incfix 177 idx
+        sql &= logOleDB.Val2SqlStr(CInt(Me.InitialGo(0)) & vbTab & CInt(Me.InitialGo(1))) & ","
+        sql &= logOleDB.Val2SqlStr(Me.PumpOffDisplay.Read) & ","
 
         sql &= logOleDB.Val2SqlStr(Me.BuzzerSilence) & ","
 
@@ -281,7 +281,7 @@ Partial Public Class GXForce
                     ' The raw 16-bit reading is divided by 10^Points of that gas. For example,
                     ' bytes 0x01 0x2C with Points 1 give 300 / 10 = 30.0, or -30.0 when mask bit 0
                     ' is set.
-                    values = (vData(i) * 256 + vData(i + 1)) / (10 ^ Me.GasLists(index).Points) ' incfix #45
+                    values = (vData(i) * 256 + vData(i + 1)) / (10 ^ Me.GasLists(index).Points)
                     tmp = offset And (2 ^ index)
                     values = values * IIf(tmp <> 0, -1, 1)
                 Else
@@ -303,7 +303,7 @@ Partial Public Class GXForce
             For i = st To (st + 15 - 1) Step 3
                 Msb_Lsb = isConcentration(vData(i), vData(i + 1))
                 If (Msb_Lsb = 0) Then
-                    values = (vData(i) * 256 + vData(i + 1)) / (10 ^ Me.GasLists(index).Points) ' incfix #45
+                    values = (vData(i) * 256 + vData(i + 1)) / (10 ^ Me.GasLists(index).Points)
                     tmp = offset And (2 ^ index)
                     values = values * IIf(tmp <> 0, -1, 1)
                 Else

@@ -195,7 +195,7 @@ Partial Public Class NineK
             Next
             m_SDMCal(1).AppliedZero = 20.9F
 
-            Return 0    '修正2013/06/05障害No.88対策
+            Return 0
 
         Catch ex As Exception
             Return -9
@@ -344,7 +344,7 @@ Partial Public Class NineK
             Dim strData As String = ""
             Dim strDataPart As String = ""
 
-            For i As Integer = 0 To SensorCmdCount - 1    '2013/06/05障害No.88list3対策
+            For i As Integer = 0 To SensorCmdCount - 1
                 ' A value of -1 means the channel is not calibrated and is sent as eight
                 ' asterisks.
                 If sensorValue(i) = -1 Then
