@@ -187,13 +187,13 @@ Partial Public Class GXForce
     Private Function GetHeader(ByVal vData() As Byte, ByVal st As Integer, ByVal typ As Integer) As Boolean
         Dim id As Integer
         Dim tmp As Integer
-        Dim str As String
+        Dim yy As String
         Dim shw As Boolean = False
         Dim j As Integer
         Dim L1 As Byte
         Dim L2 As Byte
         Dim np As Integer
-        Dim sL As String
+        Dim mm As String
         Dim num As Integer
 
         GetHeader = False
@@ -394,12 +394,12 @@ Partial Public Class GXForce
             st = st + 2
         End If
         ' Skip one byte to reach the 6-byte date. Its first two bytes also name the folder as
-        ' sL/str.
+        ' mm/yy.
         st = st + 1
         tmpGasBase.Dates = logDate(vData, st)
 
-        str = Right("0" & vData(st), 2)
-        sL = Right("0" & vData(st + 1), 2)
+        yy = Right("0" & vData(st), 2)
+        mm = Right("0" & vData(st + 1), 2)
 
         st = st + 6
 
@@ -460,7 +460,7 @@ Partial Public Class GXForce
             End If
         End If
         If typ = 0 Or typ = 1 Then
-            tmpGasBase.FolderID = sL & "/" & str
+            tmpGasBase.FolderID = mm & "/" & yy
             ' This path must be composed the same way as the trend file path opened for data
             ' blocks, or that FileOpen has no folder to write into.
             If Not Directory.Exists(g_ClsStringHandler.GetMainFileName(g_Setting.DataLocation) & "_Trend\" & ValideName(Trim(tmpGasBase.SerialNo)) & "\" & g_ClsOther.SwitchRL(tmpGasBase.FolderID)) Then

@@ -76,32 +76,32 @@ Partial Public Class GXForce
             commandStr = commandStr & GasBase.vol_lo & ","
             commandStr = commandStr & GasBase.vol_hi & ","
             commandStr = commandStr & GasBase.A1H & ","
-            Dim xxx As Integer
+            Dim i As Integer
             ' The bound is inclusive, giving SensorCount + 1 groups. Every group ends with a comma
             ' because Model follows the loop.
-            For xxx = 0 To SensorCount
-                commandStr = commandStr & "'" & IIf(Len(GasLists(xxx).Names) > 0, Replace(GasLists(xxx).Names, "'", "''"), " ") & "','"
-                commandStr = commandStr & GasLists(xxx).FullScale & "','"
-                commandStr = commandStr & GasLists(xxx).Digit & "',"
-                commandStr = commandStr & IIf(GasLists(xxx).Enabled = True, "True", "False") & ","
-                commandStr = commandStr & GasLists(xxx).Points & ",'"
-                commandStr = commandStr & IIf(Len(GasLists(xxx).Units) > 0, Replace(GasLists(xxx).Units, "'", "''"), " ") & "','"
-                commandStr = commandStr & GasLists(xxx).Max & "','"
-                commandStr = commandStr & GasLists(xxx).Avr & "','"
-                commandStr = commandStr & GasLists(xxx).Min & "',"
-                commandStr = commandStr & "#" & Format(GasLists(xxx).MaxDate, General.mdlCalibrationStation.LocaleDateFormat) & "#,#"
-                commandStr = commandStr & Format(GasLists(xxx).MinDate, General.mdlCalibrationStation.LocaleDateFormat) & "#,'"
-                commandStr = commandStr & GasLists(xxx).Warning & "','"
-                commandStr = commandStr & GasLists(xxx).Alarm & "','"
-                commandStr = commandStr & GasLists(xxx).Stel & "','"
-                commandStr = commandStr & GasLists(xxx).Twa & "',"
+            For i = 0 To SensorCount
+                commandStr = commandStr & "'" & IIf(Len(GasLists(i).Names) > 0, Replace(GasLists(i).Names, "'", "''"), " ") & "','"
+                commandStr = commandStr & GasLists(i).FullScale & "','"
+                commandStr = commandStr & GasLists(i).Digit & "',"
+                commandStr = commandStr & IIf(GasLists(i).Enabled = True, "True", "False") & ","
+                commandStr = commandStr & GasLists(i).Points & ",'"
+                commandStr = commandStr & IIf(Len(GasLists(i).Units) > 0, Replace(GasLists(i).Units, "'", "''"), " ") & "','"
+                commandStr = commandStr & GasLists(i).Max & "','"
+                commandStr = commandStr & GasLists(i).Avr & "','"
+                commandStr = commandStr & GasLists(i).Min & "',"
+                commandStr = commandStr & "#" & Format(GasLists(i).MaxDate, General.mdlCalibrationStation.LocaleDateFormat) & "#,#"
+                commandStr = commandStr & Format(GasLists(i).MinDate, General.mdlCalibrationStation.LocaleDateFormat) & "#,'"
+                commandStr = commandStr & GasLists(i).Warning & "','"
+                commandStr = commandStr & GasLists(i).Alarm & "','"
+                commandStr = commandStr & GasLists(i).Stel & "','"
+                commandStr = commandStr & GasLists(i).Twa & "',"
                 ' Ratio is written unquoted, and AlarmH fills the GasNThird column.
-                commandStr = commandStr & GasLists(xxx).Ratio & ",'"
-                commandStr = commandStr & GasLists(xxx).AlarmH & "',"
-                commandStr = commandStr & GasLists(xxx).IR_Hi_FullScale & ","
-                commandStr = commandStr & GasLists(xxx).IR_Hi_Chg & ","
-                commandStr = commandStr & GasLists(xxx).IR_Hi_Point & ",'"
-                commandStr = commandStr & Replace(GasLists(xxx).IR_Hi_Unit, "'", "''") & "',"
+                commandStr = commandStr & GasLists(i).Ratio & ",'"
+                commandStr = commandStr & GasLists(i).AlarmH & "',"
+                commandStr = commandStr & GasLists(i).IR_Hi_FullScale & ","
+                commandStr = commandStr & GasLists(i).IR_Hi_Chg & ","
+                commandStr = commandStr & GasLists(i).IR_Hi_Point & ",'"
+                commandStr = commandStr & Replace(GasLists(i).IR_Hi_Unit, "'", "''") & "',"
             Next
             ' Model is always "GX-Force" for this header and closes the statement.
             commandStr = commandStr & "'" & "GX-Force" & "');"
@@ -136,16 +136,16 @@ Partial Public Class GXForce
             commandStr = commandStr & "#" & Format(GasBase.Dates, General.mdlCalibrationStation.LocaleDateFormat) & "#,"
             ' A LunchBreak of 2 writes mode PEAK, and any other value writes BASE.
             commandStr = commandStr & IIf(GasBase.LunchBreak = 2, "'PEAK'", "'BASE'") & ","
-            For xxx = 0 To SensorCount
-                commandStr = commandStr & "'" & IIf(Len(GasLists(xxx).Names) > 0, Replace(GasLists(xxx).Names, "'", "''"), " ") & "','"
-                commandStr = commandStr & GasLists(xxx).FullScale & "','"
-                commandStr = commandStr & GasLists(xxx).Digit & "',"
-                commandStr = commandStr & GasLists(xxx).Points & ",'"
-                commandStr = commandStr & IIf(Len(GasLists(xxx).Units) > 0, Replace(GasLists(xxx).Units, "'", "''"), " ") & "',"
-                commandStr = commandStr & IIf(GasLists(xxx).Enabled = True, "True", "False") & ",'"
-                commandStr = commandStr & GasDatasSnap(xxx).Values & "',"
+            For i = 0 To SensorCount
+                commandStr = commandStr & "'" & IIf(Len(GasLists(i).Names) > 0, Replace(GasLists(i).Names, "'", "''"), " ") & "','"
+                commandStr = commandStr & GasLists(i).FullScale & "','"
+                commandStr = commandStr & GasLists(i).Digit & "',"
+                commandStr = commandStr & GasLists(i).Points & ",'"
+                commandStr = commandStr & IIf(Len(GasLists(i).Units) > 0, Replace(GasLists(i).Units, "'", "''"), " ") & "',"
+                commandStr = commandStr & IIf(GasLists(i).Enabled = True, "True", "False") & ",'"
+                commandStr = commandStr & GasDatasSnap(i).Values & "',"
                 ' The last group closes the statement instead of adding a comma.
-                commandStr = commandStr & GasDatasSnap(xxx).Events & IIf(xxx = SensorCount, ");", ",")
+                commandStr = commandStr & GasDatasSnap(i).Events & IIf(i = SensorCount, ");", ",")
             Next
             logOleDB.ExecuteSql(commandStr)
         End If
@@ -210,28 +210,28 @@ Partial Public Class GXForce
             commandStr = commandStr & GasBase.A1H & ","
             ' The bound is exclusive, giving four gas groups to match the four in the column list.
             ' The last group closes the statement.
-            For xxx As Integer = 0 To SensorCount - 1
-                commandStr = commandStr & "'" & IIf(Len(GasLists(xxx).Names) > 0, Replace(GasLists(xxx).Names, "'", "''"), " ") & "','"
-                commandStr = commandStr & GasLists(xxx).FullScale & "','"
-                commandStr = commandStr & GasLists(xxx).Digit & "',"
-                commandStr = commandStr & IIf(GasLists(xxx).Enabled = True, "True", "False") & ","
-                commandStr = commandStr & GasLists(xxx).Points & ",'"
-                commandStr = commandStr & IIf(Len(GasLists(xxx).Units) > 0, Replace(GasLists(xxx).Units, "'", "''"), " ") & "','"
-                commandStr = commandStr & GasLists(xxx).Max & "','"
-                commandStr = commandStr & GasLists(xxx).Avr & "','"
-                commandStr = commandStr & GasLists(xxx).Min & "',"
-                commandStr = commandStr & "#" & Format(GasLists(xxx).MaxDate, General.mdlCalibrationStation.LocaleDateFormat) & "#,#"
-                commandStr = commandStr & Format(GasLists(xxx).MinDate, General.mdlCalibrationStation.LocaleDateFormat) & "#,'"
-                commandStr = commandStr & GasLists(xxx).Warning & "','"
-                commandStr = commandStr & GasLists(xxx).Alarm & "','"
-                commandStr = commandStr & GasLists(xxx).Stel & "','"
-                commandStr = commandStr & GasLists(xxx).Twa & "',"
-                commandStr = commandStr & GasLists(xxx).Ratio & ","
-                commandStr = commandStr & GasLists(xxx).IR_Hi_FullScale & ","
-                commandStr = commandStr & GasLists(xxx).IR_Hi_Chg & ","
-                commandStr = commandStr & GasLists(xxx).IR_Hi_Point & ",'"
-                commandStr = commandStr & Replace(GasLists(xxx).IR_Hi_Unit, "'", "''") & "'"
-                commandStr = commandStr & IIf(xxx = SensorCount - 1, ");", ",")
+            For i As Integer = 0 To SensorCount - 1
+                commandStr = commandStr & "'" & IIf(Len(GasLists(i).Names) > 0, Replace(GasLists(i).Names, "'", "''"), " ") & "','"
+                commandStr = commandStr & GasLists(i).FullScale & "','"
+                commandStr = commandStr & GasLists(i).Digit & "',"
+                commandStr = commandStr & IIf(GasLists(i).Enabled = True, "True", "False") & ","
+                commandStr = commandStr & GasLists(i).Points & ",'"
+                commandStr = commandStr & IIf(Len(GasLists(i).Units) > 0, Replace(GasLists(i).Units, "'", "''"), " ") & "','"
+                commandStr = commandStr & GasLists(i).Max & "','"
+                commandStr = commandStr & GasLists(i).Avr & "','"
+                commandStr = commandStr & GasLists(i).Min & "',"
+                commandStr = commandStr & "#" & Format(GasLists(i).MaxDate, General.mdlCalibrationStation.LocaleDateFormat) & "#,#"
+                commandStr = commandStr & Format(GasLists(i).MinDate, General.mdlCalibrationStation.LocaleDateFormat) & "#,'"
+                commandStr = commandStr & GasLists(i).Warning & "','"
+                commandStr = commandStr & GasLists(i).Alarm & "','"
+                commandStr = commandStr & GasLists(i).Stel & "','"
+                commandStr = commandStr & GasLists(i).Twa & "',"
+                commandStr = commandStr & GasLists(i).Ratio & ","
+                commandStr = commandStr & GasLists(i).IR_Hi_FullScale & ","
+                commandStr = commandStr & GasLists(i).IR_Hi_Chg & ","
+                commandStr = commandStr & GasLists(i).IR_Hi_Point & ",'"
+                commandStr = commandStr & Replace(GasLists(i).IR_Hi_Unit, "'", "''") & "'"
+                commandStr = commandStr & IIf(i = SensorCount - 1, ");", ",")
             Next
             logOleDB.ExecuteSql(commandStr)
         End If

@@ -14,7 +14,7 @@ Partial Public Class GXForce
 
     Function SetHeader(ByVal vData() As Byte, ByRef st As Integer, ByVal logOleDB As OleDbCon, ByVal typ As Integer) As Boolean
 
-        Dim IsIntervalFound, IsTempAvailable As Boolean, vNo As Integer, vType As Boolean, j As Integer, tmp As Integer, sdate, stime As String
+        Dim IsIntervalFound, IsTempAvailable As Boolean, vNo As Integer, vType As Boolean, j As Integer, tmp As Integer, yy, mm As String
         Dim fullscale As Single
 
         '----- Starting Header
@@ -226,8 +226,8 @@ Partial Public Class GXForce
 
         st = st + 1
         GasBase.Dates = logDate(vData, st)
-        sdate = Microsoft.VisualBasic.Right("0" + CStr(vData(st)), 2)
-        stime = Microsoft.VisualBasic.Right("0" + CStr(vData(st + 1)), 2)
+        yy = Microsoft.VisualBasic.Right("0" + CStr(vData(st)), 2)
+        mm = Microsoft.VisualBasic.Right("0" + CStr(vData(st + 1)), 2)
         st = st + 6
         GasBase.LunchBreak = vData(st)
         st = st + 1
@@ -301,10 +301,10 @@ Partial Public Class GXForce
             Else
                 GasBase.Names = "lk" + Format(GasBase.Dates, "ddHHmmss") & "_" & ValideName(Trim(GasBase.SerialNo))
             End If
-            GasBase.FolderID = stime & "/" & sdate
+            GasBase.FolderID = mm & "/" & yy
         End If
         If typ = LogFileType.Interval Or typ = LogFileType.Alarm Then
-            GasBase.FolderID = stime & "/" & sdate
+            GasBase.FolderID = mm & "/" & yy
             If Directory.Exists(g_ClsStringHandler.GetMainFileName(g_Setting.DataLocation) & "_Trend\" & ValideName(Trim(GasBase.SerialNo)) & "\" & g_ClsOther.SwitchRL(GasBase.FolderID)) = False Then
                 Directory.CreateDirectory(g_ClsStringHandler.GetMainFileName(g_Setting.DataLocation) & "_Trend\" & ValideName(Trim(GasBase.SerialNo)) & "\" & g_ClsOther.SwitchRL(GasBase.FolderID))
             End If

@@ -15,8 +15,8 @@ Partial Public Class NineK
 
         Dim x As Integer
         Dim y As Integer
-        Dim Swp As String
-        Dim SwpP As String
+        Dim yy As String
+        Dim mm As String
         Dim IR_Hi_Flg As Boolean
         Dim FlgIRHi As Boolean
 
@@ -173,8 +173,8 @@ Partial Public Class NineK
 
         st = st + 1
         GasBase.Dates = logDate(vData, st)
-        Swp = Right("0" & CStr(vData(st)), 2)
-        SwpP = Right("0" & CStr(vData(st + 1)), 2)
+        yy = Right("0" & CStr(vData(st)), 2)
+        mm = Right("0" & CStr(vData(st + 1)), 2)
 
         st = st + 6
         GasBase.LunchBreak = vData(st)
@@ -237,12 +237,12 @@ Partial Public Class NineK
             Else
                 GasBase.Names = "lk" & Format(GasBase.Dates, "ddHHmmss") & "_" & ValideName(Trim(GasBase.SerialNo))
             End If
-            GasBase.FolderID = SwpP & "/" & Swp
+            GasBase.FolderID = mm & "/" & yy
         End If
 
         If typ = 0 Or typ = 1 Then
 
-            GasBase.FolderID = SwpP & "/" & Swp
+            GasBase.FolderID = mm & "/" & yy
             If Not (System.IO.Directory.Exists(g_ClsStringHandler.GetMainFileName(g_Setting.DataLocation) & "_Trend\" & ValideName(Trim(GasBase.SerialNo)) & "\" & g_ClsOther.SwitchRL(GasBase.FolderID))) Then
                 System.IO.Directory.CreateDirectory(g_ClsStringHandler.GetMainFileName(g_Setting.DataLocation) & "_Trend\" & ValideName(Trim(GasBase.SerialNo)) & "\" & g_ClsOther.SwitchRL(GasBase.FolderID))
             End If

@@ -220,8 +220,8 @@ Partial Public Class Welretro
         Dim tmpP As Integer
         Dim tmpV As Integer
         Dim aH As Boolean = False
-        Dim ab As String
-        Dim bc As String
+        Dim yy As String
+        Dim mm As String
 
         FlexiMode = False
         ' Header numbers are big-endian. For example, bytes 01 2C give 300.
@@ -402,10 +402,10 @@ Partial Public Class Welretro
         st = st + 1
         tmpGasBase.Dates = logDate(vData, st)
         ' The first two bytes of the timestamp become two-digit strings that make up FolderID as
-        ' "bc/ab". For example, bytes 24 and 5 give "24" and "05", so the folder is "05/24".
+        ' "mm/yy". For example, bytes 24 and 5 give "24" and "05", so the folder is "05/24".
         ' Values of 100 or more keep only their last two digits.
-        ab = Right("0" & vData(st), 2)
-        bc = Right("0" & vData(st + 1), 2)
+        yy = Right("0" & vData(st), 2)
+        mm = Right("0" & vData(st + 1), 2)
         st = st + 6
         tmpGasBase.LunchBreak = vData(st)
         st = st + 1
@@ -461,7 +461,7 @@ Partial Public Class Welretro
         Else
         End If
         If typ = 0 Or typ = 1 Then
-            tmpGasBase.FolderID = bc & "/" & ab
+            tmpGasBase.FolderID = mm & "/" & yy
             Dim tmp1(4) As String
             tmp1(0) = mdlCalibrationStation.g_ClsStringHandler.GetMainFileName(mdlCalibrationStation.g_Setting.DataLocation)
             tmp1(1) = "_Trend\"
