@@ -161,7 +161,7 @@ Partial Public Class NineK
         If RelNo < 0 Then
             strSQL = "SELECT MAX(SEQNO)+1"
             strSQL = strSQL & " FROM Log_Head"
-            objectValue = DirectCast(logOleDB.SelectSqlScalar(strSQL), Object)
+            objectValue = logOleDB.SelectSqlScalar(strSQL)
             If objectValue Is System.DBNull.Value Then
                 RelNo = 1
             Else
