@@ -880,8 +880,6 @@ Partial Public Class NineK
     ''' a block read fails, and True when every read succeeds.
     ''' </summary>
     Private Function EventTypeData(ByVal sp As Integer, ByVal ep As Integer, ByVal lgSz As Integer) As Boolean
-        Dim result As Boolean = False
-
         '末尾データ読み込み＆確認
         Dim ret As Boolean = GetBinDump2(mBinDumpPath, ep, ep, lgSz)
         If ret = False Then
@@ -902,8 +900,7 @@ Partial Public Class NineK
         If ret = False Then Return False
 
         '読み込み終了
-        result = True
-        Return result
+        Return True
     End Function
     ''' <summary>
     ''' Reads blocks sb to eb inclusive, one IRDA_GETN-byte block per EP request. Each block is

@@ -300,8 +300,7 @@ Partial Public Class Welretro
                 If WriteData = ReadData.Substring(10, WriteData.Length) Then
                     Exit Do
                 ElseIf cnt > g_Setting.MaxRetry Then
-                    ret = -5
-                    Return ret
+                    Return -5
                 Else
                     cnt = cnt + 1
                 End If
