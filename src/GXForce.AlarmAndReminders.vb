@@ -32,7 +32,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             ' A reply whose first payload character is ACK (Chr(6)) carries no value, so Read
@@ -73,7 +73,7 @@ Partial Public Class GXForce
             ' at 1 and -5 is returned once it exceeds MaxRetry, so with MaxRetry = 3 the command
             ' is sent up to four times.
             Do While True
-                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
                 If errCode <> 0 Then Return errCode
 
                 ' The reply payload starts at offset 10 and must echo CmdPara exactly. A reply
@@ -118,7 +118,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             ' One hex digit, so Read ranges 0–15; "C" gives 12.
@@ -145,7 +145,7 @@ Partial Public Class GXForce
             RespDataStr = ""
             ' Unlike the echo-checked writes, this sends once with no retry and stores whatever
             ' value the device returns.
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             m_TWA_A1H.Read = CInt("&H" + RespDataStr.Substring(10, 1))
@@ -175,7 +175,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             m_AlarmFunction.Read = CInt("&H" + RespDataStr.Substring(10, 1))
@@ -197,7 +197,7 @@ Partial Public Class GXForce
             CmdSub = "W"
             CmdPara = Hex(dat)
             RespDataStr = ""
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             m_AlarmFunction.Read = CInt("&H" + RespDataStr.Substring(10, 1))
@@ -236,7 +236,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             m_Stealth(0) = CInt(RespDataStr.Substring(10, 1))
@@ -264,7 +264,7 @@ Partial Public Class GXForce
 
             TryTime = 1
             Do While True
-                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
                 If errCode <> 0 Then Return errCode
 
                 If Not CmdPara = RespDataStr.Substring(10, CmdPara.Length) Then
@@ -307,7 +307,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             m_buzzer = CInt(RespDataStr.Substring(10, 1))
@@ -334,7 +334,7 @@ Partial Public Class GXForce
 
             TryTime = 1
             Do While True
-                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
                 If errCode <> 0 Then Return errCode
 
                 If Not CmdPara = RespDataStr.Substring(10, CmdPara.Length) Then
@@ -380,7 +380,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             ' The array needs at least two elements; a shorter one throws and ends as -9 before the
@@ -412,7 +412,7 @@ Partial Public Class GXForce
 
             TryTime = 1
             Do While True
-                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
                 If errCode <> 0 Then Return errCode
 
                 If Not CmdPara = RespDataStr.Substring(10, CmdPara.Length) Then
@@ -454,7 +454,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then
                 ' NAK (-3) leaves an empty string while any other failure leaves Nothing, so
                 ' callers can tell a refused command from a missing reply.
@@ -495,7 +495,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then
                 ' NAK gives -1. Other failures leave 0, which is the same as a device value of 0,
                 ' so check the return code before trusting the value.
@@ -527,7 +527,7 @@ Partial Public Class GXForce
             RespDataStr = ""
             ' Sent once without an echo check, and the stored type is the first reply character,
             ' not dat.
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             m_NCItype = CInt(RespDataStr.Substring(10, 1))
@@ -558,7 +558,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then
                 ' One dash per status byte keeps the five-character width on NAK. Other failures
                 ' leave Nothing.
@@ -591,7 +591,7 @@ Partial Public Class GXForce
             ' characters the device returns, whatever dat was.
             CmdPara = dat
             RespDataStr = ""
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             m_NCIstatus = RespDataStr.Substring(10, 5)
@@ -619,7 +619,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             If (RespDataStr.Substring(10, 1) <> Chr(6)) Then
@@ -650,7 +650,7 @@ Partial Public Class GXForce
 
             TryTime = 1
             Do While True
-                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
                 If errCode <> 0 Then Return errCode
 
                 If Not CmdPara = RespDataStr.Substring(10, CmdPara.Length) Then
@@ -687,7 +687,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             If (RespDataStr.Substring(10, 1) <> Chr(6)) Then
@@ -715,7 +715,7 @@ Partial Public Class GXForce
 
             TryTime = 1
             Do While True
-                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
                 If errCode <> 0 Then Return errCode
 
                 If Not CmdPara = RespDataStr.Substring(10, CmdPara.Length) Then
@@ -753,7 +753,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             If (RespDataStr.Substring(10, 1) <> Chr(6)) Then
@@ -783,7 +783,7 @@ Partial Public Class GXForce
 
             TryTime = 1
             Do While True
-                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
                 If errCode <> 0 Then Return errCode
 
                 If Not CmdPara = RespDataStr.Substring(10, CmdPara.Length) Then
@@ -821,7 +821,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             If (RespDataStr.Substring(10, 1) <> Chr(6)) Then
@@ -850,7 +850,7 @@ Partial Public Class GXForce
 
             TryTime = 1
             Do While True
-                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+                errCode = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
                 If errCode <> 0 Then Return errCode
 
                 If Not CmdPara = RespDataStr.Substring(10, CmdPara.Length) Then
@@ -895,7 +895,7 @@ Partial Public Class GXForce
             CmdPara = ""
             RespDataStr = ""
 
-            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, Chr(4), RespDataStr, 10, "02")
+            retry = MakeCmdStrAndSendCmdStr(Cmd, CmdSub, CmdPara, EOT, RespDataStr, 10, "02")
             If retry <> 0 Then Return retry
 
             If (RespDataStr.Substring(10, 1) <> Chr(6)) Then

@@ -41,7 +41,7 @@ Partial Public Class GXForce
 			RcvCmd = "R"
 			WhtDat = ""
 			RcvDat = ""
-			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, WhtDat, Chr(4), RcvDat, 10, "02")
+			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, WhtDat, EOT, RcvDat, 10, "02")
 			
 			If RetVal <> 0 Then
 				CalGroupRead = RetVal
@@ -100,7 +100,7 @@ Partial Public Class GXForce
 			Do
 				' A reply shorter than 10 plus the sent length makes the echo Substring throw.
 				' That ends in -9 rather than a retry.
-				retval = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, Chr(4), SendStr, 10, "02")
+				retval = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, EOT, SendStr, 10, "02")
 				'Comunication Error
 				If retval <> 0 Then
 					CalGroupWrite = retval
@@ -159,7 +159,7 @@ Partial Public Class GXForce
 			RcvCmd = "R"
 			WhtDat = ""
 			RetVal2 = ""
-			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, WhtDat, Chr(4), RetVal2, 10, "02")
+			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, WhtDat, EOT, RetVal2, 10, "02")
 			
 			If RetVal <> 0 Then
 				ZeroSuppressRead = RetVal
@@ -217,7 +217,7 @@ Partial Public Class GXForce
 			Msg = ""
 			sendCount = 1
 			Do
-				RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, sendData, Chr(4), Msg, 10, "02")
+				RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, sendData, EOT, Msg, 10, "02")
 				'Comunication Error
 				If RetVal <> 0 Then
 					ZeroSuppressWrite = RetVal
@@ -274,7 +274,7 @@ Partial Public Class GXForce
 			Msg = ""
 			
 			'Make sendstring
-			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, Chr(4), Msg, 10, "02")
+			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, EOT, Msg, 10, "02")
 			If RetVal <> 0 Then
 				ZeroFollowerRead = RetVal
 				Exit Function
@@ -325,7 +325,7 @@ Partial Public Class GXForce
 			Next i
 			
 			'Make sendstring
-			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, SendData, Chr(4), RetVal2, 10, "02")
+			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, SendData, EOT, RetVal2, 10, "02")
 			' Unlike the other writes, the echo is not compared and no retry is made. The reply is
 			' parsed as it comes back.
 			If RetVal <> 0 Then
@@ -370,7 +370,7 @@ Partial Public Class GXForce
 			Retval2 = ""
 			RcvMsg = ""
 			
-			Retval = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, Retval2, Chr(4), RcvMsg, 10, "02")
+			Retval = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, Retval2, EOT, RcvMsg, 10, "02")
 			If Retval <> 0 Then
 				LastCalibrationRead = Retval
 				Exit Function
@@ -428,7 +428,7 @@ Partial Public Class GXForce
 			Dat = ""
 			
 			'Send Command
-			Retval = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, Retval2, Chr(4), Dat, 10, "02")
+			Retval = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, Retval2, EOT, Dat, 10, "02")
 			
 			If Retval <> 0 Then
 				SDMSnoRead = Retval
@@ -473,7 +473,7 @@ Partial Public Class GXForce
 			Retval2 = ""
 			RcvMsg = ""
 			
-			Retval = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, Retval2, Chr(4), RcvMsg, 10, "02")
+			Retval = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, Retval2, EOT, RcvMsg, 10, "02")
 			' On any nonzero code from BO, the last calibration values are copied and the function
 			' still returns 0, so the caller cannot tell the two paths apart. LastCalibrationRead
 			' must run first for the copied data to be current.
@@ -538,7 +538,7 @@ Partial Public Class GXForce
 			Dat = ""
 			
 			'Send Command
-			Retval = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, Retval2, Chr(4), Dat, 10, "02")
+			Retval = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, Retval2, EOT, Dat, 10, "02")
 			
 			If Retval <> 0 Then
 				SDMSnoBumpRead = Retval
@@ -587,7 +587,7 @@ Partial Public Class GXForce
 			RetVal2 = ""
 			
 			'Make sendstring
-			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, Chr(4), RcvMsg, 10, "02")
+			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, EOT, RcvMsg, 10, "02")
 			If RetVal <> 0 Then
 				MainteDateRead = RetVal
 				Exit Function
@@ -636,7 +636,7 @@ Partial Public Class GXForce
 			Next 
 			
 			Do
-				RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, SendData, Chr(4), RetVal2, 10, "02")
+				RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, SendData, EOT, RetVal2, 10, "02")
 				'Comunication Error
 				If RetVal <> 0 Then
 					MainteDateWrite = RetVal
@@ -692,7 +692,7 @@ Partial Public Class GXForce
 			Dat = ""
 			
 			'Send Command
-			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, Chr(4), Dat, 10, "02")
+			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, EOT, Dat, 10, "02")
 			
 			If RetVal <> 0 Then
 				ZeroCalibrationRead = RetVal
@@ -737,7 +737,7 @@ Partial Public Class GXForce
 			Dat = ""
 			
 			'Send Command
-			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, Chr(4), Dat, 10, "02")
+			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, EOT, Dat, 10, "02")
 			
 			If RetVal <> 0 Then
 				ZeroCalibrationWrite = RetVal
@@ -784,7 +784,7 @@ Partial Public Class GXForce
 			Dat = ""
 			
 			'Send Command
-			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, Chr(4), Dat, 10, "02")
+			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, EOT, Dat, 10, "02")
 			
 			If RetVal <> 0 Then
 				ZeroCalibrationCheck = RetVal
@@ -868,7 +868,7 @@ Partial Public Class GXForce
 			RetVal2 = ""
 			
 			'Send Command
-			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, wId, Chr(4), RetVal2, 10, "02")
+			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, wId, EOT, RetVal2, 10, "02")
 			
 			' No echo check or retry is made for S2 W; a zero code from the send is taken as
 			' success.
@@ -911,7 +911,7 @@ Partial Public Class GXForce
 			Dat = ""
 			
 			'Send Command
-			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, Chr(4), Dat, 10, "02")
+			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, EOT, Dat, 10, "02")
 			
 			If RetVal <> 0 Then
 				GasCalibrationCheck = RetVal
@@ -957,7 +957,7 @@ Partial Public Class GXForce
 			Dat = ""
 			
 			'Send Command
-			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, Chr(4), Dat, 10, "02")
+			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, EOT, Dat, 10, "02")
 			
 			If RetVal <> 0 Then
 				GasCalibrationRead = RetVal
@@ -1030,7 +1030,7 @@ Partial Public Class GXForce
 			RetVal2 = ""
 			
 			'Make sendstring
-			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, Chr(4), RcvMsg, 10, "02")
+			RetVal = MakeCmdStrAndSendCmdStr(WhtCmd, RcvCmd, RetVal2, EOT, RcvMsg, 10, "02")
 			If RetVal <> 0 Then
 				PartsDateRead = RetVal
 				Exit Function

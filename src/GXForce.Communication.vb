@@ -340,7 +340,7 @@ Partial Public Class GXForce
                 str = "Command " & cmd & " Timeout error"
                 g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, str)
                 Dim resetStr As String = ""
-                If MakeCmdStrAndSendCmdStr("RC", "R", "", ChrW(4), resetStr) <> 0 Then
+                If MakeCmdStrAndSendCmdStr("RC", "R", "", EOT, resetStr) <> 0 Then
                     Return returnValue
                 End If
             End If
@@ -392,7 +392,7 @@ Partial Public Class GXForce
 
         Try
             m_CommTimeOut = g_Setting.TimeOutA
-            rtn = MakeCmdStrAndSendCmdStr("GJ", "R", "", ChrW(4), retStr, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr("GJ", "R", "", EOT, retStr, 10, "02")
             If rtn <> 0 Then Return rtn
 
             For intCnt = 1 To SensorCmdCount

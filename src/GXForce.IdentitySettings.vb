@@ -28,7 +28,7 @@ Partial Public Class GXForce
 
 TryAgain:
 
-            Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
 
             If Ret <> 0 Then Return Ret
 
@@ -75,7 +75,7 @@ RetVal:
             Dim Atm As String = ""
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             ' An all-blank serial field is stored as twenty dashes, so a successful read never
@@ -109,7 +109,7 @@ RetVal:
 
 TryAgain:
 
-            Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
 
             If Ret <> 0 Then Return Ret
 
@@ -143,7 +143,7 @@ RetVal:
             Dim Atm As String = ""
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             ' The twenty characters are stored untrimmed, padding included.
@@ -172,7 +172,7 @@ RetVal:
 
 TryAgain:
 
-            Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
 
             If Ret <> 0 Then Return Ret
 
@@ -207,7 +207,7 @@ RetVal:
             ' "0A".
             For i As Integer = 0 To 127
                 Atm = Hex(i).PadLeft(2, "0")
-                Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+                Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
                 ' An error stops the loop, leaving slots before i updated and the rest as they
                 ' were.
                 If Ret <> 0 Then Return Ret
@@ -232,7 +232,7 @@ RetVal:
             Dim Atm As String = "**"
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             m_User = ResponseRW.Substring(13, 16)
@@ -257,7 +257,7 @@ RetVal:
                 Atm = Hex(i).PadLeft(2, "0") & "," & lst(i).PadRight(16)
                 RetryCount = 1
                 Do
-                    Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+                    Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
                     ' Each slot is retried on its own. An error or -5 returns with earlier slots
                     ' already written on the device and already stored in List.
                     If Ret <> 0 Then Return Ret
@@ -287,7 +287,7 @@ RetVal:
 
             ' Unlike the list write, this is sent once with no echo check or retry. The stored
             ' user comes from the reply.
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             m_User = ResponseRW.Substring(13, 16)
@@ -309,7 +309,7 @@ RetVal:
                 ' This uses the same 128-slot hex addressing and reply layout as the user list.
                 Atm = Hex(i).PadLeft(2, "0")
                 ResponseRW = ""
-                Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+                Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
 
                 If Ret <> 0 Then Return Ret
                 m_StationID.Read.List(i) = ResponseRW.Substring(13, 16)
@@ -330,7 +330,7 @@ RetVal:
             Dim Atm As String = "**"
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             m_Station = ResponseRW.Substring(13, 16)
@@ -354,7 +354,7 @@ RetVal:
                 Atm = Hex(i).PadLeft(2, "0") & "," & lst(i).PadRight(16)
                 RetryCount = 1
                 Do
-                    Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+                    Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
                     If Ret <> 0 Then Return Ret
                     If Atm = ResponseRW.Substring(10, Atm.Length) Then
                         Exit Do
@@ -382,7 +382,7 @@ RetVal:
 
             ' This is sent once with no echo check or retry. m_Station takes the name from the
             ' reply.
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             m_Station = ResponseRW.Substring(13, 16)
@@ -407,7 +407,7 @@ RetVal:
             Dim Formula As String = ""
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Formula, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Formula, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             ' The number field is ten characters wide, and Trim drops its padding.
@@ -428,7 +428,7 @@ RetVal:
             Dim ResponseRW As String = ""
 
             ' This is sent once. The stored value comes from the reply, not from speno.
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Formula, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Formula, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             m_SPENo.Read = ResponseRW.Substring(10, 10).Trim
@@ -449,7 +449,7 @@ RetVal:
             Dim Atm As String = ""
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             ' Read stays Nothing unless the first reply character passes IsNumericComma.
@@ -474,7 +474,7 @@ RetVal:
             Dim RetryCount As Integer = 1
 
 TryAgain:
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
 
             If Ret <> 0 Then Return Ret
 
@@ -507,7 +507,7 @@ RetVal:
             Dim Atm As String = ""
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             ' The "&H" prefix makes CInt parse the two characters as hex, so "1E" reads back as
@@ -534,7 +534,7 @@ RetVal:
             Dim RetryCount As Integer = 1
 
 TryAgain:
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
 
             If Ret <> 0 Then Return Ret
 
@@ -572,7 +572,7 @@ RetVal:
             Dim Atm As String = ""
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             ' The setting is one decimal digit at offset 10. A non-digit makes CInt throw, and -9
@@ -596,7 +596,7 @@ RetVal:
             Dim Atm As String = dat
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             m_HCLongLife.Read = CInt(ResponseRW.Substring(10, 1))
@@ -622,7 +622,7 @@ RetVal:
             Dim Atm As String = ""
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
 
             If Ret <> 0 Then
                 ' Only -3 turns Read into -1, which callers can tell apart from the cleared value
@@ -651,7 +651,7 @@ RetVal:
 
             ' This is sent once with no retry, even though the reply is parsed the same way as in
             ' the read.
-            Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
 
             If Ret <> 0 Then Return Ret
 
@@ -676,7 +676,7 @@ RetVal:
             Dim Atm As String = ""
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             m_LELType.Read = CInt(ResponseRW.Substring(10, 1))
@@ -694,7 +694,7 @@ RetVal:
             Dim Atm As String = dat
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             m_LELType.Read = CInt(ResponseRW.Substring(10, 1))
@@ -718,7 +718,7 @@ RetVal:
             Dim Atm As String = ""
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             m_HCmode.Read = CInt(ResponseRW.Substring(10, 1))
@@ -736,7 +736,7 @@ RetVal:
             Dim Atm As String = dat
             Dim ResponseRW As String = ""
 
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
 
             m_HCmode.Read = CInt(ResponseRW.Substring(10, 1))
@@ -760,7 +760,7 @@ RetVal:
             Dim RW As String = "R"
             Dim Atm As String = ""
             Dim ResponseRW As String = ""
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
             m_SpanDisp.Read = CInt(ResponseRW.Substring(10, 1))
             Return 0
@@ -777,7 +777,7 @@ RetVal:
             Dim RW As String = "W"
             Dim Atm As String = dat
             Dim ResponseRW As String = ""
-            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, Chr(4), ResponseRW, 10, "02")
+            Dim Ret As Integer = MakeCmdStrAndSendCmdStr(Command, RW, Atm, EOT, ResponseRW, 10, "02")
             If Ret <> 0 Then Return Ret
             m_SpanDisp.Read = CInt(ResponseRW.Substring(10, 1))
             Return 0

@@ -72,7 +72,7 @@ Partial Public Class GXForce
             Next i
 
             OutText = OutText & TmpText & Text
-            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, Chr(4), ResponseText, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, EOT, ResponseText, 10, "02")
             If Ret <> 0 Then
                 FastBumpRecord = Ret
                 Exit Try
@@ -120,7 +120,7 @@ Partial Public Class GXForce
             Do
                 ' Retries only while the reply lacks an ACK (Chr(6)), up to MaxRetry+1 sends in
                 ' total; a comm error stops at once.
-                Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, InDate, Chr(4), OutText, 10, "02")
+                Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, InDate, EOT, OutText, 10, "02")
                 If Ret <> 0 Then
                     RefreshDisplay = Ret
                     Exit Try
@@ -162,7 +162,7 @@ Partial Public Class GXForce
             InText = "BP"
             StrDate = "R"
             OutText = ""
-            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, Chr(4), OutText, 10, "01")
+            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, EOT, OutText, 10, "01")
             If Ret <> 0 Then
                 Return Ret
             End If
@@ -200,7 +200,7 @@ Partial Public Class GXForce
                 ValueStr = value
                 ResponseStr = ""
 
-                Ret = MakeCmdStrAndSendCmdStr(CmdStr, StrDate, ValueStr, Chr(4), ResponseStr, 10, "01")
+                Ret = MakeCmdStrAndSendCmdStr(CmdStr, StrDate, ValueStr, EOT, ResponseStr, 10, "01")
                 If Ret <> 0 Then
                     Return Ret
                 End If
@@ -239,7 +239,7 @@ Partial Public Class GXForce
             InText = "CP"
             StrDate = "R"
             OutText = ""
-            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, Chr(4), OutText, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, EOT, OutText, 10, "02")
             If Ret <> 0 Then
                 Return Ret
             End If
@@ -265,7 +265,7 @@ Partial Public Class GXForce
             InText = "DN"
             StrDate = "R"
             OutText = ""
-            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, Chr(4), OutText, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, EOT, OutText, 10, "02")
             If Ret <> 0 Then
                 Return Ret
             End If
@@ -314,7 +314,7 @@ Partial Public Class GXForce
             InText = "HA"
             StrDate = "R"
             OutText = ""
-            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, Chr(4), OutText, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, EOT, OutText, 10, "02")
             If Ret <> 0 Then
                 Return Ret
             End If
@@ -347,7 +347,7 @@ Partial Public Class GXForce
             InText = "RC"
             StrDate = "R"
             OutText = ""
-            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, Chr(4), OutText, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, EOT, OutText, 10, "02")
             If Ret <> 0 Then
                 Return Ret
             End If
@@ -375,7 +375,7 @@ Partial Public Class GXForce
             InText = "RM"
             StrDate = "S"
             OutText = ""
-            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, dat, Chr(4), OutText, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, dat, EOT, OutText, 10, "02")
             If Ret <> 0 Then
                 Return Ret
             End If
@@ -402,7 +402,7 @@ Partial Public Class GXForce
             InText = "RM"
             StrDate = "E"
             OutText = ""
-            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, Chr(4), OutText, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, EOT, OutText, 10, "02")
             If Ret <> 0 Then
                 Return Ret
             End If
@@ -435,7 +435,7 @@ Partial Public Class GXForce
             InText = "UO"
             StrDate = "R"
             OutText = ""
-            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, Chr(4), OutText, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, OutText, EOT, OutText, 10, "02")
             If Ret <> 0 Then
                 Return Ret
             End If
@@ -467,7 +467,7 @@ Partial Public Class GXForce
                 ' A comm error returns immediately without retrying. A mismatched echo is resent,
                 ' up to MaxRetry+1 sends in total: with MaxRetry=3 the device is sent the command
                 ' 4 times before -5 is returned.
-                Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, StrValue, Chr(4), OutText, 10, "02")
+                Ret = MakeCmdStrAndSendCmdStr(InText, StrDate, StrValue, EOT, OutText, 10, "02")
                 If Ret <> 0 Then
                     Return Ret
                 End If
@@ -500,7 +500,7 @@ Partial Public Class GXForce
             StrDate = "C"
             InText = ""
             OutText = ""
-            Ret = MakeCmdStrAndSendCmdStr(cmd, StrDate, InText, Chr(4), OutText, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(cmd, StrDate, InText, EOT, OutText, 10, "02")
             ' The comm return code is kept alongside the Boolean, so callers can tell a timeout
             ' from other errors.
             m_Complete.Ret = Ret

@@ -28,7 +28,7 @@ Partial Public Class GXForce
             Do While (True)
                 ' Every command in this region passes the same terminator, offset and code here;
                 ' only cmd, cmdFun and cmdData change.
-                Dim ret As Integer = Me.MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+                Dim ret As Integer = Me.MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
                 If ret <> 0 Then Return ret
                 If cmdData = recData.Substring(10, cmdData.Length) Then Exit Do
                 If retry > g_Setting.MaxRetry Then Return -5
@@ -52,7 +52,7 @@ Partial Public Class GXForce
             Dim cmdFun As String = "R"
             Dim cmdData As String = ""
             Dim recData As String = ""
-            Dim retVal As Integer = Me.MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = Me.MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             ' The reply is one hexadecimal digit, and "&H" makes CInt parse it as hex, so "A"
             ' becomes 10. One digit covers 0 to 15.
@@ -74,7 +74,7 @@ Partial Public Class GXForce
             Dim recData As String = ""
             Dim retry As Integer = 1
             Do While (True)
-                Dim ret As Integer = Me.MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+                Dim ret As Integer = Me.MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
                 If ret <> 0 Then Return ret
                 If cmdData = recData.Substring(10, cmdData.Length) Then Exit Do
                 If retry > g_Setting.MaxRetry Then Return -5
@@ -111,7 +111,7 @@ Partial Public Class GXForce
             Dim cmdData As String = ""
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             ' Two one-digit fields at offsets 10 and 12. The character between them is skipped.
             m_OI(0) = CShort(recData.Substring(10, 1))
@@ -135,7 +135,7 @@ Partial Public Class GXForce
             Dim cmdData As String = CStr(bump) & "," & CStr(cal)
             Dim recData As String = ""
             Dim retry As Integer = 1
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If ret <> 0 Then Return ret
             m_OI(0) = CShort(recData.Substring(10, 1))
             m_OI(1) = CShort(recData.Substring(12, 1))
@@ -163,7 +163,7 @@ Partial Public Class GXForce
             Dim cmdData As String = ""
             Dim recData As String = ""
 
-            Dim retVal As Integer = Me.MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = Me.MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             m_PumpOffDisplay.Read = CInt(recData.Substring(10, 1))
             Return 0
@@ -179,7 +179,7 @@ Partial Public Class GXForce
             Dim cmdData As String = CStr(isOn)
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             ' The stored value comes from the device reply, not from isOn.
             m_PumpOffDisplay.Read = CInt(recData.Substring(10, 1))
@@ -206,7 +206,7 @@ Partial Public Class GXForce
             Dim cmdData As String = ""
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             m_BuzzerSilence = CInt(recData.Substring(10, 1).Trim())
             Return 0
@@ -225,7 +225,7 @@ Partial Public Class GXForce
             Dim cmdData As String = CStr(dat)
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             m_BuzzerSilence = CInt(recData.Substring(10, 1).Trim())
             Return 0
@@ -253,7 +253,7 @@ Partial Public Class GXForce
             Dim cmdData As String = ""
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             ' Three one-digit fields at offsets 10, 12 and 14, in the order LeakWrite sends them:
             ' on/off, fs, buzzer. m_WB is not cleared first, so a failed read keeps the old
@@ -279,7 +279,7 @@ Partial Public Class GXForce
             Dim cmdData As String = CStr(isOn) & "," & CStr(fs) & "," & CStr(buzzer)
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             m_WB.LeakOnOff = CInt(recData.Substring(10, 1))
             m_WB.LeakFS = CInt(recData.Substring(12, 1))
@@ -320,7 +320,7 @@ Partial Public Class GXForce
             Dim cmdData As String = ""
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             ' The flag is at offset 10, then exactly four password characters from offset 12. A
             ' reply shorter than 16 characters throws, and the method returns -9.
@@ -345,7 +345,7 @@ Partial Public Class GXForce
             Dim cmdData As String = CStr(isOn) & "," & dat
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             m_UserPasswordOnOff.Read = CInt(recData.Substring(10, 1))
             m_UserPassword.Read = recData.Substring(12, 4)
@@ -385,7 +385,7 @@ Partial Public Class GXForce
             Dim cmdData As String = ""
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             ' Same layout as MO: the flag at 10 and a four-character password from 12.
             m_MaintePasswordOnOff.Read = CInt(recData.Substring(10, 1))
@@ -408,7 +408,7 @@ Partial Public Class GXForce
             Dim cmdData As String = CStr(isOn) & "," & dat
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             m_MaintePasswordOnOff.Read = CInt(recData.Substring(10, 1))
             m_MaintePassword.Read = recData.Substring(12, 4)
@@ -439,7 +439,7 @@ Partial Public Class GXForce
             Dim cmdData As String = ""
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             m_PasswordProtectOnOff.Read = CInt(recData.Substring(10, 1))
             Return 0
@@ -458,7 +458,7 @@ Partial Public Class GXForce
             Dim cmdData As String = CStr(isOn)
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             m_PasswordProtectOnOff.Read = CInt(recData.Substring(10, 1))
             Return 0
@@ -477,7 +477,7 @@ Partial Public Class GXForce
             Dim cmdData As String = ""
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             ' Three characters from offset 10. CInt accepts the leading spaces that the write pads
             ' with.
@@ -499,7 +499,7 @@ Partial Public Class GXForce
             Dim recData As String = ""
             Dim retry As Integer = 1
             Do While (True)
-                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
                 If ret <> 0 Then Return ret
                 If cmdData = recData.Substring(10, cmdData.Length) Then Exit Do
                 If retry > g_Setting.MaxRetry Then Return -5
@@ -523,7 +523,7 @@ Partial Public Class GXForce
             Dim cmdData As String = ""
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             ' Chr(6) is the ASCII ACK control character. If it sits in the value position, the
             ' read still returns 0 and the value stays 0, instead of CInt throwing and returning
@@ -547,7 +547,7 @@ Partial Public Class GXForce
             Dim retry As Integer = 1
             ' Same echo-and-resend rule as the zero writes: -5 after MaxRetry + 1 mismatches.
             Do While (True)
-                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
                 If ret <> 0 Then Return ret
                 If cmdData = recData.Substring(10, cmdData.Length) Then Exit Do
                 If retry > g_Setting.MaxRetry Then Return -5
@@ -584,7 +584,7 @@ Partial Public Class GXForce
             Dim cmdData As String = CStr(Index)
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             ' Offset 12 is fixed, so the text lines up only when the echoed Index is one character
             ' long (0 to 9). Trim removes the padding added on write.
@@ -608,7 +608,7 @@ Partial Public Class GXForce
             Dim cmdData As String = CStr(Index) & "," & dat.PadRight(30, " "c)
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             m_RadioRuleString(Index).Read = recData.Substring(12, 30).Trim()
             Return 0
@@ -629,7 +629,7 @@ Partial Public Class GXForce
             Dim cmdData As String = ""
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             ' Twelve characters, two digits each for year, month, day, hour, minute and second.
             ' The year carries no century.
@@ -655,7 +655,7 @@ Partial Public Class GXForce
             Dim cmdData As String = Format$(dateTimeData, "yyMMddHHmmss")
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             Dim timerd As String = recData.Substring(10, 12)
             m_DateTime.Read = Me.yyMMddHHmmss2DateTime(timerd)
@@ -675,7 +675,7 @@ Partial Public Class GXForce
             Dim cmdData As String = ""
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             ' Version fields are fixed width from offset 10: 5 characters for VP, 17 for VQ and 8
             ' for VN, each with padding trimmed.
@@ -708,7 +708,7 @@ Partial Public Class GXForce
             Dim cmdData As String = ""
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             m_SUBRomNumber.Read = recData.Substring(10, 17).Trim()
             Return 0
@@ -739,7 +739,7 @@ Partial Public Class GXForce
             Dim cmdData As String = ""
             Dim recData As String = ""
 
-            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, Chr(4), recData, 10, "02")
+            Dim retVal As Integer = MakeCmdStrAndSendCmdStr(cmd, cmdFun, cmdData, EOT, recData, 10, "02")
             If retVal <> 0 Then Return retVal
             m_BLERomNumber.Read = recData.Substring(10, 8).Trim()
             Return 0

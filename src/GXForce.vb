@@ -59,7 +59,7 @@ Partial Public Class GXForce
             'GJｺﾏﾝﾄﾞ送信
             m_CommTimeOut = g_Setting.TimeOutA        ' DeviceのTimeOutはA系で設定する<T35>
             Cmd = "GJ"
-            rtn = MakeCmdStrAndSendCmdStr(Cmd, "W", dat, Chr(4), OneByteStr, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(Cmd, "W", dat, EOT, OneByteStr, 10, "02")
             If rtn <> 0 Then Return rtn
 
             '----------------------
@@ -178,7 +178,7 @@ Partial Public Class GXForce
             ' Both numbers go out as hex padded to two digits: gas 1 and table 26 become "01,1A".
             ' Values above 255 give three digits, since PadLeft never shortens.
             data = Hex(Gas).PadLeft(2, "0"c) & "," & Hex(Index).PadLeft(2, "0"c)
-            rtn = MakeCmdStrAndSendCmdStr(Cmd, "R", data, Chr(4), OneByteStr, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(Cmd, "R", data, EOT, OneByteStr, 10, "02")
             If rtn <> 0 Then Return rtn
 
             ' 応答文字列をカンマで分解
@@ -319,7 +319,7 @@ Partial Public Class GXForce
 
         Try
             m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
-            ret = MakeCmdStrAndSendCmdStr("LP", "G", Hex(Index).PadLeft(2, "0"c), Chr(4), Cmd, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("LP", "G", Hex(Index).PadLeft(2, "0"c), EOT, Cmd, 10, "02")
             If ret <> 0 Then Return ret
 
             ' Only one hex character at offset 13 is taken, so each stored number is 0 to 15.
@@ -365,7 +365,7 @@ Partial Public Class GXForce
             ' The table number is two hex characters at offset 10. The display string is built
             ' from channel 0 of LIData, so GasTable must have loaded channel 0 first. A number
             ' outside LIData's bounds throws and returns -9.
-            ret = MakeCmdStrAndSendCmdStr("LP", "R", "", Chr(4), Cmd, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("LP", "R", "", EOT, Cmd, 10, "02")
             If ret <> 0 Then Return ret
 
             m_HcTableNo = CInt("&H" & Cmd.Substring(10, 2))
@@ -392,7 +392,7 @@ Partial Public Class GXForce
 
         Try
             m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
-            ret = MakeCmdStrAndSendCmdStr("LP", "W", Hex(dat).PadLeft(2, "0"c), Chr(4), Cmd, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("LP", "W", Hex(dat).PadLeft(2, "0"c), EOT, Cmd, 10, "02")
             If ret <> 0 Then Return ret
 
             ' The stored table number is the one echoed by the device, not dat.
@@ -438,7 +438,7 @@ Partial Public Class GXForce
             ' The A7 gas index goes out as two decimal digits, while LI and LP send their indexes
             ' in hex. Gas 10 is sent here as "10", not "0A".
             Data = CStr(gas).PadLeft(2, "0"c)
-            Rtn = MakeCmdStrAndSendCmdStr("A7", "R", Data, Chr(4), txt, 10, "02")
+            Rtn = MakeCmdStrAndSendCmdStr("A7", "R", Data, EOT, txt, 10, "02")
             If Rtn <> 0 Then Return Rtn
 
             ' The last four characters of the reply are dropped before splitting on commas.
@@ -480,7 +480,7 @@ Partial Public Class GXForce
             Data &= "," & g_ClsOther.GasValueAtFormatSendPoint(True, dat.R.Stel, m_Point.Read.Point(gas), 8)
             Data &= "," & g_ClsOther.GasValueAtFormatSendPoint(True, dat.R.Twa, m_Point.Read.Point(gas), 8)
 
-            Rtn = MakeCmdStrAndSendCmdStr("A7", "W", Data, Chr(4), txt, 10, "02")
+            Rtn = MakeCmdStrAndSendCmdStr("A7", "W", Data, EOT, txt, 10, "02")
             If Rtn <> 0 Then Return Rtn
 
             ' The stored values come from the device's echo, not from dat, so the cache holds what
@@ -529,7 +529,7 @@ Partial Public Class GXForce
             m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
 
             Data = CStr(gas).PadLeft(2, "0"c)
-            Rtn = MakeCmdStrAndSendCmdStr("B9", "R", Data, Chr(4), txt, 10, "02")
+            Rtn = MakeCmdStrAndSendCmdStr("B9", "R", Data, EOT, txt, 10, "02")
             If Rtn <> 0 Then Return Rtn
 
             txt = Mid(txt, 1, Len(txt) - 4)
@@ -574,7 +574,7 @@ Partial Public Class GXForce
             m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
 
             Data = CStr(gas).PadLeft(2, "0"c)
-            Rtn = MakeCmdStrAndSendCmdStr("B8", "R", Data, Chr(4), txt, 10, "02")
+            Rtn = MakeCmdStrAndSendCmdStr("B8", "R", Data, EOT, txt, 10, "02")
             If Rtn <> 0 Then Return Rtn
 
             txt = Mid(txt, 1, Len(txt) - 4)
@@ -617,7 +617,7 @@ Partial Public Class GXForce
             m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
 
             Data = CStr(gas).PadLeft(2, "0"c)
-            Rtn = MakeCmdStrAndSendCmdStr("B7", "R", Data, Chr(4), txt, 10, "02")
+            Rtn = MakeCmdStrAndSendCmdStr("B7", "R", Data, EOT, txt, 10, "02")
             If Rtn <> 0 Then Return Rtn
 
             txt = Mid(txt, 1, Len(txt) - 4)
@@ -652,7 +652,7 @@ Partial Public Class GXForce
             m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
 
             Data = CStr(gas).PadLeft(2, "0"c)
-            Rtn = MakeCmdStrAndSendCmdStr("SA", "R", Data, Chr(4), txt, 10, "02")
+            Rtn = MakeCmdStrAndSendCmdStr("SA", "R", Data, EOT, txt, 10, "02")
             If Rtn <> 0 Then Return Rtn
 
             txt = Mid(txt, 1, Len(txt) - 4)
@@ -713,7 +713,7 @@ Partial Public Class GXForce
             ' data.Length throws and yields -9.
             LoopCnt = 1
             Do  '<S077>
-                rtn = MakeCmdStrAndSendCmdStr(Cmd, "W", data, Chr(4), OneByteStr, 10, "02")
+                rtn = MakeCmdStrAndSendCmdStr(Cmd, "W", data, EOT, OneByteStr, 10, "02")
                 If rtn <> 0 Then Return rtn
 
                 '<S077>-------------------------------------------------- 
@@ -769,7 +769,7 @@ Partial Public Class GXForce
             m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
 
             Data = CStr(gas).PadLeft(2, "0"c)   ' S4読込み
-            Rtn = MakeCmdStrAndSendCmdStr("S4", "R", Data, Chr(4), txt, 10, "02")
+            Rtn = MakeCmdStrAndSendCmdStr("S4", "R", Data, EOT, txt, 10, "02")
             If Rtn <> 0 Then Return Rtn
 
             txt = Mid(txt, 1, Len(txt) - 4)

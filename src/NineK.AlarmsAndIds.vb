@@ -31,7 +31,7 @@ Partial Public Class NineK
             y += dat.R.Stel.RangeStr & dat.R.Stel.Data.PadLeft(8) & ","
             y += dat.R.Twa.RangeStr & dat.R.Twa.Data.PadLeft(8)
             Dim res As String = ""
-            r = MakeCmdStrAndSendCmdStr(cmd, w, y, Chr(4), res, 10, "02")
+            r = MakeCmdStrAndSendCmdStr(cmd, w, y, EOT, res, 10, "02")
             If r <> 0 Then Return r
             ' The last four characters of the reply are dropped before splitting on commas. A
             ' reply shorter than four characters makes Mid throw, which ends in -9.
@@ -85,7 +85,7 @@ Partial Public Class NineK
             Dim y As String = ""
             Dim gas As Integer
             Dim res As String = ""
-            r = MakeCmdStrAndSendCmdStr(cmd, w, y, Chr(4), res, 10, "02")
+            r = MakeCmdStrAndSendCmdStr(cmd, w, y, EOT, res, 10, "02")
             If r <> 0 Then Return r
             Dim tmp As String = Strings.Mid(res, 1, Len(res) - 4)
             tkn = Strings.Split(tmp, ",")
@@ -139,7 +139,7 @@ Partial Public Class NineK
             y += dat.R.Stel.RangeStr & dat.R.Stel.Data.PadLeft(8) & ","
             y += dat.R.Twa.RangeStr & dat.R.Twa.Data.PadLeft(8)
             Dim res As String = ""
-            r = MakeCmdStrAndSendCmdStr(cmd, w, y, Chr(4), res, 10, "02")
+            r = MakeCmdStrAndSendCmdStr(cmd, w, y, EOT, res, 10, "02")
             If r <> 0 Then Return r
             Dim tmp As String = Strings.Mid(res, 1, Len(res) - 4)
             tkn = Strings.Split(tmp, ",")
@@ -184,7 +184,7 @@ Partial Public Class NineK
             Dim w As String = "R"
             y = gas.ToString.PadLeft(2, "0")
             Dim res As String = ""
-            r = MakeCmdStrAndSendCmdStr(cmd, w, y, Chr(4), res, 10, "02")
+            r = MakeCmdStrAndSendCmdStr(cmd, w, y, EOT, res, 10, "02")
             If r <> 0 Then Return r
             Dim tmp As String = Strings.Mid(res, 1, Len(res) - 4)
             tkn = Strings.Split(tmp, ",")
@@ -228,7 +228,7 @@ Partial Public Class NineK
             Dim y As String = ""
             Dim gas As Integer
             Dim res As String = ""
-            r = MakeCmdStrAndSendCmdStr(cmd, w, y, Chr(4), res, 10, "02")
+            r = MakeCmdStrAndSendCmdStr(cmd, w, y, EOT, res, 10, "02")
             If r <> 0 Then Return r
             Dim tmp As String = Strings.Mid(res, 1, Len(res) - 4)
             tkn = Strings.Split(tmp, ",")
@@ -277,7 +277,7 @@ Partial Public Class NineK
             Dim w As String = "R"       'Read
             y = ""
             Dim res As String = ""
-            r = MakeCmdStrAndSendCmdStr(cmd, w, y, Chr(4), res, 10, "02")
+            r = MakeCmdStrAndSendCmdStr(cmd, w, y, EOT, res, 10, "02")
             If r <> 0 Then Return r
             Dim tmp As String = Strings.Mid(res, 1, Len(res) - 4)
             tkn = Strings.Split(tmp, ",")
@@ -307,7 +307,7 @@ Partial Public Class NineK
             ' stops the loop and leaves earlier slots already updated.
             For i As Integer = 0 To 127
                 opr = Hex(i).PadLeft(2, "0")
-                r = MakeCmdStrAndSendCmdStr(CmdTag, "R", opr, Chr(4), res, 10, "02")
+                r = MakeCmdStrAndSendCmdStr(CmdTag, "R", opr, EOT, res, 10, "02")
                 If r <> 0 Then Return r
                 ' The 16-character ID follows the 3-character slot prefix, e.g. "05,", which
                 ' begins at offset 10 of the reply.
@@ -332,7 +332,7 @@ Partial Public Class NineK
             ' so the ID is again at offset 13.
             Dim opr As String = "**"
             Dim res As String = ""
-            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "R", opr, Chr(4), res, 10, "02")
+            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "R", opr, EOT, res, 10, "02")
             If r <> 0 Then Return r
             m_User = res.Substring(13, 16)
             Return 0
@@ -358,7 +358,7 @@ Partial Public Class NineK
                 Dim rtr As Integer = 1
                 Dim r As Integer
                 Do While (True)
-                    r = MakeCmdStrAndSendCmdStr(CmdTag, "W", opr, Chr(4), res, 10, "02")
+                    r = MakeCmdStrAndSendCmdStr(CmdTag, "W", opr, EOT, res, 10, "02")
                     If r <> 0 Then Return r
                     ' The device must echo the operand at offset 10. On a mismatch the same write
                     ' is resent. Counting from rtr = 1, up to MaxRetry + 1 sends are made before
@@ -388,7 +388,7 @@ Partial Public Class NineK
 
             Dim opr As String = "**," & user.PadRight(16, " ")
             Dim res As String = ""
-            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "W", opr, Chr(4), res, 10, "02")
+            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "W", opr, EOT, res, 10, "02")
             If r <> 0 Then Return r
             Me.m_User = res.Substring(13, 16)
             Return 0
@@ -412,7 +412,7 @@ Partial Public Class NineK
                 ' Same slot numbering and reply layout as the user ID list.
                 opr = Hex(i).PadLeft(2, "0")
                 res = ""
-                r = MakeCmdStrAndSendCmdStr(CmdTag, "R", opr, Chr(4), res, 10, "02")
+                r = MakeCmdStrAndSendCmdStr(CmdTag, "R", opr, EOT, res, 10, "02")
                 If r <> 0 Then Return r
                 Me.m_StationID.Read.List(i) = res.Substring(13, 16)
             Next i
@@ -433,7 +433,7 @@ Partial Public Class NineK
 
             Dim opr As String = "**"
             Dim res As String = ""
-            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "R", opr, Chr(4), res, 10, "02")
+            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "R", opr, EOT, res, 10, "02")
             If r <> 0 Then Return r
             m_Station = res.Substring(13, 16)
             Return 0
@@ -459,7 +459,7 @@ Partial Public Class NineK
                 Dim rtr As Integer = 1
                 Dim r As Integer
                 Do While (True)
-                    r = MakeCmdStrAndSendCmdStr(CmdTag, "W", opr, Chr(4), res, 10, "02")
+                    r = MakeCmdStrAndSendCmdStr(CmdTag, "W", opr, EOT, res, 10, "02")
                     If r <> 0 Then Return r
                     If opr = res.Substring(10, opr.Length) Then Exit Do
                     If rtr > g_Setting.MaxRetry Then Return -5
@@ -483,7 +483,7 @@ Partial Public Class NineK
 
             Dim opr As String = "**," & Station.PadRight(16, " ")
             Dim res As String = ""
-            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "W", opr, Chr(4), res, 10, "02")
+            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "W", opr, EOT, res, 10, "02")
             If r <> 0 Then Return r
             Me.m_Station = res.Substring(13, 16)
             Return 0
@@ -504,7 +504,7 @@ Partial Public Class NineK
 
             Dim opr As String = ""
             Dim res As String = ""
-            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "R", opr, Chr(4), res, 10, "02")
+            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "R", opr, EOT, res, 10, "02")
             If r <> 0 Then Return r
             m_IntervalTrendCycle.Read = CInt(res.Substring(10, 3))
             Return 0
@@ -529,7 +529,7 @@ Partial Public Class NineK
             Dim rtr As Integer = 1
             Dim r As Integer
             Do While (True)
-                r = MakeCmdStrAndSendCmdStr(CmdTag, "W", opr, Chr(4), res, 10, "02")
+                r = MakeCmdStrAndSendCmdStr(CmdTag, "W", opr, EOT, res, 10, "02")
                 If r <> 0 Then Return r
                 ' Resent until the device echoes the same three characters, with at most MaxRetry
                 ' + 1 sends before returning -5.
@@ -558,7 +558,7 @@ Partial Public Class NineK
 
             Dim opr As String = ""
             Dim res As String = ""
-            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "W", opr, Chr(4), res, 10, "02")
+            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "W", opr, EOT, res, 10, "02")
             If r <> 0 Then Return r
             If res.Substring(10, 1) = Chr(6) Then m_DataLogClear.Complete = True
             Return 0
@@ -578,7 +578,7 @@ Partial Public Class NineK
 
             Dim opr As String = ""
             Dim res As String = ""
-            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "R", opr, Chr(4), res, 10, "02")
+            Dim r As Integer = MakeCmdStrAndSendCmdStr(CmdTag, "R", opr, EOT, res, 10, "02")
             If r <> 0 Then Return r
             ' A non-digit at offset 10 makes CInt throw, which returns -9 with Read left at 0.
             m_LaunchBreakOnOff.Read = CInt(res.Substring(10, 1))

@@ -35,7 +35,7 @@ Partial Public Class NineK
                 strSep = ","
             Next
             Do
-                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, Chr(4), strBuff, 10, "02")
+                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, EOT, strBuff, 10, "02")
                 If intRet <> 0 Then
                     Return intRet
                 End If
@@ -87,7 +87,7 @@ Partial Public Class NineK
             strCmd = "VN"
             strCmdData = ""
             strBuff = ""
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -117,7 +117,7 @@ Partial Public Class NineK
             strCmd = "U0"
             strCmdData = ""
             strBuff = ""
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -145,7 +145,7 @@ Partial Public Class NineK
             strBuff = ""
             strCnt = 1
             Do
-                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, Chr(4), strBuff, 10, "02")
+                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, EOT, strBuff, 10, "02")
                 If intRet <> 0 Then
                     Return intRet
                 End If
@@ -187,7 +187,7 @@ Partial Public Class NineK
             strCmd = "O4"
             strCmdData = ""
             strBuff = ""
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -214,7 +214,7 @@ Partial Public Class NineK
             strBuff = ""
             ' This write sends once with no echo check or retry. The stored value is whatever
             ' digit the reply carries at offset 10.
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "W", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "W", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -246,7 +246,7 @@ Partial Public Class NineK
             strCmd = "OG"
             strCmdData = ""
             strBuff = ""
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -276,7 +276,7 @@ Partial Public Class NineK
             strBuff = ""
             strCnt = 1
             Do
-                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, Chr(4), strBuff, 10, "02")
+                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, EOT, strBuff, 10, "02")
                 If intRet <> 0 Then
                     Return intRet
                 End If
@@ -314,7 +314,7 @@ Partial Public Class NineK
             strCmd = "O7"
             strCmdData = ""
             strBuff = ""
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -341,7 +341,7 @@ Partial Public Class NineK
             strBuff = ""
             ' This write sends once with no echo comparison. The stored value comes from the
             ' reply's first data character.
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "W", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "W", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -375,7 +375,7 @@ Partial Public Class NineK
             strCmd = "AN"
             strCmdData = ""
             strBuff = ""
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -426,7 +426,7 @@ Partial Public Class NineK
             strBuff = ""
             strCnt = 1
             Do
-                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, Chr(4), strBuff, 10, "02")
+                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, EOT, strBuff, 10, "02")
                 If intRet <> 0 Then
                     Return intRet
                 End If
@@ -477,7 +477,7 @@ Partial Public Class NineK
             strCmd = "EB"
             strCmdData = ""
             strBuff = ""
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -506,7 +506,7 @@ Partial Public Class NineK
             strBuff = ""
             strCnt = 1
             Do
-                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, Chr(4), strBuff, 10, "02")
+                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, EOT, strBuff, 10, "02")
                 If intRet <> 0 Then
                     Return intRet
                 End If
@@ -546,7 +546,7 @@ Partial Public Class NineK
             strCmd = "XA"
             strCmdData = ""
             strBuff = ""
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -573,7 +573,7 @@ Partial Public Class NineK
             strBuff = ""
             ' This write sends once with no retry. Any single digit the reply holds at offset 10
             ' is accepted.
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "W", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "W", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -599,7 +599,7 @@ Partial Public Class NineK
             strBuff = ""
             ' This is a read that restores the alarm settings. The reply content is not parsed,
             ' and success depends only on the send result.
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -623,7 +623,7 @@ Partial Public Class NineK
             strBuff = ""
             ' This is a write that saves the alarm settings. As with the restore, only the send
             ' result is checked and there is no retry.
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "W", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "W", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -657,7 +657,7 @@ Partial Public Class NineK
             strCmd = "OH"
             strCmdData = ""
             strBuff = ""
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -684,7 +684,7 @@ Partial Public Class NineK
             strBuff = ""
             ' This write sends once with no retry. m_OH.R is set from the reply's first data
             ' character.
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "W", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "W", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -717,7 +717,7 @@ Partial Public Class NineK
             strCmd = "B0"
             strCmdData = ""
             strBuff = ""
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -751,7 +751,7 @@ Partial Public Class NineK
             strBuff = ""
             strCnt = 1
             Do
-                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, Chr(4), strBuff, 10, "02")
+                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, EOT, strBuff, 10, "02")
                 If intRet <> 0 Then
                     Return intRet
                 End If
@@ -785,7 +785,7 @@ Partial Public Class NineK
             strCmd = "XT"
             strCmdData = ""
             strBuff = ""
-            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, Chr(4), strBuff, 10, "02")
+            intRet = MakeCmdStrAndSendCmdStr(strCmd, "R", strCmdData, EOT, strBuff, 10, "02")
             If intRet <> 0 Then
                 Return intRet
             End If
@@ -817,7 +817,7 @@ Partial Public Class NineK
             strBuff = ""
             strCnt = 1
             Do
-                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, Chr(4), strBuff, 10, "02")
+                intRet = MakeCmdStrAndSendCmdStr(strCmd, strRetryChk, strCmdData, EOT, strBuff, 10, "02")
                 If intRet <> 0 Then
                     Return intRet
                 End If

@@ -17,7 +17,7 @@ Partial Public Class NineK
             Dim mPara As String = "", mRead As String = ""
 
             Dim mReturn As Integer
-            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
             If mReturn <> 0 Then
                 SWRead = mReturn
@@ -53,7 +53,7 @@ Partial Public Class NineK
 
             Dim mReturn As Integer
             ' Unlike the single-value writes, this send has no echo check and no retry.
-            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
             If mReturn <> 0 Then
                 SWWrite = mReturn
@@ -93,7 +93,7 @@ Partial Public Class NineK
             Dim mPara As String = "", mRead As String = ""
 
             Dim mReturn As Integer
-            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
             If mReturn <> 0 Then
                 LastCalibrationRead = mReturn
@@ -140,7 +140,7 @@ Partial Public Class NineK
             Dim mPara As String = "", mRead As String = ""
 
             Dim mReturn As Integer
-            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
             If mReturn <> 0 Then
                 BumpIntervalRead = mReturn
@@ -176,7 +176,7 @@ Partial Public Class NineK
             ' -5.
             Dim i1 As Integer = 1
             Do
-                mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+                mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
                 If mReturn <> 0 Then
                     BumpIntervalWrite = mReturn
@@ -226,7 +226,7 @@ Partial Public Class NineK
             Dim mPara As String = "", mRead As String = ""
 
             Dim mReturn As Integer
-            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
             If mReturn <> 0 Then
                 BumpReminderRead = mReturn
@@ -260,7 +260,7 @@ Partial Public Class NineK
 
             Dim i1 As Integer = 1
             Do
-                mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+                mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
                 If mReturn <> 0 Then
                     BumpReminderWrite = mReturn
@@ -308,7 +308,7 @@ Partial Public Class NineK
             Dim mPara As String = "", mRead As String = ""
 
             Dim mReturn As Integer
-            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
             If mReturn <> 0 Then
                 BumpPeriodCheckMethodRead = mReturn
@@ -341,7 +341,7 @@ Partial Public Class NineK
 
             Dim i1 As Integer = 1
             Do
-                mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+                mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
                 If mReturn <> 0 Then
                     BumpPeriodCheckMethodWrite = mReturn
@@ -389,7 +389,7 @@ Partial Public Class NineK
             Dim mPara As String = "", mRead As String = ""
 
             Dim mReturn As Integer
-            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
             If mReturn <> 0 Then
                 BWRead = mReturn
@@ -423,7 +423,7 @@ Partial Public Class NineK
             Next
 
             Dim mReturn As Integer
-            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
             If mReturn <> 0 Then
                 BWWrite = mReturn
@@ -464,7 +464,7 @@ Partial Public Class NineK
             Dim mPara As String = "", mRead As String = ""
 
             Dim mReturn As Integer
-            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
             mRead = Mid(mRead, 1, Len(mRead) - 4)
             Dim mSplitData As Array = Split(mRead, ",")
@@ -529,7 +529,7 @@ Partial Public Class NineK
             Dim mPara As String = "", mRead As String = ""
 
             Dim mReturn As Integer
-            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
             If mReturn <> 0 Then
                 NoticeRead = mReturn
@@ -579,7 +579,7 @@ Partial Public Class NineK
             Dim mReturn As Integer
             Dim i1 As Integer = 1
             Do
-                mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+                mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
                 If mReturn <> 0 Then
                     NoticeWrite = mReturn
@@ -644,7 +644,7 @@ Partial Public Class NineK
             Dim mPara As String = "", mRead As String = ""
 
             Dim mReturn As Integer
-            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, ChrW(4), mRead, 10, "02")
+            mReturn = MakeCmdStrAndSendCmdStr(msEndCmd, mRWCmd, mPara, EOT, mRead, 10, "02")
 
             If mReturn <> 0 Then
                 MainteDateRead = mReturn

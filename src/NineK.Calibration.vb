@@ -72,7 +72,7 @@ Partial Public Class NineK
 
             Dim resCommand As String
             resCommand = ""
-            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("RO", "W", "", ChrW(4), resCommand, 10, "02")
+            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("RO", "W", "", EOT, resCommand, 10, "02")
             If sAns <> 0 Then
                 Return sAns
             End If
@@ -100,7 +100,7 @@ Partial Public Class NineK
             m_CommTimeOut = g_Setting.TimeOutA    'タイムアウト時間
 
             Dim resCommand As String = ""
-            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("DW", "W", "", ChrW(4), resCommand, 10, "02")
+            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("DW", "W", "", EOT, resCommand, 10, "02")
             If sAns <> 0 Then
                 Return sAns
             End If
@@ -121,7 +121,7 @@ Partial Public Class NineK
             m_CommTimeOut = g_Setting.TimeOutA    'タイムアウト時間
 
             Dim resCommand As String = ""
-            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("FB", "R", "", ChrW(4), resCommand, 10, "02")
+            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("FB", "R", "", EOT, resCommand, 10, "02")
             If sAns <> 0 Then
                 Return sAns
             End If
@@ -142,7 +142,7 @@ Partial Public Class NineK
             m_CommTimeOut = g_Setting.TimeOutA    'タイムアウト時間
 
             Dim resCommand As String = ""
-            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("FB", "W", "", ChrW(4), resCommand, 10, "02")
+            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("FB", "W", "", EOT, resCommand, 10, "02")
             If sAns <> 0 Then
                 Return sAns
             End If
@@ -164,7 +164,7 @@ Partial Public Class NineK
             m_CommTimeOut = g_Setting.TimeOutA    'タイムアウト時間
 
             Dim resCommand As String = ""
-            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("SZ", "R", "", ChrW(4), resCommand, 10, "02")
+            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("SZ", "R", "", EOT, resCommand, 10, "02")
             If sAns <> 0 Then
                 Return sAns
             End If
@@ -184,7 +184,7 @@ Partial Public Class NineK
             m_CommTimeOut = g_Setting.TimeOutA    'タイムアウト時間
 
             Dim resCommand As String = ""
-            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("SZ", "W", "1111111", ChrW(4), resCommand, 10, "02")
+            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("SZ", "W", "1111111", EOT, resCommand, 10, "02")
             If sAns <> 0 Then
                 Return sAns
             End If
@@ -210,7 +210,7 @@ Partial Public Class NineK
             m_CommTimeOut = g_Setting.TimeOutA    'タイムアウト時間
 
             Dim resCommand As String = ""
-            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("SZ", "C", "", ChrW(4), resCommand, 10, "02")
+            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("SZ", "C", "", EOT, resCommand, 10, "02")
             If sAns <> 0 Then
                 Return sAns
             End If
@@ -252,7 +252,7 @@ Partial Public Class NineK
             m_CommTimeOut = g_Setting.TimeOutA    'タイムアウト時間
 
             Dim resCommand As String = ""
-            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("SN", "W", dat, ChrW(4), resCommand, 10, "02")
+            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("SN", "W", dat, EOT, resCommand, 10, "02")
             If sAns <> 0 Then
                 Return sAns
             End If
@@ -271,7 +271,7 @@ Partial Public Class NineK
             m_CommTimeOut = g_Setting.TimeOutA    'タイムアウト時間
 
             Dim resCommand As String = ""
-            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("SN", "C", "", ChrW(4), resCommand, 10, "02")
+            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("SN", "C", "", EOT, resCommand, 10, "02")
             If sAns <> 0 Then
                 Return sAns
             End If
@@ -368,7 +368,7 @@ Partial Public Class NineK
             tmp &= strDataPart & strData
 
             resCommand = ""
-            sAns = MakeCmdStrAndSendCmdStr(sendData, "W", tmp, ChrW(4), resCommand, 10, "02")
+            sAns = MakeCmdStrAndSendCmdStr(sendData, "W", tmp, EOT, resCommand, 10, "02")
             If sAns <> 0 Then
                 Return sAns
             End If
@@ -386,7 +386,7 @@ Partial Public Class NineK
             m_CommTimeOut = g_Setting.TimeOutA    'タイムアウト時間
 
             Dim resCommand As String = ""
-            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("S2", "C", "", ChrW(4), resCommand, 10, "02")
+            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("S2", "C", "", EOT, resCommand, 10, "02")
             If sAns <> 0 Then
                 Return sAns
             End If
@@ -420,7 +420,7 @@ Partial Public Class NineK
 
             Dim resCommand As String = ""      '受信コマンド
 
-            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("S2", "R", "", ChrW(4), resCommand, 10, "02")
+            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("S2", "R", "", EOT, resCommand, 10, "02")
             If sAns <> 0 Then
                 Return sAns
             End If
@@ -449,7 +449,7 @@ Partial Public Class NineK
         Try
             m_CommTimeOut = g_Setting.TimeOutA
             Dim resCommand As String = ""
-            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("GJ", "R", "", ChrW(4), resCommand, 10, "02")
+            Dim sAns As Integer = MakeCmdStrAndSendCmdStr("GJ", "R", "", EOT, resCommand, 10, "02")
 
             If sAns <> 0 Then Return sAns
 

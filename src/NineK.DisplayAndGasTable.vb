@@ -65,7 +65,7 @@ Partial Public Class NineK
             ' sensor fields. With zero sensors, only the padded serial is sent.
             sData &= sDataSend & sDataSendAll
 
-            Dim nRet As Integer = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            Dim nRet As Integer = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
 
             ' The reply payload starts at offset 10. The record time is the 12 characters after
@@ -123,7 +123,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             m_U5.R = CInt("&H" & sResp.Substring(10, 1))
             LCDInverseRead = 0
@@ -147,7 +147,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             m_U5.R = CInt("&H" & sResp.Substring(10, 1))
             LCDInverseWrite = 0
@@ -165,7 +165,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             ' KL is parsed as one decimal digit, unlike U5, which is parsed as hex.
             m_LCDUpsideDown.Read = CInt(sResp.Substring(10, 1))
@@ -184,7 +184,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             m_LCDUpsideDown.Read = CInt(sResp.Substring(10, 1))
             LCDUpsideDownWrite = 0
@@ -213,7 +213,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             ' Contrast is two decimal digits at offset 10.
             m_contrast = CInt(sResp.Substring(10, 2))
@@ -237,7 +237,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             m_contrast = CInt(sResp.Substring(10, 2))
 
@@ -266,7 +266,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             m_IRAir = CInt(sResp.Substring(10, 1))
             IRAirRead = 0
@@ -285,7 +285,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             m_IRAir = CInt(sResp.Substring(10, 1))
             IRAirWrite = 0
@@ -315,7 +315,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             ' Drops the last four characters of the reply, so Substring(10) below takes only the
             ' payload.
@@ -340,7 +340,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             sResp = Mid(sResp, 1, Len(sResp) - 4)
 
@@ -371,7 +371,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             sResp = Mid(sResp, 1, Len(sResp) - 4)
 
@@ -409,7 +409,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             sResp = Mid(sResp, 1, Len(sResp) - 4)
 
@@ -442,7 +442,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             m_LeakDispType = CInt(sResp.Substring(10, 1))
             ReadLeakDispType = 0
@@ -465,7 +465,7 @@ Partial Public Class NineK
             ' is returned.
             Dim i As Integer = 1
             Do
-                nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+                nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
                 If nRet <> 0 Then Return nRet
                 If sData = sResp.Substring(10, sData.Length) Then Exit Do
                 If i > g_Setting.MaxRetry Then Return -5
@@ -503,7 +503,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             sResp = Mid(sResp, 1, Len(sResp) - 4)
 
@@ -566,7 +566,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             sResp = Mid(sResp, 1, Len(sResp) - 4)
 
@@ -635,7 +635,7 @@ Partial Public Class NineK
             Dim nRet As Integer
             Dim sResp As String = ""
 
-            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, Chr(4), sResp, 10, "02")
+            nRet = MakeCmdStrAndSendCmdStr(sCmd, sSubCmd, sData, EOT, sResp, 10, "02")
             If nRet <> 0 Then Return nRet
             sResp = Mid(sResp, 1, Len(sResp) - 4)
 

@@ -49,7 +49,7 @@ Partial Public Class NineK
             Dim retry As Integer = 1
             Do
                 '処理が終了し、返信コマンドをResponse変数に格納する
-                errCode = MakeCmdStrAndSendCmdStr(commandHead, arg_type, request_data, Chr(4), response_data, 10, "02")
+                errCode = MakeCmdStrAndSendCmdStr(commandHead, arg_type, request_data, EOT, response_data, 10, "02")
                 If errCode <> 0 Then
 
                     Return errCode
@@ -177,7 +177,7 @@ Partial Public Class NineK
             Dim retArray As Array
             Dim i As Integer
             '処理が終了し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 Return errCode
@@ -234,7 +234,7 @@ Partial Public Class NineK
             Dim retArray As Array
             Dim i As Integer
             '処理が終了し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 Return errCode
@@ -284,7 +284,7 @@ Partial Public Class NineK
             Dim retArray As Array
             Dim i As Integer
             '処理が終了し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 Return errCode
@@ -334,7 +334,7 @@ Partial Public Class NineK
             Dim retArray As Array
             Dim i As Integer
             '処理が終了し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 Return errCode
@@ -416,7 +416,7 @@ Partial Public Class NineK
 
 
             '処理が終了し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 Return errCode
@@ -477,7 +477,7 @@ Partial Public Class NineK
 
             Do
                 '処理が終了し、返信コマンドをResponse変数に格納する
-                errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+                errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
                 If errCode <> 0 Then
 
                     Return errCode
@@ -582,7 +582,7 @@ Partial Public Class NineK
             Dim j As Integer
 
             '処理が終了し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 Return errCode
@@ -669,7 +669,7 @@ Partial Public Class NineK
             Dim errCode As Integer
 
             '処理が終了し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 Return errCode
@@ -712,7 +712,7 @@ Partial Public Class NineK
 
             Do
                 '処理が終了し、返信コマンドをResponse変数に格納する
-                errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+                errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
                 If errCode <> 0 Then
 
                     Return errCode
@@ -785,7 +785,7 @@ Partial Public Class NineK
             Dim errCode As Integer
 
             '処理が終了し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 If errCode = -3 Then
@@ -860,7 +860,7 @@ Partial Public Class NineK
             Dim errCode As Integer
 
             '処理が終了し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 If errCode = -3 Then
@@ -913,7 +913,7 @@ Partial Public Class NineK
             Dim errCode As Integer
 
             '処理が終了し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 Return errCode
@@ -984,7 +984,7 @@ Partial Public Class NineK
             Dim errCode As Integer
 
             '処理が終了し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 If errCode = -3 Then
@@ -1039,7 +1039,7 @@ Partial Public Class NineK
             Dim errCode As Integer
 
             '処理が終了し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 Return errCode
@@ -1087,7 +1087,7 @@ Partial Public Class NineK
             Dim response_data As String = ""
             Dim errCode As Integer
             '処理を実行し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 Return errCode
@@ -1145,7 +1145,7 @@ Partial Public Class NineK
             Dim errCode As Integer
 
             '処理を実行し、返信コマンドをResponse変数に格納する
-            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, Chr(4), response_data, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(comannd_head, arg_type, request_data, EOT, response_data, 10, "02")
             If errCode <> 0 Then
 
                 Return errCode
@@ -1240,7 +1240,7 @@ Partial Public Class NineK
             requestData &= sep & temp
 
             '処理を実行し、返信コマンドをResponseValue格納する
-            errCode = MakeCmdStrAndSendCmdStr(commandHead, argType, requestData, Chr(4), responseData, 10, "02")
+            errCode = MakeCmdStrAndSendCmdStr(commandHead, argType, requestData, EOT, responseData, 10, "02")
             ' Flags set in the loop above stay set when the exchange fails, even though no
             ' results are copied into m_SDMMailBump.
             If errCode <> 0 Then

@@ -22,7 +22,7 @@ Partial Public Class NineK
             ' Return codes for these commands: 0 means success, a nonzero result from the send is
             ' passed back unchanged, -5 means the retries ran out, and -9 means any exception,
             ' such as a short reply or non-numeric text.
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, w, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, w, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
 
             Dim temp As String
@@ -104,7 +104,7 @@ Partial Public Class NineK
             Dim r As String = "R"
             Dim send As String = ""
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             m_HCmode.Read = CInt(rcv.Substring(10, 1))
             Return 0
@@ -120,7 +120,7 @@ Partial Public Class NineK
             Dim r As String = "W"
             Dim send As String = dat
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             ' Read is updated from the device's echo, so it shows what the device reports after
             ' the write, not the value passed in.
@@ -150,7 +150,7 @@ Partial Public Class NineK
             Dim r As String = "R"
             Dim send As String = ""
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             m_HcTableNo = CInt("&H" + rcv.Substring(10, 2))
             ' The table number is always looked up in row 0 of LIData, the first sensor position.
@@ -170,7 +170,7 @@ Partial Public Class NineK
             ' The table number is sent as two uppercase hex digits, for example 10 becomes "0A".
             Dim send As String = Hex(dat).PadLeft(2, "0")
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             m_HcTableNo = CInt("&H" + rcv.Substring(10, 2))
             m_HcTableStr = g_ClsOther.GasNameAndUnitStr(LIData(0, m_HcTableNo).Name, LIData(0, m_HcTableNo).Unit, LIData(0, m_HcTableNo).FullScale, LIData(0, m_HcTableNo).Point)
@@ -196,7 +196,7 @@ Partial Public Class NineK
             Dim r As String = "R"
             Dim send As String = ""
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             m_LELType.Read = CInt(rcv.Substring(10, 1))
             Return 0
@@ -212,7 +212,7 @@ Partial Public Class NineK
             Dim r As String = "W"
             Dim send As String = dat
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             m_LELType.Read = CInt(rcv.Substring(10, 1))
             Return 0
@@ -237,7 +237,7 @@ Partial Public Class NineK
             Dim r As String = "R"
             Dim send As String = ""
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             ' Only one hex digit is read, so the value read back lies between 0 and 15.
             m_LifeTimeCheck.Read = CInt("&H" + rcv.Substring(10, 1))
@@ -255,7 +255,7 @@ Partial Public Class NineK
             ' The value is sent as uppercase hex with no padding, for example 12 becomes "C".
             Dim send As String = Hex(dat)
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             m_LifeTimeCheck.Read = CInt("&H" + rcv.Substring(10, 1))
             Return 0
@@ -282,7 +282,7 @@ Partial Public Class NineK
             Dim r As String = "R"
             Dim send As String = ""
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
 
             ' The flags are kept as the raw 7-character text, unparsed.
@@ -300,7 +300,7 @@ Partial Public Class NineK
             Dim r As String = "W"
             Dim send As String = dat
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             m_LifeTimeFlag.Read = rcv.Substring(10, 7)
             Return 0
@@ -317,7 +317,7 @@ Partial Public Class NineK
             Dim r As String = "R"
             Dim send As String = ""
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             For i As Integer = 0 To SensorCmd7Count - 1
                 ' Each sensor's setting is a single decimal digit, so a value must lie between 0
@@ -345,7 +345,7 @@ Partial Public Class NineK
                 send &= comma & sensorPlusOne(i)
                 comma = ","
             Next
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, w, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, w, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             For i As Integer = 0 To SensorCmd7Count - 1
                 m_ZeroFollower.Read.Sensor(i) = CInt(rcv.Substring(10, send.Length).Split(","c)(i))
@@ -365,7 +365,7 @@ Partial Public Class NineK
             Dim r As String = "R"
             Dim send As String = ""
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             For i As Integer = 0 To SensorCmd7Count - 1
                 m_ZeroSuppress.Data(i) = CInt(rcv.Substring(10 + i, 1))
@@ -394,7 +394,7 @@ Partial Public Class NineK
             hantei = ""
             cnt = 1
             Do     'メモリに書換え終わるまで次へはいかない
-                Dim ret1 As Integer = MakeCmdStrAndSendCmdStr(cmd, w, send, Chr(4), rcv, 10, "02")
+                Dim ret1 As Integer = MakeCmdStrAndSendCmdStr(cmd, w, send, EOT, rcv, 10, "02")
                 If ret1 <> 0 Then Return ret1
                 ' The device echoes the written values back from character 10. Anything that
                 ' differs means the write has not been stored yet, so the same command is sent
@@ -424,7 +424,7 @@ Partial Public Class NineK
             Dim r As String = "R"
             Dim send As String = ""
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             ' If the ACK character sits where the value should be, no pattern value was returned,
             ' and Read keeps the 0 set above.
@@ -444,7 +444,7 @@ Partial Public Class NineK
             Dim rcv As String = ""
             Dim cnt As Integer = 1
             Do     'メモリに書換え終わるまで次へはいかない
-                Dim ret1 As Integer = MakeCmdStrAndSendCmdStr(cmd, w, send, Chr(4), rcv, 10, "02")
+                Dim ret1 As Integer = MakeCmdStrAndSendCmdStr(cmd, w, send, EOT, rcv, 10, "02")
                 If ret1 <> 0 Then Return ret1
                 ' A write counts as done only when the echoed text from character 10 equals what
                 ' was sent. The command is repeated until it matches, with at most MaxRetry + 1
@@ -475,7 +475,7 @@ Partial Public Class NineK
             Dim r As String = "R"
             Dim send As String = ""
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             ' The setting is one hex digit, from 0 to 15.
             m_AlarmFunction.Read = CInt("&H" + rcv.Substring(10, 1))
@@ -492,7 +492,7 @@ Partial Public Class NineK
             Dim r As String = "W"
             Dim send As String = Hex(dat)
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             m_AlarmFunction.Read = CInt("&H" + rcv.Substring(10, 1))
             Return 0
@@ -517,7 +517,7 @@ Partial Public Class NineK
             ' The gas number is sent as two decimal digits, for example 3 becomes "03".
             Dim send As String = CStr(gas).PadLeft(2, "0")
             Dim rcv As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, Chr(4), rcv, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, r, send, EOT, rcv, 10, "02")
             If ret <> 0 Then Return ret
             ' The last 4 characters of the reply are cut off before splitting, so the final field
             ' holds only its value.

@@ -40,7 +40,7 @@ Partial Public Class NineK
             ' starts at 1, so with MaxRetry = 3 there are at most four sends before -5 is
             ' returned. A transport error ends the loop at once with its own code.
             Do
-                Result = MakeCmdStrAndSendCmdStr(cmd, ch, param, Chr(4), outStr, 10, "02")
+                Result = MakeCmdStrAndSendCmdStr(cmd, ch, param, EOT, outStr, 10, "02")
                 If Result <> 0 Then Return Result
 
                 ' Substring throws if the reply is shorter than 10 + param.Length. That exception
@@ -113,7 +113,7 @@ Partial Public Class NineK
             param = CStr(gas).PadLeft(2, "0"c)
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, ch, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, ch, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             outStr = Mid(outStr, 1, Len(outStr) - 4) '取出計算部份
@@ -163,7 +163,7 @@ Partial Public Class NineK
             param = ""
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             ' The on/off flag is one character at offset 10. Offset 11 is skipped, and the
@@ -193,7 +193,7 @@ Partial Public Class NineK
             param = CStr(isOn) + "," + dat
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             ' Cached values come from the device's reply, not from the arguments.
@@ -236,7 +236,7 @@ Partial Public Class NineK
             param = ""
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             ' Same layout as the user password reply: a flag at 10 and four characters at 12.
@@ -266,7 +266,7 @@ Partial Public Class NineK
             param = CStr(isOn) + "," + dat
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             m_MaintePasswordOnOff.Read = CInt(outStr.Substring(10, 1))
@@ -301,7 +301,7 @@ Partial Public Class NineK
             param = ""
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             m_PasswordProtectOnOff.Read = CInt(outStr.Substring(10, 1))
@@ -326,7 +326,7 @@ Partial Public Class NineK
             param = CStr(isOn)
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             m_PasswordProtectOnOff.Read = CInt(outStr.Substring(10, 1))
@@ -363,7 +363,7 @@ Partial Public Class NineK
             cmd1 = "R"
             param = ""
             outStr = ""
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             ' The language is two decimal digits at offset 10, and a non-numeric reply returns -9
@@ -391,7 +391,7 @@ Partial Public Class NineK
             ' digits.
             param = CStr(Lang).PadLeft(2, "0"c)
             outStr = ""
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             m_Language = CInt(outStr.Substring(10, 2))
@@ -426,7 +426,7 @@ Partial Public Class NineK
             cmd1 = "R"
             param = ""
             outStr = ""
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             ' Only a reply digit of 1 means enabled, and any other digit gives False. A
@@ -453,7 +453,7 @@ Partial Public Class NineK
             ' IIf returns an Object, so CStr turns the boxed 1 or 0 into "1" or "0".
             param = CStr(IIf(enable, 1, 0))
             outStr = ""
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             m_EnableChinese = IIf(CDbl(outStr.Substring(10, 1)) = 1, True, False)
@@ -492,7 +492,7 @@ Partial Public Class NineK
             param = ""
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             m_DispSetting.Read = CInt(outStr.Substring(10, 1))
@@ -521,7 +521,7 @@ Partial Public Class NineK
             x = 1
             ' Same echo retry as SA: at most MaxRetry + 1 sends, then -5.
             Do
-                reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+                reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
                 If reInt <> 0 Then Return reInt
 
                 If param <> outStr.Substring(10, param.Length) Then
@@ -571,7 +571,7 @@ Partial Public Class NineK
             param = ""
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             ' Two single-digit flags, at offsets 10 and 12.
@@ -607,7 +607,7 @@ Partial Public Class NineK
             x = 1
             ' Sent once with no echo comparison. The flags come from the reply, bump first and cal
             ' second, matching the param order.
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             m_OI(0) = CShort(outStr.Substring(10, 1))
@@ -640,7 +640,7 @@ Partial Public Class NineK
             param = ""
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             ' The three settings are single digits at offsets 10, 12 and 14, in the same order as
@@ -671,7 +671,7 @@ Partial Public Class NineK
             param = CStr(isOn) + "," + CStr(fs) + "," + CStr(buzzer)
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             m_WB.LeakOnOff = CInt(outStr.Substring(10, 1))
@@ -703,7 +703,7 @@ Partial Public Class NineK
             param = ""
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             ' When the data position holds Chr(6) instead of a value, Read stays 0. Otherwise four
@@ -735,7 +735,7 @@ Partial Public Class NineK
 
             x = 1
             Do
-                reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+                reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
                 If reInt <> 0 Then Return reInt
 
                 If param <> outStr.Substring(10, param.Length) Then
@@ -775,7 +775,7 @@ Partial Public Class NineK
             param = ""
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             ' The reminder flag is one digit at offset 10.
@@ -804,7 +804,7 @@ Partial Public Class NineK
 
             x = 1
             Do
-                reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+                reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
                 If reInt <> 0 Then Return reInt
 
                 ' Same echo retry as SA, ending in -5 after MaxRetry + 1 mismatched replies.
@@ -843,7 +843,7 @@ Partial Public Class NineK
             param = ""
             outStr = ""
 
-            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+            reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
             If reInt <> 0 Then Return reInt
 
             ' Trim lets a space in the data position parse, but an empty result after Trim throws
@@ -873,7 +873,7 @@ Partial Public Class NineK
 
             x = 1
             Do
-                reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, Chr(4), outStr, 10, "02")
+                reInt = MakeCmdStrAndSendCmdStr(cmd, cmd1, param, EOT, outStr, 10, "02")
                 If reInt <> 0 Then Return reInt
 
                 ' Same echo retry as SA. Only the first character is cached afterwards, so a

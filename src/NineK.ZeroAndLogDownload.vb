@@ -12,7 +12,7 @@ Partial Public Class NineK
             Dim strCMD As String = "JZ"
             Dim strOPT As String = "R"
             Dim strDAT As String = "", strRet As String = ""
-            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
             If ResWORun <> 0 Then Return ResWORun
             m_KeySound.Read = strRet.Substring(10, 1)
             Return 0
@@ -33,7 +33,7 @@ Partial Public Class NineK
 
             Dim cnt As Integer = 1
             Do
-                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
                 If ResWORun <> 0 Then Return ResWORun
                 ' The device echoes the written value starting at reply offset 10, and a mismatch
                 ' resends. Because cnt starts at 1 and is checked after each send, MaxRetry = 3
@@ -66,7 +66,7 @@ Partial Public Class NineK
             Dim strCMD As String = "U7"
             Dim strOPT As String = "R"
             Dim strDAT As String = "", strRet As String = ""
-            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
             If ResWORun <> 0 Then Return ResWORun
             m_AnyTimeIrDA = strRet.Substring(10, 1)
             Return 0
@@ -84,7 +84,7 @@ Partial Public Class NineK
 
             Dim cnt As Integer = 1
             Do
-                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
                 If ResWORun <> 0 Then Return ResWORun
                 If strDAT = strRet.Substring(10, strDAT.Length) Then Exit Do
                 If cnt > g_Setting.MaxRetry Then Return -5
@@ -112,7 +112,7 @@ Partial Public Class NineK
             Dim strCMD As String = "V0"
             Dim strOPT As String = "R"
             Dim strDAT As String = Index, strRet As String = ""
-            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
             If ResWORun <> 0 Then Return ResWORun
             ' Index must lie within m_RadioRuleString, and an out-of-range index or a short reply
             ' returns -9. Offset 12 assumes a one-digit index and a comma before the text.
@@ -133,7 +133,7 @@ Partial Public Class NineK
             ' The rule text is padded to 30 characters to fill the fixed field read back at offset
             ' 12. Longer text is sent as is. This write has no echo check or retry.
             Dim strDAT As String = Index & "," & dat.PadRight(30, " "c), strRet As String = ""
-            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
             If ResWORun <> 0 Then Return ResWORun
             m_RadioRuleString(Index).Read = strRet.Substring(12, 30).Trim
             Return 0
@@ -159,7 +159,7 @@ Partial Public Class NineK
             Dim strCMD As String = "V1"
             Dim strOPT As String = "R"
             Dim strDAT As String = mk, strRet As String = ""
-            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
             If ResWORun <> 0 Then Return ResWORun
             ' The value sits at offset 12 because the reply echoes the index and a comma first, so
             ' "3,1" puts the state at offset 12. This holds only for a single-digit index.
@@ -180,7 +180,7 @@ Partial Public Class NineK
 
             Dim cnt As Integer = 1
             Do
-                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
                 If ResWORun <> 0 Then Return ResWORun
                 If strDAT = strRet.Substring(10, strDAT.Length) Then Exit Do
                 If cnt > g_Setting.MaxRetry Then Return -5
@@ -200,7 +200,7 @@ Partial Public Class NineK
             Dim strCMD As String = "SJ"
             Dim strOPT As String = "R"
             Dim strDAT As String = "", strRet As String = ""
-            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
             If ResWORun <> 0 Then Return ResWORun
             ' A non-numeric character leaves Read as Nothing, yet the call still returns 0.
             If IsNumericComma(strRet.Substring(10, 1)) Then m_AutoZero.Read = strRet.Substring(10, 1)
@@ -219,7 +219,7 @@ Partial Public Class NineK
 
             Dim cnt As Integer = 1
             Do
-                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
                 If ResWORun <> 0 Then Return ResWORun
                 If strDAT = strRet.Substring(10, strDAT.Length) Then Exit Do
                 If cnt > g_Setting.MaxRetry Then Return -5
@@ -240,7 +240,7 @@ Partial Public Class NineK
             Dim strCMD As String = "SG"
             Dim strOPT As String = "R"
             Dim strDAT As String = "", strRet As String = ""
-            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
             If ResWORun <> 0 Then Return ResWORun
             ' The single hex digit read back gets the "&H" prefix so a later numeric conversion
             ' parses it as hexadecimal. For example, "A" becomes "&HA", which is 10.
@@ -262,7 +262,7 @@ Partial Public Class NineK
 
             Dim cnt As Integer = 1
             Do
-                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
                 If ResWORun <> 0 Then Return ResWORun
                 If strDAT = strRet.Substring(10, strDAT.Length) Then Exit Do
                 If cnt > g_Setting.MaxRetry Then Return -5
@@ -292,7 +292,7 @@ Partial Public Class NineK
             Dim strCMD As String = "M9"
             Dim strOPT As String = "R"
             Dim strDAT As String = "", strRet As String = ""
-            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
             If ResWORun <> 0 Then Return ResWORun
 
             ' The same trailer trim applies here. Fields 0 and 1 come before the data, so the
@@ -324,7 +324,7 @@ Partial Public Class NineK
 
             Dim cnt As Integer = 1
             Do
-                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
                 If ResWORun <> 0 Then Return ResWORun
                 If strDAT = strRet.Substring(10, strDAT.Length) Then Exit Do
                 If cnt > g_Setting.MaxRetry Then Return -5
@@ -358,7 +358,7 @@ Partial Public Class NineK
             Dim strCMD As String = "FF"
             Dim strOPT As String = "R"
             Dim strDAT As String = "", strRet As String = ""
-            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
             If ResWORun <> 0 Then Return ResWORun
             m_FF.R = strRet.Substring(10, 1)
             Return 0
@@ -376,7 +376,7 @@ Partial Public Class NineK
 
             Dim cnt As Integer = 1
             Do
-                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+                ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
                 If ResWORun <> 0 Then Return ResWORun
                 If strDAT = strRet.Substring(10, strDAT.Length) Then Exit Do
                 If cnt > g_Setting.MaxRetry Then Return -5
@@ -402,7 +402,7 @@ Partial Public Class NineK
             Dim strCMD As String = "HB"
             Dim strOPT As String = "R"
             Dim strDAT As String = "", strRet As String = ""
-            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
             If ResWORun <> 0 Then Return ResWORun
             m_HB.Read = strRet.Substring(10, 1)
             Return 0
@@ -431,7 +431,7 @@ Partial Public Class NineK
             Dim strOPT As String = "R"
             Dim strDAT As String = "", strRet As String = ""
 
-            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
             If ResWORun <> 0 Then Return ResWORun
 
             ' A ChrW(6) where data should start means the device acknowledged without readings,
@@ -476,7 +476,7 @@ Partial Public Class NineK
             Dim strCMD As String = "CP"
             Dim strOPT As String = "R"
             Dim strDAT As String = "", strRet As String = ""
-            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+            ResWORun = MakeCmdStrAndSendCmdStr(strCMD, strOPT, strDAT, EOT, strRet, 10, "02")
             If ResWORun <> 0 Then Return ResWORun
 
             ' Four characters are taken from offset 10. An all-blank field leaves Read as Nothing
@@ -515,7 +515,7 @@ Partial Public Class NineK
             Dim strDAT As String = "", strRet As String = ""
             ' This sends the caller's command code with option "C". Any nonzero result, including
             ' a timeout, counts as not complete and is kept in m_Complete.Ret.
-            Dim ResWORun As Integer = MakeCmdStrAndSendCmdStr(cmd, strOPT, strDAT, ChrW(4), strRet, 10, "02")
+            Dim ResWORun As Integer = MakeCmdStrAndSendCmdStr(cmd, strOPT, strDAT, EOT, strRet, 10, "02")
             m_Complete.Ret = ResWORun
             If ResWORun = 0 Then
                 m_Complete.Complete = True

@@ -36,7 +36,7 @@ Partial Public Class Welretro
             ' In every reply handled in this class the value starts at offset 10. The cache below
             ' takes the device's reply rather than dat, so it holds what the device reports. This
             ' command has no echo check and no retry.
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             m_HCLongLife.Read = CInt(datRead.Substring(10, 1))
@@ -69,7 +69,7 @@ Partial Public Class Welretro
 
             ' send
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then
                 ' Only result -3 sets the cache to -1, so a caller can tell this outcome apart
                 ' from a real setting of 0. Any other failure leaves 0.
@@ -96,7 +96,7 @@ Partial Public Class Welretro
             Dim datWrite As String = CType(dat, String)
             Dim datRead As String = ""
 
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             ' The device's reply is cached without comparing it to dat.
@@ -132,7 +132,7 @@ Partial Public Class Welretro
 
             ' send
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             ' A non-digit at offset 10 makes CInt throw, giving -9 with the cache at 0.
@@ -152,7 +152,7 @@ Partial Public Class Welretro
             Dim datWrite As String = CType(dat, String)
             Dim datRead As String = ""
 
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             m_LELType.Read = CInt(datRead.Substring(10, 1))
@@ -194,7 +194,7 @@ Partial Public Class Welretro
             datRead = ""
 
             ' send
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             If IsNumericComma(datRead.Substring(10, 1)) Then
@@ -226,7 +226,7 @@ Partial Public Class Welretro
             Dim datWrite As String = CType(dat, String)
             Dim datRead As String = ""
 
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             m_SpanDisp.Read = CInt(datRead.Substring(10, 1))
@@ -254,7 +254,7 @@ Partial Public Class Welretro
 
             ' send
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             m_SpanDisp.Read = CInt(datRead.Substring(10, 1))
@@ -289,7 +289,7 @@ Partial Public Class Welretro
 
             ' send
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             ' Same offset-10 single digit as the other unit reads. A short reply gives -9.
@@ -309,7 +309,7 @@ Partial Public Class Welretro
             Dim datWrite As String = CType(dat, String)
             Dim datRead As String = ""
 
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             ' The reply digit is cached as sent back, with no comparison against dat and no retry.
@@ -340,7 +340,7 @@ Partial Public Class Welretro
 
             ' send
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             m_IRAir = CInt(datRead.Substring(10, 1))
@@ -359,7 +359,7 @@ Partial Public Class Welretro
             Dim datWrite As String = CType(dat, String)
             Dim datRead As String = ""
 
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             ' Stored as a plain Integer rather than a response structure, so a failure before this
@@ -391,7 +391,7 @@ Partial Public Class Welretro
 
             ' send
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             ' If the data position holds character code 6 instead of a digit, nothing is parsed,
@@ -416,7 +416,7 @@ Partial Public Class Welretro
             Dim iRet As Integer
             Dim i As Integer = 1
             Do
-                iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+                iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
                 If iRet <> 0 Then Return iRet
 
                 ' The device must echo exactly the written text starting at offset 10. The
@@ -465,7 +465,7 @@ Partial Public Class Welretro
 
             ' send
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             ' Only one hex digit is parsed, so the cached value is always 0 to 15.
@@ -488,7 +488,7 @@ Partial Public Class Welretro
             Dim datWrite As String = Hex(dat)
             Dim datRead As String = ""
 
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             m_TWA_A1H.Read = CInt("&H" & datRead.Substring(10, 1))
@@ -524,7 +524,7 @@ Partial Public Class Welretro
 
             ' send
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             ' A single hex digit, so "C" reads as 12.
@@ -547,7 +547,7 @@ Partial Public Class Welretro
             Dim datWrite As String = Hex(dat)
             Dim datRead As String = ""
 
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
             m_AlarmFunction.Read = CInt("&H" & datRead.Substring(10, 1))
         Catch ex As Exception
@@ -587,7 +587,7 @@ Partial Public Class Welretro
 
             ' send
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             ' The comma at offset 11 is skipped, and both fields must be single decimal digits.
@@ -616,7 +616,7 @@ Partial Public Class Welretro
             Dim i As Integer = 1
 
             Do
-                iRet = MakeCmdStrAndSendCmdStr(CMD, cmdType, datWrite, ChrW(4), datRead, 10, "02")
+                iRet = MakeCmdStrAndSendCmdStr(CMD, cmdType, datWrite, ControlChar.EOT, datRead, 10, "02")
                 If iRet <> 0 Then Return iRet
 
                 ' The whole "typ,moter" text, comma included, must echo back for the write to
@@ -657,7 +657,7 @@ Partial Public Class Welretro
 
             ' send
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             ' A failed read leaves 0, because the field was cleared before sending.
@@ -679,7 +679,7 @@ Partial Public Class Welretro
             Dim iRet As Integer
             Dim i As Integer = 1
             Do
-                iRet = MakeCmdStrAndSendCmdStr(CMD, cmdType, datWrite, ChrW(4), datRead, 10, "02")
+                iRet = MakeCmdStrAndSendCmdStr(CMD, cmdType, datWrite, ControlChar.EOT, datRead, 10, "02")
                 If iRet <> 0 Then Return iRet
 
                 ' Same retry rule as the other echoed writes: MaxRetry + 1 sends at most, then -5.
@@ -725,7 +725,7 @@ Partial Public Class Welretro
 
             ' send
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             m_SetConfirmationBeep(0) = CInt(datRead.Substring(10, 1))
@@ -751,7 +751,7 @@ Partial Public Class Welretro
             Dim iRet As Integer
             Dim i As Integer = 1
             Do
-                iRet = MakeCmdStrAndSendCmdStr(CMD, cmdType, datWrite, ChrW(4), datRead, 10, "02")
+                iRet = MakeCmdStrAndSendCmdStr(CMD, cmdType, datWrite, ControlChar.EOT, datRead, 10, "02")
                 If iRet <> 0 Then Return iRet
 
                 If datWrite = datRead.Substring(10, datWrite.Length) Then
@@ -796,7 +796,7 @@ Partial Public Class Welretro
 
             ' send
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
 
@@ -831,7 +831,7 @@ Partial Public Class Welretro
             Dim iRet As Integer
             Dim i As Integer = 1
             Do
-                iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+                iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
                 If iRet <> 0 Then Return iRet
 
                 ' All four padded characters must echo. An unpadded echo such as "1E" would not
@@ -874,7 +874,7 @@ Partial Public Class Welretro
 
             ' send
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
             If iRet <> 0 Then Return iRet
 
             ' Character code 6 here leaves the reminder cache at 0 while still returning 0.
@@ -898,7 +898,7 @@ Partial Public Class Welretro
             Dim iRet As Integer
             Dim i As Integer = 1
             Do
-                iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ChrW(4), datRead, 10, "02")
+                iRet = MakeCmdStrAndSendCmdStr(CMD, Typ, datWrite, ControlChar.EOT, datRead, 10, "02")
                 If iRet <> 0 Then Return iRet
 
                 If datWrite = datRead.Substring(10, datWrite.Length) Then

@@ -36,7 +36,7 @@ Partial Public Class Welretro
             ' starts at 1, so the command goes out at most MaxRetry + 1 times before -5; with
             ' MaxRetry 2 that is three sends.
             Do
-                ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ChrW(4), ReadData, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ControlChar.EOT, ReadData, 10, "02")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -93,7 +93,7 @@ Partial Public Class Welretro
             Func = FUNC_R
             WriteData = "0"
             ReadData = ""
-            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ChrW(4), ReadData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ControlChar.EOT, ReadData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -107,7 +107,7 @@ Partial Public Class Welretro
             ' A second request with selector "1" reads the upper limits. If it fails, the lower
             ' limits already read above stay updated.
             WriteData = "1"
-            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ChrW(4), ReadData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ControlChar.EOT, ReadData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -161,7 +161,7 @@ Partial Public Class Welretro
             writeData = ""
             readString = ""
             response = MakeCmdStrAndSendCmdStr(cmdName, dataFormat, writeData, _
-                                               ChrW(4), readString, 10, "02")
+                                               ControlChar.EOT, readString, 10, "02")
             If response <> 0 Then
                 Return response
             Else
@@ -204,7 +204,7 @@ Partial Public Class Welretro
 
             Do
                 Response = MakeCmdStrAndSendCmdStr(cmdName, dataFormat, writeData, _
-                                                       ChrW(4), ReadString, 10, "02")
+                                                       ControlChar.EOT, ReadString, 10, "02")
                 If Response <> 0 Then Return Response
                 ' The echo starts at offset 10; a reply shorter than 10 characters plus the
                 ' written text makes Substring throw, and the call returns -9.
@@ -243,7 +243,7 @@ Partial Public Class Welretro
             Func = FUNC_R
             WriteData = ""
             ReadData = ""
-            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ChrW(4), ReadData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ControlChar.EOT, ReadData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -293,7 +293,7 @@ Partial Public Class Welretro
             ReadData = ""
             cnt = 1
             Do
-                ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ChrW(4), ReadData, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ControlChar.EOT, ReadData, 10, "02")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -338,7 +338,7 @@ Partial Public Class Welretro
             writeData = ""
             readString = ""
             returnCode = MakeCmdStrAndSendCmdStr(cmdName, dataFormat, writeData, _
-                                                 ChrW(4), readString, 10, "02")
+                                                 ControlChar.EOT, readString, 10, "02")
             If returnCode <> 0 Then
                 Return returnCode
             End If
@@ -384,7 +384,7 @@ Partial Public Class Welretro
             ' This write is sent once with no echo comparison or retry. The reply is stored as the
             ' new settings.
             returnCode = MakeCmdStrAndSendCmdStr(cmdName, dataFormat, writeData, _
-                                                 ChrW(4), readString, 10, "02")
+                                                 ControlChar.EOT, readString, 10, "02")
             If returnCode <> 0 Then
                 Return returnCode
             End If
@@ -414,7 +414,7 @@ Partial Public Class Welretro
             Func = FUNC_R
             WriteData = ""
             ReadData = ""
-            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ChrW(4), ReadData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ControlChar.EOT, ReadData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -464,7 +464,7 @@ Partial Public Class Welretro
             writeData = ""
             readString = ""
             response = MakeCmdStrAndSendCmdStr(cmdName, writeDataFormat, writeData, _
-                                               ChrW(4), readString, 10, "02")
+                                               ControlChar.EOT, readString, 10, "02")
 
             If response <> 0 Then
                 Return response
@@ -498,7 +498,7 @@ Partial Public Class Welretro
             Func = FUNC_R
             WriteData = ""
             ReadData = ""
-            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ChrW(4), ReadData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ControlChar.EOT, ReadData, 10, "02")
             ' When the request fails, bump history is filled from the last calibration history and
             ' the function still returns 0, so callers cannot tell the two cases apart from the
             ' return code.
@@ -552,7 +552,7 @@ Partial Public Class Welretro
             writeData = ""
             readString = ""
             response = MakeCmdStrAndSendCmdStr(cmdName, writeDataFormat, writeData, _
-                                               ChrW(4), readString, 10, "02")
+                                               ControlChar.EOT, readString, 10, "02")
 
             If response <> 0 Then
                 Return response
@@ -599,7 +599,7 @@ Partial Public Class Welretro
             writeData = ""
             readString = ""
             response = MakeCmdStrAndSendCmdStr(cmdName, writeDataFormat, writeData, _
-                                               ChrW(4), readString, 10, "02")
+                                               ControlChar.EOT, readString, 10, "02")
 
             If response <> 0 Then
                 Return response
@@ -646,7 +646,7 @@ Partial Public Class Welretro
 
             Do
                 Response = MakeCmdStrAndSendCmdStr(cmdName, dataFormat, writeData, _
-                                                       ChrW(4), ReadString, 10, "02")
+                                                       ControlChar.EOT, ReadString, 10, "02")
                 If Response <> 0 Then Return Response
                 If writeData = ReadString.Substring(10, writeData.Length) Then Exit Do
                 If cnt > g_Setting.MaxRetry Then
@@ -684,7 +684,7 @@ Partial Public Class Welretro
             Dim Func As String = FUNC_R
             WriteData = ""
             ReadData = ""
-            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ChrW(4), ReadData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ControlChar.EOT, ReadData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -723,7 +723,7 @@ Partial Public Class Welretro
             Dim Func As String = FUNC_W
             WriteData = ""
             ReadData = ""
-            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ChrW(4), ReadData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ControlChar.EOT, ReadData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -754,7 +754,7 @@ Partial Public Class Welretro
             Dim Func As String = FUNC_C
             WriteData = ""
             ReadData = ""
-            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ChrW(4), ReadData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ControlChar.EOT, ReadData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -822,7 +822,7 @@ Partial Public Class Welretro
             ' so only the serial number is sent.
             WriteData = WriteData & Delimita & prevStr
             ReadData = ""
-            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ChrW(4), ReadData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ControlChar.EOT, ReadData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If

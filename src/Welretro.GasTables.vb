@@ -36,7 +36,7 @@ Partial Public Class Welretro
 
             ' The reply lists the table number selected for each sensor. LIData must already
             ' be filled by GasTable, since names, scales and units are looked up from it.
-            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, Chr(4), retStr, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, ControlChar.EOT, retStr, 10, "02")
             If ret <> 0 Then Return ret
 
             For i As Integer = 1 To Me.SensorCmdCount
@@ -122,7 +122,7 @@ Partial Public Class Welretro
             dataStr = Hex(Gas).PadLeft(2, "0") & "," & Hex(Index).PadLeft(2, "0")
             retStr = ""
 
-            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, Chr(4), retStr, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, ControlChar.EOT, retStr, 10, "02")
             If ret <> 0 Then Return ret
 
             dsp = Split(retStr.Substring(10), ",")
@@ -305,7 +305,7 @@ Partial Public Class Welretro
             retStr = ""
 
             'コマンドを送信する
-            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, Chr(4), retStr, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, ControlChar.EOT, retStr, 10, "02")
             If ret <> 0 Then Return ret
 
             ' The value is one hex digit at character 13, so it lies between 0 and 15.
@@ -345,7 +345,7 @@ Partial Public Class Welretro
             retStr = ""
 
             'コマンドを送信する
-            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, Chr(4), retStr, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, ControlChar.EOT, retStr, 10, "02")
             If ret <> 0 Then Return ret
 
             'データ設定      
@@ -374,7 +374,7 @@ Partial Public Class Welretro
             retStr = ""
 
             'コマンドを送信する
-            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, Chr(4), retStr, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, ControlChar.EOT, retStr, 10, "02")
             ' On success the number stored is the one the device echoes back, not dat, so it
             ' reflects what the device accepted.
             If ret <> 0 Then Return ret
@@ -410,7 +410,7 @@ Partial Public Class Welretro
             retStr = ""
 
             'コマンドを送信する
-            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, Chr(4), retStr, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, ControlChar.EOT, retStr, 10, "02")
             If ret <> 0 Then Return ret
 
             setLSData(retStr)
@@ -437,7 +437,7 @@ Partial Public Class Welretro
             retStr = ""
 
             'コマンドを送信する
-            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, Chr(4), retStr, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, ControlChar.EOT, retStr, 10, "02")
             If ret <> 0 Then Return ret
             ' The reply to a write is parsed like a read, so LSData holds the settings as the
             ' device reports them after the write.
@@ -608,7 +608,7 @@ Partial Public Class Welretro
             retStr = ""
 
             'コマンドを送信する
-            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, Chr(4), retStr, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, ControlChar.EOT, retStr, 10, "02")
             If ret <> 0 Then Return ret
 
             setB4Data(retStr)
@@ -635,7 +635,7 @@ Partial Public Class Welretro
             retStr = ""
 
             'コマンドを送信する
-            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, Chr(4), retStr, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, ControlChar.EOT, retStr, 10, "02")
             If ret <> 0 Then Return ret
             ' The write reply is parsed like a read, so B4data holds the values the device
             ' reports after the write.
@@ -702,7 +702,7 @@ Partial Public Class Welretro
             retStr = ""
 
             'コマンドを送信する
-            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, Chr(4), retStr, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, ControlChar.EOT, retStr, 10, "02")
             If ret <> 0 Then Return ret
 
             'データ設定      
@@ -729,7 +729,7 @@ Partial Public Class Welretro
             retStr = ""
 
             'コマンドを送信する
-            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, Chr(4), retStr, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, ControlChar.EOT, retStr, 10, "02")
             ' As with the H/C table, the stored curve number is the device's echo, not No.
             If ret <> 0 Then Return ret
 
@@ -771,7 +771,7 @@ Partial Public Class Welretro
             retStr = ""
 
             'コマンドを送信する
-            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, Chr(4), retStr, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(CmdStr, ResponseStr, dataStr, ControlChar.EOT, retStr, 10, "02")
             If ret <> 0 Then Return ret
 
             Idm = retStr.Substring(10, 1)

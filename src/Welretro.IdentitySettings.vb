@@ -17,7 +17,7 @@ Partial Public Class Welretro
             Dim communicationMode As String = "C"
             Dim paramCmd As String = ""
             Dim result As String = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -55,7 +55,7 @@ Partial Public Class Welretro
             Dim communicationMode As String = "R"
             Dim paramCmd As String = ""
             Dim result As String = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -132,7 +132,7 @@ Partial Public Class Welretro
             Dim communicationMode As String = "R"
             Dim paramCmd As String = ""
             Dim result As String = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -173,7 +173,7 @@ Partial Public Class Welretro
 
             ' コマンド発行
             Do
-                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -218,7 +218,7 @@ Partial Public Class Welretro
             Dim communicationMode As String = "R"
             Dim paramCmd As String = ""
             Dim result As String = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -256,7 +256,7 @@ Partial Public Class Welretro
 
             ' コマンド発行
             Do
-                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -294,7 +294,7 @@ Partial Public Class Welretro
             Dim communicationMode As String = "R"
             Dim paramCmd As String = ""
             Dim result As String = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -324,7 +324,7 @@ Partial Public Class Welretro
 
             ' コマンド発行
             Do
-                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -372,7 +372,7 @@ Partial Public Class Welretro
             Dim communicationMode As String = "R"
             Dim paramCmd As String = ""
             Dim result As String = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -401,7 +401,7 @@ Partial Public Class Welretro
             ' コマンド発行
             For i As Integer = 0 To 127
                 paramCmd = Hex(i).PadLeft(2, "0"c)
-                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -431,7 +431,7 @@ Partial Public Class Welretro
             Dim result As String = ""
 
             ' コマンド発行
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -470,7 +470,7 @@ Partial Public Class Welretro
                 ' MaxRetry+1 attempts.
                 retryCount = 1
                 Do
-                    ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+                    ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
                     If ret <> 0 Then
                         Return ret
                     End If
@@ -505,7 +505,7 @@ Partial Public Class Welretro
 
             ' コマンド発行
             paramCmd = "**" + "," + user.PadRight(16, " "c)
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -537,7 +537,7 @@ Partial Public Class Welretro
                 paramCmd = Hex(i).PadLeft(2, "0"c)
                 ' result is reset before each slot here, but UserIDRead does not do this.
                 result = ""
-                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -563,7 +563,7 @@ Partial Public Class Welretro
             Dim result As String = ""
 
             ' コマンド発行
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -598,7 +598,7 @@ Partial Public Class Welretro
                 paramCmd = Hex(i).PadLeft(2, "0"c) + "," + lst(i).PadRight(16)
                 retryCount = 1
                 Do
-                    ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+                    ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
                     If ret <> 0 Then
                         Return ret
                     End If
@@ -633,7 +633,7 @@ Partial Public Class Welretro
 
             ' This is sent once with no echo comparison or retry, unlike the list form.
             paramCmd = "**" + "," + Station.PadRight(16, " "c)
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -662,7 +662,7 @@ Partial Public Class Welretro
             Dim communicationMode As String = "R"
             Dim paramCmd As String = ""
             Dim result As String = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -688,7 +688,7 @@ Partial Public Class Welretro
             Dim result As String = ""
 
             paramCmd = speno.PadRight(10, " "c)
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -715,7 +715,7 @@ Partial Public Class Welretro
             Dim communicationMode As String = "R"
             Dim paramCmd As String = ""
             Dim result As String = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -750,7 +750,7 @@ Partial Public Class Welretro
             ' コマンド発行
             paramCmd = CStr(language)
             Do
-                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -798,7 +798,7 @@ Partial Public Class Welretro
             Dim communicationMode As String = "R"
             Dim paramCmd As String = ""
             Dim result As String = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -860,7 +860,7 @@ Partial Public Class Welretro
             Dim communicationMode As String = "R"
             Dim paramCmd As String = ""
             Dim result As String = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -893,7 +893,7 @@ Partial Public Class Welretro
 
             ' コマンド発行
             Do
-                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -940,7 +940,7 @@ Partial Public Class Welretro
             Dim communicationMode As String = "R"
             Dim paramCmd As String = ""
             Dim result As String = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ChrW(4), result, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, communicationMode, paramCmd, ControlChar.EOT, result, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If

@@ -32,7 +32,7 @@ Partial Public Class Welretro
             Dim retVal As Integer
 
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             ' Transport errors are passed through unchanged; -9 is reserved for exceptions such as
             ' a reply too short for Substring.
             If retVal <> 0 Then Return retVal
@@ -59,7 +59,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
 
             'ROM番号値をセット
@@ -88,7 +88,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             'ROM番号値をセット
             m_IRRomNumber.Read = retStrRead.Substring(10, 5).Trim
@@ -115,7 +115,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             'ROM番号値をセット
             m_BLERomNumber.Read = retStrRead.Substring(10, 8).Trim
@@ -138,7 +138,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             ' A Chr(6) in the first payload position replaces the checksum, so "----" is stored
             ' instead of four characters.
@@ -171,7 +171,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             If retStrRead.Substring(10, 1) <> Chr(6) Then
                 m_IRSUMValue.Read = retStrRead.Substring(10, 4)
@@ -195,7 +195,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
 
             ret = 0
@@ -449,7 +449,7 @@ Partial Public Class Welretro
                 Threading.Thread.Sleep(10)
                 Application.DoEvents()
             Loop
-            retVal = SendStrReceiveBin(strCommand, strFunction, strPara, Chr(4), _
+            retVal = SendStrReceiveBin(strCommand, strFunction, strPara, ControlChar.EOT, _
                                       CvtBuf, IRDA_GETN + 14)
             If retVal <> 0 Then
                 debugCommanIn("ret= " & CStr(retVal))
@@ -560,7 +560,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             If retStrRead.Substring(10, 1) = Chr(6) Then
                 m_DataLogClear.Complete = True
@@ -582,7 +582,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
 
             ret = 0
@@ -602,7 +602,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             ret = 0
         Catch ex As Exception
@@ -621,7 +621,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
 
             ret = 0
@@ -641,7 +641,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
 
             ret = 0
@@ -666,7 +666,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             ' CInt throws on a non-digit reply, which ends as -9 with m_EN unchanged.
             m_EN.Read = CInt(retStrRead.Substring(10, 1))
@@ -687,7 +687,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             m_EN.Read = CInt(retStrRead.Substring(10, 1))
             ret = 0
@@ -712,7 +712,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             m_WakeUpDate = retStrRead.Substring(10, 10)
             ret = 0
@@ -732,7 +732,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             m_WakeUpDate = retStrRead.Substring(10, 10)
             ret = 0
@@ -757,7 +757,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             ' The reply is two hex digits, e.g. "1F" gives 31.
             m_Onetouch = CInt("&H" & retStrRead.Substring(10, 2))
@@ -779,7 +779,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             m_Onetouch = CInt("&H" & retStrRead.Substring(10, 2))
             ret = 0
@@ -800,7 +800,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             ' Only a Chr(6) acknowledgement counts as accepted; any other first character leaves
             ' Write False.
@@ -841,7 +841,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             ret = 0
         Catch ex As Exception
@@ -861,7 +861,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             ' The result is the single digit at offset 10; a non-digit throws and returns -9.
             m_N2CalResult = CInt(retStrRead.Substring(10, 1))
@@ -884,7 +884,7 @@ Partial Public Class Welretro
             Dim retStrRead As String = ""
             Dim retVal As Integer
             '情報のリード
-            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, Chr(4), retStrRead, 10, "02")
+            retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
             ' Only the digit 1 enables calibration; any other digit leaves it False and sets
             ' m_IRAir to 1.
