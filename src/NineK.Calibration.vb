@@ -302,9 +302,9 @@ Partial Public Class NineK
         If IsNumeric(data) Then
             Str2Single = CSng(CSng(data) * (0.1 ^ Point))
         ElseIf data = enumGasEventNODATAStr Then
-            Str2Single = -10253
+            Str2Single = enumGasEventNODATA
         ElseIf data = enumGasEventIMPOSSIBLEStr Then
-            Str2Single = -10254
+            Str2Single = enumGasEventIMPOSSIBLE
         End If
 
     End Function
@@ -316,9 +316,9 @@ Partial Public Class NineK
     ''' </summary>
     Public Function Single2Str(ByVal data As Single, ByVal Point As Integer) As String
 
-        If data = -10253 Then
+        If data = enumGasEventNODATA Then
             Single2Str = enumGasEventNODATAStr
-        ElseIf data = -10254 Then
+        ElseIf data = enumGasEventIMPOSSIBLE Then
             Single2Str = enumGasEventIMPOSSIBLEStr
         Else
             Single2Str = CStr(CInt(data / (0.1 ^ Point))).PadLeft(8)

@@ -1269,7 +1269,7 @@ Partial Public Class NineK
                 If strGasEvent = enumGasEventNODATAStr Then
                     ' A field of eight asterisks is stored as -10253.0F instead of being
                     ' passed to CSngComma.
-                    m_BumpResult.Read.result(ch - 1) = -10253.0F
+                    m_BumpResult.Read.result(ch - 1) = enumGasEventNODATA
                 Else
                     m_BumpResult.Read.result(ch - 1) = CSngComma(responseData.Substring(15 + (ch - 1) * 18, 8))         'GasEvent
                 End If
@@ -1277,7 +1277,7 @@ Partial Public Class NineK
 
                 strGasEvent = responseData.Substring(24 + (ch - 1) * 18, 8)         'GasEvent  
                 If strGasEvent = enumGasEventNODATAStr Then
-                    m_BumpResult.Read.test(ch - 1) = -10253.0F
+                    m_BumpResult.Read.test(ch - 1) = enumGasEventNODATA
                 Else
                     m_BumpResult.Read.test(ch - 1) = CSngComma(responseData.Substring(24 + (ch - 1) * 18, 8))
                 End If

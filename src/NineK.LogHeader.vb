@@ -92,9 +92,9 @@ Partial Public Class NineK
 			' negative flags. Any other pair goes through code2ppm and is divided by 10 to the
 			' point count.
 			If vData(st + 16) = &HDD And vData(st + 17) = &HDD Then
-				tmpGasLists(Idx).Warning = -10253
+				tmpGasLists(Idx).Warning = enumGasEventNODATA
 			ElseIf vData(st + 16) = &HFE And vData(st + 17) = &HFE Then
-				tmpGasLists(Idx).Warning = -10254 'sPosErr
+				tmpGasLists(Idx).Warning = enumGasEventIMPOSSIBLE 'sPosErr
 			ElseIf vData(st + 16) = &HFF And vData(st + 17) = &HFF Then
 				tmpGasLists(Idx).Warning = -101 'sNoAvail
 			Else
@@ -102,9 +102,9 @@ Partial Public Class NineK
 				tmpGasLists(Idx).Warning = CSng(tmpVal / (10 ^ tmpGasLists(Idx).Points))
 			End If
 			If vData(st + 18) = &HDD And vData(st + 19) = &HDD Then
-				tmpGasLists(Idx).Alarm = -10253
+				tmpGasLists(Idx).Alarm = enumGasEventNODATA
 			ElseIf vData(st + 18) = &HFE And vData(st + 19) = &HFE Then
-				tmpGasLists(Idx).Alarm = -10254 'sPosErr
+				tmpGasLists(Idx).Alarm = enumGasEventIMPOSSIBLE 'sPosErr
 			ElseIf vData(st + 18) = &HFF And vData(st + 19) = &HFF Then
 				tmpGasLists(Idx).Alarm = -101 'sNoAvail
 			Else
@@ -113,9 +113,9 @@ Partial Public Class NineK
 			End If
 			
 			If vData(st + 20) = &HDD And vData(st + 21) = &HDD Then
-				tmpGasLists(Idx).Stel = -10253
+				tmpGasLists(Idx).Stel = enumGasEventNODATA
 			ElseIf vData(st + 20) = &HFE And vData(st + 21) = &HFE Then
-				tmpGasLists(Idx).Stel = -10254 'sPosErr
+				tmpGasLists(Idx).Stel = enumGasEventIMPOSSIBLE 'sPosErr
 			ElseIf vData(st + 20) = &HFF And vData(st + 21) = &HFF Then
 				tmpGasLists(Idx).Stel = -101 'sNoAvail
 			Else
@@ -123,9 +123,9 @@ Partial Public Class NineK
 				tmpGasLists(Idx).Stel = CSng(tmpVal / (10 ^ tmpGasLists(Idx).Points))
 			End If
 			If vData(st + 22) = &HDD And vData(st + 23) = &HDD Then
-				tmpGasLists(Idx).Twa = -10253
+				tmpGasLists(Idx).Twa = enumGasEventNODATA
 			ElseIf vData(st + 22) = &HFE And vData(st + 23) = &HFE Then
-				tmpGasLists(Idx).Twa = -10254 'sPosErr
+				tmpGasLists(Idx).Twa = enumGasEventIMPOSSIBLE 'sPosErr
 			ElseIf vData(st + 22) = &HFF And vData(st + 23) = &HFF Then
 				tmpGasLists(Idx).Twa = -101 'sNoAvail
 			Else
@@ -136,7 +136,7 @@ Partial Public Class NineK
 			' Ratio is read only for %LEL gases; every other unit gets -10253 whatever the bytes
 			' hold.
 			If vData(st + 24) = &HDD And vData(st + 25) = &HDD OrElse tmpGasLists(Idx).Units <> "%LEL" Then
-				tmpGasLists(Idx).Ratio = -10253
+				tmpGasLists(Idx).Ratio = enumGasEventNODATA
 
 			Else
 				tmpVal = g_ClsOther.code2ppm(CDbl(vData(st + 24)) * 256 + vData(st + 25))
@@ -145,9 +145,9 @@ Partial Public Class NineK
 			
 			
 			If vData(st + 26) = &HDD And vData(st + 27) = &HDD Then
-				tmpGasLists(Idx).AlarmH = -10253
+				tmpGasLists(Idx).AlarmH = enumGasEventNODATA
 			ElseIf vData(st + 26) = &HFE And vData(st + 27) = &HFE Then
-				tmpGasLists(Idx).AlarmH = -10254 'sPosErr
+				tmpGasLists(Idx).AlarmH = enumGasEventIMPOSSIBLE 'sPosErr
 			ElseIf vData(st + 26) = &HFF And vData(st + 27) = &HFF Then
 				tmpGasLists(Idx).AlarmH = -101 'sNoAvail
 			Else
@@ -166,37 +166,37 @@ Partial Public Class NineK
 			If Not (vData(st) = &HDD And vData(st + 1) = &HDD) Then
 				tmpGasBase.LEL_lo = CInt(vData(st)) * 256 + vData(st + 1)
 			Else
-				tmpGasBase.LEL_lo = -10253
+				tmpGasBase.LEL_lo = enumGasEventNODATA
 			End If
 			st += 2
 			If Not (vData(st) = &HDD And vData(st + 1) = &HDD) Then
 				tmpGasBase.LEL_hi = CInt(vData(st)) * 256 + vData(st + 1)
 			Else
-				tmpGasBase.LEL_hi = -10253
+				tmpGasBase.LEL_hi = enumGasEventNODATA
 			End If
 			st += 2
 			If Not (vData(st) = &HDD And vData(st + 1) = &HDD) Then
 				tmpGasBase.ppm_lo = CInt(vData(st)) * 256 + vData(st + 1)
 			Else
-				tmpGasBase.ppm_lo = -10253
+				tmpGasBase.ppm_lo = enumGasEventNODATA
 			End If
 			st += 2
 			If Not (vData(st) = &HDD And vData(st + 1) = &HDD) Then
 				tmpGasBase.ppm_hi = CInt(vData(st)) * 256 + vData(st + 1)
 			Else
-				tmpGasBase.ppm_hi = -10253
+				tmpGasBase.ppm_hi = enumGasEventNODATA
 			End If
 			st += 2
 			If Not (vData(st) = &HDD And vData(st + 1) = &HDD) Then
 				tmpGasBase.vol_lo = CInt(vData(st)) * 256 + vData(st + 1)
 			Else
-				tmpGasBase.vol_lo = -10253
+				tmpGasBase.vol_lo = enumGasEventNODATA
 			End If
 			st += 2
 			If Not (vData(st) = &HDD And vData(st + 1) = &HDD) Then
 				tmpGasBase.vol_hi = CInt(vData(st)) * 256 + vData(st + 1)
 			Else
-				tmpGasBase.vol_hi = -10253
+				tmpGasBase.vol_hi = enumGasEventNODATA
 			End If
 			st += 2
 		End If
@@ -280,15 +280,15 @@ Partial Public Class NineK
 			GasLists(4).Units = "°C"
 			GasLists(4).FullScale = CSng(70)
 			GasLists(4).Digit = CSng(0.1)
-			GasLists(4).Warning = -10253
-			GasLists(4).Alarm = -10253
-			GasLists(4).Stel = -10253
-			GasLists(4).Twa = -10253
-			GasLists(4).AlarmH = -10253
+			GasLists(4).Warning = enumGasEventNODATA
+			GasLists(4).Alarm = enumGasEventNODATA
+			GasLists(4).Stel = enumGasEventNODATA
+			GasLists(4).Twa = enumGasEventNODATA
+			GasLists(4).AlarmH = enumGasEventNODATA
 			GasLists(4).Enabled = True
-			GasLists(4).Avr = -10253
-			GasLists(4).Max = -10253
-			GasLists(4).Min = -10253
+			GasLists(4).Avr = enumGasEventNODATA
+			GasLists(4).Max = enumGasEventNODATA
+			GasLists(4).Min = enumGasEventNODATA
 		End If
 		
 		Return True

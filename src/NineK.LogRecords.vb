@@ -67,8 +67,8 @@ Partial Public Class NineK
 
             GasLists(x).Digit = (vData(st + 13) * 256 + vData(st + 14)) / 10 ^ GasLists(x).Points
             Select Case True
-                Case vData(st + 16) = &HDD And vData(st + 17) = &HDD : GasLists(x).Warning = -10253
-                Case vData(st + 16) = &HFE And vData(st + 17) = &HFE : GasLists(x).Warning = -10254
+                Case vData(st + 16) = &HDD And vData(st + 17) = &HDD : GasLists(x).Warning = enumGasEventNODATA
+                Case vData(st + 16) = &HFE And vData(st + 17) = &HFE : GasLists(x).Warning = enumGasEventIMPOSSIBLE
                 Case vData(st + 16) = &HFF And vData(st + 17) = &HFF : GasLists(x).Warning = -101
                 Case Else
                     y = g_ClsOther.code2ppm((vData(st + 16) * 256 + vData(st + 17)))
@@ -76,8 +76,8 @@ Partial Public Class NineK
             End Select
 
             Select Case True
-                Case vData(st + 18) = &HDD And vData(st + 19) = &HDD : GasLists(x).Alarm = -10253
-                Case vData(st + 18) = &HFE And vData(st + 19) = &HFE : GasLists(x).Alarm = -10254
+                Case vData(st + 18) = &HDD And vData(st + 19) = &HDD : GasLists(x).Alarm = enumGasEventNODATA
+                Case vData(st + 18) = &HFE And vData(st + 19) = &HFE : GasLists(x).Alarm = enumGasEventIMPOSSIBLE
                 Case vData(st + 18) = &HFF And vData(st + 19) = &HFF : GasLists(x).Alarm = -101
                 Case Else
                     y = g_ClsOther.code2ppm((vData(st + 18) * 256 + vData(st + 19)))
@@ -85,8 +85,8 @@ Partial Public Class NineK
             End Select
 
             Select Case True
-                Case vData(st + 20) = &HDD And vData(st + 21) = &HDD : GasLists(x).Stel = -10253
-                Case vData(st + 20) = &HFE And vData(st + 21) = &HFE : GasLists(x).Stel = -10254
+                Case vData(st + 20) = &HDD And vData(st + 21) = &HDD : GasLists(x).Stel = enumGasEventNODATA
+                Case vData(st + 20) = &HFE And vData(st + 21) = &HFE : GasLists(x).Stel = enumGasEventIMPOSSIBLE
                 Case vData(st + 20) = &HFF And vData(st + 21) = &HFF : GasLists(x).Stel = -101
                 Case Else
                     y = g_ClsOther.code2ppm((vData(st + 20) * 256 + vData(st + 21)))
@@ -94,8 +94,8 @@ Partial Public Class NineK
             End Select
 
             Select Case True
-                Case vData(st + 22) = &HDD And vData(st + 23) = &HDD : GasLists(x).Twa = -10253
-                Case vData(st + 22) = &HFE And vData(st + 23) = &HFE : GasLists(x).Twa = -10254
+                Case vData(st + 22) = &HDD And vData(st + 23) = &HDD : GasLists(x).Twa = enumGasEventNODATA
+                Case vData(st + 22) = &HFE And vData(st + 23) = &HFE : GasLists(x).Twa = enumGasEventIMPOSSIBLE
                 Case vData(st + 22) = &HFF And vData(st + 23) = &HFF : GasLists(x).Twa = -101
                 Case Else
                     y = g_ClsOther.code2ppm((vData(st + 22) * 256 + vData(st + 23)))
@@ -107,12 +107,12 @@ Partial Public Class NineK
                 y = g_ClsOther.code2ppm((vData(st + 24) * 256 + vData(st + 25)))
                 GasLists(x).Ratio = (y / (10 ^ GasLists(x).Points))
             Else
-                GasLists(x).Ratio = -10253
+                GasLists(x).Ratio = enumGasEventNODATA
             End If
 
             Select Case True
-                Case vData(st + 26) = &HDD And vData(st + 27) = &HDD : GasLists(x).AlarmH = -10253
-                Case vData(st + 26) = &HFE And vData(st + 27) = &HFE : GasLists(x).AlarmH = -10254
+                Case vData(st + 26) = &HDD And vData(st + 27) = &HDD : GasLists(x).AlarmH = enumGasEventNODATA
+                Case vData(st + 26) = &HFE And vData(st + 27) = &HFE : GasLists(x).AlarmH = enumGasEventIMPOSSIBLE
                 Case vData(st + 26) = &HFF And vData(st + 27) = &HFF : GasLists(x).AlarmH = -101
                 Case Else
                     y = g_ClsOther.code2ppm((vData(st + 26) * 256 + vData(st + 27)))
@@ -130,42 +130,42 @@ Partial Public Class NineK
             If Not (vData(st) = &HDD And vData(st + 1) = &HDD) Then
                 GasBase.LEL_lo = (vData(st) * 256 + vData(st + 1))
             Else
-                GasBase.LEL_lo = -10253
+                GasBase.LEL_lo = enumGasEventNODATA
             End If
 
             st = st + 2
             If Not (vData(st) = &HDD And vData(st + 1) = &HDD) Then
                 GasBase.LEL_hi = (vData(st) * 256 + vData(st + 1))
             Else
-                GasBase.LEL_hi = -10253
+                GasBase.LEL_hi = enumGasEventNODATA
             End If
 
             st = st + 2
             If Not (vData(st) = &HDD And vData(st + 1) = &HDD) Then
                 GasBase.ppm_lo = (vData(st) * 256 + vData(st + 1))
             Else
-                GasBase.ppm_lo = -10253
+                GasBase.ppm_lo = enumGasEventNODATA
             End If
 
             st = st + 2
             If Not (vData(st) = &HDD And vData(st + 1) = &HDD) Then
                 GasBase.ppm_hi = (vData(st) * 256 + vData(st + 1))
             Else
-                GasBase.ppm_hi = -10253
+                GasBase.ppm_hi = enumGasEventNODATA
             End If
 
             st = st + 2
             If Not (vData(st) = &HDD And vData(st + 1) = &HDD) Then
                 GasBase.vol_lo = (vData(st) * 256 + vData(st + 1))
             Else
-                GasBase.vol_lo = -10253
+                GasBase.vol_lo = enumGasEventNODATA
             End If
 
             st = st + 2
             If Not (vData(st) = &HDD And vData(st + 1) = &HDD) Then
                 GasBase.vol_hi = (vData(st) * 256 + vData(st + 1))
             Else
-                GasBase.vol_hi = -10253
+                GasBase.vol_hi = enumGasEventNODATA
             End If
 
             st = st + 2
@@ -257,15 +257,15 @@ Partial Public Class NineK
                 .Units = "°C"
                 .FullScale = 70.0
                 .Digit = 0.1
-                .Warning = -10253
-                .Alarm = -10253
-                .Stel = -10253
-                .Twa = -10253
-                .AlarmH = -10253
+                .Warning = enumGasEventNODATA
+                .Alarm = enumGasEventNODATA
+                .Stel = enumGasEventNODATA
+                .Twa = enumGasEventNODATA
+                .AlarmH = enumGasEventNODATA
                 .Enabled = True
-                .Avr = -10253
-                .Max = -10253
-                .Min = -10253
+                .Avr = enumGasEventNODATA
+                .Max = enumGasEventNODATA
+                .Min = enumGasEventNODATA
             End With
 
 
@@ -382,8 +382,8 @@ L1:
             '.Avrは応答結果平均
             With GasLists(y)
                 Select Case True
-                    Case vData(st + 1) = &HDD And vData(st + 2) = &HDD : .Avr = -10253
-                    Case vData(st + 1) = &HFE And vData(st + 2) = &HFE : .Avr = -10254
+                    Case vData(st + 1) = &HDD And vData(st + 2) = &HDD : .Avr = enumGasEventNODATA
+                    Case vData(st + 1) = &HFE And vData(st + 2) = &HFE : .Avr = enumGasEventIMPOSSIBLE
                     Case vData(st + 1) = &HFF And vData(st + 2) = &HFF : .Avr = -101
                     Case Else
                         Dim wVal As Integer
@@ -402,8 +402,8 @@ L1:
 
                 Select Case True       'MaxValue
 
-                    Case vData(st + 3) = &HDD And vData(st + 4) = &HDD : .Max = -10253
-                    Case vData(st + 3) = &HFE And vData(st + 4) = &HFE : .Max = -10254
+                    Case vData(st + 3) = &HDD And vData(st + 4) = &HDD : .Max = enumGasEventNODATA
+                    Case vData(st + 3) = &HFE And vData(st + 4) = &HFE : .Max = enumGasEventIMPOSSIBLE
                     Case vData(st + 3) = &HFF And vData(st + 4) = &HFF : .Max = -101
                     Case Else
                         Dim wVal As Integer
@@ -424,8 +424,8 @@ L1:
                 End If
 
                 Select Case True         'MinValue
-                    Case vData(st + 11) = &HDD And vData(st + 12) = &HDD : .Min = -10253
-                    Case vData(st + 11) = &HFE And vData(st + 12) = &HFE : .Min = -10254
+                    Case vData(st + 11) = &HDD And vData(st + 12) = &HDD : .Min = enumGasEventNODATA
+                    Case vData(st + 11) = &HFE And vData(st + 12) = &HFE : .Min = enumGasEventIMPOSSIBLE
                     Case vData(st + 11) = &HFF And vData(st + 12) = &HFF : .Min = -101
 
                     Case Else

@@ -275,9 +275,9 @@ Partial Public Class NineK
 
                 If vData(st + 1) = &HFE And vData(st + 2) = &HFE Then
                     If GasBase.Sampling = SamplingType.enumBump Then
-                        GasDataHist(SensorNumber, mCount).After = -10254
+                        GasDataHist(SensorNumber, mCount).After = enumGasEventIMPOSSIBLE
                     Else
-                        GasDataHist(SensorNumber, mCount).Before = -10254
+                        GasDataHist(SensorNumber, mCount).Before = enumGasEventIMPOSSIBLE
                     End If
                 Else
                     After = g_ClsOther.code2ppm(CInt(CLng(vData(st + 1)) * 256 + CLng(vData(st + 2))))
@@ -300,9 +300,9 @@ Partial Public Class NineK
 
                 If vData(st + 3) = &HFE And vData(st + 4) = &HFE Then
                     If GasBase.Sampling = SamplingType.enumBump Then
-                        GasDataHist(SensorNumber, mCount).Before = -10254
+                        GasDataHist(SensorNumber, mCount).Before = enumGasEventIMPOSSIBLE
                     Else
-                        GasDataHist(SensorNumber, mCount).After = -10254
+                        GasDataHist(SensorNumber, mCount).After = enumGasEventIMPOSSIBLE
                     End If
                 Else
                     Before = g_ClsOther.code2ppm(CInt(CLng(vData(st + 3)) * 256 + CLng(vData(st + 4))))
