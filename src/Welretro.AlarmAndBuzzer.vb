@@ -396,7 +396,7 @@ Partial Public Class Welretro
 
             ' If the data position holds character code 6 instead of a digit, nothing is parsed,
             ' the method still returns 0, and the cache stays at 0.
-            If datRead.Substring(10, 1) <> ChrW(6) Then
+            If datRead.Substring(10, 1) <> ControlChar.ACK Then
                 m_AlarmPattern.Read = CInt(datRead.Substring(10, 1))
             End If
         Catch ex As Exception
@@ -802,7 +802,7 @@ Partial Public Class Welretro
 
             ' Character code 6 at the data position means no interval is parsed, and the cache
             ' stays at 0. Otherwise four hex characters are read, for example "001E" gives 30.
-            If datRead.Substring(10, 1) <> ChrW(6) Then
+            If datRead.Substring(10, 1) <> ControlChar.ACK Then
                 m_CalibrationInterval.Read = CInt("&H" & datRead.Substring(10, 4))
 
             End If
@@ -878,7 +878,7 @@ Partial Public Class Welretro
             If iRet <> 0 Then Return iRet
 
             ' Character code 6 here leaves the reminder cache at 0 while still returning 0.
-            If datRead.Substring(10, 1) <> ChrW(6) Then
+            If datRead.Substring(10, 1) <> ControlChar.ACK Then
                 m_CalibrationReminder.Read = CInt(datRead.Substring(10, 1))
             End If
         Catch ex As Exception

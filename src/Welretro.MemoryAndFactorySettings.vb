@@ -142,7 +142,7 @@ Partial Public Class Welretro
             If retVal <> 0 Then Return retVal
             ' A Chr(6) in the first payload position replaces the checksum, so "----" is stored
             ' instead of four characters.
-            If retStrRead.Substring(10, 1) <> Chr(6) Then
+            If retStrRead.Substring(10, 1) <> ControlChar.ACK Then
                 m_SUMValue.Read = retStrRead.Substring(10, 4)
             Else
                 m_SUMValue.Read = "----"
@@ -173,7 +173,7 @@ Partial Public Class Welretro
             '情報のリード
             retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
-            If retStrRead.Substring(10, 1) <> Chr(6) Then
+            If retStrRead.Substring(10, 1) <> ControlChar.ACK Then
                 m_IRSUMValue.Read = retStrRead.Substring(10, 4)
             Else
                 m_IRSUMValue.Read = "----"
@@ -562,7 +562,7 @@ Partial Public Class Welretro
             '情報のリード
             retVal = MakeCmdStrAndSendCmdStr(strCommand, strFunction, strPara, ControlChar.EOT, retStrRead, 10, "02")
             If retVal <> 0 Then Return retVal
-            If retStrRead.Substring(10, 1) = Chr(6) Then
+            If retStrRead.Substring(10, 1) = ControlChar.ACK Then
                 m_DataLogClear.Complete = True
             End If
             ret = 0
@@ -804,7 +804,7 @@ Partial Public Class Welretro
             If retVal <> 0 Then Return retVal
             ' Only a Chr(6) acknowledgement counts as accepted; any other first character leaves
             ' Write False.
-            If retStrRead.Substring(10, 1) = Chr(6) Then
+            If retStrRead.Substring(10, 1) = ControlChar.ACK Then
                 m_PowerOff.Write = True
             Else
                 m_PowerOff.Write = False
