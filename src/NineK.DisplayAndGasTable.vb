@@ -26,7 +26,7 @@ Partial Public Class NineK
 
                 ' -101 means there is no reading. Eight asterisks fill the same 8-character width
                 ' as a formatted value, so the field positions stay fixed.
-                If GasDataHist(i, 0).Before = -101 Then
+                If GasDataHist(i, 0).Before = IGNORE_DATA Then
                     sDataSendAll &= sDataSend & "*".PadRight(8, "*")
                 Else
                     strPv = g_ClsOther.GasValueAtFormatSendPoint(True, GasDataHist(i, 0).Before, m_Point.Read.Point(i), 8)
@@ -40,7 +40,7 @@ Partial Public Class NineK
                 ' preceded by one.
                 sDataSend = ","
 
-                If GasDataHist(i, 0).After = -101 Then
+                If GasDataHist(i, 0).After = IGNORE_DATA Then
                     sDataSendAll &= sDataSend & "*".PadRight(8, "*")
                 Else
                     strPv = g_ClsOther.GasValueAtFormatSendPoint(True, GasDataHist(i, 0).After, m_Point.Read.Point(i), 8)

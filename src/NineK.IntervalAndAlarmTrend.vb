@@ -418,13 +418,13 @@ Partial Public Class NineK
             'set not available as NA
             If b = 0 Then
                 ' Points of -101 marks the reading as not available, and it is stored as -101.
-                If GasLists(Shiftbit).Points <> -101 Then
+                If GasLists(Shiftbit).Points <> IGNORE_DATA Then
                     t = g_ClsOther.code2ppm(vData(j) * &H100 + vData(j + 1))
                     ' Worked example: code2ppm gives 1234, Points 1 and the sign bit is set, so V
                     ' = 1234 / 10 * -1 = -123.4.
                     V = t / 10 ^ GasLists(Shiftbit).Points * tValue(Shiftbit)
                 Else
-                    V = -101
+                    V = IGNORE_DATA
                 End If
             Else
                 ' A nonzero isConcentration result is stored as the value itself in place of a

@@ -96,7 +96,7 @@ Partial Public Class NineK
 			ElseIf vData(st + 16) = &HFE And vData(st + 17) = &HFE Then
 				tmpGasLists(Idx).Warning = enumGasEventIMPOSSIBLE 'sPosErr
 			ElseIf vData(st + 16) = &HFF And vData(st + 17) = &HFF Then
-				tmpGasLists(Idx).Warning = -101 'sNoAvail
+				tmpGasLists(Idx).Warning = IGNORE_DATA 'sNoAvail
 			Else
 				tmpVal = g_ClsOther.code2ppm(CDbl(vData(st + 16)) * 256 + vData(st + 17))
 				tmpGasLists(Idx).Warning = CSng(tmpVal / (10 ^ tmpGasLists(Idx).Points))
@@ -106,7 +106,7 @@ Partial Public Class NineK
 			ElseIf vData(st + 18) = &HFE And vData(st + 19) = &HFE Then
 				tmpGasLists(Idx).Alarm = enumGasEventIMPOSSIBLE 'sPosErr
 			ElseIf vData(st + 18) = &HFF And vData(st + 19) = &HFF Then
-				tmpGasLists(Idx).Alarm = -101 'sNoAvail
+				tmpGasLists(Idx).Alarm = IGNORE_DATA 'sNoAvail
 			Else
 				tmpVal = g_ClsOther.code2ppm(CDbl(vData(st + 18)) * 256 + vData(st + 19))
 				tmpGasLists(Idx).Alarm = CSng(tmpVal / (10 ^ tmpGasLists(Idx).Points))
@@ -117,7 +117,7 @@ Partial Public Class NineK
 			ElseIf vData(st + 20) = &HFE And vData(st + 21) = &HFE Then
 				tmpGasLists(Idx).Stel = enumGasEventIMPOSSIBLE 'sPosErr
 			ElseIf vData(st + 20) = &HFF And vData(st + 21) = &HFF Then
-				tmpGasLists(Idx).Stel = -101 'sNoAvail
+				tmpGasLists(Idx).Stel = IGNORE_DATA 'sNoAvail
 			Else
 				tmpVal = g_ClsOther.code2ppm(CDbl(vData(st + 20)) * 256 + vData(st + 21))
 				tmpGasLists(Idx).Stel = CSng(tmpVal / (10 ^ tmpGasLists(Idx).Points))
@@ -127,7 +127,7 @@ Partial Public Class NineK
 			ElseIf vData(st + 22) = &HFE And vData(st + 23) = &HFE Then
 				tmpGasLists(Idx).Twa = enumGasEventIMPOSSIBLE 'sPosErr
 			ElseIf vData(st + 22) = &HFF And vData(st + 23) = &HFF Then
-				tmpGasLists(Idx).Twa = -101 'sNoAvail
+				tmpGasLists(Idx).Twa = IGNORE_DATA 'sNoAvail
 			Else
 				tmpVal = g_ClsOther.code2ppm(CDbl(vData(st + 22)) * 256 + vData(st + 23))
 				tmpGasLists(Idx).Twa = CSng(tmpVal / (10 ^ tmpGasLists(Idx).Points))
@@ -149,7 +149,7 @@ Partial Public Class NineK
 			ElseIf vData(st + 26) = &HFE And vData(st + 27) = &HFE Then
 				tmpGasLists(Idx).AlarmH = enumGasEventIMPOSSIBLE 'sPosErr
 			ElseIf vData(st + 26) = &HFF And vData(st + 27) = &HFF Then
-				tmpGasLists(Idx).AlarmH = -101 'sNoAvail
+				tmpGasLists(Idx).AlarmH = IGNORE_DATA 'sNoAvail
 			Else
 				tmpVal = g_ClsOther.code2ppm(CDbl(vData(st + 26)) * 256 + vData(st + 27))
 				tmpGasLists(Idx).AlarmH = CSng(tmpVal / (10 ^ tmpGasLists(Idx).Points))

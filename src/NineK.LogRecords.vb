@@ -69,7 +69,7 @@ Partial Public Class NineK
             Select Case True
                 Case vData(st + 16) = &HDD And vData(st + 17) = &HDD : GasLists(x).Warning = enumGasEventNODATA
                 Case vData(st + 16) = &HFE And vData(st + 17) = &HFE : GasLists(x).Warning = enumGasEventIMPOSSIBLE
-                Case vData(st + 16) = &HFF And vData(st + 17) = &HFF : GasLists(x).Warning = -101
+                Case vData(st + 16) = &HFF And vData(st + 17) = &HFF : GasLists(x).Warning = IGNORE_DATA
                 Case Else
                     y = g_ClsOther.code2ppm((vData(st + 16) * 256 + vData(st + 17)))
                     GasLists(x).Warning = (y / (10 ^ GasLists(x).Points))
@@ -78,7 +78,7 @@ Partial Public Class NineK
             Select Case True
                 Case vData(st + 18) = &HDD And vData(st + 19) = &HDD : GasLists(x).Alarm = enumGasEventNODATA
                 Case vData(st + 18) = &HFE And vData(st + 19) = &HFE : GasLists(x).Alarm = enumGasEventIMPOSSIBLE
-                Case vData(st + 18) = &HFF And vData(st + 19) = &HFF : GasLists(x).Alarm = -101
+                Case vData(st + 18) = &HFF And vData(st + 19) = &HFF : GasLists(x).Alarm = IGNORE_DATA
                 Case Else
                     y = g_ClsOther.code2ppm((vData(st + 18) * 256 + vData(st + 19)))
                     GasLists(x).Alarm = (y / (10 ^ GasLists(x).Points))
@@ -87,7 +87,7 @@ Partial Public Class NineK
             Select Case True
                 Case vData(st + 20) = &HDD And vData(st + 21) = &HDD : GasLists(x).Stel = enumGasEventNODATA
                 Case vData(st + 20) = &HFE And vData(st + 21) = &HFE : GasLists(x).Stel = enumGasEventIMPOSSIBLE
-                Case vData(st + 20) = &HFF And vData(st + 21) = &HFF : GasLists(x).Stel = -101
+                Case vData(st + 20) = &HFF And vData(st + 21) = &HFF : GasLists(x).Stel = IGNORE_DATA
                 Case Else
                     y = g_ClsOther.code2ppm((vData(st + 20) * 256 + vData(st + 21)))
                     GasLists(x).Stel = (y / (10 ^ GasLists(x).Points))
@@ -96,7 +96,7 @@ Partial Public Class NineK
             Select Case True
                 Case vData(st + 22) = &HDD And vData(st + 23) = &HDD : GasLists(x).Twa = enumGasEventNODATA
                 Case vData(st + 22) = &HFE And vData(st + 23) = &HFE : GasLists(x).Twa = enumGasEventIMPOSSIBLE
-                Case vData(st + 22) = &HFF And vData(st + 23) = &HFF : GasLists(x).Twa = -101
+                Case vData(st + 22) = &HFF And vData(st + 23) = &HFF : GasLists(x).Twa = IGNORE_DATA
                 Case Else
                     y = g_ClsOther.code2ppm((vData(st + 22) * 256 + vData(st + 23)))
                     GasLists(x).Twa = (y / (10 ^ GasLists(x).Points))
@@ -113,7 +113,7 @@ Partial Public Class NineK
             Select Case True
                 Case vData(st + 26) = &HDD And vData(st + 27) = &HDD : GasLists(x).AlarmH = enumGasEventNODATA
                 Case vData(st + 26) = &HFE And vData(st + 27) = &HFE : GasLists(x).AlarmH = enumGasEventIMPOSSIBLE
-                Case vData(st + 26) = &HFF And vData(st + 27) = &HFF : GasLists(x).AlarmH = -101
+                Case vData(st + 26) = &HFF And vData(st + 27) = &HFF : GasLists(x).AlarmH = IGNORE_DATA
                 Case Else
                     y = g_ClsOther.code2ppm((vData(st + 26) * 256 + vData(st + 27)))
                     GasLists(x).AlarmH = (y / (10 ^ GasLists(x).Points))
@@ -384,7 +384,7 @@ L1:
                 Select Case True
                     Case vData(st + 1) = &HDD And vData(st + 2) = &HDD : .Avr = enumGasEventNODATA
                     Case vData(st + 1) = &HFE And vData(st + 2) = &HFE : .Avr = enumGasEventIMPOSSIBLE
-                    Case vData(st + 1) = &HFF And vData(st + 2) = &HFF : .Avr = -101
+                    Case vData(st + 1) = &HFF And vData(st + 2) = &HFF : .Avr = IGNORE_DATA
                     Case Else
                         Dim wVal As Integer
                         wVal = g_ClsOther.code2ppm((vData(st + 1) * 256) + vData(st + 2))
@@ -404,7 +404,7 @@ L1:
 
                     Case vData(st + 3) = &HDD And vData(st + 4) = &HDD : .Max = enumGasEventNODATA
                     Case vData(st + 3) = &HFE And vData(st + 4) = &HFE : .Max = enumGasEventIMPOSSIBLE
-                    Case vData(st + 3) = &HFF And vData(st + 4) = &HFF : .Max = -101
+                    Case vData(st + 3) = &HFF And vData(st + 4) = &HFF : .Max = IGNORE_DATA
                     Case Else
                         Dim wVal As Integer
                         wVal = g_ClsOther.code2ppm(vData(st + 3) * 256 + vData(st + 4))
@@ -426,7 +426,7 @@ L1:
                 Select Case True         'MinValue
                     Case vData(st + 11) = &HDD And vData(st + 12) = &HDD : .Min = enumGasEventNODATA
                     Case vData(st + 11) = &HFE And vData(st + 12) = &HFE : .Min = enumGasEventIMPOSSIBLE
-                    Case vData(st + 11) = &HFF And vData(st + 12) = &HFF : .Min = -101
+                    Case vData(st + 11) = &HFF And vData(st + 12) = &HFF : .Min = IGNORE_DATA
 
                     Case Else
                         Dim wVal As Integer

@@ -165,7 +165,7 @@ Partial Public Class NineK
 
                     GetHeader(fData, cNo, 2)
 
-                    If GasBase.Dates = #1/1/1900# OrElse tmpGasBase.Dates = GasBase.Dates Then
+                    If GasBase.Dates = DEFAULT_DATE OrElse tmpGasBase.Dates = GasBase.Dates Then
                         uptoSp = False
                     Else
                         uptoSp = True
