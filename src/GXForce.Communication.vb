@@ -245,7 +245,7 @@ Partial Public Class GXForce
         Dim returnValue As Integer
         Dim str As String
 
-        cmdStr = ChrW(2) & addr & chnl & cmd & "," & subcmd & "," & data & ChrW(3)
+        cmdStr = STX & addr & chnl & cmd & "," & subcmd & "," & data & ETX
         cmdStr = cmdStr & CalculateSum(cmdStr) & endStr
 
         For cntr = 1 To g_Setting.MaxRetry
@@ -262,14 +262,14 @@ Partial Public Class GXForce
             End If
             If returnValue = 0 Then
                 If retStr.Length < 10 Then returnValue = -4
-                If retStr.Substring(0, 1) <> ChrW(2) Then returnValue = -4
+                If retStr.Substring(0, 1) <> STX Then returnValue = -4
                 If retStr.Substring(0, 8) <> cmdStr.Substring(0, 8) Then returnValue = -4
             End If
             If returnValue = 0 Then
                 If Not ChechSum(retStr) Then returnValue = -2
             End If
             If returnValue = 0 Then
-                If retStr.Substring(chkPos, 1) = ChrW(21) Then
+                If retStr.Substring(chkPos, 1) = NAK Then
                     If cmd = "LI" And subcmd = "R" Then
                         returnValue = -6
                     Else
@@ -288,10 +288,10 @@ Partial Public Class GXForce
             ' A checksum error or another negative code sends NAK in place of the data next time;
             ' timeouts, NAK replies and header errors resend the frame unchanged.
             If returnValue < 0 And returnValue <> -1 And returnValue <> -3 And returnValue <> -4 Then
-                cmdStr = ChrW(2) & addr & chnl & cmd & "," & subcmd & "," & ChrW(21) & ChrW(3)
+                cmdStr = STX & addr & chnl & cmd & "," & subcmd & "," & NAK & ETX
                 cmdStr = cmdStr & CalculateSum(cmdStr) & endStr
             Else
-                cmdStr = ChrW(2) & addr & chnl & cmd & "," & subcmd & "," & data & ChrW(3)
+                cmdStr = STX & addr & chnl & cmd & "," & subcmd & "," & data & ETX
                 cmdStr = cmdStr & CalculateSum(cmdStr) & endStr
             End If
         Next
@@ -326,7 +326,7 @@ Partial Public Class GXForce
         Dim returnValue As Integer
         Dim str As String
 
-        cmdStr = ChrW(2) & addr & chnl & cmd & "," & subcmd & "," & data & ChrW(3)
+        cmdStr = STX & addr & chnl & cmd & "," & subcmd & "," & data & ETX
         cmdStr = cmdStr & CalculateSum(cmdStr) & endStr
 
         For cntr = 1 To g_Setting.MaxRetry
@@ -374,7 +374,7 @@ Partial Public Class GXForce
     ''' characters before the one-character terminator.
     ''' </summary>
     Private Function ChechSum(ByVal cmdStr As String) As Boolean
-        Dim chkstr As String = cmdStr.Substring(0, InStr(cmdStr, ChrW(3)))
+        Dim chkstr As String = cmdStr.Substring(0, InStr(cmdStr, ETX))
         Dim buff As String = cmdStr.Substring(cmdStr.Length - 3, 2)
         Return CalculateSum(chkstr) = buff
     End Function

@@ -475,7 +475,7 @@ Partial Public Class NineK
             ' comma + subcmd + comma. A NAK there gives -3, or -6 for LP G. SUB gives -5 and FF
             ' gives -6.
             If errStatus = 0 Then
-                If retStr.Substring(chkPos, 1) = Chr(&H15) Then
+                If retStr.Substring(chkPos, 1) = NAK Then
                     If cmd = "LP" And subcmd = "G" Then
                         ' These hex literals are Integer bit patterns: &HFFFFFFFA is -6,
                         ' &HFFFFFFFB is -5, &HFFFFFFFC is -4 and &HFFFFFFFD is -3.
@@ -506,7 +506,7 @@ Partial Public Class NineK
             ' except -1, -3 and -4 resend the command with NAK in place of the data. Timeouts, NAK
             ' replies, header errors and positive codes resend the original frame.
             If Not ((errStatus >= 0) OrElse (errStatus = -1)) And (errStatus <> &HFFFFFFFD) And (errStatus <> &HFFFFFFFC) Then
-                cmdstr = STX & ID & chnl & cmd & "," & subcmd & "," & Chr(&H15) & ETX
+                cmdstr = STX & ID & chnl & cmd & "," & subcmd & "," & NAK & ETX
                 cmdstr = cmdstr & CalculateSum(cmdstr) & endStr
             Else
                 cmdstr = STX & ID & chnl & cmd & "," & subcmd & "," & data & ETX

@@ -148,7 +148,7 @@ Start:
 
             Return 0
         Catch ex As Exception
-            g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & ChrW(13) & ChrW(10) & ex.StackTrace)
+            g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
             logOleDB.RollbackSubTrans()
             Return -9
         Finally
@@ -328,7 +328,7 @@ Start:
 
             Return 0
         Catch ex As Exception
-            g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & ChrW(13) & ChrW(10) & ex.StackTrace)
+            g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
             logOleDB.RollbackSubTrans()
             Return -9
         Finally
