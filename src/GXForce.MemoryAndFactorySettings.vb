@@ -16,10 +16,10 @@ Partial Public Class GXForce
             Dim status As String = "R"
             Dim sendData As String = ""
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 ReadGasTableVer = ret
                 Exit Function
@@ -48,10 +48,10 @@ Partial Public Class GXForce
             Dim status As String = "R"
             Dim sendData As String = ""
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 SUMValueRead = ret
                 Exit Function
@@ -94,10 +94,10 @@ Partial Public Class GXForce
             Dim status As String = "R"
             Dim sendData As String = ""
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 SUBSUMValueRead = ret
                 Exit Function
@@ -139,10 +139,10 @@ Partial Public Class GXForce
             Dim status As String = "R"
             Dim sendData As String = ""
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 ReadGasTableSUM = ret
                 Exit Function
@@ -169,10 +169,10 @@ Partial Public Class GXForce
             Dim status As String = "W"
             Dim sendData As String = ""
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 EEPROMWrite = ret
                 Exit Function
@@ -528,10 +528,10 @@ Partial Public Class GXForce
             Dim status As String = "W"
             Dim sendData As String = ""
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 DataLogClearExec = ret
                 Exit Function
@@ -566,10 +566,10 @@ Partial Public Class GXForce
             Dim status As String = "R"
             Dim sendData As String = ""
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 RecoveryFactorySettings = ret
                 Exit Function
@@ -591,10 +591,10 @@ Partial Public Class GXForce
             Dim status As String = "W"
             Dim sendData As String = ""
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 SaveFactorySettings = ret
                 Exit Function
@@ -622,10 +622,10 @@ Partial Public Class GXForce
             Dim status As String = "R"
             Dim sendData As String = ""
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 RecoveryAlarmSettings = ret
                 Exit Function
@@ -647,10 +647,10 @@ Partial Public Class GXForce
             Dim status As String = "W"
             Dim sendData As String = ""
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 SaveAlarmSettings = ret
                 Exit Function
@@ -682,10 +682,10 @@ Partial Public Class GXForce
             Dim status As String = "R"
             Dim sendData As String = ""
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 ENRead = ret
                 Exit Function
@@ -715,10 +715,10 @@ Partial Public Class GXForce
             ' key-lock value.
             Dim sendData As String = CStr(dat)
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 ENWrite = ret
                 Exit Function
@@ -750,10 +750,10 @@ Partial Public Class GXForce
             Dim status As String = "W"
             Dim sendData As String = ""
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 PowerOffWrite = ret
                 Exit Function
@@ -796,8 +796,8 @@ Partial Public Class GXForce
             Dim status As String = "W"
             Dim sendData As String
             Dim retData As String = ""
-            Dim waitnak As Integer = 10
-            Dim stx As String = "02"
+            Dim chkPos As Integer = 10
+            Dim chnl As String = "02"
 
             ' The layout is the serial number padded to 20, a comma, and the threshold
             ' right-aligned in 2 characters, for example "ABC" + 17 spaces + ", 5". One
@@ -831,7 +831,7 @@ Partial Public Class GXForce
             Next
             sendData = sendData & comma & sendGasStr
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, waitnak, stx)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
             If ret <> 0 Then
                 BumpExec = ret
                 Exit Function
