@@ -19,7 +19,7 @@ Partial Public Class GXForce
             Dim chkPos As Integer = 10
             Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 ReadGasTableVer = ret
                 Exit Function
@@ -51,7 +51,7 @@ Partial Public Class GXForce
             Dim chkPos As Integer = 10
             Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 SUMValueRead = ret
                 Exit Function
@@ -97,7 +97,7 @@ Partial Public Class GXForce
             Dim chkPos As Integer = 10
             Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 SUBSUMValueRead = ret
                 Exit Function
@@ -142,7 +142,7 @@ Partial Public Class GXForce
             Dim chkPos As Integer = 10
             Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 ReadGasTableSUM = ret
                 Exit Function
@@ -172,7 +172,7 @@ Partial Public Class GXForce
             Dim chkPos As Integer = 10
             Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 EEPROMWrite = ret
                 Exit Function
@@ -433,7 +433,7 @@ Partial Public Class GXForce
                 Application.DoEvents()
             Loop
 
-            ret = SendStrReceiveBin(cmd, status, ptr, "" & EOT & "", GetBinData, IRDA_GETN + 19)
+            ret = SendStrReceiveBin(cmd, status, ptr, EOT, GetBinData, IRDA_GETN + 19)
             If ret <> 0 Then
                 debugCommanIn("ret= " & CStr(ret))
                 ' A failed transfer checks the cradle connection and returns False. The caller
@@ -531,7 +531,7 @@ Partial Public Class GXForce
             Dim chkPos As Integer = 10
             Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 DataLogClearExec = ret
                 Exit Function
@@ -569,7 +569,7 @@ Partial Public Class GXForce
             Dim chkPos As Integer = 10
             Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 RecoveryFactorySettings = ret
                 Exit Function
@@ -594,7 +594,7 @@ Partial Public Class GXForce
             Dim chkPos As Integer = 10
             Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 SaveFactorySettings = ret
                 Exit Function
@@ -625,7 +625,7 @@ Partial Public Class GXForce
             Dim chkPos As Integer = 10
             Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 RecoveryAlarmSettings = ret
                 Exit Function
@@ -650,7 +650,7 @@ Partial Public Class GXForce
             Dim chkPos As Integer = 10
             Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 SaveAlarmSettings = ret
                 Exit Function
@@ -685,7 +685,7 @@ Partial Public Class GXForce
             Dim chkPos As Integer = 10
             Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 ENRead = ret
                 Exit Function
@@ -718,7 +718,7 @@ Partial Public Class GXForce
             Dim chkPos As Integer = 10
             Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 ENWrite = ret
                 Exit Function
@@ -753,7 +753,7 @@ Partial Public Class GXForce
             Dim chkPos As Integer = 10
             Dim chnl As String = "02"
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 PowerOffWrite = ret
                 Exit Function
@@ -831,7 +831,7 @@ Partial Public Class GXForce
             Next
             sendData = sendData & comma & sendGasStr
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, "" & EOT & "", retData, chkPos, chnl)
+            ret = MakeCmdStrAndSendCmdStr(cmd, status, sendData, EOT, retData, chkPos, chnl)
             If ret <> 0 Then
                 BumpExec = ret
                 Exit Function
