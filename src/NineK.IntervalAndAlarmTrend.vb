@@ -391,7 +391,7 @@ Partial Public Class NineK
     Public Function SetAlarmData(ByVal vData() As Byte, ByRef st As Int64, ByVal logOleDB As DockingE2.General.OleDbCon, ByVal Tfno As Int32, ByVal Apnt As Int32) As Boolean
         Dim V As Single
         Dim Xt As Int32
-        Dim Shiftbit As Int32
+        Dim gasIndex As Int32
         Dim aa As Integer, Gas As Integer, i As Integer, j As Integer
         Dim tValue(4) As Integer
         Dim t As Int64
@@ -399,7 +399,7 @@ Partial Public Class NineK
         Dim tDate As DateTime
 
         Xt = vData(st + 1)
-        Shiftbit = 0
+        gasIndex = 0
         For i = 0 To 4
             ' Bit i of the byte at record offset 12 sets gas i's sign: set gives -1, clear gives
             ' +1.
@@ -409,7 +409,7 @@ Partial Public Class NineK
         ' Five big-endian 2-byte readings follow the 2 leading bytes, one per gas, in GasLists
         ' order.
         For j = st To st + 5 * 2 - 1 Step 2
-            TimeCount(Shiftbit) = TimeCount(Shiftbit) + 1
+            TimeCount(gasIndex) = TimeCount(gasIndex) + 1
             ' tDate does not depend on the gas, so all five readings of a record share one
             ' timestamp.
             tDate = DateAdd("s", Apnt * GasBase.Interval, GasBase.Dates)
@@ -418,11 +418,11 @@ Partial Public Class NineK
             'set not available as NA
             If b = 0 Then
                 ' Points of -101 marks the reading as not available, and it is stored as -101.
-                If GasLists(Shiftbit).Points <> IGNORE_DATA Then
+                If GasLists(gasIndex).Points <> IGNORE_DATA Then
                     t = g_ClsOther.code2ppm(vData(j) * &H100 + vData(j + 1))
                     ' Worked example: code2ppm gives 1234, Points 1 and the sign bit is set, so V
                     ' = 1234 / 10 * -1 = -123.4.
-                    V = t / 10 ^ GasLists(Shiftbit).Points * tValue(Shiftbit)
+                    V = t / 10 ^ GasLists(gasIndex).Points * tValue(gasIndex)
                 Else
                     V = IGNORE_DATA
                 End If
@@ -431,8 +431,8 @@ Partial Public Class NineK
                 ' reading.
                 V = b
             End If
-            PutData(TimeCount(Shiftbit), Tfno, Shiftbit + 1, V, tDate)
-            Shiftbit = Shiftbit + 1
+            PutData(TimeCount(gasIndex), Tfno, gasIndex + 1, V, tDate)
+            gasIndex = gasIndex + 1
         Next j
         ' Each record uses 16 bytes in all (2 + 14), so the caller's st lands on the next record.
         st = st + 14

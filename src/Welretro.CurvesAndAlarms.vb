@@ -204,7 +204,7 @@ Partial Public Class Welretro
     Public Overrides Function FirstAlarmWrite(ByVal sensorValue() As Single) As Integer
         Dim cmdName As String
         Dim cmdParam As String
-        Dim Responvalue As String
+        Dim delimiter As String
         Dim i, resultCode As Integer
         Dim recvPacket As String
         Dim cmdType As String
@@ -218,14 +218,14 @@ Partial Public Class Welretro
             cmdType = "W"
 
             cmdParam = ""
-            Responvalue = ""
+            delimiter = ""
 
             For i = 0 To SensorCmdCount - 1
                 ' Each value is formatted 8 characters wide and joined by commas, so 4 sensors
                 ' give 4*8+3 = 35 characters. This is the same layout the reply uses.
                 value = g_ClsOther.GasValueAtFormatSendPoint(True, sensorValue(i), m_Point.Read.Point(i), 8)
-                cmdParam = cmdParam & Responvalue & value
-                Responvalue = ","
+                cmdParam = cmdParam & delimiter & value
+                delimiter = ","
             Next
 
             recvPacket = ""
@@ -306,7 +306,7 @@ Partial Public Class Welretro
     Public Overrides Function SecondAlarmWrite(ByVal sensorValue() As Single) As Integer
         Dim cmdName As String
         Dim cmdParam As String
-        Dim Responvalue As String
+        Dim delimiter As String
         Dim i, resultCode As Integer
         Dim recvPacket As String
         Dim cmdType As String
@@ -321,12 +321,12 @@ Partial Public Class Welretro
             cmdType = "W"
 
             cmdParam = ""
-            Responvalue = ""
+            delimiter = ""
 
             For i = 0 To SensorCmdCount - 1
                 value = g_ClsOther.GasValueAtFormatSendPoint(True, sensorValue(i), m_Point.Read.Point(i), 8)
-                cmdParam = cmdParam & Responvalue & value
-                Responvalue = ","
+                cmdParam = cmdParam & delimiter & value
+                delimiter = ","
             Next
             recvPacket = ""
 
@@ -403,7 +403,7 @@ Partial Public Class Welretro
     Public Function ThirdAlarmWrite(ByVal sensorValue() As Single) As Integer
         Dim cmdName As String
         Dim cmdParam As String
-        Dim Responvalue As String
+        Dim delimiter As String
         Dim i, resultCode As Integer
         Dim recvPacket As String
         Dim cmdType As String
@@ -417,12 +417,12 @@ Partial Public Class Welretro
             cmdType = "W"
 
             cmdParam = ""
-            Responvalue = ""
+            delimiter = ""
 
             For i = 0 To SensorCmdCount - 1
                 value = g_ClsOther.GasValueAtFormatSendPoint(True, sensorValue(i), m_Point.Read.Point(i), 8)
-                cmdParam = cmdParam & Responvalue & value
-                Responvalue = ","
+                cmdParam = cmdParam & delimiter & value
+                delimiter = ","
             Next
 
             recvPacket = ""
@@ -494,7 +494,7 @@ Partial Public Class Welretro
     Public Overrides Function STELAlarmWrite(ByVal sensorValue() As Single) As Integer
         Dim cmdName As String
         Dim cmdParam As String
-        Dim Responvalue As String
+        Dim delimiter As String
         Dim i, resultCode As Integer
         Dim recvPacket As String
         Dim cmdType As String
@@ -508,12 +508,12 @@ Partial Public Class Welretro
             cmdType = "W"
 
             cmdParam = ""
-            Responvalue = ""
+            delimiter = ""
 
             For i = 0 To SensorCmdCount - 1
                 value = g_ClsOther.GasValueAtFormatSendPoint(True, sensorValue(i), m_Point.Read.Point(i), 8)
-                cmdParam = cmdParam & Responvalue & value
-                Responvalue = ","
+                cmdParam = cmdParam & delimiter & value
+                delimiter = ","
             Next
 
             recvPacket = ""
@@ -585,7 +585,7 @@ Partial Public Class Welretro
     Public Overrides Function TWAAlarmWrite(ByVal sensorValue() As Single) As Integer
         Dim cmdName As String
         Dim cmdParam As String
-        Dim Responvalue As String
+        Dim delimiter As String
         Dim i, resultCode As Integer
         Dim recvPacket As String
         Dim cmdType As String
@@ -599,12 +599,12 @@ Partial Public Class Welretro
             cmdType = "W"
 
             cmdParam = ""
-            Responvalue = ""
+            delimiter = ""
 
             For i = 0 To SensorCmdCount - 1
                 value = g_ClsOther.GasValueAtFormatSendPoint(True, sensorValue(i), m_Point.Read.Point(i), 8)
-                cmdParam = cmdParam & Responvalue & value
-                Responvalue = ","
+                cmdParam = cmdParam & delimiter & value
+                delimiter = ","
             Next
 
             recvPacket = ""

@@ -25,7 +25,7 @@ Partial Public Class Welretro
 
             '* Command
             Dim cmd As String = "D2"                            ' command
-            Dim py As String = "W"                              ' py
+            Dim subcmd As String = "W"                              ' subcmd
             '* Send data setup 
             Dim dat As String = Cradle.SerialNumber.Read.PadRight(20)   ' No,1
             ' The threshold is padded left to two characters, so 5 is sent as " 5".
@@ -61,7 +61,7 @@ Partial Public Class Welretro
             dat &= con & dat_sen
 
             '* Cmd&Dat Make & Send
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, py, dat, vbEOT, ls, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, subcmd, dat, vbEOT, ls, 10, "02")
             ' A nonzero transport code is passed straight back to the caller. An exception
             ' anywhere below returns -9.
             If ret <> 0 Then Return ret
@@ -133,7 +133,7 @@ Partial Public Class Welretro
 
             '* Command
             Dim cmd As String = "D3"                            ' command
-            Dim py As String = "W"                              ' py
+            Dim subcmd As String = "W"                              ' subcmd
             '* Send data setup 
             Dim dat As String = Cradle.SerialNumber.Read.PadRight(20)   ' No,1
             Dim dat_sen As String = ""
@@ -176,7 +176,7 @@ Partial Public Class Welretro
             dat &= con & dat_sen
 
             '* Cmd&Dat Make & Send
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, py, dat, vbEOT, ls, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, subcmd, dat, vbEOT, ls, 10, "02")
             If ret <> 0 Then Return ret
 
             ' The record timestamp is read from offset 10 (12 characters, yyMMddHHmmss). It is
@@ -206,7 +206,7 @@ Partial Public Class Welretro
             m_CommTimeOut = g_Setting.TimeOutA
             '* Command
             Dim cmd As String = "EX"                  ' command
-            Dim py As String = "W"                              ' py
+            Dim subcmd As String = "W"                              ' subcmd
             Dim ls As String = ""
             Dim cntRetry As Integer = 1
             ' The command is resent until the reply carries ACK at offset 10. There are MaxRetry +
@@ -214,7 +214,7 @@ Partial Public Class Welretro
             ' transport error ends the loop at once, with no retry.
             While True
                 '* Cmd&Dat Make & Send
-                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, py, dat, vbEOT, ls, 10, "02")
+                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, subcmd, dat, vbEOT, ls, 10, "02")
                 If ret <> 0 Then Return ret
                 If vbACK = ls.Substring(10, 1) Then
                     Exit While
@@ -235,12 +235,12 @@ Partial Public Class Welretro
             m_CommTimeOut = g_Setting.TimeOutA
             ' op command set
             Dim cmd As String = "DN"
-            Dim py As String = "R"
+            Dim subcmd As String = "R"
 
             Dim dat As String = ""
             Dim ls As String = ""
             ' command Write
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, py, dat, vbEOT, ls, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, subcmd, dat, vbEOT, ls, 10, "02")
             ' Command Error
             If ret <> 0 Then Return ret
             ' An ACK at offset 10 means no density data was sent, and the method returns -5.
@@ -273,13 +273,13 @@ Partial Public Class Welretro
 
             '* Command
             Dim cmd As String = "HA"                  ' command
-            Dim py As String = "R"                              ' py
+            Dim subcmd As String = "R"                              ' subcmd
 
             Dim dat As String = ""
             Dim ls As String = ""
 
             '* Cmd&Dat Make & Send
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, py, dat, vbEOT, ls, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, subcmd, dat, vbEOT, ls, 10, "02")
             If ret <> 0 Then Return ret
 
             ' This drops the 10-character header, then the last 4 characters of the reply, leaving
@@ -307,16 +307,16 @@ Partial Public Class Welretro
 
             '* Command
             Dim cmd As String = "RC"                  ' command
-            Dim py As String = "R"                              ' py
+            Dim subcmd As String = "R"                              ' subcmd
 
             '* Send data setup 
-            ' py Read
+            ' subcmd Read
             Dim dat As String = ""
             '* Receive data
             Dim ls As String = ""
 
             '* Cmd&Dat Make & Send
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, py, dat, vbEOT, ls, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, subcmd, dat, vbEOT, ls, 10, "02")
             If ret <> 0 Then Return ret
             '  Data(1) = ModelName(12byte)
             Dim strTmp As String
@@ -338,13 +338,13 @@ Partial Public Class Welretro
 
             '* Command
             Dim cmd As String = "RM"                  ' command
-            Dim py As String = "S"                              ' py
+            Dim subcmd As String = "S"                              ' subcmd
 
             '* Receive data
             Dim ls As String = ""
 
             '* Cmd&Dat Make & Send
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, py, dat, vbEOT, ls, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, subcmd, dat, vbEOT, ls, 10, "02")
             If ret <> 0 Then Return ret
 
             ' The three result flags are single characters at offsets 10, 12 and 14.
@@ -363,14 +363,14 @@ Partial Public Class Welretro
 
             '* Command
             Dim cmd As String = "RM"                  ' command
-            Dim py As String = "E"                              ' py
+            Dim subcmd As String = "E"                              ' subcmd
             '* Send data setup 
-            ' py Read
+            ' subcmd Read
             Dim dat As String = ""
             '* Receive data
             Dim ls As String = ""
             '* Cmd&Dat Make & Send
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, py, dat, vbEOT, ls, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, subcmd, dat, vbEOT, ls, 10, "02")
             If ret <> 0 Then Return ret
             Return 0
 
@@ -391,15 +391,15 @@ Partial Public Class Welretro
             m_CommTimeOut = g_Setting.TimeOutA
             '* Command
             Dim cmd As String = "BP"                  ' command
-            Dim py As String = "R"                              ' py
+            Dim subcmd As String = "R"                              ' subcmd
             '* Send data setup 
-            ' py Read
+            ' subcmd Read
             Dim dat As String = ""
             '* Receive data
             Dim ls As String = ""
 
             '* Cmd&Dat Make & Send
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, py, dat, vbEOT, ls, 10, "01")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, subcmd, dat, vbEOT, ls, 10, "01")
             If ret <> 0 Then Return ret
             m_BalvePomp.Read = ls.Substring(10, 1).Trim
             Return 0
@@ -414,7 +414,7 @@ Partial Public Class Welretro
 
             '* Command
             Dim cmd As String = "BP"                  ' command
-            Dim py As String = "W"                              ' py
+            Dim subcmd As String = "W"                              ' subcmd
 
             '* Send data setup 
             Dim dat As String = CType(value, String)
@@ -422,7 +422,7 @@ Partial Public Class Welretro
             Dim ls As String = ""
 
             '* Cmd&Dat Make & Send
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, py, dat, vbEOT, ls, 10, "01")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, subcmd, dat, vbEOT, ls, 10, "01")
             If ret <> 0 Then Return ret
             m_BalvePomp.Read = ls.Substring(10, 1).Trim
             Return 0
@@ -441,11 +441,11 @@ Partial Public Class Welretro
         Try
             m_CommTimeOut = g_Setting.TimeOutA
             ' op command set
-            Dim py As String = "C"
+            Dim subcmd As String = "C"
             Dim dat As String = ""
             Dim ls As String = ""
             ' command Write
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, py, dat, vbEOT, ls, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, subcmd, dat, vbEOT, ls, 10, "02")
             ' Command Error
             m_Complete.Ret = ret
             ' Ret keeps the raw code so callers can tell why the command did not complete.
