@@ -164,16 +164,16 @@ Partial Public Class GXForce
     ' -1は使えないポート
 
     Private Function ch2port(ByVal ch As Int16) As Int16
-        Dim Piport As Int16 = -1
+        Dim port As Int16 = -1
         If ch > (Me.m_SensorCmdCount - 1) Then
-            Return Piport
+            Return port
         End If
         ' A channel named "---" maps to -1, meaning an unusable port. Any other channel maps to a
         ' port with its own number.
         If Me.m_name.Read.Data(ch) <> "---" Then
-            Piport = ch
+            port = ch
         End If
-        Return Piport
+        Return port
     End Function
 
 
