@@ -281,18 +281,18 @@ Partial Public Class GXForce
     Public Function GetTablePareNo(ByVal GasPare As Integer) As Integer
         Dim RetValue As Integer = 1
         Dim ii As Integer
-        Dim MaxGas As Integer
+        Dim CellNum As Integer
 
         If GasPare = 2 Then
-            MaxGas = 3
+            CellNum = 3
         Else
-            MaxGas = 2
+            CellNum = 2
         End If
 
         For ii = 0 To UBound(LIData, 2)
             ' InStr returns 0 when the text is absent and compares case-sensitively by default.
             ' The first matching entry wins.
-            If InStr(LIData(MaxGas, ii).Name, "CO-H2") <> 0 Then
+            If InStr(LIData(CellNum, ii).Name, "CO-H2") <> 0 Then
                 RetValue = ii
                 GoTo Done
             End If
