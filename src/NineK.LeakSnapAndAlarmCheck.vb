@@ -301,7 +301,6 @@ Partial Public Class NineK
             End If
         Next
 
-        GetTablePareNo = GetTablePareNo
     End Function
 
     ''' <summary>
@@ -320,7 +319,6 @@ Partial Public Class NineK
                 End If
             End If
         Next
-        GetTableNByName = GetTableNByName
     End Function
 
 End Class

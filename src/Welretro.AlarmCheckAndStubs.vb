@@ -349,7 +349,6 @@ Partial Public Class Welretro
             End If
         Next
 
-        GetTablePareNo = GetTablePareNo
 
     End Function
 
@@ -370,7 +369,6 @@ Partial Public Class Welretro
                 Exit For
             End If
         Next
-        GetTableNByName = GetTableNByName
     End Function
 
     ''' <summary>
@@ -390,7 +388,6 @@ Partial Public Class Welretro
                     Exit For
                 End If
             Next
-            GetTableNo = GetTableNo
         End Get
     End Property
 
