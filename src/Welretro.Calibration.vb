@@ -11,7 +11,7 @@ Partial Public Class Welretro
         Dim cnt As Integer
         Dim Assign As Integer
         Dim writeValue As String
-        Dim Delimita As String
+        Dim delimiter As String
         Dim item As String
 
         Try
@@ -22,13 +22,13 @@ Partial Public Class Welretro
             CmdName = "SA"
             Func = FUNC_W
             WriteData = ""
-            Delimita = ""
+            delimiter = ""
             ' Fields are joined with commas and have no trailing comma, so the echo comparison
             ' covers exactly SensorCmdCount fields.
             For Assign = 0 To SensorCmdCount - 1
                 writeValue = g_ClsOther.GasValueAtFormatSendPoint(True, sensorValue(Assign), m_Point.Read.Point(Assign), 8)
-                WriteData = WriteData & Delimita & writeValue
-                Delimita = COMMA
+                WriteData = WriteData & delimiter & writeValue
+                delimiter = COMMA
             Next Assign
             ReadData = ""
             cnt = 1
@@ -188,7 +188,7 @@ Partial Public Class Welretro
         Dim ReadString As String
         Dim Response As Integer
         Dim i As Integer
-        Dim Delimita As String
+        Dim delimiter As String
         Try
             m_CommTimeOut = g_Setting.TimeOutA
             cmdName = CMD_LQ
@@ -196,10 +196,10 @@ Partial Public Class Welretro
             writeData = ""
             ReadString = ""
             cnt = 1
-            Delimita = ""
+            delimiter = ""
             For i = 0 To SensorCmdCount - 1
-                writeData = writeData & Delimita & CStr(dat(i))
-                Delimita = COMMA
+                writeData = writeData & delimiter & CStr(dat(i))
+                delimiter = COMMA
             Next i
 
             Do
@@ -274,7 +274,7 @@ Partial Public Class Welretro
         Dim ReadData As String
         Dim ret As Integer
         Dim I As Integer
-        Dim Delimita As String
+        Dim delimiter As String
         Dim cnt As Integer
 
         Try
@@ -283,12 +283,12 @@ Partial Public Class Welretro
             Func = FUNC_W
             WriteData = ""
             WriteString = ""
-            Delimita = ""
+            delimiter = ""
             ' The argument array must hold at least SensorCmdCount + 1 elements, or indexing
             ' throws and the call returns -9.
             For I = 0 To SensorCmdCount
-                WriteData = WriteData & Delimita & CStr(sensorPlusOne(I))
-                Delimita = COMMA
+                WriteData = WriteData & delimiter & CStr(sensorPlusOne(I))
+                delimiter = COMMA
             Next I
             ReadData = ""
             cnt = 1
@@ -366,7 +366,7 @@ Partial Public Class Welretro
         Dim readString As String
         Dim returnCode As Integer
         Dim response As Integer
-        Dim Delimita As String
+        Dim delimiter As String
 
         Try
             m_CommTimeOut = g_Setting.TimeOutA
@@ -375,10 +375,10 @@ Partial Public Class Welretro
             writeData = ""
             readString = ""
             writeString = ""
-            Delimita = ""
+            delimiter = ""
             For response = 0 To SensorCmdCount
-                writeData = writeData & Delimita & CStr(sensorPlusOne(response))
-                Delimita = COMMA
+                writeData = writeData & delimiter & CStr(sensorPlusOne(response))
+                delimiter = COMMA
             Next response
 
             ' This write is sent once with no echo comparison or retry. The reply is stored as the
@@ -628,7 +628,7 @@ Partial Public Class Welretro
         Dim ReadString As String
         Dim Response As Integer
         Dim i As Integer
-        Dim Delimita As String
+        Dim delimiter As String
         Try
             m_CommTimeOut = g_Setting.TimeOutA
             cmdName = CMD_PS
@@ -636,12 +636,12 @@ Partial Public Class Welretro
             writeData = ""
             ReadString = ""
             cnt = 1
-            Delimita = ""
+            delimiter = ""
             For i = 0 To SensorCmdCount - 1
                 ' Each element of dat is sent as it stands; its length must match the 6-character
                 ' slots, or the echo comparison and the readback offsets no longer line up.
-                writeData = writeData & Delimita & dat(i)
-                Delimita = COMMA
+                writeData = writeData & delimiter & dat(i)
+                delimiter = COMMA
             Next i
 
             Do
@@ -788,7 +788,7 @@ Partial Public Class Welretro
         Dim ret As Integer
         Dim Assign As Integer
         Dim writeValue As String
-        Dim Delimita As String
+        Dim delimiter As String
 
         Try
             m_CommTimeOut = g_Setting.TimeOutA
@@ -797,15 +797,15 @@ Partial Public Class Welretro
             ' The cradle serial number goes first, padded to a fixed 20 characters.
             WriteData = Cradle.SerialNumber.Read.PadRight(20)
             Dim prevStr As String = ""
-            Delimita = ""
+            delimiter = ""
             For Assign = 0 To SensorCmdCount - 1
                 ' A value of -1 sends eight asterisks in place of a number, so that sensor's slot
                 ' is filled but gets no mail flag and no applied value.
                 If sensorValue(Assign) = -1 Then
-                    prevStr = prevStr & Delimita & "*".PadRight(8, "*"c)
+                    prevStr = prevStr & delimiter & "*".PadRight(8, "*"c)
                 Else
                     writeValue = g_ClsOther.GasValueAtFormatSendPoint(True, sensorValue(Assign), m_Point.Read.Point(Assign), 8)
-                    prevStr = prevStr & Delimita & writeValue
+                    prevStr = prevStr & delimiter & writeValue
                     ' Only a formatted value other than "*****" marks the sensor for mail and
                     ' records the applied value. These flags are set while the frame is built, so
                     ' they stay set even if the send below fails.
@@ -815,12 +815,12 @@ Partial Public Class Welretro
                         m_SDMCal(Assign).Applied = sensorValue(Assign)
                     End If
                 End If
-                Delimita = COMMA
+                delimiter = COMMA
             Next
             ' The frame is the serial number padded to 20 characters, then a comma, then one
             ' 8-character field per sensor. With SensorCmdCount at 0 the delimiter is still empty,
             ' so only the serial number is sent.
-            WriteData = WriteData & Delimita & prevStr
+            WriteData = WriteData & delimiter & prevStr
             ReadData = ""
             ret = MakeCmdStrAndSendCmdStr(CmdName, Func, WriteData, ControlChar.EOT, ReadData, 10, "02")
             If ret <> 0 Then
