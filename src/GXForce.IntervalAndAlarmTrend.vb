@@ -9,10 +9,10 @@ Partial Public Class GXForce
     Private Sub InsertInterval(ByVal logOleDB As OleDbCon)
 
         'Inserting Gas Data Base.
-        Dim ValidateFps As Boolean = (GasBase.Sampling = SamplingModeEnums.modeFastSTEL) And Not GasBase.BarHole
+        Dim skipFastStel As Boolean = (GasBase.Sampling = SamplingModeEnums.modeFastSTEL) And Not GasBase.BarHole
         ' Fast STEL logs without bar hole data are never stored, and m_lastinterval is not updated
         ' for them either.
-        If ValidateFps Then Exit Sub
+        If skipFastStel Then Exit Sub
 
 
         Dim TrendNum As Integer
