@@ -10,8 +10,8 @@ Partial Public Class GXForce
     ''' The first index is the sensor channel and the second is the table number reported by the
     ''' device. GasTable fills tables 1 to 29 for every channel.
     ''' </summary>
-    Friend LIData(,) As LIType                  '---READ/WRITE: 全ガス種類選択データ---<S22>
-    Protected m_TableNo() As Integer            '---READ: 全ガス種類選択用テーブル番号---<S22><S290>
+    Friend LIData(,) As LIType                  '---READ/WRITE: 全ガス種類選択データ---
+    Protected m_TableNo() As Integer            '---READ: 全ガス種類選択用テーブル番号---
 
     ''' <summary>
     ''' Indexed by table number. IsobutaneTable writes indexes 1 to 29, so the upper bound must be
@@ -19,8 +19,8 @@ Partial Public Class GXForce
     ''' </summary>
     Friend LP_IsobutaneNO() As Integer
 
-    Protected m_HcTableStr As String            '---READ: イソブタン標準ガス値字列---<S230>
-    Protected m_HcTableNo As Integer            '---READ/WRITE: イソブタン標準ガステーブル番号---<S230>
+    Protected m_HcTableStr As String            '---READ: イソブタン標準ガス値字列---
+    Protected m_HcTableNo As Integer            '---READ/WRITE: イソブタン標準ガステーブル番号---
 
     Private m_A7() As ResponseA7                    'WRITE/READ : ガス毎警報設定選択
     ''' <summary>
@@ -42,7 +42,7 @@ Partial Public Class GXForce
         Dim Cmd As String               'GJｺﾏﾝﾄﾞ
 
         Dim rtn As Integer
-        Dim OneByteStr As String = ""   '1byteの文字列バッファ<V09>
+        Dim OneByteStr As String = ""   '1byteの文字列バッファ
 
         Try
 
@@ -57,7 +57,7 @@ Partial Public Class GXForce
 
             '-----------------------
             'GJｺﾏﾝﾄﾞ送信
-            m_CommTimeOut = g_Setting.TimeOutA        ' DeviceのTimeOutはA系で設定する<T35>
+            m_CommTimeOut = g_Setting.TimeOutA        ' DeviceのTimeOutはA系で設定する
             Cmd = "GJ"
             rtn = MakeCmdStrAndSendCmdStr(Cmd, "W", dat, EOT, OneByteStr, 10, "02")
             If rtn <> 0 Then Return rtn
@@ -96,7 +96,7 @@ Partial Public Class GXForce
                 ' This branch runs after the table values are copied above and overwrites them, so
                 ' it must stay after those copies. Either table number 0 or a ten-asterisk name
                 ' blanks the channel. The name test uses the name copied above.
-                If ((intPos = 0) Or AllGasData.Read.GasName(intCnt - 1) = "**********") Then                 'ｶｸ未使用の場合<V11><V13>
+                If ((intPos = 0) Or AllGasData.Read.GasName(intCnt - 1) = "**********") Then                 'ｶｸ未使用の場合
                     m_Point.Read.Point(intCnt - 1) = 0
                     m_AllGasData.Read.GasName(intCnt - 1) = "---"
                     m_AllGasData.Read.GasName3(intCnt - 1) = "---"
@@ -141,7 +141,7 @@ Partial Public Class GXForce
                         Case 1
                             m_SensorType.Read.Type(intCnt - 1) = CInt(ESensorType.F1) 'FREON11
                         Case Else
-                            m_SensorType.Read.Type(intCnt - 1) = CInt(ESensorType.SX) '<S02A>
+                            m_SensorType.Read.Type(intCnt - 1) = CInt(ESensorType.SX)
                     End Select
                     '----------------------------------
 
@@ -168,12 +168,12 @@ Partial Public Class GXForce
         Dim Cmd As String               'LIｺﾏﾝﾄﾞ
         Dim data As String
         Dim rtn As Integer
-        Dim OneByteStr As String = ""   '1byteの文字列バッファ<V09>
+        Dim OneByteStr As String = ""   '1byteの文字列バッファ
 
         Try
 
             'LIｺﾏﾝﾄﾞ送信
-            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
+            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用
             Cmd = "LI"
             ' Both numbers go out as hex padded to two digits: gas 1 and table 26 become "01,1A".
             ' Values above 255 give three digits, since PadLeft never shortens.
@@ -196,7 +196,7 @@ Partial Public Class GXForce
             ' The unused check compares the untrimmed field, so only exactly ten asterisks match.
             ' An unused entry gets -101 for scale, digit, point, unit and all limits, and -121 for
             ' the alarm, exposure and calibration values.
-            If rarray(3) = "**********" Then     '未使用データを消す<V01>
+            If rarray(3) = "**********" Then     '未使用データを消す
                 LIData(Gas, Index).FullScale = -101
                 LIData(Gas, Index).Digit = -101
                 LIData(Gas, Index).Point = -101
@@ -318,7 +318,7 @@ Partial Public Class GXForce
         Dim ret As Integer
 
         Try
-            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
+            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用
             ret = MakeCmdStrAndSendCmdStr("LP", "G", Hex(Index).PadLeft(2, "0"c), EOT, Cmd, 10, "02")
             If ret <> 0 Then Return ret
 
@@ -361,7 +361,7 @@ Partial Public Class GXForce
         Dim ret As Integer
 
         Try
-            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
+            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用
             ' The table number is two hex characters at offset 10. The display string is built
             ' from channel 0 of LIData, so GasTable must have loaded channel 0 first. A number
             ' outside LIData's bounds throws and returns -9.
@@ -391,7 +391,7 @@ Partial Public Class GXForce
         Dim ret As Integer
 
         Try
-            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
+            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用
             ret = MakeCmdStrAndSendCmdStr("LP", "W", Hex(dat).PadLeft(2, "0"c), EOT, Cmd, 10, "02")
             If ret <> 0 Then Return ret
 
@@ -433,7 +433,7 @@ Partial Public Class GXForce
         Dim txt As String = ""
 
         Try
-            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
+            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用
 
             ' The A7 gas index goes out as two decimal digits, while LI and LP send their indexes
             ' in hex. Gas 10 is sent here as "10", not "0A".
@@ -469,7 +469,7 @@ Partial Public Class GXForce
         Dim txt As String = ""
 
         Try
-            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
+            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用
 
             Data = CStr(gas).PadLeft(2, "0"c)
             ' Each value is formatted to eight characters using this channel's decimal position,
@@ -526,7 +526,7 @@ Partial Public Class GXForce
         Dim txt As String = ""
 
         Try
-            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
+            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用
 
             Data = CStr(gas).PadLeft(2, "0"c)
             Rtn = MakeCmdStrAndSendCmdStr("B9", "R", Data, EOT, txt, 10, "02")
@@ -571,7 +571,7 @@ Partial Public Class GXForce
         Dim txt As String = ""
 
         Try
-            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
+            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用
 
             Data = CStr(gas).PadLeft(2, "0"c)
             Rtn = MakeCmdStrAndSendCmdStr("B8", "R", Data, EOT, txt, 10, "02")
@@ -614,7 +614,7 @@ Partial Public Class GXForce
         Dim txt As String = ""
 
         Try
-            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
+            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用
 
             Data = CStr(gas).PadLeft(2, "0"c)
             Rtn = MakeCmdStrAndSendCmdStr("B7", "R", Data, EOT, txt, 10, "02")
@@ -635,7 +635,6 @@ Partial Public Class GXForce
     '===================================================================
     '　 機能： 校正時のガス濃度値ＳＡ－
     '===================================================================
-    '<S118>
     Public Overrides Function AutoCALDensityRead() As Integer
         ' Returning Nothing from an Integer function yields 0, so this overload reports success
         ' without sending anything. The overload that takes a gas index does the read.
@@ -649,7 +648,7 @@ Partial Public Class GXForce
         Dim txt As String = ""
 
         Try
-            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
+            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用
 
             Data = CStr(gas).PadLeft(2, "0"c)
             Rtn = MakeCmdStrAndSendCmdStr("SA", "R", Data, EOT, txt, 10, "02")
@@ -669,7 +668,6 @@ Partial Public Class GXForce
     '===================================================================
     '　 機能： 校正時のガス濃度値ＳＡ－
     '===================================================================
-    '<S118>
     Public Overrides Function AutoCALDensityWrite(ByVal sensorValue() As Single) As Integer
         ' This also returns 0 and sends nothing. The per-gas overload below writes the value.
         Return Nothing
@@ -690,21 +688,21 @@ Partial Public Class GXForce
         Dim Cmd As String                   'SAｺﾏﾝﾄﾞ
         Dim data As String
         Dim rtn As Integer
-        Dim OneByteStr As String            '1byteの文字列バッファ<V09>
-        Dim sndbuf As String                '送信コマンド文字列<S077>
-        Dim LoopCnt As Integer              'ループカウンタ<S077>
+        Dim OneByteStr As String            '1byteの文字列バッファ
+        Dim sndbuf As String                '送信コマンド文字列
+        Dim LoopCnt As Integer              'ループカウンタ
 
         Try
 
             '-----------------------
             'SA,wコマンド送信
-            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
+            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用
             Cmd = "SA"
             ' The payload is the gas as two decimal digits, a comma, and the value formatted to
             ' eight characters with the channel's decimal position.
             data = CStr(gas).PadLeft(2, "0"c) & "," & g_ClsOther.GasValueAtFormatSendPoint(True, dat, m_Point.Read.Point(gas), 8)
-            sndbuf = ""     '<S077>
-            OneByteStr = "" '<S077>
+            sndbuf = ""
+            OneByteStr = ""
 
             ' Each pass sends the full SA write and compares the echoed payload, which starts at
             ' offset 10, with what was sent. With MaxRetry = 3, passes 1 to 3 raise LoopCnt to 4,
@@ -712,25 +710,23 @@ Partial Public Class GXForce
             ' send result returns at once without another pass. A reply shorter than 10 +
             ' data.Length throws and yields -9.
             LoopCnt = 1
-            Do  '<S077>
+            Do
                 rtn = MakeCmdStrAndSendCmdStr(Cmd, "W", data, EOT, OneByteStr, 10, "02")
                 If rtn <> 0 Then Return rtn
 
-                '<S077>-------------------------------------------------- 
                 '返送されたコマンドと比較
                 If data = OneByteStr.Substring(10, data.Length) Then Exit Do
 
                 If LoopCnt > g_Setting.MaxRetry Then
                     Return -5      '規定リトライ数以上失敗のときリターン
                 End If
-                '<S077>-------------------------------------------------- 
                 LoopCnt += 1
             Loop
             ' ----------------------
             ' スニファ用にレスポンスデータを分解・格納
             OneByteStr = Mid(OneByteStr, 1, Len(OneByteStr) - 4)
             'ｶｰｿﾙ位置のｶｸのデータに変換
-            rarray = Split(OneByteStr, ",")  '<V02>
+            rarray = Split(OneByteStr, ",")
             ' Field 3 of the echoed reply, after the trailing four characters are removed, is
             ' stored as the concentration.
             m_AutoCALDensity.Read.SensorValue(gas) = g_ClsOther.CheckToGasValuePoint(True, rarray(3), m_Point.Read.Point(gas))
@@ -766,7 +762,7 @@ Partial Public Class GXForce
         Dim txt As String = ""
 
         Try
-            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用<T35>
+            m_CommTimeOut = g_Setting.TimeOutA        ' Deviceのcommand timerのタイムアウトはA系を使用
 
             Data = CStr(gas).PadLeft(2, "0"c)   ' S4読込み
             Rtn = MakeCmdStrAndSendCmdStr("S4", "R", Data, EOT, txt, 10, "02")
