@@ -59,7 +59,6 @@ Partial Public Class frmDeviceGW3
         Try
             Dim mesg As String
             Dim fmLog As frmLog
-            '<<2013.06.15 issue No.13 Modify Start >>
             Dim blnFound As Boolean = False
             Dim i As Integer
 
@@ -75,7 +74,6 @@ Partial Public Class frmDeviceGW3
                     Exit For
                 End If
             Next
-            '<<2013.06.15 issue No.13 Modify End >>
 
             If blnFound = False Then
                 ' Only one log window is kept. A new one is created and owned by the main form
@@ -85,9 +83,7 @@ Partial Public Class frmDeviceGW3
                 fmLog.Show()
                 fmLog.SelectDevice(Me.txtHeaderSerialNo.Text, False)
             Else
-                '<<2013.06.15 issue No.13 Modify Start >>
                 fmLog = CType(fms(i), frmLog)
-                '<<2013.06.15 issue No.13 Modify End >>
 
                 fmLog.whereFrom = frmLog.enumWhereFrom.DEVICE
                 ' The existing log window is pointed at this device and rebuilt by initialView
