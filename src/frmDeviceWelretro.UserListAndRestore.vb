@@ -33,7 +33,7 @@ Partial Public Class frmDeviceWelretro
             Try
             ' The grid and the combo box are cleared first, so an import replaces the previous
             ' list instead of appending to it.
-            dgvUser.Rows.Clear() 'AY923560	Welretro(Form1)セル遷移処理追加
+            dgvUser.Rows.Clear()
             cmbUserID.Items.Clear()
 
             I = 0
@@ -78,7 +78,6 @@ Partial Public Class frmDeviceWelretro
             ' A cell is red if it has a disallowed character or is longer than 16 characters. An
             ' empty cell passes, because checkE2string finds nothing to reject.
             For I = 0 To dgvUser.Rows.Count - 1
-                'AY923560	Welretro(Form1)セル遷移処理追加
                 If checkE2string(dgvUser(1, I).Value, CheckBothQuotes, Space1stOK) = False _
                    Or 16 < Len(dgvUser(1, I).Value) Then
                     dgvUser(1, I).Style.BackColor = System.Drawing.Color.Red
@@ -105,10 +104,10 @@ Partial Public Class frmDeviceWelretro
         ' The whole cell value is checked; the cell value itself is not truncated.
         strTmp = CType(sender.Item(e.ColumnIndex, e.RowIndex).Value, String)
 
-        If checkE2string(strTmp, CheckBothQuotes, Space1stOK) = False Then 'OY124587	DT900一般情報特記対応一式 追加
+        If checkE2string(strTmp, CheckBothQuotes, Space1stOK) = False Then
             sender.Item(e.ColumnIndex, e.RowIndex).Style.BackColor = System.Drawing.Color.Red
         Else
-            If Len(strTmp) > 16 Then 'OY124587	DT900一般情報特記対応一式
+            If Len(strTmp) > 16 Then
                 sender.Item(e.ColumnIndex, e.RowIndex).Style.BackColor = System.Drawing.Color.Red
 
             Else
@@ -118,7 +117,6 @@ Partial Public Class frmDeviceWelretro
     End Sub
 
     Private Sub dgvStationUser_EditingControlShowing(sender As Object, e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgvUser.EditingControlShowing, dgvStation.EditingControlShowing
-        'OY124587	DT900一般情報特記対応一式 追加-s
         If sender.CurrentCell.ColumnIndex = 1 And e.Control IsNot Nothing Then
             Dim tb As TextBox = CType(e.Control, TextBox)
             ' The grid reuses one editing TextBox for every cell. Removing the handlers before
@@ -131,11 +129,10 @@ Partial Public Class frmDeviceWelretro
             AddHandler tb.LostFocus, AddressOf lblSpaceCountClear
 
         End If
-        'OY124587	DT900一般情報特記対応一式 追加-e
     End Sub
 
     Private Sub StationUserChrCheck(sender As Object, e As System.Windows.Forms.KeyPressEventArgs)
-        If g_ClsOther.CheckE2Chr(Asc(e.KeyChar), True, True) = False Then 'OY124587	DT900一般情報特記対応一式 
+        If g_ClsOther.CheckE2Chr(Asc(e.KeyChar), True, True) = False Then
             e.KeyChar = ""
             e.Handled = True
             Beep()
