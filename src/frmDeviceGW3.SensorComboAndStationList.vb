@@ -483,13 +483,13 @@ Partial Public Class frmDeviceGW3
             Finally
                 sr1.Close()
             End Try
-            Dim m_valS As Boolean = True
-            Dim m_valE As Boolean = True
+            Dim OnlyDisplay As Boolean = True
+            Dim Quotes As Boolean = True
 
             For i = 0 To dgvStation.Rows.Count - 1
                 ' Names that fail checkE2string or are longer than 16 characters are marked in red
                 ' but still kept.
-                If Not checkE2string(dgvStation.Item(1, i).Value, m_valS, m_valE) Or Len(dgvStation.Item(1, i).Value) > 16 Then
+                If Not checkE2string(dgvStation.Item(1, i).Value, OnlyDisplay, Quotes) Or Len(dgvStation.Item(1, i).Value) > 16 Then
                     dgvStation.Item(1, i).Style.BackColor = Color.Red
                 Else
                     dgvStation.Item(1, i).Style.BackColor = Color.White

@@ -299,21 +299,21 @@ Partial Public Class frmDeviceGW3
     ''' an exception, leaves the result True.
     ''' </summary>
     Private Function CheckAutoCalRange(ByVal GasNo As Int32, ByVal Values As Single) As Boolean
-        Dim mrrr As Single
+        Dim defWarning As Single
         CheckAutoCalRange = True
 
         If Values >= 0 Then
             ' These limits are used only when the Warning cell is not numeric. Rows above 3 get no
-            ' limit here, so mrrr stays 0.
+            ' limit here, so defWarning stays 0.
             Select Case GasNo
                 Case 0
-                    mrrr = 10
+                    defWarning = 10
                 Case 1
-                    mrrr = 19.5
+                    defWarning = 19.5
                 Case 2
-                    mrrr = 10
+                    defWarning = 10
                 Case 3
-                    mrrr = 25
+                    defWarning = 25
             End Select
             Try
                 If dgvSensor.Item("SENSOR_TYPE", GasNo).Value = SensorTypeEnum.enumSensorOXY Then
@@ -324,7 +324,7 @@ Partial Public Class frmDeviceGW3
                             CheckAutoCalRange = False
                         End If
                     Else
-                        If (Values <= mrrr) Then
+                        If (Values <= defWarning) Then
                             CheckAutoCalRange = True
                         Else
                             CheckAutoCalRange = False
@@ -338,7 +338,7 @@ Partial Public Class frmDeviceGW3
                             CheckAutoCalRange = False
                         End If
                     Else
-                        If Values >= mrrr Then
+                        If Values >= defWarning Then
                             CheckAutoCalRange = True
                         Else
                             CheckAutoCalRange = False

@@ -146,12 +146,12 @@ Partial Public Class frmDeviceGW3
     End Sub
 
     Private Sub btnRestore_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRestore.Click
-        Dim yajimirushi As DialogResult
+        Dim dlgRes As DialogResult
         Dim Device As GW3
 
-        yajimirushi = MsgBox(g_ClsAppMessage.GetMessage("Message656"), MsgBoxStyle.OkCancel)
+        dlgRes = MsgBox(g_ClsAppMessage.GetMessage("Message656"), MsgBoxStyle.OkCancel)
 
-        If yajimirushi = DialogResult.Cancel Then
+        If dlgRes = DialogResult.Cancel Then
             Exit Sub
         Else
             Me.Cursor = Cursors.WaitCursor
@@ -184,13 +184,13 @@ Partial Public Class frmDeviceGW3
     End Sub
 
     Private Sub btnResetAlarm_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnResetAlarm.Click
-        Dim yajimirushi As DialogResult
+        Dim dlgRes As DialogResult
         Dim Device As GW3
 
         Dim result As Boolean = False
 
-        yajimirushi = MsgBox(g_ClsAppMessage.GetMessage("Message661"), MsgBoxStyle.OkCancel)
-        If yajimirushi = DialogResult.Cancel Then
+        dlgRes = MsgBox(g_ClsAppMessage.GetMessage("Message661"), MsgBoxStyle.OkCancel)
+        If dlgRes = DialogResult.Cancel Then
             Exit Sub
         Else
             Try
