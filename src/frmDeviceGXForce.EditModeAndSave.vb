@@ -21,7 +21,7 @@ Partial Public Class frmDeviceGXForce
     'Side by SideのExcel、CSVから数値を読み込む
     Private Sub csv2LITable(ByVal Sstr As String)
         Dim i As Integer = 1
-        Dim Ai() As String
+        Dim TsvArray() As String
         Dim j As Integer = 0
         Dim DELIMITER As String = vbTab
 
@@ -39,7 +39,7 @@ Partial Public Class frmDeviceGXForce
             Dim Str1 As String
             Str1 = Mid(Sstr, 1, CrLf_Pos - 1)
 
-            Ai = Str1.Split(DELIMITER)
+            TsvArray = Str1.Split(DELIMITER)
 
             ' Names, full scale, digits, decimal point and unit come from the connected device's
             ' table for the same sensor and row.
@@ -156,7 +156,7 @@ Partial Public Class frmDeviceGXForce
     Private Sub setStation(ByVal StationTsv As String)
         'Stringの分割文字
         Dim DELIMITER As String = vbTab
-        Dim Ai() As String
+        Dim TsvArray() As String
         Dim CrLf_Pos As Integer
         Dim Str1 As String
         Dim listparam(1) As String
@@ -174,18 +174,18 @@ Partial Public Class frmDeviceGXForce
 
             Str1 = Mid(StationTsv, 1, CrLf_Pos - 1)
 
-            Ai = Str1.Split(DELIMITER)
+            TsvArray = Str1.Split(DELIMITER)
 
             listparam(0) = i + 1
             ' Every line needs at least two tab-separated fields: field 1 is the ID and field 0 is
             ' ignored. A line with no tab throws, and text after the last CRLF is dropped.
-            listparam(1) = Ai(1)
+            listparam(1) = TsvArray(1)
 
             dgvStation.Rows.Add(listparam)
 
             ' The combo box is filled in the same order as the grid, so combo index k matches grid
             ' row k, whose No is k + 1.
-            cmbStationID.Items.Add(Ai(1))
+            cmbStationID.Items.Add(TsvArray(1))
 
             i += 1
 
@@ -202,7 +202,7 @@ Partial Public Class frmDeviceGXForce
     Private Sub setUser(ByVal UserTsv As String)
         'Stringの分割文字
         Dim DELIMITER As String = vbTab
-        Dim Ai() As String
+        Dim TsvArray() As String
         Dim CrLf_Pos As Integer
         Dim Str1 As String
         Dim listparam(1) As String
@@ -220,14 +220,14 @@ Partial Public Class frmDeviceGXForce
 
             Str1 = Mid(UserTsv, 1, CrLf_Pos - 1)
 
-            Ai = Str1.Split(DELIMITER)
+            TsvArray = Str1.Split(DELIMITER)
 
             listparam(0) = i + 1
-            listparam(1) = Ai(1)
+            listparam(1) = TsvArray(1)
 
             dgvUser.Rows.Add(listparam)
 
-            cmbUserID.Items.Add(Ai(1))
+            cmbUserID.Items.Add(TsvArray(1))
 
             i += 1
 

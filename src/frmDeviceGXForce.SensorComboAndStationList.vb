@@ -278,53 +278,53 @@ Partial Public Class frmDeviceGXForce
     '-----------------------------------------------------------------------------
     Private Sub setLIdata(ByVal gas As Integer, ByVal idx As Integer)
         ' Data comes from the device's LIData, not the LIData array declared on this form.
-        Dim AGCFLT As GXForce = CType(m_dev, GXForce)
+        Dim dev As GXForce = CType(m_dev, GXForce)
 
         Dim sSensorName As String
 
         ' A name of "**********" marks an empty slot and is shown as "---(---)". The other columns
         ' are still filled from that slot.
-        If AGCFLT.LIData(gas, idx).Name = "**********" Then
+        If dev.LIData(gas, idx).Name = "**********" Then
             sSensorName = "---(---)"
         Else
-            sSensorName = AGCFLT.LIData(gas, idx).Name & "(" & _
+            sSensorName = dev.LIData(gas, idx).Name & "(" & _
                           mdlCalibrationStation.g_ClsOther.GasValueAtFormat( _
-                          AGCFLT.LIData(gas, idx).FullScale, _
-                          AGCFLT.LIData(gas, idx).Point, -101, -101, -101, -101, "", False) & _
-                          AGCFLT.LIData(gas, idx).Unit & ")"
+                          dev.LIData(gas, idx).FullScale, _
+                          dev.LIData(gas, idx).Point, -101, -101, -101, -101, "", False) & _
+                          dev.LIData(gas, idx).Unit & ")"
         End If
         dgvSensor.Item("SensorFullName", gas).Value = sSensorName
         dgvSensor.Item("Warning", gas).Value = mdlCalibrationStation.g_ClsOther.GasValueAtFormat( _
-            AGCFLT.LIData(gas, idx).Warn, _
-            AGCFLT.LIData(gas, idx).Point, -101, -101, -101, -101, "", False)        'Sep27,2011
+            dev.LIData(gas, idx).Warn, _
+            dev.LIData(gas, idx).Point, -101, -101, -101, -101, "", False)        'Sep27,2011
         dgvSensor.Item("Alarm", gas).Value = mdlCalibrationStation.g_ClsOther.GasValueAtFormat( _
-            AGCFLT.LIData(gas, idx).Alarm, _
-            AGCFLT.LIData(gas, idx).Point, -101, -101, -101, -101, "", False)
+            dev.LIData(gas, idx).Alarm, _
+            dev.LIData(gas, idx).Point, -101, -101, -101, -101, "", False)
         dgvSensor.Item("AlarmH", gas).Value = mdlCalibrationStation.g_ClsOther.GasValueAtFormat(
-            AGCFLT.LIData(gas, idx).AlarmH,
-            AGCFLT.LIData(gas, idx).Point, -101, -101, -101, -101, "", False)
+            dev.LIData(gas, idx).AlarmH,
+            dev.LIData(gas, idx).Point, -101, -101, -101, -101, "", False)
         dgvSensor.Item("STEL", gas).Value = mdlCalibrationStation.g_ClsOther.GasValueAtFormat(
-            AGCFLT.LIData(gas, idx).Stel,
-            AGCFLT.LIData(gas, idx).Point, -101, -101, -101, -101, "", False)
+            dev.LIData(gas, idx).Stel,
+            dev.LIData(gas, idx).Point, -101, -101, -101, -101, "", False)
         dgvSensor.Item("TWA", gas).Value = mdlCalibrationStation.g_ClsOther.GasValueAtFormat( _
-            AGCFLT.LIData(gas, idx).Twa, _
-            AGCFLT.LIData(gas, idx).Point, -101, -101, -101, -101, "", False)       'Sep27,2011
+            dev.LIData(gas, idx).Twa, _
+            dev.LIData(gas, idx).Point, -101, -101, -101, -101, "", False)       'Sep27,2011
         dgvSensor.Item("AUTO_CAL", gas).Value = mdlCalibrationStation.g_ClsOther.GasValueAtFormat(
-            AGCFLT.LIData(gas, idx).AutoCal,
-            AGCFLT.LIData(gas, idx).Point, -101, -101, -101, -101, "", False)
-        dgvSensor.Item("ALARM_LO", gas).Value = AGCFLT.LIData(gas, idx).AlarmLoLimit
-        dgvSensor.Item("ALARM_HI", gas).Value = AGCFLT.LIData(gas, idx).AlarmHiLimit
-        dgvSensor.Item("STEL_LO", gas).Value = AGCFLT.LIData(gas, idx).StelLoLimit
-        dgvSensor.Item("STEL_HI", gas).Value = AGCFLT.LIData(gas, idx).StelHiLimit
-        dgvSensor.Item("TWA_LO", gas).Value = AGCFLT.LIData(gas, idx).TWALoLimit
-        dgvSensor.Item("TWA_HI", gas).Value = AGCFLT.LIData(gas, idx).TWAHiLimit
-        dgvSensor.Item("CAL_LO", gas).Value = AGCFLT.LIData(gas, idx).CalLoLimit
-        dgvSensor.Item("CAL_HI", gas).Value = AGCFLT.LIData(gas, idx).CalHiLimit
-        dgvSensor.Item("FULL_SCALE", gas).Value = AGCFLT.LIData(gas, idx).FullScale
-        dgvSensor.Item("POINT", gas).Value = AGCFLT.LIData(gas, idx).Point
-        dgvSensor.Item("DIGIT", gas).Value = AGCFLT.LIData(gas, idx).Digit
-        dgvSensor.Item("UNIT", gas).Value = mdlCalibrationStation.g_ClsOther.StrUnitCode(AGCFLT.LIData(gas, idx).Unit)
-        dgvSensor.Item("GASNAME", gas).Value = AGCFLT.LIData(gas, idx).Name
+            dev.LIData(gas, idx).AutoCal,
+            dev.LIData(gas, idx).Point, -101, -101, -101, -101, "", False)
+        dgvSensor.Item("ALARM_LO", gas).Value = dev.LIData(gas, idx).AlarmLoLimit
+        dgvSensor.Item("ALARM_HI", gas).Value = dev.LIData(gas, idx).AlarmHiLimit
+        dgvSensor.Item("STEL_LO", gas).Value = dev.LIData(gas, idx).StelLoLimit
+        dgvSensor.Item("STEL_HI", gas).Value = dev.LIData(gas, idx).StelHiLimit
+        dgvSensor.Item("TWA_LO", gas).Value = dev.LIData(gas, idx).TWALoLimit
+        dgvSensor.Item("TWA_HI", gas).Value = dev.LIData(gas, idx).TWAHiLimit
+        dgvSensor.Item("CAL_LO", gas).Value = dev.LIData(gas, idx).CalLoLimit
+        dgvSensor.Item("CAL_HI", gas).Value = dev.LIData(gas, idx).CalHiLimit
+        dgvSensor.Item("FULL_SCALE", gas).Value = dev.LIData(gas, idx).FullScale
+        dgvSensor.Item("POINT", gas).Value = dev.LIData(gas, idx).Point
+        dgvSensor.Item("DIGIT", gas).Value = dev.LIData(gas, idx).Digit
+        dgvSensor.Item("UNIT", gas).Value = mdlCalibrationStation.g_ClsOther.StrUnitCode(dev.LIData(gas, idx).Unit)
+        dgvSensor.Item("GASNAME", gas).Value = dev.LIData(gas, idx).Name
         ' Sensor type follows the row, not the chosen gas: row 0 is IR, row 1 MBF, and every other
         ' row EC.
         Select Case gas
@@ -365,11 +365,11 @@ Partial Public Class frmDeviceGXForce
         Dim sMsg As String
         Try
             Cursor = Cursors.WaitCursor
-            Dim AGCFLT As GXForce = CType(mdlCalibrationStation.g_Cradles.DeviceBySerialNo(txtHeaderSerialNo.Text, txtHeaderModel.Text), GXForce)
+            Dim dev As GXForce = CType(mdlCalibrationStation.g_Cradles.DeviceBySerialNo(txtHeaderSerialNo.Text, txtHeaderModel.Text), GXForce)
             ' A nonzero return means the instrument read failed. The message is shown and neither
             ' the list nor m_StationIDRead changes. Finally still runs, with no connection opened
             ' yet.
-            Dim ret As Integer = AGCFLT.StationIDRead
+            Dim ret As Integer = dev.StationIDRead
             If ret <> 0 Then
                 sMsg = g_ClsAppMessage.GetMessage("Message061") 'Apr05-2016
                 MsgBox(sMsg)
@@ -380,7 +380,7 @@ Partial Public Class frmDeviceGXForce
             ' Only the list conversion runs inside the transaction; the instrument read above runs
             ' outside it.
             Db.BeginTrans()
-            s = AGCFLT.StationList2Csv(vbTab)
+            s = dev.StationList2Csv(vbTab)
             Db.CommitTrans()
             setStation(s)
             cmbStationID.SelectedItem = txtStationID.Text
@@ -412,10 +412,10 @@ Partial Public Class frmDeviceGXForce
 
         Try
             Cursor = Cursors.WaitCursor
-            Dim AGCFLT As GXForce = CType(mdlCalibrationStation.g_Cradles.DeviceBySerialNo(txtHeaderSerialNo.Text, txtHeaderModel.Text), GXForce)
+            Dim dev As GXForce = CType(mdlCalibrationStation.g_Cradles.DeviceBySerialNo(txtHeaderSerialNo.Text, txtHeaderModel.Text), GXForce)
             ' Same flow as the station read: a nonzero return stops before any connection is
             ' opened, and m_UserIDRead is set only after setUser succeeds.
-            Dim ret As Integer = AGCFLT.UserIDRead
+            Dim ret As Integer = dev.UserIDRead
             If ret <> 0 Then
                 sMsg = g_ClsAppMessage.GetMessage("Message061") 'Apr05-2016
                 MsgBox(sMsg)
@@ -424,7 +424,7 @@ Partial Public Class frmDeviceGXForce
             Dim s As String
             Db = New General.OleDbCon(g_Setting.DataLocation, "DB_PASSWORD_PLACEHOLDER", 1000, 10)
             Db.BeginTrans()
-            s = AGCFLT.UserList2Csv(vbTab)
+            s = dev.UserList2Csv(vbTab)
             Db.CommitTrans()
             setUser(s)
             cmbUserID.SelectedItem = txtUserID.Text
@@ -523,11 +523,11 @@ Partial Public Class frmDeviceGXForce
             End Try
 
             For i = 0 To dgvStation.Rows.Count - 1
-                Const Alpha As Boolean = True
-                Const Numeric As Boolean = True
+                Const OnlyDisplay As Boolean = True
+                Const Quotes As Boolean = True
                 ' Names that fail checkE2string or run longer than 16 characters are only marked
                 ' red. They stay in the grid and in the combo.
-                If Not checkE2string(dgvStation.Item(1, i).Value, Alpha, Numeric) Or _
+                If Not checkE2string(dgvStation.Item(1, i).Value, OnlyDisplay, Quotes) Or _
                     Len(dgvStation.Item(1, i).Value) > 16 Then   'Nov12,2019
                     dgvStation.Item(1, i).Style.BackColor = Color.Red
                 Else
