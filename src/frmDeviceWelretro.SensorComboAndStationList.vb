@@ -346,7 +346,7 @@ Partial Public Class frmDeviceWelretro
     '　 備考:Eventで呼ばれる
     '-------------------------------------------------------------------------------
     Private Sub btnReadStation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReadStation.Click
-        Dim zer4 As Welretro
+        Dim dev As Welretro
         Dim Conn As General.OleDbCon = Nothing
         Dim Ret As Integer
         Dim str As String
@@ -355,11 +355,11 @@ Partial Public Class frmDeviceWelretro
         Try
             Cursor = System.Windows.Forms.Cursors.WaitCursor
 
-            zer4 = g_Cradles.DeviceBySerialNo(txtHeaderSerialNo.Text(), txtHeaderModel.Text())
+            dev = g_Cradles.DeviceBySerialNo(txtHeaderSerialNo.Text(), txtHeaderModel.Text())
 
             ' On a device read error the method exits before any connection is opened. The Finally
             ' block still restores the cursor.
-            Ret = zer4.StationIDRead()
+            Ret = dev.StationIDRead()
             If Ret <> NO_ERR Then
                 Msg = g_ClsAppMessage.GetMessage("Message061") 'LCData Read Error
                 MsgBox(Msg)
@@ -371,7 +371,7 @@ Partial Public Class frmDeviceWelretro
             ' logged, with no message shown, and m_StationIDRead stays unchanged.
             Conn = New OleDbCon(g_Setting.DataLocation, PASSWORD, 1000, 10)
             Conn.BeginTrans()
-            str = zer4.StationList2Csv
+            str = dev.StationList2Csv
             Conn.CommitTrans()
 
             setStation(str)
@@ -410,7 +410,7 @@ Partial Public Class frmDeviceWelretro
     '　 備考:Eventで呼ばれる
     '-------------------------------------------------------------------------------
     Private Sub btnReadUser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReadUser.Click
-        Dim zer4 As Welretro
+        Dim dev As Welretro
         Dim Conn As General.OleDbCon = Nothing
         Dim Ret As Integer
         Dim str As String
@@ -419,9 +419,9 @@ Partial Public Class frmDeviceWelretro
         Try
             Cursor = System.Windows.Forms.Cursors.WaitCursor
 
-            zer4 = g_Cradles.DeviceBySerialNo(txtHeaderSerialNo.Text(), txtHeaderModel.Text())
+            dev = g_Cradles.DeviceBySerialNo(txtHeaderSerialNo.Text(), txtHeaderModel.Text())
 
-            Ret = zer4.UserIDRead()
+            Ret = dev.UserIDRead()
             If Ret <> NO_ERR Then
                 Msg = g_ClsAppMessage.GetMessage("Message061") 'LCData Read Error
                 MsgBox(Msg)
@@ -432,7 +432,7 @@ Partial Public Class frmDeviceWelretro
             ' This follows the same transaction and error rules as the station read.
             Conn = New OleDbCon(g_Setting.DataLocation, PASSWORD, 1000, 10)
             Conn.BeginTrans()
-            str = zer4.UserList2Csv
+            str = dev.UserList2Csv
             Conn.CommitTrans()
 
             setUser(str)
@@ -564,14 +564,14 @@ Partial Public Class frmDeviceWelretro
             sr.Close()
 
 
-            Dim bAlpha As Boolean
-            Dim bNumeric As Boolean
-            bAlpha = True
-            bNumeric = True
+            Dim OnlyDisplay As Boolean
+            Dim Quotes As Boolean
+            OnlyDisplay = True
+            Quotes = True
             For i = 0 To dgvStation.Rows.Count - 1
                 ' An ID that fails checkE2string or is longer than 16 characters is only shown in
                 ' red. It is still kept, and the data is still marked modified.
-                If checkE2string(dgvStation.Item(1, i).Value, bAlpha, bNumeric) = False Or _
+                If checkE2string(dgvStation.Item(1, i).Value, OnlyDisplay, Quotes) = False Or _
                        Len(dgvStation.Item(1, i).Value) > 16 Then
                     dgvStation.Item(1, i).Style.BackColor = Color.Red
                 Else

@@ -73,12 +73,12 @@ Partial Public Class frmDeviceWelretro
             End Try
 
             '③(pwd24が1の場合、)ID,Name,PW表示禁止文字チェック/黄色表示
-            Dim CheckBothQuotes As Boolean = True
-            Dim Space1stOK As Boolean = True
+            Dim OnlyDisplay As Boolean = True
+            Dim Quotes As Boolean = True
             ' A cell is red if it has a disallowed character or is longer than 16 characters. An
             ' empty cell passes, because checkE2string finds nothing to reject.
             For I = 0 To dgvUser.Rows.Count - 1
-                If checkE2string(dgvUser(1, I).Value, CheckBothQuotes, Space1stOK) = False _
+                If checkE2string(dgvUser(1, I).Value, OnlyDisplay, Quotes) = False _
                    Or 16 < Len(dgvUser(1, I).Value) Then
                     dgvUser(1, I).Style.BackColor = System.Drawing.Color.Red
 
@@ -97,14 +97,14 @@ Partial Public Class frmDeviceWelretro
     End Sub
 
     Private Sub dgvStationUser_CellEndEdit(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvUser.CellEndEdit, dgvStation.CellEndEdit
-        Const CheckBothQuotes As Boolean = True
-        Const Space1stOK As Boolean = True
+        Const OnlyDisplay As Boolean = True
+        Const Quotes As Boolean = True
         Dim strTmp As String
 
         ' The whole cell value is checked; the cell value itself is not truncated.
         strTmp = CType(sender.Item(e.ColumnIndex, e.RowIndex).Value, String)
 
-        If checkE2string(strTmp, CheckBothQuotes, Space1stOK) = False Then
+        If checkE2string(strTmp, OnlyDisplay, Quotes) = False Then
             sender.Item(e.ColumnIndex, e.RowIndex).Style.BackColor = System.Drawing.Color.Red
         Else
             If Len(strTmp) > 16 Then
