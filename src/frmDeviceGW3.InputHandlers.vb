@@ -78,7 +78,7 @@ Partial Public Class frmDeviceGW3
     Private Sub frmDevice_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         ' Expects the form to have an owner. Polling is turned back on only when btnOK is enabled
         ' at close.
-        Me.Owner.RemoveOwnedForm(CType(Me, Form))
+        Me.Owner.RemoveOwnedForm(Me)
 
         If btnOK.Enabled Then g_MainForm.PollingEnable(True)
 
