@@ -122,7 +122,7 @@ Partial Public Class frmDeviceWelretro
 			RowInf(0) = CStr(n + 1)
 			' Only the second tab field is shown. A line with no tab has no index 1 and throws
 			' here. Example: "1<TAB>ST01<CRLF>2<TAB>ST02<CRLF>" gives rows "1 ST01" and "2 ST02".
-			RowInf(1) = CStr(TsvArray(1))
+			RowInf(1) = TsvArray(1)
 
 			dgvStation.Rows.Add(RowInf)
 			cmbStationID.Items.Add(TsvArray(1))
@@ -159,7 +159,7 @@ Partial Public Class frmDeviceWelretro
 			TsvArray = ln.Split(CChar(delim))
 
 			RowInf(0) = CStr(n + 1)
-			RowInf(1) = CStr(TsvArray(1))
+			RowInf(1) = TsvArray(1)
 
 			dgvUser.Rows.Add(RowInf)
 			cmbUserID.Items.Add(TsvArray(1))

@@ -35,7 +35,7 @@ Partial Public Class frmDeviceWelretro
                 '' コミット
                 Call cnn.CommitTrans()
 
-                Dim wk As BaseDevice = g_Cradles.DeviceBySerialNo(CStr(Me.txtHeaderSerialNo.Text), CStr(Me.txtHeaderModel.Text))
+                Dim wk As BaseDevice = g_Cradles.DeviceBySerialNo(Me.txtHeaderSerialNo.Text, Me.txtHeaderModel.Text)
 
                 Return 0
 
@@ -479,7 +479,7 @@ Partial Public Class frmDeviceWelretro
         Dim dv As BaseDevice
         Dim retCode As Integer
 
-        dv = g_Cradles.DeviceBySerialNo(CStr(txtHeaderSerialNo.Text), CStr(txtHeaderModel.Text))
+        dv = g_Cradles.DeviceBySerialNo(txtHeaderSerialNo.Text, txtHeaderModel.Text)
         ' Nothing happens unless a docked device matches the header serial number and model.
         If dv Is Nothing Then Exit Sub
 
