@@ -11,7 +11,7 @@ Partial Public Class frmDeviceGW3
         End Get
     End Property
 
-    Private Sub frmInstrumentSummary_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmDevice_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim iColumnIndx As Integer
 

@@ -171,7 +171,7 @@ Partial Public Class frmDeviceGW3
                 End While
 
                 Device.getAllParameter()
-                frmInstrumentSummary_Load(sender, e)
+                frmDevice_Load(sender, e)
             End If
 
             ToEditMode()

@@ -30,7 +30,7 @@ Partial Public Class frmDeviceGXForce
 
 #Region "Form control (Load)"
 
-    Private Sub frmInstrumentSummary_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmDevice_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim frmSize As New Size
 
         ' Stays False for the whole load and is set True only after the last step below.

@@ -175,7 +175,7 @@ Partial Public Class frmDeviceGXForce
 
             ' The form is reloaded only when the factory restore succeeds; edit mode is entered in
             ' either case.
-            frmInstrumentSummary_Load(sender, e)
+            frmDevice_Load(sender, e)
         End If
 
         ToEditMode()

@@ -13,7 +13,7 @@ Partial Public Class frmDeviceWelretro
 
 #End Region
 
-    Private Sub frmInstrumentSummary_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmDevice_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Set to True only after the option tabs and check boxes below are set, so it marks the
         ' form as still loading.
         m_DoneFormLoad = False

@@ -181,7 +181,7 @@ Partial Public Class frmDeviceWelretro
                 ' The device values are read again and the load handler is re-run so the form
                 ' shows the restored settings.
                 dev.getAllParameter()
-                frmInstrumentSummary_Load(sender, e)
+                frmDevice_Load(sender, e)
             End If
             ToEditMode()
         Finally
