@@ -15,7 +15,7 @@ Partial Public Class frmDeviceGXForce
         Dim ds As OleDb.OleDbDataReader
         Dim db As OleDbCon = Nothing
         Dim strMsg As String
-        Dim DebugStr As String
+        Dim SqlCmd As String
 
         Dim csvstr As String
         Dim csvarray As Array
@@ -31,70 +31,70 @@ Partial Public Class frmDeviceGXForce
             db = New OleDbCon(g_Setting.DataLocation, "<DB_PASSWORD>", 1000, 10)
 
             'GXFORCEテーブルを選択するＳＱＬ文
-            DebugStr = "SELECT "
+            SqlCmd = "SELECT "
             ' The reads below by position (0 to 17) follow this column order, so inserting or
             ' moving a column before BLE_ROMNO shifts them. The two '-' literals fill positions 18
             ' and 19, and nothing reads them. Columns from LP onward are read by name through
             ' GetOrdinal, so their order is free.
-            DebugStr = DebugStr & " MODEL, SERIALNO, STATIONID, USERID, DATE_TIME,"
-            DebugStr = DebugStr & " LOAD_DATE, OPERATOR, [NOTE], TREND_CYCLE, ROMNO,"
-            DebugStr = DebugStr & " [SUM], CRADLE_ROMNO, CRADLE_SUM, CRADLE_SERIALNO, SUB_ROMNO,"
-            DebugStr = DebugStr & " BLE_ROMNO, GAS_TABLE_VER, GAS_TABLE_SUM, '-', '-', "
-            DebugStr = DebugStr & "LP ,"        'Comment()="0=LEL,1=ISOBUTANE,2=--,3--,4=-- 高分解能ありorなし 
-            DebugStr = DebugStr & "LPSTR ,"     'Comment()="StrAPのリスト Isobutaneの時のみ
-            DebugStr = DebugStr & "US ,"        'Comment()="表示抑制有り false,無し true 
-            DebugStr = DebugStr & "UZ ,"        'Comment()="表示フォロワ有り false,無し true
-            DebugStr = DebugStr & "W9 ,"        'Comment()="ポンプ=指定,電池=指定
-            DebugStr = DebugStr & "BS ,"        'Comment()="０～９９
-            DebugStr = DebugStr & "UJ ,"        'Comment()="販売先 0=国内仕向け,1=海外仕向け,2=OEM,3=JG license"
-            DebugStr = DebugStr & "XT ,"        'Comment()="バックライト秒
-            DebugStr = DebugStr & "GT ,"        'long energy
-            DebugStr = DebugStr & "GY ,"        'Long Life Display (LEL only)
-            DebugStr = DebugStr & "LJ ,"        'LEL temperature compensation strategy
-            DebugStr = DebugStr & "LK ,"        '&H7FFF
-            DebugStr = DebugStr & "PN ,"        '
-            DebugStr = DebugStr & "AP ,"        'アラームラッチあり：1
-            DebugStr = DebugStr & "AM ,"        'A1=1,TWA=0
-            DebugStr = DebugStr & "AF ,"        'アラーム機能 true,false Call Unit Immediately At Alarm
-            DebugStr = DebugStr & "B0 ,"        'Comment=" stealth mode "
-            DebugStr = DebugStr & "AB ,"        'Alarm Buzzer HIGH
-            DebugStr = DebugStr & "XB ,"        'Comment="0=無し,1=消音limit2=cal return,ブザー＊１0～4s   
-            DebugStr = DebugStr & "MY ,"        'Comment="基本的にＯＮ  true = Call Unit At NCI"
-            DebugStr = DebugStr & "MZ ,"        'Comment="true=weeken,false=everydate"
-            DebugStr = DebugStr & "SC ,"        'Comment="Cal Interval =(([SC]-1)*10)+50 
-            DebugStr = DebugStr & "SD ,"        'Comment="校正期限表示"
-            DebugStr = DebugStr & "SM ,"        'Comment="校正期限 0=有効 1=無効 2=常に有効"
-            DebugStr = DebugStr & "BK ,"        'Comment="BUMP 期限
-            DebugStr = DebugStr & "BJ ,"        'Comment="bump_remainder"
-            DebugStr = DebugStr & "BL ,"        'Comment="bump期限 0=有効 1=無効 2=常に有効"
+            SqlCmd = SqlCmd & " MODEL, SERIALNO, STATIONID, USERID, DATE_TIME,"
+            SqlCmd = SqlCmd & " LOAD_DATE, OPERATOR, [NOTE], TREND_CYCLE, ROMNO,"
+            SqlCmd = SqlCmd & " [SUM], CRADLE_ROMNO, CRADLE_SUM, CRADLE_SERIALNO, SUB_ROMNO,"
+            SqlCmd = SqlCmd & " BLE_ROMNO, GAS_TABLE_VER, GAS_TABLE_SUM, '-', '-', "
+            SqlCmd = SqlCmd & "LP ,"        'Comment()="0=LEL,1=ISOBUTANE,2=--,3--,4=-- 高分解能ありorなし 
+            SqlCmd = SqlCmd & "LPSTR ,"     'Comment()="StrAPのリスト Isobutaneの時のみ
+            SqlCmd = SqlCmd & "US ,"        'Comment()="表示抑制有り false,無し true 
+            SqlCmd = SqlCmd & "UZ ,"        'Comment()="表示フォロワ有り false,無し true
+            SqlCmd = SqlCmd & "W9 ,"        'Comment()="ポンプ=指定,電池=指定
+            SqlCmd = SqlCmd & "BS ,"        'Comment()="０～９９
+            SqlCmd = SqlCmd & "UJ ,"        'Comment()="販売先 0=国内仕向け,1=海外仕向け,2=OEM,3=JG license"
+            SqlCmd = SqlCmd & "XT ,"        'Comment()="バックライト秒
+            SqlCmd = SqlCmd & "GT ,"        'long energy
+            SqlCmd = SqlCmd & "GY ,"        'Long Life Display (LEL only)
+            SqlCmd = SqlCmd & "LJ ,"        'LEL temperature compensation strategy
+            SqlCmd = SqlCmd & "LK ,"        '&H7FFF
+            SqlCmd = SqlCmd & "PN ,"        '
+            SqlCmd = SqlCmd & "AP ,"        'アラームラッチあり：1
+            SqlCmd = SqlCmd & "AM ,"        'A1=1,TWA=0
+            SqlCmd = SqlCmd & "AF ,"        'アラーム機能 true,false Call Unit Immediately At Alarm
+            SqlCmd = SqlCmd & "B0 ,"        'Comment=" stealth mode "
+            SqlCmd = SqlCmd & "AB ,"        'Alarm Buzzer HIGH
+            SqlCmd = SqlCmd & "XB ,"        'Comment="0=無し,1=消音limit2=cal return,ブザー＊１0～4s   
+            SqlCmd = SqlCmd & "MY ,"        'Comment="基本的にＯＮ  true = Call Unit At NCI"
+            SqlCmd = SqlCmd & "MZ ,"        'Comment="true=weeken,false=everydate"
+            SqlCmd = SqlCmd & "SC ,"        'Comment="Cal Interval =(([SC]-1)*10)+50 
+            SqlCmd = SqlCmd & "SD ,"        'Comment="校正期限表示"
+            SqlCmd = SqlCmd & "SM ,"        'Comment="校正期限 0=有効 1=無効 2=常に有効"
+            SqlCmd = SqlCmd & "BK ,"        'Comment="BUMP 期限
+            SqlCmd = SqlCmd & "BJ ,"        'Comment="bump_remainder"
+            SqlCmd = SqlCmd & "BL ,"        'Comment="bump期限 0=有効 1=無効 2=常に有効"
 
-            DebugStr = DebugStr & "MR ,"        'Comment="Notice items,Typeを検索  true = check on"
-            DebugStr = DebugStr & "BU ,"        'Comment="Pump_Bump_Time"
-            DebugStr = DebugStr & "U7 ,"        'Comment="赤外線 (IrDA Connection at Anytime)
-            DebugStr = DebugStr & "XI ,"        'Comment="Iso時＝０"
-            DebugStr = DebugStr & "XL ,"        'Comment="連続動作=true || false  昼休み機能"
-            DebugStr = DebugStr & "JZ ,"        'Comment=" キー操作音=true || false"
-            DebugStr = DebugStr & "U8 ,"        'Comment="D Mode　＝true || false"
-            DebugStr = DebugStr & "SJ ,"        'Comment="０＝true 電源投入時自動ゼロトラック機能 ＝ true || false"
-            DebugStr = DebugStr & "SG ,"        'Comment="デマンドゼロ機能＝true || false"
-            DebugStr = DebugStr & "OI ,"        'Comment="ANY, GO, NO-GO, ANY,GO,NO-GO"
-            DebugStr = DebugStr & "X8 ,"        'Comment="ポンプ停止時の濃度表示 Display Last Reading at Pump Off"
-            DebugStr = DebugStr & "XA ,"        'Comment="オートレンジ機能 Auto Range Allowed"
-            DebugStr = DebugStr & "WB ,"        'Comment="リークテスト機能＝true || false"
-            DebugStr = DebugStr & "MO ,"        'Comment="ユーザーパスワード=true || false"
-            DebugStr = DebugStr & "MP ,"        'Comment="メンテナンスパスワード=true || false"
-            DebugStr = DebugStr & "PG ,"        'Comment="パスワード保護設定=true || false"
-            DebugStr = DebugStr & "XW ,"        'Comment="ログメモリーの記録方法  0=stop modeにする, 1=上書き"
-            DebugStr = DebugStr & "EN ,"        'comment="EN = true, CSA = false"
-            DebugStr = DebugStr & "UO "         'comment="0-4"
-            DebugStr = DebugStr & " FROM IDS,"
-            DebugStr = DebugStr & " GXFORCE"
-            DebugStr = DebugStr & "  WHERE "
-            DebugStr = DebugStr & "      IDS.ID = " & m_ID
-            DebugStr = DebugStr & "  AND IDS.ID = GXFORCE.ID"
+            SqlCmd = SqlCmd & "MR ,"        'Comment="Notice items,Typeを検索  true = check on"
+            SqlCmd = SqlCmd & "BU ,"        'Comment="Pump_Bump_Time"
+            SqlCmd = SqlCmd & "U7 ,"        'Comment="赤外線 (IrDA Connection at Anytime)
+            SqlCmd = SqlCmd & "XI ,"        'Comment="Iso時＝０"
+            SqlCmd = SqlCmd & "XL ,"        'Comment="連続動作=true || false  昼休み機能"
+            SqlCmd = SqlCmd & "JZ ,"        'Comment=" キー操作音=true || false"
+            SqlCmd = SqlCmd & "U8 ,"        'Comment="D Mode　＝true || false"
+            SqlCmd = SqlCmd & "SJ ,"        'Comment="０＝true 電源投入時自動ゼロトラック機能 ＝ true || false"
+            SqlCmd = SqlCmd & "SG ,"        'Comment="デマンドゼロ機能＝true || false"
+            SqlCmd = SqlCmd & "OI ,"        'Comment="ANY, GO, NO-GO, ANY,GO,NO-GO"
+            SqlCmd = SqlCmd & "X8 ,"        'Comment="ポンプ停止時の濃度表示 Display Last Reading at Pump Off"
+            SqlCmd = SqlCmd & "XA ,"        'Comment="オートレンジ機能 Auto Range Allowed"
+            SqlCmd = SqlCmd & "WB ,"        'Comment="リークテスト機能＝true || false"
+            SqlCmd = SqlCmd & "MO ,"        'Comment="ユーザーパスワード=true || false"
+            SqlCmd = SqlCmd & "MP ,"        'Comment="メンテナンスパスワード=true || false"
+            SqlCmd = SqlCmd & "PG ,"        'Comment="パスワード保護設定=true || false"
+            SqlCmd = SqlCmd & "XW ,"        'Comment="ログメモリーの記録方法  0=stop modeにする, 1=上書き"
+            SqlCmd = SqlCmd & "EN ,"        'comment="EN = true, CSA = false"
+            SqlCmd = SqlCmd & "UO "         'comment="0-4"
+            SqlCmd = SqlCmd & " FROM IDS,"
+            SqlCmd = SqlCmd & " GXFORCE"
+            SqlCmd = SqlCmd & "  WHERE "
+            SqlCmd = SqlCmd & "      IDS.ID = " & m_ID
+            SqlCmd = SqlCmd & "  AND IDS.ID = GXFORCE.ID"
 
             'レコードを取得
-            ds = db.SelectSql(DebugStr)
+            ds = db.SelectSql(SqlCmd)
             ' The result of Read is not checked. If no row matches m_ID, the first GetValue throws
             ' and the Catch shows Message000.
             ds.Read()
@@ -412,14 +412,14 @@ Partial Public Class frmDeviceGXForce
             'メモ取得　check number of line
             '
             'SQL
-            DebugStr = "SELECT ID, [NOTE], OPERATOR"
-            DebugStr = DebugStr & " FROM IDS "
-            DebugStr = DebugStr & " WHERE SERIALNO = " & db.Val2SqlStr(txtHeaderSerialNo.Text)
-            DebugStr = DebugStr & "  AND MODEL = " & db.Val2SqlStr(txtHeaderModel.Text)
-            DebugStr = DebugStr & " ORDER BY LOAD_DATE DESC "
+            SqlCmd = "SELECT ID, [NOTE], OPERATOR"
+            SqlCmd = SqlCmd & " FROM IDS "
+            SqlCmd = SqlCmd & " WHERE SERIALNO = " & db.Val2SqlStr(txtHeaderSerialNo.Text)
+            SqlCmd = SqlCmd & "  AND MODEL = " & db.Val2SqlStr(txtHeaderModel.Text)
+            SqlCmd = SqlCmd & " ORDER BY LOAD_DATE DESC "
 
             'レコードを取得
-            ds = db.SelectSql(DebugStr)
+            ds = db.SelectSql(SqlCmd)
 
             ' This takes the memo and operator from the newest IDS row for the same serial number
             ' and model, ordered by LOAD_DATE. A field replaces the value from the first query
