@@ -375,11 +375,11 @@ Partial Public Class frmDeviceWelretro
         Dim selectcnt As Integer = 1
         Dim sdellimiter As String = ControlChars.Tab
         Dim eachString As String
-        Dim ZeroDev As Welretro
-        ZeroDev = CType(m_dev, Welretro)
+        Dim dev As Welretro
+        dev = CType(m_dev, Welretro)
 
         For selectcnt = 0 To LP_IsobutaneNo.Length - 1
-            LP_IsobutaneNo(selectcnt) = ZeroDev.LP_IsobutaneNO(selectcnt)
+            LP_IsobutaneNo(selectcnt) = dev.LP_IsobutaneNO(selectcnt)
         Next
 
         selectcnt = 0
@@ -409,20 +409,20 @@ Partial Public Class frmDeviceWelretro
 
         Dim sdellimiter As String = ControlChars.Tab
         Dim eachString As String
-        Dim ZeroDev As Welretro
-        ZeroDev = CType(m_dev, Welretro)
+        Dim dev As Welretro
+        dev = CType(m_dev, Welretro)
         Do
             posInt = InStr(Sstr, ControlChars.NewLine)
             If posInt = 0 Then Exit Do
             eachString = Mid(Sstr, 1, posInt - 1)
             eachStr = eachString.Split(sdellimiter)
             ' The name, full scale, digit, point and unit come from the device object in m_dev.
-            LIData(selectcnt2, selectcnt).Name3 = ZeroDev.LIData(selectcnt2, selectcnt).Name3
-            LIData(selectcnt2, selectcnt).Name = ZeroDev.LIData(selectcnt2, selectcnt).Name
-            LIData(selectcnt2, selectcnt).FullScale = ZeroDev.LIData(selectcnt2, selectcnt).FullScale
-            LIData(selectcnt2, selectcnt).Digit = ZeroDev.LIData(selectcnt2, selectcnt).Digit
-            LIData(selectcnt2, selectcnt).Point = ZeroDev.LIData(selectcnt2, selectcnt).Point
-            LIData(selectcnt2, selectcnt).Unit = ZeroDev.LIData(selectcnt2, selectcnt).Unit
+            LIData(selectcnt2, selectcnt).Name3 = dev.LIData(selectcnt2, selectcnt).Name3
+            LIData(selectcnt2, selectcnt).Name = dev.LIData(selectcnt2, selectcnt).Name
+            LIData(selectcnt2, selectcnt).FullScale = dev.LIData(selectcnt2, selectcnt).FullScale
+            LIData(selectcnt2, selectcnt).Digit = dev.LIData(selectcnt2, selectcnt).Digit
+            LIData(selectcnt2, selectcnt).Point = dev.LIData(selectcnt2, selectcnt).Point
+            LIData(selectcnt2, selectcnt).Unit = dev.LIData(selectcnt2, selectcnt).Unit
             LIData(selectcnt2, selectcnt).Warn = LIData(selectcnt2, selectcnt).Warn
             LIData(selectcnt2, selectcnt).Alarm = LIData(selectcnt2, selectcnt).Alarm
             LIData(selectcnt2, selectcnt).AlarmH = LIData(selectcnt2, selectcnt).AlarmH
