@@ -1,4 +1,4 @@
-Imports System.comPonentModel
+Imports System.ComponentModel
 Imports DockingE2.mdlCalibrationStation
 Imports System.Windows.Forms
 Imports JRO
