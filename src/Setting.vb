@@ -266,7 +266,6 @@ Public Class Setting
             Else
                 ReadSetting = -2 : Exit Function
             End If
-            '>>>ol-045 2010.05.27
             strTmp4 = ini.ReadValueFromIniFile("ParameterSetting", "AutoCalAllGas", "TRUE", m_IniFileName)
             ' This key is optional and reads as TRUE when absent. Text other than TRUE/FALSE
             ' leaves the field unchanged.
@@ -281,7 +280,6 @@ Public Class Setting
             ElseIf strTmp5.ToUpper = "FALSE" Then
                 m_AutoBumpAllGas = False
             End If
-            '<<<ol-045 2010.05.27
 
             '>>>>Monitor2 追加
             strTmp5 = ini.ReadValueFromIniFile("ParameterSetting", "FastBump", "TRUE", m_IniFileName)
@@ -830,7 +828,7 @@ Public Class Setting
         m_Cylinder(18) = "Isobutylene (100 ppm)"
         m_PartNo(18) = "81-0104RK-03"
 
-        '>>><ol-046 32ビット対応によりバージョン1のリストに、追加された機種を追加
+        '32ビット対応によりバージョン1のリストに、追加された機種を追加
         MakeCylinderListVer1(19)
 
 
@@ -1124,10 +1122,8 @@ Public Class Setting
         ini.WriteValueToIniFile("ParameterSetting", "AutoCalibrationEveryTime", m_AutoCalibrationEveryTime.ToString(), m_IniFileName)
         ini.WriteValueToIniFile("ParameterSetting", "AutoCalibration", m_AutoCalibration.ToString(), m_IniFileName)
         ini.WriteValueToIniFile("ParameterSetting", "AutoBumpTest", m_AutoBumpTest.ToString(), m_IniFileName)
-        '>>>ol-045 2010.05.27
         ini.WriteValueToIniFile("ParameterSetting", "AutoCalAllGas", m_AutoCalAllGas.ToString(), m_IniFileName)
         ini.WriteValueToIniFile("ParameterSetting", "AutoBumpAllGas", m_AutoBumpAllGas.ToString(), m_IniFileName)
-        '<<<ol-045 2010.05.27
 
         '>>>Monitor2 追加
         ini.WriteValueToIniFile("ParameterSetting", "FastBump", m_FastBump.ToString(), m_IniFileName)
@@ -1221,10 +1217,8 @@ Public Class Setting
         s.AutoCalibration = g_Setting.AutoCalibration
         s.AutoCalibrationEveryTime = g_Setting.AutoCalibrationEveryTime
         s.AutoBumpTest = g_Setting.AutoBumpTest
-        '>>>ol-045 2010.05.27
         s.AutoCalAllGas = g_Setting.AutoCalAllGas
         s.AutoBumpAllGas = g_Setting.AutoBumpAllGas
-        '<<<ol-045 2010.05.27
 
         '>>>Monitor2 追加
         s.FastBump = g_Setting.FastBump
