@@ -32,7 +32,7 @@ Public Class frmNetSearch
         Me.Font = g_Setting.Font
         ' The count-only pass queues nothing but sets restCnt, which must be known before it
         ' becomes the progress bar maximum.
-        doit(True)
+        QueueAddresses(True)
 
         ProgressBar1.Value = 0
         ProgressBar1.Maximum = restCnt
@@ -49,7 +49,7 @@ Public Class frmNetSearch
     '------------------------------------------------------------------------------------
     Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Try
-            doit(False)
+            QueueAddresses(False)
             Debug.Print("ThreadPoolQueueing End.")
         Catch ex As Exception
             g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
@@ -62,7 +62,7 @@ Public Class frmNetSearch
         End While
     End Sub
 
-    Sub doit(ByVal CountOnly As Boolean)
+    Sub QueueAddresses(ByVal CountOnly As Boolean)
         Dim d As WaitCallback = Nothing
 
         Dim ips As System.Collections.ArrayList
