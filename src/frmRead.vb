@@ -1,9 +1,9 @@
 Imports System.IO
 
 Public Class frmRead
-    Private m_doNot As Boolean
+    Private m_RestoringDrive As Boolean
     Private Sub frmRead_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        m_doNot = False
+        m_RestoringDrive = False
         Me.Font = g_Setting.Font
         g_Drive = Microsoft.VisualBasic.Left(Drive1.Drive, 2) & "\"
         Drive1.Drive = g_Drive
@@ -36,23 +36,23 @@ Public Class frmRead
                 SN = Mid(sFileName, InStr(sFileName, " ") + 1)
                 SN = Mid(SN, 1, Len(SN) - 4)
                 If Model = "GX-Force" Then
-                    Dim tpu As New DockingE2.GXForce
-                    tpu.Model = Model
-                    tpu.SerialNo = SN
-                    tpu.ReadLog(g_Drive & sFileName)
-                    tpu = Nothing
+                    Dim device As New DockingE2.GXForce
+                    device.Model = Model
+                    device.SerialNo = SN
+                    device.ReadLog(g_Drive & sFileName)
+                    device = Nothing
                 ElseIf is04(Model) Then
-                    Dim tpu As New DockingE2.Welretro(Model)
-                    tpu.Model = Model
-                    tpu.SerialNo = SN
-                    tpu.ReadLog(g_Drive & sFileName)
-                    tpu = Nothing
+                    Dim device As New DockingE2.Welretro(Model)
+                    device.Model = Model
+                    device.SerialNo = SN
+                    device.ReadLog(g_Drive & sFileName)
+                    device = Nothing
                 ElseIf isGW3(Model) Then
-                    Dim tpu As New DockingE2.GW3("")
-                    tpu.Model = Model
-                    tpu.SerialNo = SN
-                    tpu.ReadLog(g_Drive & sFileName)
-                    tpu = Nothing
+                    Dim device As New DockingE2.GW3("")
+                    device.Model = Model
+                    device.SerialNo = SN
+                    device.ReadLog(g_Drive & sFileName)
+                    device = Nothing
                 End If
             Else
                 ' Items that are not DAT files are the SDM-*.BIN entries added in Dir1_Change.
@@ -69,8 +69,8 @@ Public Class frmRead
     End Sub
 
     Private Sub Drive1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Drive1.SelectedIndexChanged
-        If m_doNot = True Then Return
-        On Error GoTo err_Renamed
+        If m_RestoringDrive = True Then Return
+        On Error GoTo DriveError
         cmdRead.Enabled = False
         ' A longer Drive string is cut to letter and colon, e.g. "c:".
         If Len(Drive1.Drive) > 2 Then
@@ -79,12 +79,12 @@ Public Class frmRead
             Dir1.Path = Drive1.Drive
         End If
         Exit Sub
-err_Renamed:
-        ' Setting Drive1.Drive raises SelectedIndexChanged again. m_doNot stops that nested call,
+DriveError:
+        ' Setting Drive1.Drive raises SelectedIndexChanged again. m_RestoringDrive stops that nested call,
         ' and the list falls back to the last drive that worked.
-        m_doNot = True
+        m_RestoringDrive = True
         Drive1.Drive = g_Drive
-        m_doNot = False
+        m_RestoringDrive = False
     End Sub
 
     Private Sub Dir1_Change(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Dir1.Change
@@ -134,7 +134,7 @@ err_Renamed:
     End Sub
 
     Private Sub chkAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAll.CheckedChanged
-        If m_doNot = True Then Return
+        If m_RestoringDrive = True Then Return
         Dim i As Integer
         For i = 0 To List1.Items.Count - 1
             List1.SetItemChecked(i, chkAll.Checked)
