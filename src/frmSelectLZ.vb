@@ -87,7 +87,7 @@ Public Class frmSelectLZ
         Dim x As Integer
         Dim msg As String
         Dim chk As CheckBox
-        Dim Ignore As Boolean
+        Dim solenoidsSet As Boolean
         Dim udtDateTime As Date
         Dim cradle As SDMBASE
         Dim y As Integer
@@ -181,10 +181,10 @@ Public Class frmSelectLZ
                     End If
                 Next
             End While
-            Ignore = g_MainForm.setSolenoidAndGas(m_type)
+            solenoidsSet = g_MainForm.setSolenoidAndGas(m_type)
             ' On failure the dialog stays on the sensor selection with OK re-enabled, so the send
             ' can be retried.
-            If Ignore = False Then
+            If solenoidsSet = False Then
                 msg = g_ClsAppMessage.GetMessage("Message694")
                 g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, msg)
                 MessageBox.Show(msg, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -483,8 +483,8 @@ nextJ:
         Dim err As Integer
         err = 0
         Dim inletNo As Integer
-        Dim gasName As String
-        Dim inletName As String
+        Dim serialNo As String
+        Dim modelText As String
         Dim SName As String
         Dim GasCmd As String
         Try
@@ -507,9 +507,9 @@ nextJ:
                 Dim column As Integer
                 Dim col As Integer
                 Dim cyl_idx As Integer
-                Dim DevSerial As String
+                Dim solenoid As String
                 Dim InletCylinder As Integer
-                Dim InletDevice As String
+                Dim model As String
                 Dim ActualConc As String
                 Dim Mantissa As String
                 Dim ColorProperty As Drawing.Color
@@ -542,8 +542,8 @@ nextJ:
                     For row = 0 To lvwList.Items.Count - 1 Step 4
 
                         y = y + 1
-                        gasName = lvwList.Items.Item(row).SubItems(0).Text
-                        inletName = lvwList.Items.Item(row + 1).SubItems(0).Text
+                        serialNo = lvwList.Items.Item(row).SubItems(0).Text
+                        modelText = lvwList.Items.Item(row + 1).SubItems(0).Text
                         SName = lvwList.Items.Item(row + 2).SubItems(0).Text
 
                         ' Device rows are added only while the first inlet column is processed.
@@ -551,7 +551,7 @@ nextJ:
                         If col = 2 Then
                             .Rows.Add()
                             .Rows(.Rows.Count - 1).DefaultCellStyle.BackColor = .DefaultCellStyle.BackColor
-                            .Item(0, .Rows.Count - 1).Value = gasName & inletName & SName
+                            .Item(0, .Rows.Count - 1).Value = serialNo & modelText & SName
                         End If
 
                         GasCmd = lvwList.Items.Item(row).SubItems(col).Text
@@ -560,7 +560,7 @@ nextJ:
 
                             inletNo = Mid(GasCmd, 1, InStr(GasCmd, "-") - 1)
 
-                            DevSerial = lvwList.Items.Item(row + 1).SubItems(col).Text           '' get device serial no.
+                            solenoid = lvwList.Items.Item(row + 1).SubItems(col).Text
 
                             ColorProperty = lvwList.Items.Item(row + 1).SubItems(col).BackColor
 
@@ -570,7 +570,7 @@ nextJ:
                                 ' The key is "cylinderNo-CylinderName-GASn". Devices fed by the
                                 ' same cylinder through the same solenoid share one column, and
                                 ' NewRow then holds its column index.
-                                If .Columns(column).HeaderText = GasCmd & "-" & DevSerial Then              '' Check for duplicate column header
+                                If .Columns(column).HeaderText = GasCmd & "-" & solenoid Then              '' Check for duplicate column header
                                     col_check = False
                                     NewRow = column                            '' if duplicate column then cross match 
                                     Exit For
@@ -588,12 +588,12 @@ nextJ:
                             ActualConc = ""
                             Mantissa = ""
                             CmdCnt = 0
-                            InletDevice = Replace(inletName, "[", "")
-                            InletDevice = Replace(InletDevice, "]", "")
+                            model = Replace(modelText, "[", "")
+                            model = Replace(model, "]", "")
 
                             ' Looks the device up by serial number and by model with its brackets
                             ' removed.
-                            dev = g_Cradles.DeviceBySerialNo(gasName, InletDevice)
+                            dev = g_Cradles.DeviceBySerialNo(serialNo, model)
 
                             If dev Is Nothing = False Then            ' get device info 
                                 InletCylinder = dev.SensorCmdCount
@@ -620,7 +620,7 @@ nextJ:
                                 ' initCheckBox parses this header: the text before the first "-"
                                 ' is the cylinder number and the text after the last "-" is the
                                 ' solenoid. A cylinder name containing "-" therefore still parses.
-                                .Columns.Add(GasCmd & "-" & DevSerial, GasCmd & "-" & DevSerial)           ' create outlet size column base on inlet-sensor command
+                                .Columns.Add(GasCmd & "-" & solenoid, GasCmd & "-" & solenoid)           ' create outlet size column base on inlet-sensor command
                                 NewRow = .ColumnCount - 1
                                 .Columns(NewRow).ReadOnly = True
                                 .Columns(NewRow).DefaultCellStyle.BackColor = .RowHeadersDefaultCellStyle.BackColor
