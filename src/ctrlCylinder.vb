@@ -155,7 +155,7 @@ Public Class ctrlCylinder
     Private Sub CylinderSetting()
         Dim i As Integer, j As Integer
         Dim aCylinder(15 + 1) As Object
-        Dim XX As String
+        Dim rowLabel As String
         Dim strPartNo As String = "", strSerialno As String = "", strYYYMMDD As String = "", strAirFlush As String = "", strAirPurge As String = "", strBumpGasSuction As String = "", strCalGasSuction As String = "", strGasResidenceTime As String = ""
         Dim ms As String = ""
         Dim ReadOnlySelect As Boolean
@@ -173,12 +173,12 @@ Public Class ctrlCylinder
         dgvCylinder.Rows.Clear()
 
         '使用一筆接著載入資料
-        XX = ""
+        rowLabel = ""
 
         ms = g_ClsAppMessage.GetMessage("String544")
         For i = 0 To 11
             ' Row label " 1" to "12", padded to two characters.
-            XX = CStr(i + 1).PadLeft(2, " ")
+            rowLabel = CStr(i + 1).PadLeft(2, " ")
 
 
             With m_Cylinder(i)
@@ -192,7 +192,7 @@ Public Class ctrlCylinder
                 ' no, 4 date, 5 usable, 6 real gas, 7 to 12 timings, 13 SH, 14 and 15 the SH upper
                 ' and lower limits. The handlers rely on these column numbers. The check box columns
                 ' get Booleans (Mono ticks no text "True"), the others text.
-                aCylinder = New Object() {XX, .CylinderName, .PNo, .SNo, CStr(.YYYMMDD), .valid, .RealGas, strAirFlush, strAirPurge, strBumpGasSuction, strCalGasSuction, CStr(.GasRetentionSuction), CStr(.GasResidenceTime), .SH, .SHupperlimit, .SHunderlimit}
+                aCylinder = New Object() {rowLabel, .CylinderName, .PNo, .SNo, CStr(.YYYMMDD), .valid, .RealGas, strAirFlush, strAirPurge, strBumpGasSuction, strCalGasSuction, CStr(.GasRetentionSuction), CStr(.GasResidenceTime), .SH, .SHupperlimit, .SHunderlimit}
 
                 dgvCylinder.Rows.Add(aCylinder)
 
@@ -215,23 +215,23 @@ Public Class ctrlCylinder
         cmbICbase.Items.Add("  OFF")
 
         Dim sdm As SDMBASE
-        Dim XX As String = ""
+        Dim rowLabel As String = ""
         Dim a As Integer, i As Integer, j As Integer
         For i = 0 To 11
             ' Items 1 to 12 follow the OFF entry at index 0, so a list index equals the cylinder
             ' number.
-            XX = CStr(i + 1).PadLeft(2, " ") + ":"
+            rowLabel = CStr(i + 1).PadLeft(2, " ") + ":"
 
             If dgvCylinder.Item(1, i).Value Is Nothing Then
-                cmbICgas1.Items.Add(XX + "")
-                cmbICgas2.Items.Add(XX + "")
-                cmbICgas3.Items.Add(XX + "")
-                cmbICbase.Items.Add(XX + "")
+                cmbICgas1.Items.Add(rowLabel + "")
+                cmbICgas2.Items.Add(rowLabel + "")
+                cmbICgas3.Items.Add(rowLabel + "")
+                cmbICbase.Items.Add(rowLabel + "")
             Else
-                cmbICgas1.Items.Add(XX & dgvCylinder.Item(1, i).Value)
-                cmbICgas2.Items.Add(XX & dgvCylinder.Item(1, i).Value)
-                cmbICgas3.Items.Add(XX & dgvCylinder.Item(1, i).Value)
-                cmbICbase.Items.Add(XX & dgvCylinder.Item(1, i).Value)
+                cmbICgas1.Items.Add(rowLabel & dgvCylinder.Item(1, i).Value)
+                cmbICgas2.Items.Add(rowLabel & dgvCylinder.Item(1, i).Value)
+                cmbICgas3.Items.Add(rowLabel & dgvCylinder.Item(1, i).Value)
+                cmbICbase.Items.Add(rowLabel & dgvCylinder.Item(1, i).Value)
             End If
 
         Next
@@ -286,24 +286,23 @@ Public Class ctrlCylinder
     End Sub
 
     Private Sub dgvCylinder_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvCylinder.CellEndEdit
-        Dim lIndex As Short
-        Dim lColumnNamber As Short
+        Dim lColumn As Short
+        Dim lRow As Short
         Dim lCylinderTemp As SDMBASE.StructureCylinder
         Dim lRowIndex As Integer
 
         Try
-            lIndex = dgvCylinder.CurrentCellAddress.X
-            lColumnNamber = dgvCylinder.CurrentCellAddress.Y
+            lColumn = dgvCylinder.CurrentCellAddress.X
+            lRow = dgvCylinder.CurrentCellAddress.Y
 
             lRowIndex = dgvCylinder.CurrentRow.Index
 
-            ' lIndex holds the column (X) and lColumnNamber the row (Y).
-            Select Case lIndex
+            Select Case lColumn
                 ' Clearing a name here matches cmbCylinder_Leave: the row and its six gases are
                 ' wiped and inlets on it go to OFF.
                 Case 1  '序號
-                    If Trim(dgvCylinder.Item(lIndex, lColumnNamber).Value) = "" Then
-                        ClearCylinderName(lIndex, lColumnNamber)
+                    If Trim(dgvCylinder.Item(lColumn, lRow).Value) = "" Then
+                        ClearCylinderName(lColumn, lRow)
                         InletUpdate(0, lRowIndex)
                     Else
                         InletUpdate(99, 99)
@@ -312,8 +311,8 @@ Public Class ctrlCylinder
                 ' Blank timing and SH-limit cells revert to the value saved when editing started.
                 Case 7 To 12, 14 To 15
 
-                    If Trim(dgvCylinder.Item(lIndex, lColumnNamber).Value) = "" Then
-                        dgvCylinder.Item(lIndex, lColumnNamber).Value = m_dgvCylinderOrgStr
+                    If Trim(dgvCylinder.Item(lColumn, lRow).Value) = "" Then
+                        dgvCylinder.Item(lColumn, lRow).Value = m_dgvCylinderOrgStr
                     End If
             End Select
         Catch ex As Exception
@@ -450,10 +449,10 @@ Public Class ctrlCylinder
     ''' new gases.
     ''' </summary>
     Private Sub dgvCylinder_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvCylinder.SelectionChanged
-        Dim strCylinderIndex As Integer = dgvCylinder.CurrentRow.Index
+        Dim cylinderIndex As Integer = dgvCylinder.CurrentRow.Index
         Dim strAllowance As String
         Dim aGasinfo(4) As String
-        Dim Xy As Integer
+        Dim gasNo As Integer
         Dim ms As String
 
         ms = g_ClsAppMessage.GetMessage("String544")
@@ -462,12 +461,12 @@ Public Class ctrlCylinder
         Dim doNotExec As Boolean = m_DoNotExec
         m_DoNotExec = True
         dgvGas.Rows.Clear()
-        For Xy = 1 To 6
+        For gasNo = 1 To 6
 
-            With m_CylinderGas(strCylinderIndex, Xy - 1)
+            With m_CylinderGas(cylinderIndex, gasNo - 1)
                 strAllowance = IIf(.allowance = 0, ms, .allowance)
 
-                aGasinfo = New String() {Xy, .GasName, .concentration, .unit, strAllowance}
+                aGasinfo = New String() {gasNo, .GasName, .concentration, .unit, strAllowance}
             End With
 
             dgvGas.Rows.Add(aGasinfo)
@@ -582,28 +581,28 @@ Public Class ctrlCylinder
     End Sub
 
     Private Sub dgvGas_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgvGas.EditingControlShowing
-        Dim iColumnNamber As Short
-        Dim itemCount As Short
+        Dim iColumn As Short
+        Dim iRow As Short
 
         Dim strCheck As String
         Dim editControl As TextBox
 
         If m_ReadOnlySelect Then Exit Sub
 
-        iColumnNamber = dgvGas.CurrentCellAddress.X
-        itemCount = dgvGas.CurrentCellAddress.Y
+        iColumn = dgvGas.CurrentCellAddress.X
+        iRow = dgvGas.CurrentCellAddress.Y
 
         '暫存目前值
-        m_dgvGasOrgStr = dgvGas.Item(iColumnNamber, itemCount).Value
+        m_dgvGasOrgStr = dgvGas.Item(iColumn, iRow).Value
         If sender.CurrentCell.ColumnIndex > 0 And Not e.Control Is Nothing Then
             strCheck = g_ClsAppMessage.GetMessage("String544")          '未輸入
 
             editControl = e.Control
 
-            Select Case iColumnNamber
+            Select Case iColumn
                 Case 4 '允差
                     ' An allowance showing the not-entered text opens as "0".
-                    If dgvGas.Item(iColumnNamber, itemCount).Value = strCheck Then
+                    If dgvGas.Item(iColumn, iRow).Value = strCheck Then
                         editControl.Text = "0"
 
                     End If
@@ -619,35 +618,35 @@ Public Class ctrlCylinder
 
     End Sub
     Private Sub dgvGas_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
-        Dim iColumnNamber As Short
-        Dim itemCount As Short
+        Dim iColumn As Short
+        Dim iRow As Short
         Dim strCheck As String
 
         If m_DoNotExec Then Exit Sub
 
-        iColumnNamber = dgvGas.CurrentCellAddress.X
-        itemCount = dgvGas.CurrentCellAddress.Y
+        iColumn = dgvGas.CurrentCellAddress.X
+        iRow = dgvGas.CurrentCellAddress.Y
         strCheck = g_ClsAppMessage.GetMessage("String544")          '未輸入
 
         '不可空白
         If Not e.Cancel Then
             m_IsModify = True
-            Select Case iColumnNamber
+            Select Case iColumn
 
                 Case 4 '允差
                     ' "0" is stored back as the not-entered text.
                     If sender.text = "0" Then
-                        dgvGas.Item(iColumnNamber, itemCount).Value = strCheck
+                        dgvGas.Item(iColumn, iRow).Value = strCheck
 
                     Else
-                        dgvGas.Item(iColumnNamber, itemCount).Value = sender.text
+                        dgvGas.Item(iColumn, iRow).Value = sender.text
                     End If
                 Case Else
-                    dgvGas.Item(iColumnNamber, itemCount).Value = sender.text
+                    dgvGas.Item(iColumn, iRow).Value = sender.text
             End Select
         Else
             '回復原值
-            dgvGas.Item(iColumnNamber, itemCount).Value = m_dgvGasOrgStr
+            dgvGas.Item(iColumn, iRow).Value = m_dgvGasOrgStr
         End If
     End Sub
 
@@ -793,8 +792,8 @@ Public Class ctrlCylinder
     End Sub
 
     Private Sub dgvCylinder_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgvCylinder.EditingControlShowing
-        Dim iColumnNamber As Short
-        Dim itemCount As Short
+        Dim iColumn As Short
+        Dim iRow As Short
         Dim strCheck As String
         Dim editControl As TextBox
 
@@ -803,11 +802,11 @@ Public Class ctrlCylinder
 
         ' The value read below is kept in m_dgvCylinderOrgStr. Validating, CellEndEdit and
         ' CellValueChanged restore it on a blank or out-of-range entry.
-        iColumnNamber = dgvCylinder.CurrentCellAddress.X
-        itemCount = dgvCylinder.CurrentCellAddress.Y
+        iColumn = dgvCylinder.CurrentCellAddress.X
+        iRow = dgvCylinder.CurrentCellAddress.Y
 
         '暫存目前值
-        m_dgvCylinderOrgStr = dgvCylinder.Item(iColumnNamber, itemCount).Value
+        m_dgvCylinderOrgStr = dgvCylinder.Item(iColumn, iRow).Value
 
         strCheck = g_ClsAppMessage.GetMessage("String544")          '未輸入
 
@@ -816,7 +815,7 @@ Public Class ctrlCylinder
 
             editControl = e.Control
 
-            Select Case iColumnNamber
+            Select Case iColumn
                 Case 1 '序號
 
                     editControl.Text = m_dgvCylinderOrgStr
@@ -824,7 +823,7 @@ Public Class ctrlCylinder
                 ' Timing cells showing the not-entered text open as "0" so the digit-only key
                 ' filter can edit them.
                 Case 7 To 10 '各項時間
-                    If dgvCylinder.Item(iColumnNamber, itemCount).Value = strCheck Then
+                    If dgvCylinder.Item(iColumn, iRow).Value = strCheck Then
                         editControl.Text = "0"
                     End If
 
@@ -838,42 +837,42 @@ Public Class ctrlCylinder
 
     End Sub
     Private Sub dgvCylinder_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
-        Dim iColumnNamber As Short
-        Dim itemCount As Short
+        Dim iColumn As Short
+        Dim iRow As Short
         Dim strCheck As String
 
         If m_DoNotExec Then Exit Sub
 
-        iColumnNamber = dgvCylinder.CurrentCellAddress.X
-        itemCount = dgvCylinder.CurrentCellAddress.Y
+        iColumn = dgvCylinder.CurrentCellAddress.X
+        iRow = dgvCylinder.CurrentCellAddress.Y
         strCheck = g_ClsAppMessage.GetMessage("String544")          '未輸入
 
         '不可空白
         If Not e.Cancel Then
             m_IsModify = True
 
-            Select Case iColumnNamber
+            Select Case iColumn
                 Case 7 To 10 '各項時間
                     ' "0" is stored back as the not-entered text, the way CylinderSetting shows
                     ' zero timings; a blank restores the old value.
                     If sender.text = "0" Then
-                        dgvCylinder.Item(iColumnNamber, itemCount).Value = strCheck
+                        dgvCylinder.Item(iColumn, iRow).Value = strCheck
 
                     ElseIf Trim(sender.Text) <> "" Then
-                        dgvCylinder.Item(iColumnNamber, itemCount).Value = sender.text
+                        dgvCylinder.Item(iColumn, iRow).Value = sender.text
                     Else
                         '回復原值
-                        dgvCylinder.Item(iColumnNamber, itemCount).Value = m_dgvCylinderOrgStr
+                        dgvCylinder.Item(iColumn, iRow).Value = m_dgvCylinderOrgStr
                     End If
 
 
                 Case Else
-                    dgvCylinder.Item(iColumnNamber, itemCount).Value = sender.text
+                    dgvCylinder.Item(iColumn, iRow).Value = sender.text
 
             End Select
         Else
             '回復原值
-            dgvCylinder.Item(iColumnNamber, itemCount).Value = m_dgvCylinderOrgStr
+            dgvCylinder.Item(iColumn, iRow).Value = m_dgvCylinderOrgStr
         End If
     End Sub
 
@@ -1178,20 +1177,20 @@ Public Class ctrlCylinder
 
                     dgvCylinder.Item(5, mRow).Value = True
 
-                    Dim SoundNo As String = "need"
-                    Dim Singles As String = "", Chemicals As String = ""
+                    Dim unitText As String = "need"
+                    Dim concentrationText As String = "", Chemicals As String = ""
                     Dim aSline() As String, i As Integer
                     Dim a As String = ""
                     ' Each "/"-separated part of the name fills one gas slot, in order. With three
                     ' parts, slots 0 to 2 are filled and InletUpdate then resets slots 3 to 5.
                     aSline = Split(CylinderName, "/")
                     For i = 0 To aSline.Length - 1
-                        g_ClsOther.PickupNumeric(aSline(i), Chemicals, Singles, SoundNo)
+                        g_ClsOther.PickupNumeric(aSline(i), Chemicals, concentrationText, unitText)
                         a &= Chemicals + " "
 
                         m_CylinderGas(cIndex, i).GasName = g_ClsOther.ChemicalFormula(Trim(Chemicals))
-                        m_CylinderGas(cIndex, i).concentration = CSng(Trim(Singles))
-                        m_CylinderGas(cIndex, i).unit = Trim(SoundNo)
+                        m_CylinderGas(cIndex, i).concentration = CSng(Trim(concentrationText))
+                        m_CylinderGas(cIndex, i).unit = Trim(unitText)
                         m_CylinderGas(cIndex, i).allowance = 0
 
                         gc += 1
@@ -1251,15 +1250,15 @@ Public Class ctrlCylinder
     ''' such as the 99 passed after a plain rename, resets none.
     ''' </summary>
     Private Sub InletUpdate(ByVal gc As Integer, ByVal cylinder As Integer)
-        Dim XX As String = CStr(mRow + 1).PadLeft(2, " ") + ":"
+        Dim rowLabel As String = CStr(mRow + 1).PadLeft(2, " ") + ":"
         Dim a As Integer
 
         ' The list index is row + 1 because index 0 is the OFF entry; row 2 becomes item 3 with
         ' the text " 3:" and the name.
-        cmbICgas1.Items.Item(mRow + 1) = XX & dgvCylinder.Item(mCol, mRow).Value
-        cmbICgas2.Items.Item(mRow + 1) = XX & dgvCylinder.Item(mCol, mRow).Value
-        cmbICgas3.Items.Item(mRow + 1) = XX & dgvCylinder.Item(mCol, mRow).Value
-        cmbICbase.Items.Item(mRow + 1) = XX & dgvCylinder.Item(mCol, mRow).Value
+        cmbICgas1.Items.Item(mRow + 1) = rowLabel & dgvCylinder.Item(mCol, mRow).Value
+        cmbICgas2.Items.Item(mRow + 1) = rowLabel & dgvCylinder.Item(mCol, mRow).Value
+        cmbICgas3.Items.Item(mRow + 1) = rowLabel & dgvCylinder.Item(mCol, mRow).Value
+        cmbICbase.Items.Item(mRow + 1) = rowLabel & dgvCylinder.Item(mCol, mRow).Value
 
         Dim CGas As SDMBASE.strCylinderGas
         For a = gc To 5
