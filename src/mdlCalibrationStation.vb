@@ -557,7 +557,7 @@ Namespace General
                 Next
 
                 Dim sql As String = "SELECT BP.SERIALNO, BP.STATIONID, BP.USERID, LH.MODEL, BP.DATES"
-                For g As Integer = 1 To 6
+                For g As Integer = 1 To MAX_SENSOR_CNT
                     sql &= ", BP.GAS" & g & "NAME, BP.GAS" & g & "FULL, BP.GAS" & g & "POINT, BP.GAS" & g & "UNIT, BP.GAS" & g & "ENABLE, BP.GAS" & g & "BEFORE, BP.GAS" & g & "AFTER, BP.GAS" & g & "JUDGE"
                 Next
                 sql &= " FROM BUMP AS BP, LOG_HEAD AS LH WHERE BP.RELNO = LH.SEQNO AND BP.PROCESS_ERR = 0"
