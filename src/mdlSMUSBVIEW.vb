@@ -112,7 +112,7 @@ Public Module mdlSMUSBVIEW
         Dim AddPos As Integer 'アドレス
         Dim i As Integer
         Dim J As Integer
-        Dim RCnt As Integer
+        Dim fileNo As Integer
         Dim reccnt As Integer
         Dim length As Integer
         Dim sensorCnt As Integer
@@ -136,14 +136,14 @@ Public Module mdlSMUSBVIEW
                 AddPos = 0
                 reccnt = 0
                 'BINDataオープン
-                RCnt = FreeFile()
-                FileOpen(RCnt, F, OpenMode.Binary, OpenAccess.Read)
+                fileNo = FreeFile()
+                FileOpen(fileNo, F, OpenMode.Binary, OpenAccess.Read)
 
                 'レコード単位データ取得
                 While True
                     Judge = "" : jdgStr = ""
                     length = 160
-                    flashData = readFlashData(RCnt, AddPos, length)
+                    flashData = readFlashData(fileNo, AddPos, length)
 
                     ' The header fields tile the 160-byte block exactly; the last one, YOBI2 at
                     ' &H8A for 22 bytes, ends at byte 160. The gas fields likewise end at byte 96.
@@ -175,7 +175,7 @@ Public Module mdlSMUSBVIEW
                     ' 7 overruns sdmGas and ends the import in the Catch below.
                     For i = 0 To sensorCnt
                         AddPos = GasTop + i * length
-                        flashData = readFlashData(RCnt, AddPos, length)
+                        flashData = readFlashData(fileNo, AddPos, length)
                         With sdmGas(i)
                             .NAME = Microsoft.VisualBasic.Trim(logStr(flashData, &H0S, 10))
                             ' Outside ITEM 2, a blank name marks an unused sensor. Under ITEM 2, a
@@ -257,12 +257,12 @@ Public Module mdlSMUSBVIEW
                 End While
 
                 'LOG.BIN閉じる
-                FileClose(RCnt)
+                FileClose(fileNo)
 
             Catch ex As Exception
                 g_AppLog.WriteLine(AppLog.EnumLogMode.RELEASE, ex.Message + Microsoft.VisualBasic.vbCrLf + ex.StackTrace)
-                If RCnt <> 0 Then
-                    FileClose(RCnt)
+                If fileNo <> 0 Then
+                    FileClose(fileNo)
                 End If
 
             Finally
