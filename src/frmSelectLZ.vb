@@ -191,7 +191,7 @@ Public Class frmSelectLZ
                 btnOK.Enabled = True
             Else
                 showCylinderGas(m_type)
-                If True Then
+                If Style3R Then
                     Me.pnlBase.Visible = False
                     Me.pnlStyle3R.Visible = True
                     Me.lblCaution.Visible = False
