@@ -17,7 +17,7 @@ Namespace General
     Public Class OleDbCon
 
         ''' <summary>
-        ''' Imported by frmLog.3.vb; nothing is used from it.
+        ''' Imported by frmLog.HistoryTree.vb; nothing is used from it.
         ''' </summary>
         Public Class OleDbUtil
         End Class
