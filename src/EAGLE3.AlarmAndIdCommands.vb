@@ -16,7 +16,7 @@ Partial Public Class EAGLE3
             ' Hex without padding, e.g. 10 is sent as "A".
             Dim sSend As String = Hex(dat)
             Dim sRec As String = ""
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             ' Only one hex digit is parsed. A reply that is too short or not hex throws and
             ' returns -9, leaving Read unchanged.
@@ -46,7 +46,7 @@ Partial Public Class EAGLE3
             Dim sSend As String = gas.ToString.PadLeft(2, "0"c)
             Dim sRec As String = ""
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             ' Drops the last four characters of the reply so that the final field, s(7), holds
             ' only its value before the split.
@@ -108,7 +108,7 @@ Partial Public Class EAGLE3
             sSend &= dat.R.Twa.Data.PadLeft(8)
             Dim iRet As Integer
             Dim sRec As String = ""
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             ' The reply is parsed like AlarmRead, so the cached slot holds what the device reports
             ' back, not what was sent.
@@ -149,7 +149,7 @@ Partial Public Class EAGLE3
             Dim sSend As String = gas.ToString.PadLeft(2, "0"c)
             Dim sRec As String = ""
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             sRec = Mid(sRec, 1, Len(sRec) - 4)
             Dim s() As String = Split(sRec, ",")
@@ -187,7 +187,7 @@ Partial Public Class EAGLE3
             Dim sSend As String = ""
             Dim iRet As Integer
             Dim sRec As String = ""
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             ' A single character at offset 10. A blank trims to "" and CInt throws, which gives
             ' -9.
@@ -212,7 +212,7 @@ Partial Public Class EAGLE3
             Dim sSend As String = CStr(dat)
             Dim iRet As Integer
             Dim sRec As String = ""
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             m_BuzzerSilence = CInt(sRec.Substring(10, 1).Trim)
             Return 0
@@ -234,7 +234,7 @@ Partial Public Class EAGLE3
             Dim sRec As String = ""
             ' Same AJ command as SaveAlarmSettings but with "R". Only the status code matters and
             ' the reply content is ignored.
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             Return 0
         Catch ex As Exception
@@ -254,7 +254,7 @@ Partial Public Class EAGLE3
             Dim iRet As Integer
             Dim sRec As String = ""
             ' The "W" form of AJ. As with the recovery command, only the status code is checked.
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             Return 0
         Catch ex As Exception
@@ -273,7 +273,7 @@ Partial Public Class EAGLE3
             Dim sSend As String = ""
             Dim sRec As String = ""
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             If sRec.Substring(10, 20).Trim = "" Then
                 ' An all-blank serial number is stored as 20 dashes so callers see a visible
@@ -304,7 +304,7 @@ Partial Public Class EAGLE3
             ' after each attempt, there are MaxRetry + 1 sends in total, e.g. MaxRetry 3 gives 4
             ' sends.
             Do
-                iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, Chr(4), sRec, 10, "02")
+                iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, CHAR_EOT, sRec, 10, "02")
                 If iRet <> 0 Then Return iRet
                 If sSend = sRec.Substring(10, sSend.Length) Then
                     Exit Do
@@ -330,7 +330,7 @@ Partial Public Class EAGLE3
             Dim sSend As String = ""
             Dim sRec As String = ""
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             m_ManufactureNumber.Read = sRec.Substring(10, 20)
             Return 0
@@ -349,7 +349,7 @@ Partial Public Class EAGLE3
             Dim sRec As String = ""
             Dim i As Integer = 1
             Do
-                iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, Chr(4), sRec, 10, "02")
+                iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, CHAR_EOT, sRec, 10, "02")
                 If iRet <> 0 Then Return iRet
                 If sSend = sRec.Substring(10, sSend.Length) Then
                     Exit Do
@@ -378,7 +378,7 @@ Partial Public Class EAGLE3
             Dim sSend As String = ""
             Dim sRec As String = ""
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             ' The 10-character field is trimmed before it is stored.
             m_SPENo.Read = sRec.Substring(10, 10).Trim
@@ -397,7 +397,7 @@ Partial Public Class EAGLE3
             Dim iRet As Integer
             Dim sRec As String = ""
             ' No echo check or retry. The cached value is whatever the device returns.
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             m_SPENo.Read = sRec.Substring(10, 10).Trim
             Return 0
@@ -420,7 +420,7 @@ Partial Public Class EAGLE3
             ' entries.
             For i = 0 To 127
                 sSend = Hex(i).PadLeft(2, "0"c)
-                iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, Chr(4), sRec, 10, "02")
+                iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, CHAR_EOT, sRec, 10, "02")
                 If iRet <> 0 Then Return iRet
                 ' The reply echoes "hh," at offset 10, so the 16-character name starts at 13. For
                 ' example, "05,NAME" padded to 16 occupies offsets 10 to 28.
@@ -441,7 +441,7 @@ Partial Public Class EAGLE3
             Dim sSend As String = "**"
             Dim sRec As String = ""
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             m_User = sRec.Substring(13, 16)
             Return 0
@@ -468,7 +468,7 @@ Partial Public Class EAGLE3
                 ' Each entry is confirmed by its echo with up to MaxRetry + 1 sends. A failure
                 ' midway leaves the earlier entries written on the device and in the cache.
                 Do
-                    iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, Chr(4), sRec, 10, "02")
+                    iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, CHAR_EOT, sRec, 10, "02")
                     If iRet <> 0 Then Return iRet
                     If sSend = sRec.Substring(10, sSend.Length) Then
                         Exit Do
@@ -494,7 +494,7 @@ Partial Public Class EAGLE3
             Dim sSend As String = "**," & user.PadRight(16, " "c)
             Dim iRet As Integer
             Dim sRec As String = ""
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             m_User = sRec.Substring(13, 16)
             Return 0
@@ -517,7 +517,7 @@ Partial Public Class EAGLE3
             For i = 0 To 127
                 sSend = Hex(i).PadLeft(2, "0"c)
                 sRec = ""
-                iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, Chr(4), sRec, 10, "02")
+                iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, CHAR_EOT, sRec, 10, "02")
                 If iRet <> 0 Then Return iRet
                 m_StationID.Read.List(i) = sRec.Substring(13, 16)
             Next
@@ -535,7 +535,7 @@ Partial Public Class EAGLE3
             Dim sSend As String = "**"
             Dim sRec As String = ""
             Dim iRet As Integer
-            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, Chr(4), sRec, 10, "02")
+            iRet = MakeCmdStrAndSendCmdStr(sCmd, "R", sSend, CHAR_EOT, sRec, 10, "02")
             If iRet <> 0 Then Return iRet
             m_Station = sRec.Substring(13, 16)
             Return 0
@@ -557,7 +557,7 @@ Partial Public Class EAGLE3
                 sSend = Hex(i).PadLeft(2, "0"c) & "," & lst(i).PadRight(16)
                 Dim j As Integer = 1
                 Do
-                    iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, Chr(4), sRec, 10, "02")
+                    iRet = MakeCmdStrAndSendCmdStr(sCmd, "W", sSend, CHAR_EOT, sRec, 10, "02")
                     If iRet <> 0 Then Return iRet
                     If sSend = sRec.Substring(10, sSend.Length) Then
                         Exit Do

@@ -37,7 +37,7 @@ Partial Public Class EAGLE3
             ' truncates.
             dataX = "**," & Station.PadRight(16, " "c)
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr(cmdX, "W", dataX, Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmdX, "W", dataX, CHAR_EOT, rcvData, 10, "02")
 
             If ret <> 0 Then
                 Return ret
@@ -71,7 +71,7 @@ Partial Public Class EAGLE3
             m_CommTimeOut = g_Setting.TimeOutA
 
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr("RM", "S", dat & ",00000000", Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("RM", "S", dat & ",00000000", CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -97,7 +97,7 @@ Partial Public Class EAGLE3
             m_CommTimeOut = g_Setting.TimeOutA
 
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr("RM", "E", "", Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("RM", "E", "", CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -118,7 +118,7 @@ Partial Public Class EAGLE3
             m_CommTimeOut = g_Setting.TimeOutA
 
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr("RM", "R", "", Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("RM", "R", "", CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -143,7 +143,7 @@ Partial Public Class EAGLE3
             m_CommTimeOut = g_Setting.TimeOutA
 
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr("FB", "R", "", Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("FB", "R", "", CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -163,7 +163,7 @@ Partial Public Class EAGLE3
             m_CommTimeOut = g_Setting.TimeOutA
 
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr("FB", "W", "", Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("FB", "W", "", CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -197,7 +197,7 @@ Partial Public Class EAGLE3
             rcvData = ""
             ' Index is an Integer passed where command text is expected; Option Strict Off
             ' converts it implicitly.
-            ret = MakeCmdStrAndSendCmdStr("V0", "R", Index, Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("V0", "R", Index, CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -222,7 +222,7 @@ Partial Public Class EAGLE3
             rcvData = ""
             ' The rule text fills a fixed 30-character field, and 30 characters are read back from
             ' offset 12. Longer text is sent whole, because PadRight never truncates.
-            ret = MakeCmdStrAndSendCmdStr("V0", "W", Index & "," & dat.PadRight(30, " "c), Chr(4), rcvData, 10, "02") '2009_0315
+            ret = MakeCmdStrAndSendCmdStr("V0", "W", Index & "," & dat.PadRight(30, " "c), CHAR_EOT, rcvData, 10, "02") '2009_0315
             If ret <> 0 Then
                 Return ret
             End If
@@ -257,7 +257,7 @@ Partial Public Class EAGLE3
             m_CommTimeOut = g_Setting.TimeOutA
 
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr("S4", "R", CStr(gas).PadLeft(2, "0"), Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("S4", "R", CStr(gas).PadLeft(2, "0"), CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -316,7 +316,7 @@ Partial Public Class EAGLE3
             m_CommTimeOut = g_Setting.TimeOutA
 
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr("SA", "R", CStr(gas).PadLeft(2, "0"), Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("SA", "R", CStr(gas).PadLeft(2, "0"), CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -370,7 +370,7 @@ Partial Public Class EAGLE3
             retryCount = 1
 
             Do
-                ret = MakeCmdStrAndSendCmdStr("SA", "W", dataX, Chr(4), rcvData, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr("SA", "W", dataX, CHAR_EOT, rcvData, 10, "02")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -422,7 +422,7 @@ Partial Public Class EAGLE3
             m_CommTimeOut = g_Setting.TimeOutA
 
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr("LQ", "R", "", Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("LQ", "R", "", CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -463,7 +463,7 @@ Partial Public Class EAGLE3
             Next
 
             Do
-                ret = MakeCmdStrAndSendCmdStr("LQ", "W", sndData, Chr(4), rcvData, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr("LQ", "W", sndData, CHAR_EOT, rcvData, 10, "02")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -515,7 +515,7 @@ Partial Public Class EAGLE3
             m_CommTimeOut = g_Setting.TimeOutA
 
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr("LY", "R", CStr(gas).PadLeft(2, "0"), Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("LY", "R", CStr(gas).PadLeft(2, "0"), CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -552,7 +552,7 @@ Partial Public Class EAGLE3
             m_CommTimeOut = g_Setting.TimeOutA
 
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr("SZ", "R", "", Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("SZ", "R", "", CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -574,7 +574,7 @@ Partial Public Class EAGLE3
             m_CommTimeOut = g_Setting.TimeOutA
 
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr("SZ", "W", "1111111", Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("SZ", "W", "1111111", CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -604,7 +604,7 @@ Partial Public Class EAGLE3
             m_CommTimeOut = g_Setting.TimeOutA
 
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr("SZ", "C", "", Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("SZ", "C", "", CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -713,7 +713,7 @@ Partial Public Class EAGLE3
             dataX = dataX & Tmp & dat
 
             rcvData = ""
-            ret = MakeCmdStrAndSendCmdStr(cmdX, "W", dataX, Chr(4), rcvData, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmdX, "W", dataX, CHAR_EOT, rcvData, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If

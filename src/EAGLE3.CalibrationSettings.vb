@@ -93,7 +93,7 @@ Partial Public Class EAGLE3
 
             ' The payload starts at zero-based position 10. A payload that begins with ChrW(6),
             ' the ASCII ACK, carries no value, so Read keeps 0.
-            If CmdReceive.Substring(10, 1) <> ChrW(6) Then
+            If CmdReceive.Substring(10, 1) <> ACK Then
                 ' Four hex digits, for example "00B4" gives 180.
                 m_CalibrationInterval.Read = CInt("&H" + CmdReceive.Substring(10, 4))
             End If
@@ -164,7 +164,7 @@ Partial Public Class EAGLE3
                 Return nRet
             End If
 
-            If CmdReceive.Substring(10, 1) <> ChrW(6) Then
+            If CmdReceive.Substring(10, 1) <> ACK Then
                 m_CalibrationReminder.Read = CmdReceive.Substring(10, 1)
             End If
 
@@ -232,7 +232,7 @@ Partial Public Class EAGLE3
                 Return nRet
             End If
 
-            If CmdReceive.Substring(10, 1) <> ChrW(6) Then
+            If CmdReceive.Substring(10, 1) <> ACK Then
                 m_CalibrationPeriodCheckMethod.Read = CmdReceive.Substring(10, 1).Trim
             End If
 
@@ -423,7 +423,7 @@ Partial Public Class EAGLE3
                 Return nRet
             End If
 
-            If CmdReceive.Substring(10, 1) <> ChrW(6) Then
+            If CmdReceive.Substring(10, 1) <> ACK Then
                 m_AlarmPattern.Read = CmdReceive.Substring(10, 1)
             End If
 

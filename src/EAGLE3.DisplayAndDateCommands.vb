@@ -17,7 +17,7 @@ Partial Public Class EAGLE3
             Dim strData As String = CStr(value) & "," & CStr(LoHi)
             Dim strResp As String = ""
 
-            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CStr(Chr(4)), strResp, 10, "01")
+            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CHAR_EOT, strResp, 10, "01")
             ' A nonzero result from the send is passed through unchanged. 0 means success, and -9
             ' is kept for exceptions caught here.
             If retch <> 0 Then
@@ -55,7 +55,7 @@ Partial Public Class EAGLE3
             Dim strData As String = ""
             Dim strResp As String = ""
 
-            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CStr(Chr(4)), strResp, 10, "02")
+            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CHAR_EOT, strResp, 10, "02")
             If retch <> 0 Then
                 Return retch
             End If
@@ -98,7 +98,7 @@ Partial Public Class EAGLE3
             Dim strData As String = ""
             Dim strResp As String = ""
 
-            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CStr(Chr(4)), strResp, 10, "02")
+            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CHAR_EOT, strResp, 10, "02")
             If retch <> 0 Then
                 Return retch
             End If
@@ -122,7 +122,7 @@ Partial Public Class EAGLE3
             Dim strData As String = Hex(dat)
             Dim strResp As String = ""
 
-            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CStr(Chr(4)), strResp, 10, "02")
+            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CHAR_EOT, strResp, 10, "02")
             If retch <> 0 Then
                 Return retch
             End If
@@ -157,7 +157,7 @@ Partial Public Class EAGLE3
             Dim strData As String = ""
             Dim strResp As String = ""
 
-            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CStr(Chr(4)), strResp, 10, "02")
+            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CHAR_EOT, strResp, 10, "02")
             If retch <> 0 Then
                 Return retch
             End If
@@ -184,7 +184,7 @@ Partial Public Class EAGLE3
             Dim strData As String = CStr(dat).PadLeft(2, "0"c)
             Dim strResp As String = ""
 
-            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CStr(Chr(4)), strResp, 10, "02")
+            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CHAR_EOT, strResp, 10, "02")
             If retch <> 0 Then
                 Return retch
             End If
@@ -219,7 +219,7 @@ Partial Public Class EAGLE3
             Dim strData As String = ""
             Dim strResp As String = ""
 
-            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CStr(Chr(4)), strResp, 10, "02")
+            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CHAR_EOT, strResp, 10, "02")
             If retch <> 0 Then
                 Return retch
             End If
@@ -244,7 +244,7 @@ Partial Public Class EAGLE3
 
             Dim i As Integer = 1
             Do
-                Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CStr(Chr(4)), strResp, 10, "02")
+                Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CHAR_EOT, strResp, 10, "02")
                 If retch <> 0 Then
                     Return retch
                 End If
@@ -287,7 +287,7 @@ Partial Public Class EAGLE3
             Dim strData As String = ""
             Dim strResp As String = ""
 
-            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CStr(Chr(4)), strResp, 10, "02")
+            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CHAR_EOT, strResp, 10, "02")
             If retch <> 0 Then
                 Return retch
             End If
@@ -309,7 +309,7 @@ Partial Public Class EAGLE3
             Dim strData As String = CStr(dat)
             Dim strResp As String = ""
 
-            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CStr(Chr(4)), strResp, 10, "02")
+            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CHAR_EOT, strResp, 10, "02")
             If retch <> 0 Then
                 Return retch
             End If
@@ -336,7 +336,7 @@ Partial Public Class EAGLE3
             Dim strData As String = ""
             Dim strResp As String = ""
 
-            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CStr(Chr(4)), strResp, 10, "02")
+            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CHAR_EOT, strResp, 10, "02")
             If retch <> 0 Then
                 Return retch
             End If
@@ -364,7 +364,7 @@ Partial Public Class EAGLE3
             Dim strData As String = Format(dateTimeData, "yyMMddHHmmss")
             Dim strResp As String = ""
 
-            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CStr(Chr(4)), strResp, 10, "02")
+            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CHAR_EOT, strResp, 10, "02")
             If retch <> 0 Then
                 Return retch
             End If
@@ -440,7 +440,7 @@ Partial Public Class EAGLE3
             Dim strData As String = CStr(Gas).PadLeft(2, "0"c) & "," & Hex(no).PadLeft(4, "0"c) '"01,0000"
             Dim strResp As String = ""
 
-            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CStr(Chr(4)), strResp, 10, "02")
+            Dim retch As Integer = MakeCmdStrAndSendCmdStr(strCmd, strSubCmd, strData, CHAR_EOT, strResp, 10, "02")
             If retch <> 0 Then
                 Return retch
             End If

@@ -232,7 +232,7 @@ Partial Public Class EAGLE3
                 System.Windows.Forms.Application.DoEvents()
             Loop
             ' The reply buffer is IRDA_GETN + 19 bytes, and the block data starts at offset 15.
-            ret = SendStrReceiveBin(pTxt, pRxt, Msg, Chr(4), readata, IRDA_GETN + 19)
+            ret = SendStrReceiveBin(pTxt, pRxt, Msg, CHAR_EOT, readata, IRDA_GETN + 19)
             If ret <> 0 Then
                 Call debugCommanIn("ret= " & ret)
                 ret = Cradle.DeviceConnectionConfirmRead()
@@ -326,7 +326,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, GetData, 10, "02")
 
             If Ret <> 0 Then RomNumberRead = Ret : Exit Function
 
@@ -361,14 +361,14 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, GetData, 10, "02")
             If Ret <> ERR_CODE_Success Then
                 SUMValueRead = Ret
                 Exit Function
             End If
             ' An ACK in the payload position means no checksum was returned, so "----" is stored
             ' instead.
-            If GetData.Substring(10, 1) <> Chr(6) Then
+            If GetData.Substring(10, 1) <> ACK Then
                 m_SUMValue.Read = GetData.Substring(10, 4)
             Else
                 m_SUMValue.Read = "----"
@@ -403,7 +403,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, GetData, 10, "02")
 
             If Ret <> 0 Then BLERomNumberRead = Ret : Exit Function
 
@@ -441,7 +441,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, GetData, 10, "02")
             If Ret <> ERR_CODE_Success Then
                 SUBSUMValueRead = Ret
                 Exit Function
@@ -481,7 +481,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, GetData, 10, "02")
 
             If Ret <> 0 Then SUBRomNumberRead = Ret : Exit Function
 
@@ -527,7 +527,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, GetData, 10, "02")
 
             If Ret <> ERR_CODE_Success Then
                 NowDensityValueRead = Ret
@@ -535,7 +535,7 @@ Partial Public Class EAGLE3
             End If
 
             ' On an ACK reply, m_DN is left unchanged and still holds the previous reading.
-            If GetData.Substring(10, 1) <> Chr(6) Then
+            If GetData.Substring(10, 1) <> ACK Then
 
                 GetData = Mid(GetData, 1, Len(GetData) - 4)
                 Data = Split(GetData, ",")
@@ -582,7 +582,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, GetData, 10, "02")
 
             If Ret <> 0 Then BuzzerRead = Ret : Exit Function
             m_buzzer = GetData.Substring(10, 1)
@@ -614,7 +614,7 @@ Partial Public Class EAGLE3
             ' 1, so up to MaxRetry + 1 sends are made (for example, 4 when MaxRetry is 3) before
             ' -5 is returned.
             Do
-                Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), sData, 10, "02")
+                Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, sData, 10, "02")
 
                 If Ret <> ERR_CODE_Success Then
                     BuzzerWrite = Ret
@@ -662,7 +662,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, GetData, 10, "02")
 
             If Ret <> 0 Then KeySoundRead = Ret : Exit Function
 
@@ -694,7 +694,7 @@ Partial Public Class EAGLE3
             Cnt = 1
 
             Do
-                Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), sData, 10, "02")
+                Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, sData, 10, "02")
 
                 If Ret <> ERR_CODE_Success Then
                     KeySoundWrite = Ret
@@ -735,7 +735,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, GetData, 10, "02")
 
             If Ret <> 0 Then LCDBacklightTimeRead = Ret : Exit Function
 
@@ -773,7 +773,7 @@ Partial Public Class EAGLE3
             Cnt = 1
 
             Do
-                Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), sData, 10, "02")
+                Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, sData, 10, "02")
 
                 If Ret <> ERR_CODE_Success Then
                     LCDBacklightTimeWrite = Ret
@@ -814,7 +814,7 @@ Partial Public Class EAGLE3
 
             ' There is no echo check here. Success means only that the command exchange itself
             ' returned success.
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), sData, 10, "02")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, sData, 10, "02")
 
             If Ret <> ERR_CODE_Success Then
                 EEPROMWrite = Ret
@@ -854,7 +854,7 @@ Partial Public Class EAGLE3
             pData = ""
             GetData = ""
 
-            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, Chr(4), GetData, 10, "01")
+            Ret = MakeCmdStrAndSendCmdStr(pTxt, pRxt, pData, CHAR_EOT, GetData, 10, "01")
 
             If Ret <> 0 Then BalvePompRead = Ret : Exit Function
 

@@ -633,7 +633,7 @@ L_EXIT:
                 Return rtnCode
             End If
 
-            If datResult.Substring(10, 1) = Chr(&H6) Then
+            If datResult.Substring(10, 1) = ACK Then
                 m_DataLogClear.Complete = True
 
             End If

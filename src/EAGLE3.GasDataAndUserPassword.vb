@@ -19,7 +19,7 @@ Partial Public Class EAGLE3
             Dim idx As Integer
 
             m_CommTimeOut = g_Setting.TimeOutA 'MUST -----------<<20160921_再転送機能対応>>
-            ret = Me.MakeCmdStrAndSendCmdStr("GJ", "R", "", ChrW(4), data, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr("GJ", "R", "", CHAR_EOT, data, 10, "02")
             If ret <> 0 Then Return ret
 
             For idx = 1 To SensorCmd7Count
@@ -144,7 +144,7 @@ Partial Public Class EAGLE3
             Dim intTableNo As Integer
 
             m_CommTimeOut = g_Setting.TimeOutA 'MUST -----------<<20160921_再転送機能対応>>
-            ret = Me.MakeCmdStrAndSendCmdStr("GJ", "W", dat, ChrW(4), data, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr("GJ", "W", dat, CHAR_EOT, data, 10, "02")
             If ret <> 0 Then Return ret
 
             ' ReDim without Preserve clears these four arrays to SensorCmdCount entries. GasName3
@@ -240,7 +240,7 @@ Partial Public Class EAGLE3
             ' The leak display type is reset to single before every IG read.
             m_LeakDispType = 0      'EAGLE3  Leakガス濃度表示方式 0:1個 1:2個(現在/最大)
             m_CommTimeOut = g_Setting.TimeOutA 'MUST -----------<<20160921_再転送機能対応>>
-            ret = Me.MakeCmdStrAndSendCmdStr("IG", "R", typ, ChrW(4), data, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr("IG", "R", typ, CHAR_EOT, data, 10, "02")
             If ret <> 0 Then Return ret
             ' The last four characters are cut off so they do not end up inside the final comma
             ' field.
@@ -295,7 +295,7 @@ Partial Public Class EAGLE3
             Dim d As Array
 
             m_CommTimeOut = g_Setting.TimeOutA 'MUST -----------<<20160921_再転送機能対応>>
-            ret = Me.MakeCmdStrAndSendCmdStr("I2", "R", "", ChrW(4), data, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr("I2", "R", "", CHAR_EOT, data, 10, "02")
             If ret <> 0 Then Return ret
 
             data = Mid(data, 1, Len(data) - 4)
@@ -319,7 +319,7 @@ Partial Public Class EAGLE3
             Dim d As Array
 
             m_CommTimeOut = g_Setting.TimeOutA 'MUST -----------<<20160921_再転送機能対応>>
-            ret = Me.MakeCmdStrAndSendCmdStr("I2", "W", dat, ChrW(4), data, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr("I2", "W", dat, CHAR_EOT, data, 10, "02")
             If ret <> 0 Then Return ret
 
             data = Mid(data, 1, Len(data) - 4)
@@ -345,7 +345,7 @@ Partial Public Class EAGLE3
             Dim d As Array
 
             m_CommTimeOut = g_Setting.TimeOutA 'MUST -----------<<20160921_再転送機能対応>>
-            ret = Me.MakeCmdStrAndSendCmdStr("I2", "C", "", ChrW(4), data, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr("I2", "C", "", CHAR_EOT, data, 10, "02")
             If ret <> 0 Then Return ret
 
             data = Mid(data, 1, Len(data) - 4)
@@ -369,7 +369,7 @@ Partial Public Class EAGLE3
             Dim d As Array
 
             m_CommTimeOut = g_Setting.TimeOutA 'MUST -----------<<20160921_再転送機能対応>>
-            ret = Me.MakeCmdStrAndSendCmdStr("I2", "D", "", ChrW(4), data, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr("I2", "D", "", CHAR_EOT, data, 10, "02")
             If ret <> 0 Then Return ret
 
             data = Mid(data, 1, Len(data) - 4)
@@ -403,7 +403,7 @@ Partial Public Class EAGLE3
             Dim ret As Integer
             Dim data As String = ""
             m_CommTimeOut = g_Setting.TimeOutA 'MUST -----------<<20160921_再転送機能対応>>
-            ret = Me.MakeCmdStrAndSendCmdStr("MO", "R", "", ChrW(4), data, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr("MO", "R", "", CHAR_EOT, data, 10, "02")
             If ret <> 0 Then Return ret
             ' Fixed positions in the reply: character 10 is the on/off flag and characters 12-15
             ' are the four-character password.
@@ -422,7 +422,7 @@ Partial Public Class EAGLE3
             Dim data As String = ""
             m_CommTimeOut = g_Setting.TimeOutA 'MUST -----------<<20160921_再転送機能対応>>
             ' The payload is "isOn,password". The cached values again come from the echoed reply.
-            ret = Me.MakeCmdStrAndSendCmdStr("MO", "W", CStr(isOn) & "," & dat, ChrW(4), data, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr("MO", "W", CStr(isOn) & "," & dat, CHAR_EOT, data, 10, "02")
             If ret <> 0 Then Return ret
             m_UserPasswordOnOff.Read = data.Substring(10, 1)
             m_UserPassword.Read = data.Substring(12, 4)

@@ -22,7 +22,7 @@ Partial Public Class EAGLE3
             ' reply only sets m_WB.Mode.
             buf = CStr(isOn) & "," & CStr(fs) & "," & CStr(buzzer)
             rec = ""
-            ret = MakeCmdStrAndSendCmdStr(msg, cmd, buf, ChrW(4), rec, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(msg, cmd, buf, CHAR_EOT, rec, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -63,7 +63,7 @@ Partial Public Class EAGLE3
             cmd = "R"
             buf = ""
             rec = ""
-            ret = MakeCmdStrAndSendCmdStr(msg, cmd, buf, ChrW(4), rec, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(msg, cmd, buf, CHAR_EOT, rec, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -97,7 +97,7 @@ Partial Public Class EAGLE3
             Dim i As Integer
             i = 1
             Do
-                ret = MakeCmdStrAndSendCmdStr(msg, cmd, buf, ChrW(4), rec, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(msg, cmd, buf, CHAR_EOT, rec, 10, "02")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -137,7 +137,7 @@ Partial Public Class EAGLE3
             cmd = "R"
             buf = ""
             rec = ""
-            ret = MakeCmdStrAndSendCmdStr(msg, cmd, buf, ChrW(4), rec, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(msg, cmd, buf, CHAR_EOT, rec, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -171,7 +171,7 @@ Partial Public Class EAGLE3
             Dim i As Integer
             i = 1
             Do
-                ret = MakeCmdStrAndSendCmdStr(msg, cmd, buf, ChrW(4), rec, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(msg, cmd, buf, CHAR_EOT, rec, 10, "02")
                 If ret <> 0 Then
                     Return ret
                 End If
@@ -238,7 +238,7 @@ Partial Public Class EAGLE3
             rec = ""
             ' The caller's cmd is the message code, sent with the "C" subcommand. Only a return of
             ' 0 counts as complete.
-            ret = MakeCmdStrAndSendCmdStr(cmd, rcmd, buf, ChrW(4), rec, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, rcmd, buf, CHAR_EOT, rec, 10, "02")
             m_Complete.Ret = ret
             If ret = 0 Then
                 m_Complete.Complete = True

@@ -18,7 +18,7 @@ Partial Public Class EAGLE3
             Dim operatorCode As String = "R"
             arg = ""
             dat = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, dat, 10, "02")
             If status <> 0 Then
                 MaintePasswordSetRead = status
                 GoTo RET
@@ -47,7 +47,7 @@ RET:
             ' is stored.
             arg = isOn & "," & dat
             ret = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), ret, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, ret, 10, "02")
             If status <> 0 Then
                 PasswordSetWrite = status
                 GoTo RET
@@ -84,7 +84,7 @@ RET:
             operatorCode = "R"
             arg = ""
             dat = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, dat, 10, "02")
             If status <> 0 Then
                 PortChannelRead = status
                 GoTo RET
@@ -129,7 +129,7 @@ RET:
                 arg &= lst(i)
             Next
             dat = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, dat, 10, "02")
             If status <> 0 Then
                 PortChannelWrite = status
                 GoTo RET
@@ -161,7 +161,7 @@ RET:
             Dim operatorCode As String = "R"
             arg = ""
             dat = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, dat, 10, "02")
             If status <> 0 Then
                 AutoZeroRead = status
                 GoTo RET
@@ -193,7 +193,7 @@ RET:
             ret = ""
             cnt = 1
             Do
-                status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), ret, 10, "02")
+                status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, ret, 10, "02")
                 If status <> 0 Then
                     AutoZeroWrite = status
                     GoTo RET
@@ -230,7 +230,7 @@ RET:
             Dim operatorCode As String = "R"
             arg = ""
             dat = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, dat, 10, "02")
             If status <> 0 Then
                 DemandZeroRead = status
                 GoTo RET
@@ -259,7 +259,7 @@ RET:
             ret = ""
             cnt = 1
             Do
-                status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), ret, 10, "02")
+                status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, ret, 10, "02")
                 If status <> 0 Then
                     DemandZeroWrite = status
                     GoTo RET
@@ -303,7 +303,7 @@ RET:
             Dim operatorCode As String = "R"
             arg = ""
             dat = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, dat, 10, "02")
             If status <> 0 Then
                 SetConfirmationBeepRead = status
                 GoTo RET
@@ -334,7 +334,7 @@ RET:
             ret = ""
             cnt = 1
             Do
-                status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), ret, 10, "02")
+                status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, ret, 10, "02")
                 If status <> 0 Then
                     SetConfirmationBeepWrite = status
                     GoTo RET
@@ -380,7 +380,7 @@ RET:
             Dim operatorCode As String = "R"
             arg = ""
             dat = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, dat, 10, "02")
             If status <> 0 Then
                 If status = -3 Then m_ClearNCI = ""
                 ClearNCIRead = status
@@ -414,7 +414,7 @@ RET:
             Dim operatorCode As String = "R"
             arg = ""
             dat = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, dat, 10, "02")
             If status <> 0 Then
                 ' -1 marks status -3. Every other failure leaves the 0 set above, which cannot be
                 ' told apart from a device reply of 0.
@@ -441,7 +441,7 @@ RET:
             arg = dat
             ret = ""
 
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), ret, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, ret, 10, "02")
             If status <> 0 Then
                 NCItypeWrite = status
                 GoTo RET
@@ -476,7 +476,7 @@ RET:
             Dim operatorCode As String = "R"
             arg = ""
             dat = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, dat, 10, "02")
             If status <> 0 Then
                 ' Five dashes match the five-character width of a real status, so -3 shows as a
                 ' placeholder of the same length. Other failures leave Nothing.
@@ -505,7 +505,7 @@ RET:
             arg = dat
             ret = ""
 
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), ret, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, ret, 10, "02")
             If status <> 0 Then
                 NCIstatusWrite = status
                 GoTo RET
@@ -541,7 +541,7 @@ RET:
             Dim operatorCode As String = "R"
             arg = ""
             dat = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, dat, 10, "02")
             If status <> 0 Then
                 LanguageRead = status
                 GoTo RET
@@ -568,7 +568,7 @@ RET:
             arg = CStr(Lang).PadLeft(2, "0"c)
             ret = ""
 
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), ret, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, ret, 10, "02")
             If status <> 0 Then
                 LanguageWrite = status
                 GoTo RET
@@ -591,7 +591,7 @@ RET:
             Dim operatorCode As String = "R"
             arg = ""
             dat = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, dat, 10, "02")
             If status <> 0 Then
                 ZeroSuppressRead = status
                 GoTo RET
@@ -627,7 +627,7 @@ RET:
             ret = ""
             cnt = 1
             Do
-                status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), ret, 10, "02")
+                status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, ret, 10, "02")
                 If status <> 0 Then
                     ZeroSuppressWrite = status
                     GoTo RET
@@ -661,7 +661,7 @@ RET:
             Dim operatorCode As String = "R"
             arg = ""
             dat = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, dat, 10, "02")
             If status <> 0 Then
                 ZeroFollowerRead = status
                 GoTo RET
@@ -697,7 +697,7 @@ RET:
                 arg = arg & op1 & sensorPlusOne(index)
                 op1 = ","
             Next
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), ret, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, ret, 10, "02")
             If status <> 0 Then
                 ZeroFollowerWrite = status
                 GoTo RET
@@ -731,7 +731,7 @@ RET:
             Dim operatorCode As String = "R"
             arg = ""
             dat = ""
-            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, Chr(4), dat, 10, "02")
+            status = MakeCmdStrAndSendCmdStr(cmd, operatorCode, arg, CHAR_EOT, dat, 10, "02")
             If status <> 0 Then
                 LELTypeRead = status
                 GoTo RET

@@ -551,7 +551,7 @@ Partial Public Class EAGLE3
                 '190820
                 Dim rtnstr As String = ""
                 Dim rtn As Integer
-                rtn = MakeCmdStrAndSendCmdStr("RC", "R", "", Chr(4), rtnstr)
+                rtn = MakeCmdStrAndSendCmdStr("RC", "R", "", CHAR_EOT, rtnstr)
                 If Not rtn = 0 Then
                     Exit For
                 End If
@@ -604,7 +604,7 @@ Partial Public Class EAGLE3
 
         Try
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA
-            err = MakeCmdStrAndSendCmdStr("RC", "R", "", Chr(4), retStr)
+            err = MakeCmdStrAndSendCmdStr("RC", "R", "", CHAR_EOT, retStr)
 
             If err <> 0 Then
                 Return err
@@ -645,7 +645,7 @@ Partial Public Class EAGLE3
             subcmd = "W"
             data = ""
 
-            err = MakeCmdStrAndSendCmdStr(cmd, subcmd, data, Chr(4), retStr)
+            err = MakeCmdStrAndSendCmdStr(cmd, subcmd, data, CHAR_EOT, retStr)
             If err <> 0 Then
                 Return (err)
             End If
@@ -689,7 +689,7 @@ Partial Public Class EAGLE3
 
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA
 
-            err = MakeCmdStrAndSendCmdStr("HB", "R", "", Chr(4), retStr)
+            err = MakeCmdStrAndSendCmdStr("HB", "R", "", CHAR_EOT, retStr)
             If err <> 0 Then
                 Return (err)
             End If
@@ -729,7 +729,7 @@ Partial Public Class EAGLE3
 
             m_CommTimeOut = mdlCalibrationStation.g_Setting.TimeOutA
 
-            err = MakeCmdStrAndSendCmdStr("HA", "R", "", Chr(4), retStr)
+            err = MakeCmdStrAndSendCmdStr("HA", "R", "", CHAR_EOT, retStr)
             If err <> 0 Then
                 Return (err)
             End If

@@ -30,7 +30,7 @@ Partial Public Class GW3
 			Dim action As String = "R"
 			Dim value As String = ""
 			Dim readVal As String = ""
-			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 			If ret <> 0 Then
 				BumpReminderRead = ret
 				Exit Function
@@ -39,7 +39,7 @@ Partial Public Class GW3
 			
 			' The payload starts at character 10. An ASCII ACK (Chr(6)) there carries no value, so
 			' Read is left at 0.
-			If readVal.Substring(10, 1) <> Chr(6) Then
+			If readVal.Substring(10, 1) <> ACK Then
 				m_BumpReminder.Read = CInt(readVal.Substring(10, 1))
 			End If
 			
@@ -70,7 +70,7 @@ Partial Public Class GW3
 			Dim readVal As String = ""
 			Dim Retry As Integer = 1
 			Do 
-				Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+				Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 				If ret <> 0 Then
 					BumpReminderWrite = ret
 					Exit Function
@@ -124,14 +124,14 @@ Partial Public Class GW3
 			Dim action As String = "R"
 			Dim value As String = ""
 			Dim readVal As String = ""
-			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 			If ret <> 0 Then
 				BumpPeriodCheckMethodRead = ret
 				Exit Function
 			End If
 			
 			
-			If readVal.Substring(10, 1) <> Chr(6) Then
+			If readVal.Substring(10, 1) <> ACK Then
 				m_BumpPeriodCheckMethod.Read = CInt(readVal.Substring(10, 1).Trim)
 			End If
 			
@@ -160,7 +160,7 @@ Partial Public Class GW3
 			Dim readVal As String = ""
 			Dim Retry As Integer = 1
 			Do 
-				Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+				Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 				If ret <> 0 Then
 					BumpPeriodCheckMethodWrite = ret
 					Exit Function
@@ -217,7 +217,7 @@ Partial Public Class GW3
 			Dim action As String = "R"
 			Dim value As String = ""
 			Dim readVal As String = ""
-			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 			If ret <> 0 Then
 				NoticeRead = ret
 				Exit Function
@@ -258,7 +258,7 @@ Partial Public Class GW3
 			Dim readVal As String = ""
 			Dim Retry As Integer = 1
 			Do 
-				Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+				Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 				If ret <> 0 Then
 					NoticeWrite = ret
 					Exit Function
@@ -304,7 +304,7 @@ Partial Public Class GW3
 			Dim action As String = "R"
 			Dim value As String = ""
 			Dim readVal As String = ""
-			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 			If ret <> 0 Then
 				BumpCondRead = ret
 				Exit Function
@@ -348,7 +348,7 @@ Partial Public Class GW3
 			' Example: 30, 50, 10, 1 becomes "1E,32,0A,1".
 			value = Hex(BumpTime).PadLeft(2, "0"c) & "," & Hex(threshold).PadLeft(2, "0"c) & "," & Hex(BumpFailCalTime).PadLeft(2, "0"c) & "," & CStr(BumpFailCal)
 			Dim readVal As String = ""
-			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 			If ret <> 0 Then
 				BumpCondWrite = ret
 				Exit Function
@@ -395,7 +395,7 @@ Partial Public Class GW3
             Dim action As String = "R"
             Dim value As String = ""
             Dim readVal As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
             If ret <> 0 Then
                 AnyTimeIrDARead = ret
                 Exit Function
@@ -424,7 +424,7 @@ Partial Public Class GW3
             Dim readVal As String = ""
             Dim Retry As Integer = 1
             Do
-                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
                 If ret <> 0 Then
                     AnyTimeIrDAWrite = ret
                     Exit Function
@@ -471,7 +471,7 @@ Partial Public Class GW3
             Dim action As String = "R"
             Dim value As String = ""
             Dim readVal As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
             If ret <> 0 Then
                 IDVisibleOnOffRead = ret
                 Exit Function
@@ -500,7 +500,7 @@ Partial Public Class GW3
             Dim readVal As String = ""
             Dim Retry As Integer = 1
             Do
-                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
                 If ret <> 0 Then
                     IDVisibleOnOffWrite = ret
                     Exit Function
@@ -543,7 +543,7 @@ Partial Public Class GW3
             Dim action As String = "R"
             Dim value As String = ""
             Dim readVal As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
             If ret <> 0 Then
                 LaunchBreakOnOffRead = ret
                 Exit Function
@@ -573,7 +573,7 @@ Partial Public Class GW3
             Dim readVal As String = ""
             Dim Retry As Integer = 1
             Do
-                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
                 If ret <> 0 Then
                     LaunchBreakOnOffWrite = ret
                     Exit Function
@@ -622,7 +622,7 @@ Partial Public Class GW3
 			Dim action As String = "R"
 			Dim value As String = ""
 			Dim readVal As String = ""
-			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 			If ret <> 0 Then
 				KeySoundRead = ret
 				Exit Function
@@ -651,7 +651,7 @@ Partial Public Class GW3
 			Dim readVal As String = ""
 			Dim Retry As Integer = 1
 			Do 
-				Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+				Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 				If ret <> 0 Then
 					KeySoundWrite = ret
 					Exit Function
@@ -700,7 +700,7 @@ Partial Public Class GW3
 			Dim action As String = "R"
 			Dim value As String = ""
 			Dim readVal As String = ""
-			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 			If ret <> 0 Then
 				DispSettingRead = ret
 				Exit Function
@@ -729,7 +729,7 @@ Partial Public Class GW3
 			Dim readVal As String = ""
 			Dim Retry As Integer = 1
 			Do 
-				Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+				Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 				If ret <> 0 Then
 					DispSettingWrite = ret
 					Exit Function
@@ -775,7 +775,7 @@ Partial Public Class GW3
             Dim action As String = "R"
             Dim value As String = ""
             Dim readVal As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
             If ret <> 0 Then
                 AutoZeroRead = ret
                 Exit Function
@@ -808,7 +808,7 @@ Partial Public Class GW3
             Dim readVal As String = ""
             Dim Retry As Integer = 1
             Do
-                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+                Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
                 If ret <> 0 Then
                     AutoZeroWrite = ret
                     Exit Function
@@ -852,7 +852,7 @@ Partial Public Class GW3
 			Dim action As String = "R"
 			Dim value As String = ""
 			Dim readVal As String = ""
-			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 			If ret <> 0 Then
 				DemandZeroRead = ret
 				Exit Function
@@ -884,7 +884,7 @@ Partial Public Class GW3
 			Dim readVal As String = ""
 			Dim Retry As Integer = 1
 			Do 
-				Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+				Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 				If ret <> 0 Then
 					DemandZeroWrite = ret
 					Exit Function
@@ -938,7 +938,7 @@ Partial Public Class GW3
 			Dim action As String = "R"
 			Dim value As String = ""
 			Dim readVal As String = ""
-			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, Chr(4), readVal, 10, "02")
+			Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmdID, action, value, EOT, readVal, 10, "02")
 			If ret <> 0 Then
 				InitialGoRead = ret
 				Exit Function

@@ -39,7 +39,7 @@ Partial Public Class GW3
             sSndData = ""
             sRcvData = ""
 
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 ZeroCalibrationRead = rtn
                 Exit Function
@@ -94,7 +94,7 @@ Partial Public Class GW3
             sSndData = ""
             sRcvData = ""
 
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 ZeroCalibrationWrite = rtn
                 Exit Function
@@ -141,7 +141,7 @@ Partial Public Class GW3
             sSndData = ""
             sRcvData = ""
 
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 ZeroCalibrationCheck = rtn
                 Exit Function
@@ -242,7 +242,7 @@ Partial Public Class GW3
             sSndData = sSndData & tmp1 & tmp
 
             sRcvData = ""
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 GasCalibrationWrite2 = rtn
                 Exit Function
@@ -281,7 +281,7 @@ Partial Public Class GW3
             sSndData = ""
             sRcvData = ""
 
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 GasCalibrationCheck = rtn
                 Exit Function
@@ -333,7 +333,7 @@ Partial Public Class GW3
             sSndData = ""
             sRcvData = ""
 
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 GasCalibrationRead = rtn
                 Exit Function
@@ -418,7 +418,7 @@ Partial Public Class GW3
             status = "R"
             sSndData = ""
             sRcvData = ""
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 PartsDateRead = rtn
                 Exit Function
@@ -477,7 +477,7 @@ Partial Public Class GW3
             Next i
 
             Do
-                rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+                rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
                 If rtn <> eError.NONE Then
                     PartsDateWrite = rtn
                     Exit Function
@@ -539,7 +539,7 @@ Partial Public Class GW3
             sSndData = ""
             sRcvData = ""
 
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 SerialNumberRead = rtn
                 Exit Function
@@ -579,7 +579,7 @@ Partial Public Class GW3
             sRcvData = ""
             Retry = 1
             Do
-                rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+                rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
                 If rtn <> eError.NONE Then
                     SerialNumberWrite = rtn
                     Exit Function
@@ -628,7 +628,7 @@ Partial Public Class GW3
             sSndData = ""
             sRcvData = ""
 
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 ManufactureNumberRead = rtn
                 Exit Function
@@ -673,7 +673,7 @@ Partial Public Class GW3
 
             Retry = 1
             Do
-                rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+                rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
                 If rtn <> eError.NONE Then
                     ManufactureNumberWrite = rtn
                     Exit Function
@@ -715,7 +715,7 @@ Partial Public Class GW3
             ' replaced.
             For i = 0 To 127
                 sSndData = Hex(i).PadLeft(2, "0"c)
-                rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+                rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
                 If rtn <> eError.NONE Then
                     UserIDRead = rtn
                     Exit Function
@@ -747,7 +747,7 @@ Partial Public Class GW3
             sSndData = "**"
             sRcvData = ""
 
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 UserIDRead = rtn
                 Exit Function
@@ -783,7 +783,7 @@ Partial Public Class GW3
                 sSndData = Hex(i).PadLeft(2, "0"c) & "," & lst(i).PadRight(16)
                 Retry = 1
                 Do
-                    rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+                    rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
                     If rtn <> eError.NONE Then
                         UserIDWrite = rtn
                         Exit Function
@@ -822,7 +822,7 @@ Partial Public Class GW3
             sSndData = "**" & "," & user.PadRight(16, " "c)
             sRcvData = ""
 
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 UserIDWrite = rtn
                 Exit Function
@@ -856,7 +856,7 @@ Partial Public Class GW3
             For i = 0 To 127
                 sSndData = Hex(i).PadLeft(2, "0"c)
                 sRcvData = ""
-                rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+                rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
                 If rtn <> eError.NONE Then
                     StationIDRead = rtn
                     Exit Function
@@ -886,7 +886,7 @@ Partial Public Class GW3
             sSndData = "**"
             sRcvData = ""
 
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 StationIDRead = rtn
                 Exit Function
@@ -923,7 +923,7 @@ Partial Public Class GW3
                 sSndData = Hex(i).PadLeft(2, "0"c) & "," & lst(i).PadRight(16)
                 Retry = 1
                 Do
-                    rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+                    rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
                     If rtn <> eError.NONE Then
                         StationIDWrite = rtn
                         Exit Function
@@ -959,7 +959,7 @@ Partial Public Class GW3
             sSndData = "**" & "," & Station.PadRight(16, " "c)
             sRcvData = ""
 
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 StationIDWrite = rtn
                 Exit Function
@@ -1001,7 +1001,7 @@ Partial Public Class GW3
             sSndData = ""
             sRcvData = ""
 
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 SPENoRead = rtn
                 Exit Function
@@ -1041,7 +1041,7 @@ Partial Public Class GW3
             sSndData = speno.PadRight(10, " "c)
             sRcvData = ""
 
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 SPENoWrite = rtn
                 Exit Function
@@ -1069,7 +1069,7 @@ Partial Public Class GW3
             status = "R"
             sSndData = ""
             sRcvData = ""
-            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+            rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
             If rtn <> eError.NONE Then
                 DestinationRead = rtn
                 Exit Function
@@ -1104,7 +1104,7 @@ Partial Public Class GW3
 
             Retry = 1
             Do
-                rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, Chr(4), sRcvData, 10, "02")
+                rtn = MakeCmdStrAndSendCmdStr(cmdStr, status, sSndData, EOT, sRcvData, 10, "02")
                 If rtn <> eError.NONE Then
                     DestinationWrite = rtn
                     Exit Function

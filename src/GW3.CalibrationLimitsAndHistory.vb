@@ -30,7 +30,7 @@ Partial Public Class GW3
             ' Sensor Value
             dataItem = "0"
             recv = ""
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, recv, 10, "02")
             If intResult <> 0 Then Return intResult
             For intI As Integer = 1 To SensorCmdCount
                 ' After the echoed item number, values start at offset 12 and are 8 characters
@@ -44,7 +44,7 @@ Partial Public Class GW3
             dataItem = "1"
             ' If this second command fails, Under already holds the new values while Upper keeps
             ' the old ones.
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, recv, 10, "02")
             If intResult <> 0 Then Return intResult
             For intI As Integer = 1 To SensorCmdCount
                 sensorTemp = recv.Substring(12 + (intI - 1) * 9, 8).Trim
@@ -80,7 +80,7 @@ Partial Public Class GW3
             ' Sensor Value
             dataItem = "0"
             recv = ""
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, recv, 10, "02")
             If intResult <> 0 Then Return intResult
             For intI As Integer = 1 To SensorCmdCount
                 sensorTemp = recv.Substring(12 + (intI - 1) * 9, 8).Trim
@@ -88,7 +88,7 @@ Partial Public Class GW3
             Next
             ' Setpoint Value
             dataItem = "1"
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, recv, 10, "02")
             If intResult <> 0 Then Return intResult
             For intI As Integer = 1 To SensorCmdCount
                 sensorTemp = recv.Substring(12 + (intI - 1) * 9, 8).Trim
@@ -118,7 +118,7 @@ Partial Public Class GW3
             '
             dataItem = ""
             Recv = ""
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
             If intResult <> 0 Then Return intResult
             '
             For intI As Integer = 1 To SensorCmdCount
@@ -172,7 +172,7 @@ Partial Public Class GW3
             Recv = ""
             intRetry = 1
             Do
-                intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+                intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
                 If intResult <> 0 Then
                     Return intResult            ' return error
                 End If
@@ -225,7 +225,7 @@ Partial Public Class GW3
             ' Sensor Value
             dataItem = "0"
             recv = ""
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, recv, 10, "02")
             If intResult <> 0 Then Return intResult
             For intI As Integer = 1 To SensorCmdCount
                 sensorTemp = recv.Substring(12 + (intI - 1) * 9, 8).Trim
@@ -233,7 +233,7 @@ Partial Public Class GW3
             Next
             ' Setpoint Value
             dataItem = "1"
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, recv, 10, "02")
             If intResult <> 0 Then Return intResult
             For intI As Integer = 1 To SensorCmdCount
                 sensorTemp = recv.Substring(12 + (intI - 1) * 9, 8).Trim
@@ -277,7 +277,7 @@ Partial Public Class GW3
             dataRW = "R"
             dataItem = ""
             Recv = ""
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
             If intResult <> 0 Then Return intResult
             '
             For intI As Integer = 0 To SensorCmdCount - 1
@@ -320,7 +320,7 @@ Partial Public Class GW3
             Dim intRetry As Integer = 1
             Recv = ""
             Do
-                intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+                intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
                 If intResult <> 0 Then Return intResult
                 If dataItem = Recv.Substring(10, dataItem.Length) Then Exit Do
                 ' As in the other writes, the command is sent MaxRetry + 1 times in total before
@@ -353,7 +353,7 @@ Partial Public Class GW3
             dataRW = "R"
             dataItem = ""
             Recv = ""
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
             If intResult <> 0 Then Return intResult
             '
             For intI As Integer = 0 To SensorCmdCount
@@ -399,7 +399,7 @@ Partial Public Class GW3
             Recv = ""
             Dim intRetry As Integer = 1
             Do
-                intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+                intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
                 If intResult <> 0 Then Return intResult
                 If dataItem = Recv.Substring(10, dataItem.Length) Then Exit Do
                 If intRetry > g_Setting.MaxRetry Then Return -5
@@ -430,7 +430,7 @@ Partial Public Class GW3
             dataRW = "R"
             dataItem = ""
             Recv = ""
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
             If intResult <> 0 Then Return intResult
             '
             For intI As Integer = 0 To SensorCmdCount
@@ -465,7 +465,7 @@ Partial Public Class GW3
             Next
             ' There is only one send here, with no echo comparison or retry as in the other
             ' writes. The stored values come from whatever the response holds.
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
             If intResult <> 0 Then Return intResult
             ' Receive
             For intJ As Integer = 0 To SensorCmdCount
@@ -492,7 +492,7 @@ Partial Public Class GW3
             '
             dataItem = ""
             Recv = ""
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
             If intResult <> 0 Then Return intResult
             '
             For intI As Integer = 1 To SensorCmdCount '
@@ -545,7 +545,7 @@ Partial Public Class GW3
             dataRW = "R"
             dataItem = ""
             Recv = ""
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
             If intResult <> 0 Then Return intResult
             '
             For intI As Integer = 0 To 1
@@ -576,7 +576,7 @@ Partial Public Class GW3
             '
             dataItem = ""
             Recv = ""
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
             If intResult <> 0 Then
                 ' No bump record, so copy from calibration
                 ' ZeroSenSor  Befor  Afer
@@ -640,7 +640,7 @@ Partial Public Class GW3
             dataRW = "R"
             dataItem = ""
             Recv = ""
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
             If intResult <> 0 Then Return intResult
             '
             For intI As Integer = 0 To 1
@@ -681,7 +681,7 @@ Partial Public Class GW3
             dataRW = "R"
             dataItem = ""
             Recv = ""
-            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+            intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
             If intResult <> 0 Then Return intResult
             '
             For intI As Integer = 0 To m_SensorCmdCount - 1
@@ -722,7 +722,7 @@ Partial Public Class GW3
             Dim intRetry As Integer = 1
             Recv = ""
             Do
-                intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, Chr(4), Recv, 10, "02")
+                intResult = MakeCmdStrAndSendCmdStr(cmdHead, dataRW, dataItem, EOT, Recv, 10, "02")
                 If intResult <> 0 Then Return intResult
                 If dataItem = Recv.Substring(10, dataItem.Length) Then Exit Do
                 If intRetry > g_Setting.MaxRetry Then Return -5

@@ -30,7 +30,7 @@ Partial Public Class GW3
             '2. Transfer Command & Receive data
             Dim strResponse As String = ""
 
-            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
             If res <> 0 Then
                 Return res
@@ -118,7 +118,7 @@ Partial Public Class GW3
             '2. Transfer Command & Receive data
             Dim strResponse As String = ""
 
-            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
             If res <> 0 Then
                 Return res
@@ -276,7 +276,7 @@ Partial Public Class GW3
             '2. Transfer Command & Receive data
             Dim strResponse As String = ""
 
-            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
             If res <> 0 Then
                 Return res
@@ -342,7 +342,7 @@ Partial Public Class GW3
             Dim retry As Integer = 1
             Do
 
-                res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+                res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
                 ' A communication error returns at once without a retry. Only an echo mismatch is
                 ' retried.
@@ -400,7 +400,7 @@ Partial Public Class GW3
             '2. Transfer Command & Receive data
             Dim strResponse As String = ""
 
-            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
             If res <> 0 Then
                 Return res
@@ -457,7 +457,7 @@ Partial Public Class GW3
             Dim retry As Integer = 1
             Do
 
-                res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+                res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
                 If res <> 0 Then
                     Return res
@@ -512,7 +512,7 @@ Partial Public Class GW3
             '2. Transfer Command & Receive data
             Dim strResponse As String = ""
 
-            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
             If res <> 0 Then Return res
 
@@ -567,7 +567,7 @@ Partial Public Class GW3
             Dim retry As Integer = 1
             Do
 
-                res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+                res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
                 If res <> 0 Then
                     Return res
@@ -618,7 +618,7 @@ Partial Public Class GW3
             '2. Transfer Command & Receive data
             Dim strResponse As String = ""
 
-            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
             If res <> 0 Then
                 Return res
@@ -677,7 +677,7 @@ Partial Public Class GW3
             Dim retry As Integer = 1
             Do
 
-                res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+                res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
                 If res <> 0 Then
                     Return res
@@ -728,7 +728,7 @@ Partial Public Class GW3
             '2. Transfer Command & Receive data
             Dim strResponse As String = ""
 
-            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
             If res <> 0 Then
                 Return res
@@ -787,7 +787,7 @@ Partial Public Class GW3
             Dim retry As Integer = 1
             Do
 
-                res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+                res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
                 If res <> 0 Then
                     Return res
@@ -845,7 +845,7 @@ Partial Public Class GW3
             '2. Transfer Command & Receive data
             Dim strResponse As String = ""
 
-            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
             If (res <> 0) Then
                 Return res
@@ -866,7 +866,7 @@ Partial Public Class GW3
 
             ' strResponse is reused, so the lower-limit reply is overwritten by this call.
             strData = "1"
-            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, ChrW(4), strResponse, 10, "02")
+            res = MakeCmdStrAndSendCmdStr(strCmd, ComType, strData, EOT, strResponse, 10, "02")
 
             If (res <> 0) Then
                 Return res

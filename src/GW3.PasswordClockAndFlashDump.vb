@@ -34,7 +34,7 @@ Partial Public Class GW3
             response = ""
             RetryCountMax = 1
 
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             ' Reply data starts at offset 10. With two fields the comma sits at 11 and the second
@@ -70,7 +70,7 @@ Partial Public Class GW3
             DatStr = ""
             response = ""
 
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             ' Any character other than "1" reads as off.
@@ -97,7 +97,7 @@ Partial Public Class GW3
             DatStr = IIf(aw, "1", "0")
             response = ""
             RetryCountMax = 1
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             ' The state comes from the device's echo, not from aw, so the property shows what the
@@ -130,7 +130,7 @@ Partial Public Class GW3
             DatStr = ""
             response = ""
 
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             m_CalGroupOnOff = IIf(response.Substring(10, 1) = "1", True, False)
@@ -156,7 +156,7 @@ Partial Public Class GW3
             DatStr = IIf(aw, "1", "0")
             response = ""
             RetryCountMax = 1
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             m_CalGroupOnOff = IIf(response.Substring(10, 1) = "1", True, False)
@@ -190,7 +190,7 @@ Partial Public Class GW3
             DatStr = ""
             response = ""
 
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             ' Reply layout: the on/off flag at 10, then a four-character password at 12 to 15.
@@ -215,7 +215,7 @@ Partial Public Class GW3
             ' Sent as "flag,password"; the echoed reply refreshes both stored values.
             DatStr = CStr(isOn) & "," & dat
             response = ""
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             m_UserPasswordOnOff.Read = response.Substring(10, 1)
@@ -250,7 +250,7 @@ Partial Public Class GW3
             DatStr = ""
             response = ""
 
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             m_MaintePasswordOnOff.Read = response.Substring(10, 1)
@@ -277,7 +277,7 @@ Partial Public Class GW3
             CmdStr = "MP"
             DatStr = CStr(isOn) & "," & dat
             response = ""
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             m_MaintePasswordOnOff.Read = response.Substring(10, 1)
@@ -307,7 +307,7 @@ Partial Public Class GW3
             DatStr = ""
             response = ""
 
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             m_PasswordProtectOnOff.Read = response.Substring(10, 1)
@@ -329,7 +329,7 @@ Partial Public Class GW3
             CmdStr = "PG"
             DatStr = CStr(isOn)
             response = ""
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             m_PasswordProtectOnOff.Read = response.Substring(10, 1)
@@ -354,7 +354,7 @@ Partial Public Class GW3
             DatStr = ""
             response = ""
 
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             m_IntervalTrendCycle.Read = response.Substring(10, 3)
@@ -386,7 +386,7 @@ Partial Public Class GW3
 
             RetryCount = 1
             Do
-                rtn = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, Chr(4), response, 10, "02")
+                rtn = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, EOT, response, 10, "02")
                 If rtn <> 0 Then
                     Return rtn
                 End If
@@ -423,7 +423,7 @@ Partial Public Class GW3
             CmdStr = "XW"
             DatStr = ""
             response = ""
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then
                 Return rtn
@@ -455,7 +455,7 @@ Partial Public Class GW3
 
             RetryCount = 1
             Do
-                rtn = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, Chr(4), response, 10, "02")
+                rtn = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, EOT, response, 10, "02")
                 If rtn <> 0 Then
                     Return rtn
                 End If
@@ -490,7 +490,7 @@ Partial Public Class GW3
             DatStr = ""
             response = ""
 
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
 
@@ -521,7 +521,7 @@ Partial Public Class GW3
             DatStr = Format(dateTimeData, "yyMMddHHmmss")
             response = ""
 
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
 
@@ -553,7 +553,7 @@ Partial Public Class GW3
             DatStr = ""
             response = ""
 
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             ' Five-character field with its padding trimmed.
@@ -578,7 +578,7 @@ Partial Public Class GW3
             CmdStr = "VS"
             DatStr = ""
             response = ""
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             ' ACK instead of data means no checksum was returned. "----" lets callers tell that
@@ -605,7 +605,7 @@ Partial Public Class GW3
             CmdStr = "DW"
             DatStr = ""
             response = ""
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             Return 0
@@ -680,7 +680,7 @@ Partial Public Class GW3
                 Application.DoEvents()
             End While
 
-            rtn = SendStrReceiveBin(CmdStr, DatStr, hexStr, CStr(Chr(4)), datbuf, 10 + IRDA_GETN + 4)
+            rtn = SendStrReceiveBin(CmdStr, DatStr, hexStr, EOT, datbuf, 10 + IRDA_GETN + 4)
             If rtn <> 0 Then
                 debugCommanIn("ret= " + CStr(rtn))
                 ' The connection is queried before the dump gives up at this block.
@@ -766,7 +766,7 @@ Partial Public Class GW3
             CmdStr = "XC"
             DatStr = ""
             response = ""
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             If response.Substring(10, 1) = ACK Then
@@ -792,7 +792,7 @@ Partial Public Class GW3
             response = ""
             ' FB is sent with "R" here and with "W" in SaveFactorySettings; the direction letter
             ' alone picks restore or save.
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             Return 0
@@ -813,7 +813,7 @@ Partial Public Class GW3
             CmdStr = "FB"
             DatStr = ""
             response = ""
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             Return 0
@@ -835,7 +835,7 @@ Partial Public Class GW3
             DatStr = ""
             response = ""
             ' Same pattern as FB: AJ with "R" restores and with "W" saves the alarm settings.
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "R", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             Return 0
@@ -856,7 +856,7 @@ Partial Public Class GW3
             CmdStr = "AJ"
             DatStr = ""
             response = ""
-            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, Chr(4), response, 10, "02")
+            Dim rtn As Integer = MakeCmdStrAndSendCmdStr(CmdStr, "W", DatStr, EOT, response, 10, "02")
 
             If rtn <> 0 Then Return rtn
             Return 0

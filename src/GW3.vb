@@ -362,7 +362,7 @@ Partial Public Class GW3
         ' Frame layout is STX, "00", channel, command, comma, subcommand, comma, data, ETX, then
         ' the two-character sum and the terminator. For example GJ,R with empty data on channel
         ' "02" becomes STX "0002GJ,R," ETX, then the sum and EOT.
-        cmdStr = ChrW(2) & addr & chnl & cmd & "," & subcmd & "," & data & ChrW(3)
+        cmdStr = STX & addr & chnl & cmd & "," & subcmd & "," & data & ETX
         cmdStr = cmdStr & CalculateSum(cmdStr) & endStr   '各コマンドEOTとCRの組み合わせは違う
 
         cntr = 1
@@ -405,7 +405,7 @@ Partial Public Class GW3
                 If returnValue = 0 Then
                     If retStr.Length < 10 Then              ' check header
                         returnValue = -4
-                    ElseIf retStr.Substring(0, 1) <> ChrW(2) Then
+                    ElseIf retStr.Substring(0, 1) <> STX Then
                         returnValue = -4                            ' ヘッダがないことを最優先？
                         ' The first 8 characters (STX, address "00", two-character channel,
                         ' two-character command and the comma) must come back exactly, so a reply for
@@ -424,7 +424,7 @@ Partial Public Class GW3
                     ' The status character sits at chkPos (default 10). A NAK there is a response
                     ' error (-3), except for an LI read, where it gives -6 like the form feed
                     ' reply.
-                    If retStr.Substring(chkPos, 1) = ChrW(21) Then
+                    If retStr.Substring(chkPos, 1) = NAK Then
                         If cmd = "LI" And subcmd = "R" Then
                             returnValue = -6
                         Else
@@ -451,10 +451,10 @@ Partial Public Class GW3
                 ' (ChrW(21)) in place of the data. Timeouts (-1), NAK replies (-3) and header
                 ' errors (-4) resend the original frame unchanged.
                 If Not (returnValue >= 0 OrElse returnValue = -1) And returnValue <> -3 And returnValue <> -4 Then
-                    cmdStr = ChrW(2) & addr & chnl & cmd & "," & subcmd & "," & ChrW(21) & ChrW(3)
+                    cmdStr = STX & addr & chnl & cmd & "," & subcmd & "," & NAK & ETX
                     cmdStr = cmdStr & CalculateSum(cmdStr) & endStr
                 Else
-                    cmdStr = ChrW(2) & addr & chnl & cmd & "," & subcmd & "," & data & ChrW(3)
+                    cmdStr = STX & addr & chnl & cmd & "," & subcmd & "," & data & ETX
                     cmdStr = cmdStr & CalculateSum(cmdStr) & endStr
                 End If
 
@@ -483,7 +483,7 @@ Partial Public Class GW3
         addr = "00"
         chnl = "02"
 
-        cmdStr = ChrW(2) & addr & chnl & cmd & "," & subcmd & "," & data & ChrW(3)
+        cmdStr = STX & addr & chnl & cmd & "," & subcmd & "," & data & ETX
         cmdStr = cmdStr & CalculateSum(cmdStr) & endStr
 
         cntr = 1
@@ -523,7 +523,7 @@ Partial Public Class GW3
                 str1 = ""
                 ' After a timeout an RC read is sent before the next attempt. If that fails after
                 ' its own retries, -1 is returned with no further attempts.
-                retValue = MakeCmdStrAndSendCmdStr("RC", "R", "", ChrW(4), str1)
+                retValue = MakeCmdStrAndSendCmdStr("RC", "R", "", EOT, str1)
                 If Not retValue = 0 Then
                     Return returnValue
                 End If
@@ -534,7 +534,7 @@ Partial Public Class GW3
             If returnValue = 0 Then
                 Return returnValue
             Else
-                cmdStr = ChrW(2) & addr & chnl & cmd & "," & subcmd & "," & data & ChrW(3)
+                cmdStr = STX & addr & chnl & cmd & "," & subcmd & "," & data & ETX
                 cmdStr = cmdStr & CalculateSum(cmdStr) & endStr
             End If
 
@@ -549,7 +549,7 @@ Partial Public Class GW3
 
         ' InStr is 1-based, so its result is the length that ends on the ETX. The sum covers STX
         ' through ETX, the same span summed when sending.
-        chkstr = cmdStr.Substring(0, InStr(cmdStr, ChrW(3)))
+        chkstr = cmdStr.Substring(0, InStr(cmdStr, ETX))
         ' The received sum is the two characters before the last one, so this assumes a
         ' one-character terminator after the sum.
         buff = cmdStr.Substring(cmdStr.Length - 3, 2)
@@ -586,7 +586,7 @@ Partial Public Class GW3
             retstr = ""
             ' The empty string goes into the data field. The channel stays at the default "02",
             ' and the frame ends with EOT.
-            rtnValue = MakeCmdStrAndSendCmdStr(command, data, chnl, ChrW(4), retstr, chkPos:=10)
+            rtnValue = MakeCmdStrAndSendCmdStr(command, data, chnl, EOT, retstr, chkPos:=10)
             If rtnValue <> 0 Then Return rtnValue
             gakiStart = 10
             gakiLen = 33

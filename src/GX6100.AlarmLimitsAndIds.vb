@@ -30,7 +30,7 @@ Partial Public Class GX6100
             d += dat.R.Twa.RangeStr
             d += dat.R.Twa.Data.PadLeft(8)
             res = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
             ' A nonzero send result is returned as is. Any exception below, including a reply with
             ' too few fields, returns -9. 0 means the cache was updated.
             If ret <> 0 Then Return ret
@@ -86,7 +86,7 @@ Partial Public Class GX6100
             key = "R"
             d = ""
             res = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
             If ret <> 0 Then Return ret
             '受信文字列をSTXからCRCの前(後4文字削る）まで取り出し
             res = Mid(res, 1, Len(res) - 4)
@@ -143,7 +143,7 @@ Partial Public Class GX6100
             d += dat.R.Twa.RangeStr
             d += dat.R.Twa.Data.PadLeft(8)
             res = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
             If ret <> 0 Then Return ret
             '受信文字列をSTXからCRCの前(後4文字削る）まで取り出し
             res = Mid(res, 1, Len(res) - 4)
@@ -189,7 +189,7 @@ Partial Public Class GX6100
             ' is read as hex to pick the slot.
             d = CStr(gas).PadLeft(2, "0"c)
             res = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
             If ret <> 0 Then Return ret
 
             '受信文字列をSTXからCRCの前(後4文字削る）まで取り出し
@@ -233,7 +233,7 @@ Partial Public Class GX6100
             key = "R"
             d = ""
             res = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
             If ret <> 0 Then Return ret
             '受信文字列をSTXからCRCの前(後4文字削る）まで取り出し
             res = Mid(res, 1, Len(res) - 4)
@@ -285,7 +285,7 @@ Partial Public Class GX6100
             key = "R"
             d = ""
             res = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
             If ret <> 0 Then Return ret
             '受信文字列をSTXからCRCの前(後4文字削る）まで取り出し
             res = Mid(res, 1, Len(res) - 4)
@@ -321,7 +321,7 @@ Partial Public Class GX6100
             ' earlier slots keep the new values and later ones keep the old.
             For ch = 0 To 127
                 d = Hex(ch).PadLeft(2, "0"c)
-                ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
                 If ret <> 0 Then Return ret
                 ' The reply echoes the request from offset 10. The two-digit slot plus the comma
                 ' take three characters, so the 16-character ID starts at offset 13.
@@ -347,7 +347,7 @@ Partial Public Class GX6100
             ' "**" addresses the currently selected entry instead of a numbered slot.
             d = "**"
             res = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
             If ret <> 0 Then Return ret
 
             m_User = res.Substring(13, 16)
@@ -377,7 +377,7 @@ Partial Public Class GX6100
                 d = Hex(ch).PadLeft(2, "0"c) & "," & lst(ch).PadRight(16)
                 i = 1
                 Do While True
-                    ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+                    ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
                     If ret <> 0 Then Return ret
                     ' The write counts as accepted only when the device echoes the sent data
                     ' exactly from offset 10. The loop sends up to MaxRetry + 1 times and then
@@ -411,7 +411,7 @@ Partial Public Class GX6100
             d = "**," & user.PadRight(16, " "c)
             res = ""
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
             If ret <> 0 Then Return ret
 
             m_User = res.Substring(13, 16)
@@ -439,7 +439,7 @@ Partial Public Class GX6100
                 d = Hex(ch).PadLeft(2, "0"c)
                 ' res is cleared on each pass, so a reply never mixes with the previous slot's.
                 res = ""
-                ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
                 If ret <> 0 Then Return ret
                 m_StationID.Read.List(ch) = res.Substring(13, 16)
             Next ch
@@ -464,7 +464,7 @@ Partial Public Class GX6100
             key = "R"
             d = "**"
             res = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
             If ret <> 0 Then Return ret
 
             m_Station = res.Substring(13, 16)
@@ -492,7 +492,7 @@ Partial Public Class GX6100
                 d = Hex(ch).PadLeft(2, "0"c) & "," & lst(ch).PadRight(16)
                 i = 1
                 Do While True
-                    ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+                    ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
                     If ret <> 0 Then Return ret
                     If d = res.Substring(10, d.Length) Then Exit Do
                     If i > g_Setting.MaxRetry Then Return -5
@@ -520,7 +520,7 @@ Partial Public Class GX6100
             d = "**," & Station.PadRight(16, " "c)
             res = ""
 
-            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
             If ret <> 0 Then Return ret
 
             m_Station = res.Substring(13, 16)
@@ -544,7 +544,7 @@ Partial Public Class GX6100
             key = "R"
             d = ""
             res = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
             If ret <> 0 Then Return ret
             m_IntervalTrendCycle.Read = CInt(res.Substring(10, 3))
             Return 0
@@ -571,7 +571,7 @@ Partial Public Class GX6100
             res = ""
             i = 1
             Do While True
-                ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
                 If ret <> 0 Then Return ret
                 If d = res.Substring(10, d.Length) Then Exit Do
                 If i > g_Setting.MaxRetry Then Return -5
@@ -599,11 +599,11 @@ Partial Public Class GX6100
             key = "W"
             d = ""
             res = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
             If ret <> 0 Then Return ret
             ' Any reply other than ACK at offset 10 still returns 0 with Complete left False.
             ' Callers must check Complete, not the return code.
-            If res.Substring(10, 1) = Chr(6) Then m_DataLogClear.Complete = True
+            If res.Substring(10, 1) = CH_ACK Then m_DataLogClear.Complete = True
             Return 0
         Catch ex As Exception
             Return -9
@@ -623,7 +623,7 @@ Partial Public Class GX6100
             key = "R"
             d = ""
             res = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, Chr(4), res, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, key, d, EndCodeEOT, res, 10, "02")
             If ret <> 0 Then Return ret
             ' A single character at offset 10 holds the setting. A non-digit throws, which returns
             ' -9 with Read left at 0.

@@ -22,7 +22,7 @@ Partial Public Class GX6100
             Dim cnt As Integer = 1
 
             Do While True
-                r = MakeCmdStrAndSendCmdStr(cmd, "W", tgt, ChrW(4), resp, 10, "02")
+                r = MakeCmdStrAndSendCmdStr(cmd, "W", tgt, EndCodeEOT, resp, 10, "02")
                 If Not r = 0 Then Return r
                 ' The device echoes the written value starting at offset 10. The write is repeated
                 ' until the echo matches, giving up to MaxRetry + 1 attempts; with MaxRetry = 3,
@@ -80,7 +80,7 @@ Partial Public Class GX6100
             Dim dat As String = ""
             Dim resp As String = ""
             Dim r As Integer
-            r = MakeCmdStrAndSendCmdStr(cmd, "R", dat, ChrW(4), resp, 10, "02")
+            r = MakeCmdStrAndSendCmdStr(cmd, "R", dat, EndCodeEOT, resp, 10, "02")
             If r <> 0 Then Return r
 
             ' The last four characters are dropped before splitting so they do not end up in the
@@ -106,7 +106,7 @@ Partial Public Class GX6100
             Dim cmd As String = "I2"
             Dim resp As String = ""
             Dim r As Integer
-            r = MakeCmdStrAndSendCmdStr(cmd, "W", dat, ChrW(4), resp, 10, "02")
+            r = MakeCmdStrAndSendCmdStr(cmd, "W", dat, EndCodeEOT, resp, 10, "02")
             If r <> 0 Then Return r
 
             resp = Mid(resp, 1, Len(resp) - 4)
@@ -129,7 +129,7 @@ Partial Public Class GX6100
             Dim dat As String = ""
             Dim resp As String = ""
             Dim r As Integer
-            r = MakeCmdStrAndSendCmdStr(cmd, "C", dat, ChrW(4), resp, 10, "02")
+            r = MakeCmdStrAndSendCmdStr(cmd, "C", dat, EndCodeEOT, resp, 10, "02")
             If r <> 0 Then Return r
 
             resp = Mid(resp, 1, Len(resp) - 4)
@@ -153,7 +153,7 @@ Partial Public Class GX6100
             Dim resp As String = ""
             Dim r As Integer
 
-            r = MakeCmdStrAndSendCmdStr(cmd, "D", dat, ChrW(4), resp, 10, "02")
+            r = MakeCmdStrAndSendCmdStr(cmd, "D", dat, EndCodeEOT, resp, 10, "02")
             If r <> 0 Then Return r
 
             resp = Mid(resp, 1, Len(resp) - 4)
@@ -199,7 +199,7 @@ Partial Public Class GX6100
             cmd = "LQ"
             dat = ""
             resp = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, "R", dat, ChrW(4), resp, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, "R", dat, EndCodeEOT, resp, 10, "02")
             If ret <> 0 Then Return ret
 
             For i = 0 To SensorCmd7Count - 1
@@ -241,7 +241,7 @@ Partial Public Class GX6100
             Next
 
             Do While True
-                ret = MakeCmdStrAndSendCmdStr(cmd, "W", buf, ChrW(4), resp, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(cmd, "W", buf, EndCodeEOT, resp, 10, "02")
                 If ret <> 0 Then Return ret
                 If buf = resp.Substring(10, buf.Length) Then
                     Exit Do
@@ -282,7 +282,7 @@ Partial Public Class GX6100
             Dim arr As String()
             Dim n As Integer
 
-            r = MakeCmdStrAndSendCmdStr(cmd, "R", dat, ChrW(4), resp, 10, "02")
+            r = MakeCmdStrAndSendCmdStr(cmd, "R", dat, EndCodeEOT, resp, 10, "02")
             If r <> 0 Then Return r
 
             resp = Mid(resp, 1, Len(resp) - 4)
@@ -324,7 +324,7 @@ Partial Public Class GX6100
             cmd = "XB"
             dat = ""
             resp = ""
-            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "R", dat, ChrW(4), resp, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "R", dat, EndCodeEOT, resp, 10, "02")
             If ret <> 0 Then Return ret
 
             Me.m_SetConfirmationBeep(0) = CInt(resp.Substring(10, 1))
@@ -358,7 +358,7 @@ Partial Public Class GX6100
             resp = ""
             tmp = 1
             Do While True
-                r = Me.MakeCmdStrAndSendCmdStr(cmd, "W", dat, ChrW(4), resp, 10, "02")
+                r = Me.MakeCmdStrAndSendCmdStr(cmd, "W", dat, EndCodeEOT, resp, 10, "02")
                 If Not r = 0 Then Return r
                 If dat = resp.Substring(10, dat.Length) Then
                     Exit Do
@@ -397,7 +397,7 @@ Partial Public Class GX6100
             cmd = "MX"
             dat = ""
             resp = ""
-            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "R", dat, ChrW(4), resp, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "R", dat, EndCodeEOT, resp, 10, "02")
             If ret <> 0 Then
                 ' A -3 result leaves an empty string, while any other failure leaves Nothing, so
                 ' callers can tell them apart.
@@ -435,7 +435,7 @@ Partial Public Class GX6100
             cmd = "MY"
             dat = ""
             resp = ""
-            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "R", dat, ChrW(4), resp, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "R", dat, EndCodeEOT, resp, 10, "02")
             If ret <> 0 Then
                 If ret = -3 Then
                     ' -1 marks a -3 result. Any other failure leaves 0.
@@ -464,7 +464,7 @@ Partial Public Class GX6100
             cmd = "MY"
             buf = CStr(CInt(dat))
             resp = ""
-            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "W", buf, ChrW(4), resp, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "W", buf, EndCodeEOT, resp, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -497,7 +497,7 @@ Partial Public Class GX6100
             cmd = "MZ"
             dat = ""
             resp = ""
-            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "R", dat, ChrW(4), resp, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "R", dat, EndCodeEOT, resp, 10, "02")
             If ret <> 0 Then
                 If ret = -3 Then
                     ' Five dashes match the width of a successful status reading.
@@ -525,7 +525,7 @@ Partial Public Class GX6100
             cmd = "MZ"
             buf = CStr(dat)
             resp = ""
-            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "W", buf, ChrW(4), resp, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "W", buf, EndCodeEOT, resp, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If
@@ -553,7 +553,7 @@ Partial Public Class GX6100
             cmd = "BU"
             dat = ""
             resp = ""
-            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "R", dat, ChrW(4), resp, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "R", dat, EndCodeEOT, resp, 10, "02")
             If ret <> 0 Then Return ret
 
             ' The response holds three two-digit hex fields and a one-digit decimal flag,
@@ -596,7 +596,7 @@ Partial Public Class GX6100
             CStr(BumpFailCal)
 
             resp = ""
-            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "W", dat, ChrW(4), resp, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "W", dat, EndCodeEOT, resp, 10, "02")
             If ret <> 0 Then Return ret
 
             m_BumpCond.BumpTime = CInt("&H" & resp.Substring(10, 2).Trim)
@@ -666,7 +666,7 @@ Partial Public Class GX6100
             ' nothing is appended.
             dat = dat & sep & buf
 
-            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "W", dat, ChrW(4), resp, 10, "02")
+            ret = Me.MakeCmdStrAndSendCmdStr(cmd, "W", dat, EndCodeEOT, resp, 10, "02")
             If ret <> 0 Then
                 Return ret
             End If

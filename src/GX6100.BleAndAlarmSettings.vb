@@ -30,7 +30,7 @@ Partial Public Class GX6100
                 tmp = ","
             Next i
             Do
-                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
                 ' A send failure returns its own status at once, without retrying.
                 If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
@@ -91,7 +91,7 @@ Partial Public Class GX6100
 
             szWrite = ""
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
             ' Eight characters are taken from index 10, and the padding is trimmed. Read stays
             ' Nothing if the send fails.
@@ -125,7 +125,7 @@ Partial Public Class GX6100
 
             szWrite = ""
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
             ' A single digit is read at index 10. A non-digit throws, which leaves m_BLE at 0 and
             ' returns RTN_ERR.
@@ -148,7 +148,7 @@ Partial Public Class GX6100
             Dim lRty As Integer = 1
 
             Do
-                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
                 If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
                 If szWrite = szRead.Substring(10, szWrite.Length) Then Exit Do
@@ -191,7 +191,7 @@ Partial Public Class GX6100
 
             szWrite = ""
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
             m_BLEsuspendON = CInt(szRead.Substring(10, 1).Trim)
@@ -218,7 +218,7 @@ Partial Public Class GX6100
             szRead = ""
             ' This write is sent once with no echo check. The stored value is taken from the
             ' reply, not from dat.
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
             m_BLEsuspendON = CInt(szRead.Substring(10, 1).Trim)
@@ -255,7 +255,7 @@ Partial Public Class GX6100
 
             szWrite = ""
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
             ' Two hex digits are parsed as one byte; non-hex text throws and returns RTN_ERR.
             m_OG.R = CByte("&H" + szRead.Substring(10, 2))
@@ -279,7 +279,7 @@ Partial Public Class GX6100
             Dim lRty As Integer = 1
 
             Do
-                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
                 If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
                 If szWrite = szRead.Substring(10, szWrite.Length) Then Exit Do
@@ -317,7 +317,7 @@ Partial Public Class GX6100
 
             szWrite = ""
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
             m_BLEadvertise = CInt(szRead.Substring(10, 1).Trim)
@@ -342,7 +342,7 @@ Partial Public Class GX6100
 
             szWrite = CStr(dat)
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
             m_BLEadvertise = CInt(szRead.Substring(10, 1).Trim)
@@ -378,7 +378,7 @@ Partial Public Class GX6100
 
             szWrite = ""
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
             ' The last 4 characters are dropped so that they do not end up in the final field,
@@ -421,7 +421,7 @@ Partial Public Class GX6100
             Dim lRty As Integer = 1
 
             Do
-                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
                 If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
                 If szWrite = szRead.Substring(10, szWrite.Length) Then Exit Do
@@ -475,7 +475,7 @@ Partial Public Class GX6100
 
             szWrite = ""
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
             ' A single digit is read at index 10; non-numeric text throws and returns RTN_ERR.
             m_EB.R = CByte(szRead.Substring(10, 1))
@@ -497,7 +497,7 @@ Partial Public Class GX6100
             Dim lRty As Integer = 1
 
             Do
-                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
                 If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
                 If szWrite = szRead.Substring(10, szWrite.Length) Then Exit Do
@@ -534,7 +534,7 @@ Partial Public Class GX6100
 
             szWrite = ""
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
             m_BuzzerSilence = CInt(szRead.Substring(10, 1).Trim)
@@ -557,7 +557,7 @@ Partial Public Class GX6100
 
             szWrite = CStr(dat)
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
             m_BuzzerSilence = CInt(szRead.Substring(10, 1).Trim)
@@ -581,7 +581,7 @@ Partial Public Class GX6100
             szWrite = ""
             szRead = ""
             ' Only the send status matters here; the reply payload is not parsed.
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
             Return RTN_OK
@@ -602,7 +602,7 @@ Partial Public Class GX6100
             szWrite = ""
             szRead = ""
             ' The write carries an empty payload, and its echo is not checked.
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
             Return RTN_OK
@@ -641,7 +641,7 @@ Partial Public Class GX6100
 
             szWrite = ""
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
             ' A single digit is read at index 10; non-numeric text throws and returns RTN_ERR.
             m_OH.R = CByte(szRead.Substring(10, 1).Trim)
@@ -665,7 +665,7 @@ Partial Public Class GX6100
 
             szWrite = CStr(dat)
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
             m_OH.R = CByte(szRead.Substring(10, 1).Trim)
@@ -702,7 +702,7 @@ Partial Public Class GX6100
 
             szWrite = ""
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
             ' The two flags are single digits at 10 and 12, with a separator at 11, matching the
             ' "typ,moter" write form.
@@ -729,7 +729,7 @@ Partial Public Class GX6100
             Dim lRty As Integer = 1
 
             Do
-                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
                 If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
                 If szWrite = szRead.Substring(10, szWrite.Length) Then Exit Do
@@ -760,7 +760,7 @@ Partial Public Class GX6100
 
             szWrite = ""
             szRead = ""
-            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+            lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
             If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
             ' The value comes from two hex digits; for example, "1E" becomes 30. It stays 0 if the
             ' read fails.
@@ -785,7 +785,7 @@ Partial Public Class GX6100
             Dim lRty As Integer = 1
 
             Do
-                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, Chr(4), szRead, 10, "02")
+                lRtn = MakeCmdStrAndSendCmdStr(szCmd, szFunc, szWrite, EndCodeEOT, szRead, 10, "02")
                 If lRtn <> mdlCalibrationStation.RTN_OK Then Return lRtn
 
                 If szWrite = szRead.Substring(10, szWrite.Length) Then Exit Do

@@ -63,7 +63,7 @@ Partial Public Class GX6100
             Dim strMode As String = "R"
             Dim strData As String = ""
             Dim strRec As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), strRec, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, strRec, 10, "02")
             If Not ret = 0 Then Return ret
             For i = 0 To SensorCmd7Count - 1
                 ' One digit per channel, packed with no separators from offset 10: channel i is at
@@ -91,7 +91,7 @@ Partial Public Class GX6100
                 strData += strDot & sensorPlusOne(i)
                 strDot = ","
             Next
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), strRec, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, strRec, 10, "02")
             If Not ret = 0 Then Return ret
             ' The stored state is refreshed from the reply, not from the argument.
             For i = 0 To SensorCmd7Count - 1
@@ -132,7 +132,7 @@ Partial Public Class GX6100
             strMode = "R"
             strData = ""
             stdcmdread = ""
-            RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), stdcmdread, 10, "02")
+            RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, stdcmdread, 10, "02")
             If RetInt <> 0 Then Return RetInt
 
             ' The last four characters of the reply are dropped before splitting, so they never
@@ -190,12 +190,12 @@ Partial Public Class GX6100
             strMode = "R"
             strData = ""
             stdcmdread = ""
-            RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), stdcmdread, 10, "02")
+            RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, stdcmdread, 10, "02")
             If RetInt <> 0 Then Return RetInt
 
             ' A reply whose first data character is ACK (Chr(6)) carries no value, so Read keeps
             ' the 0 set above.
-            If Not stdcmdread.Substring(10, 1) = Chr(6) Then
+            If Not stdcmdread.Substring(10, 1) = CH_ACK Then
                 ' Four hex digits, for example "03E7" -> 999.
                 m_BumpInterval.Read = CType("&H" + stdcmdread.Substring(10, 4), Integer)
             End If
@@ -227,7 +227,7 @@ Partial Public Class GX6100
             ' 3 there are four attempts, and the fourth mismatch gives -5. A communication error
             ' returns at once with no retry.
             Do While (1)
-                RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), stdcmdread, 10, "02")
+                RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, stdcmdread, 10, "02")
                 If Not RetInt = 0 Then Return RetInt
 
                 If strData = stdcmdread.Substring(10, strData.Length) Then Exit Do
@@ -272,10 +272,10 @@ Partial Public Class GX6100
             strMode = "R"
             strData = ""
             stdcmdread = ""
-            RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), stdcmdread, 10, "02")
+            RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, stdcmdread, 10, "02")
             If RetInt <> 0 Then Return RetInt
 
-            If Not stdcmdread.Substring(10, 1) = Chr(6) Then
+            If Not stdcmdread.Substring(10, 1) = CH_ACK Then
                 m_BumpReminder.Read = CType(stdcmdread.Substring(10, 1), Integer)
             End If
 
@@ -304,7 +304,7 @@ Partial Public Class GX6100
 
             Times = 1
             Do While (1)
-                RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), stdcmdread, 10, "02")
+                RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, stdcmdread, 10, "02")
                 If Not RetInt = 0 Then Return RetInt
 
                 If strData = stdcmdread.Substring(10, strData.Length) Then Exit Do
@@ -349,10 +349,10 @@ Partial Public Class GX6100
             strMode = "R"
             strData = ""
             stdcmdread = ""
-            RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), stdcmdread, 10, "02")
+            RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, stdcmdread, 10, "02")
             If RetInt <> 0 Then Return RetInt
 
-            If Not stdcmdread.Substring(10, 1) = Chr(6) Then
+            If Not stdcmdread.Substring(10, 1) = CH_ACK Then
                 ' The character is trimmed before conversion, so a blank character fails the
                 ' conversion and returns -9.
                 m_BumpPeriodCheckMethod.Read = CType(stdcmdread.Substring(10, 1).Trim(), Integer)
@@ -383,7 +383,7 @@ Partial Public Class GX6100
 
             Timetimes = 1
             Do While (1)
-                RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), stdcmdread, 10, "02")
+                RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, stdcmdread, 10, "02")
                 If Not RetInt = 0 Then Return RetInt
 
                 If strData = stdcmdread.Substring(10, strData.Length) Then Exit Do
@@ -426,7 +426,7 @@ Partial Public Class GX6100
             Dim strMode As String = "R"
             Dim strData As String = ""
             Dim strRec As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), strRec, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, strRec, 10, "02")
             If Not ret = 0 Then Return ret
             For i = 0 To SensorCmd7Count - 1
                 m_BW.R.Ch(i) = CType(strRec.Substring(10 + i, 1), Integer)
@@ -450,7 +450,7 @@ Partial Public Class GX6100
                 strData += strDot & sensorPlusOne(i)
                 strDot = ","
             Next
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), strRec, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, strRec, 10, "02")
             If Not ret = 0 Then Return ret
             For i = 0 To SensorCmd7Count - 1
                 m_BW.R.Ch(i) = CType(strRec.Substring(10 + i, 1), Integer)
@@ -493,7 +493,7 @@ Partial Public Class GX6100
             strMode = "R"
             strData = ""
             stdcmdread = ""
-            RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), stdcmdread, 10, "02")
+            RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, stdcmdread, 10, "02")
 
             ' The reply is cut and split before RetInt is checked, so a failed exchange still goes
             ' through this step.
@@ -574,7 +574,7 @@ Partial Public Class GX6100
             strMode = "R"
             strData = ""
             stdcmdread = ""
-            RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), stdcmdread, 10, "02")
+            RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, stdcmdread, 10, "02")
             If RetInt <> 0 Then Return RetInt
 
             stdcmdread = Mid(stdcmdread, 1, Len(stdcmdread) - 4)
@@ -630,7 +630,7 @@ Partial Public Class GX6100
 
             Timetimes = 1
             Do While (1)
-                RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), stdcmdread, 10, "02")
+                RetInt = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, stdcmdread, 10, "02")
                 If Not RetInt = 0 Then Return RetInt
 
                 ' The echo must repeat the whole data string. The retry count follows the same
@@ -688,7 +688,7 @@ Partial Public Class GX6100
             Dim strMode As String = "R"
             Dim strData As String = ""
             Dim strRec As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, Chr(4), strRec, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(strCMD, strMode, strData, EndCodeEOT, strRec, 10, "02")
             If Not ret = 0 Then Return ret
 
             For i = 0 To m_SensorCmd7Count - 1

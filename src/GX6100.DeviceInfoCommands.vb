@@ -16,12 +16,12 @@ Partial Public Class GX6100
             Dim CommStr As String = ""
             Dim ret2 As Integer
             Dim ReStr2 As String = ""
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
             ' A first payload character of ChrW(6) (ACK) means no value. "----" is stored instead.
-            If ReStr2.Substring(10, 1) <> ChrW(6) Then
+            If ReStr2.Substring(10, 1) <> CH_ACK Then
                 m_SUMValue.Read = ReStr2.Substring(10, 4)
             Else
                 m_SUMValue.Read = "----"
@@ -47,7 +47,7 @@ Partial Public Class GX6100
             Dim CommStr As String = ""
             Dim ret2 As Integer
             Dim ReStr2 As String = ""
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -68,7 +68,7 @@ Partial Public Class GX6100
             Dim CommStr As String = ""
             Dim ret2 As Integer
             Dim ReStr2 As String = ""
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -91,7 +91,7 @@ Partial Public Class GX6100
             Dim CommStr As String = ""
             Dim ret2 As Integer
             Dim ReStr2 As String = ""
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -121,7 +121,7 @@ Partial Public Class GX6100
             ' attempts before -5, and MaxRetry = 0 gives one.
             Dim loopcnt As Integer = 1
             Do
-                ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+                ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
                 If ret2 <> 0 Then
                     Return ret2
                 End If
@@ -151,7 +151,7 @@ Partial Public Class GX6100
             Dim CommStr As String = ""
             Dim ret2 As Integer
             Dim ReStr2 As String = ""
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -173,7 +173,7 @@ Partial Public Class GX6100
             Dim ReStr2 As String = ""
             Dim loopcnt As Integer = 1
             Do
-                ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+                ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
                 If ret2 <> 0 Then
                     Return ret2
                 End If
@@ -209,7 +209,7 @@ Partial Public Class GX6100
             Dim CommStr As String = ""
             Dim ret2 As Integer
             Dim ReStr2 As String = ""
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -230,7 +230,7 @@ Partial Public Class GX6100
             Dim CommStr As String = speno.PadRight(10, " "c)
             Dim ret2 As Integer
             Dim ReStr2 As String = ""
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -251,7 +251,7 @@ Partial Public Class GX6100
             Dim CommStr As String = ""
             Dim ret2 As Integer
             Dim ReStr2 As String = ""
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -275,7 +275,7 @@ Partial Public Class GX6100
             Dim ReStr2 As String = ""
             Dim loopcnt As Integer = 1
             Do
-                ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+                ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
                 If ret2 <> 0 Then
                     Return ret2
                 End If
@@ -312,7 +312,7 @@ Partial Public Class GX6100
             Dim CommStr As String = ""
             Dim ret2 As Integer
             Dim ReStr2 As String = ""
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -332,7 +332,7 @@ Partial Public Class GX6100
             Dim ReStr2 As String = ""
             Dim ret2 As Integer
             ' Single send with no echo comparison. The first echoed character is stored.
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -358,7 +358,7 @@ Partial Public Class GX6100
             Dim CommStr As String = ""
             Dim ret2 As Integer
             Dim ReStr2 As String = ""
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -379,7 +379,7 @@ Partial Public Class GX6100
             Dim ReStr2 As String = ""
             Dim loopcnt As Integer = 1
             Do
-                ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+                ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
                 If ret2 <> 0 Then
                     Return ret2
                 End If
@@ -413,7 +413,7 @@ Partial Public Class GX6100
             Dim CommStr As String = dat + ",00000000"
             Dim ReStr2 As String = ""
             Dim ret2 As Integer
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -436,7 +436,7 @@ Partial Public Class GX6100
             Dim CommStr As String = ""
             Dim ReStr2 As String = ""
             Dim ret2 As Integer
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -454,7 +454,7 @@ Partial Public Class GX6100
             Dim CommStr As String = ""
             Dim ReStr2 As String = ""
             Dim ret2 As Integer
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -488,7 +488,7 @@ Partial Public Class GX6100
             Dim ReStr2 As String = ""
             Dim ret2 As Integer
             ' The bypass commands pass "01" where the other commands pass "02".
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "01")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "01")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -513,7 +513,7 @@ Partial Public Class GX6100
             Dim CommStr As String = CStr(value) + "," + CStr(LoHi)
             Dim ReStr2 As String = ""
             Dim ret2 As Integer
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "01")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "01")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -542,7 +542,7 @@ Partial Public Class GX6100
             Dim CommStr As String = ""
             Dim ReStr2 As String = ""
             Dim ret2 As Integer
-            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, ChrW(4), ReStr2, 10, "02")
+            ret2 = MakeCmdStrAndSendCmdStr(MESCODE, CMDTRL, CommStr, EndCodeEOT, ReStr2, 10, "02")
             If ret2 <> 0 Then
                 Return ret2
             End If
@@ -783,7 +783,7 @@ Partial Public Class GX6100
                     Threading.Thread.Sleep(10)
                     Application.DoEvents()
                 End While
-                ret2 = SendStrReceiveBin(MESCODE, CMDTRL, adrs, ChrW(4), ReStr2, IRDA_GETN + 19)
+                ret2 = SendStrReceiveBin(MESCODE, CMDTRL, adrs, EndCodeEOT, ReStr2, IRDA_GETN + 19)
                 If ret2 <> 0 Then
                     debugCommanIn("ret= " & ret2.ToString)
                     ' Probes the connection after a failed block read. Its result is not used, and

@@ -64,7 +64,7 @@ Partial Public Class GX6100
             ' datGas is "," only if at least one sensor was added. With SensorCmdCount 0, the
             ' serial number is sent alone.
             sns &= datGas & dat1
-            ret = MakeCmdStrAndSendCmdStr(cmd, dat, sns, ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, dat, sns, EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             ' The record time is the 12 characters from offset 10 of the reply, in yyMMddHHmmss
             ' form. recDateTime is assigned only after the send succeeds.
@@ -104,7 +104,7 @@ Partial Public Class GX6100
             m_CommTimeOut = g_Setting.TimeOutA
             ' The reply payload begins at character 10. A nonzero send result is returned
             ' unchanged.
-            ret = MakeCmdStrAndSendCmdStr("U5", "R", "", ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("U5", "R", "", EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             ' Only one hex digit is read, so the stored value is 0 to 15.
             m_U5.R = CInt("&H" & rs.Substring(10, 1))
@@ -121,7 +121,7 @@ Partial Public Class GX6100
             m_CommTimeOut = g_Setting.TimeOutA
             ' The value is sent in hex. For example, 10 goes out as "A", and values above 15 send
             ' two digits while only one is read back.
-            ret = MakeCmdStrAndSendCmdStr("U5", "W", Hex(dat), ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("U5", "W", Hex(dat), EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             m_U5.R = CInt("&H" & rs.Substring(10, 1))
             Return 0
@@ -142,7 +142,7 @@ Partial Public Class GX6100
             Dim ret As Integer
             Dim rs As String = ""
             m_CommTimeOut = g_Setting.TimeOutA
-            ret = MakeCmdStrAndSendCmdStr("KL", "R", "", ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("KL", "R", "", EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             m_LCDUpsideDown.Read = rs.Substring(10, 1)
             Return 0
@@ -156,7 +156,7 @@ Partial Public Class GX6100
             Dim rs As String = ""
             m_CommTimeOut = g_Setting.TimeOutA
             ' The Integer is converted to its decimal text for the payload.
-            ret = MakeCmdStrAndSendCmdStr("KL", "W", dat, ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("KL", "W", dat, EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             m_LCDUpsideDown.Read = rs.Substring(10, 1)
             Return 0
@@ -185,7 +185,7 @@ Partial Public Class GX6100
             Dim ret As Integer
             Dim rs As String = ""
             m_CommTimeOut = g_Setting.TimeOutA
-            ret = MakeCmdStrAndSendCmdStr("UL", "R", "", ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("UL", "R", "", EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             ' The two-character field is converted to Integer. A non-numeric reply throws, and the
             ' function returns -9.
@@ -201,7 +201,7 @@ Partial Public Class GX6100
             Dim rs As String = ""
             m_CommTimeOut = g_Setting.TimeOutA
             ' The value is sent as at least two decimal digits, so 5 becomes "05".
-            ret = MakeCmdStrAndSendCmdStr("UL", "W", CStr(dat).PadLeft(2, "0"c), ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("UL", "W", CStr(dat).PadLeft(2, "0"c), EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             m_contrast = rs.Substring(10, 2)
             Return 0
@@ -223,7 +223,7 @@ Partial Public Class GX6100
             Dim rs As String = ""
             m_IRAir = 0
             m_CommTimeOut = g_Setting.TimeOutA
-            ret = MakeCmdStrAndSendCmdStr("S7", "R", "", ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("S7", "R", "", EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             m_IRAir = rs.Substring(10, 1)
             Return 0
@@ -237,7 +237,7 @@ Partial Public Class GX6100
             Dim rs As String = ""
             m_CommTimeOut = g_Setting.TimeOutA
             ' The value is sent as decimal text, and one character is read back.
-            ret = MakeCmdStrAndSendCmdStr("S7", "W", CStr(dat), ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("S7", "W", CStr(dat), EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             m_IRAir = rs.Substring(10, 1)
             Return 0
@@ -262,7 +262,7 @@ Partial Public Class GX6100
             Dim rs As String = ""
             m_P7 = 0
             m_CommTimeOut = g_Setting.TimeOutA
-            ret = MakeCmdStrAndSendCmdStr("P7", "R", "", ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("P7", "R", "", EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             ' Drops the last four characters of the reply so that only the value field remains
             ' after offset 10.
@@ -279,7 +279,7 @@ Partial Public Class GX6100
             Dim rs As String = ""
             m_CommTimeOut = g_Setting.TimeOutA
             ' The value is sent as eight hex digits. For example, 400 becomes "00000190".
-            ret = MakeCmdStrAndSendCmdStr("P7", "W", Hex(dat).PadLeft(8, "0"c), ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("P7", "W", Hex(dat).PadLeft(8, "0"c), EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             rs = Mid(rs, 1, Len(rs) - 4)
             m_P7 = Convert.ToUInt32(rs.Substring(10), 16)
@@ -309,7 +309,7 @@ Partial Public Class GX6100
 
             m_CommTimeOut = g_Setting.TimeOutA
             cmd = "UG" : dat = "R" : rs = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, dat, "", ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, dat, "", EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             rs = Mid(rs, 1, Len(rs) - 4)
             ' Channel values start at reply field 2, one per element of m_UG.R.Ch. A reply with
@@ -342,7 +342,7 @@ Partial Public Class GX6100
                 dat &= lst(n)
             Next
             rs = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, "W", dat, ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, "W", dat, EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             rs = Mid(rs, 1, Len(rs) - 4)
             sp = Split(rs, ",")
@@ -376,7 +376,7 @@ Partial Public Class GX6100
             Dim rs As String = ""
             m_LeakDispType = 0
             m_CommTimeOut = g_Setting.TimeOutA
-            ret = MakeCmdStrAndSendCmdStr("UO", "R", "", ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("UO", "R", "", EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             ' One character of the reply is stored as the display type.
             m_LeakDispType = rs.Substring(10, 1)
@@ -400,7 +400,7 @@ Partial Public Class GX6100
             ' command is sent up to MaxRetry + 1 times; with MaxRetry 3 that is four sends, and
             ' then -5 is returned.
             While True
-                ret = MakeCmdStrAndSendCmdStr(cmd, dat, wdat, ChrW(4), rs, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr(cmd, dat, wdat, EndCodeEOT, rs, 10, "02")
                 If ret <> 0 Then Return ret
                 ' The echoed value is compared over the same length as the text that was sent.
                 If wdat = rs.Substring(10, wdat.Length) Then Exit While
@@ -437,7 +437,7 @@ Partial Public Class GX6100
 
             m_CommTimeOut = g_Setting.TimeOutA
             cmd = "IG" : dat = "R" : rs = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, dat, CStr(typ), ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, dat, CStr(typ), EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             rs = Mid(rs, 1, Len(rs) - 4)
             sp = Split(rs, ",")
@@ -498,7 +498,7 @@ Partial Public Class GX6100
             ' The gas number is sent as two decimal digits and the table number as two hex digits.
             ' Gas 3 with no 12 gives "03,0C".
             cmd = "L9" : dat = "R" : sdat = CStr(Gas).PadLeft(2, "0"c) & "," & Hex(no).PadLeft(2, "0"c) : rs = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, dat, sdat, ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, dat, sdat, EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             rs = Mid(rs, 1, Len(rs) - 4)
             sp = Split(rs, ",")
@@ -568,7 +568,7 @@ Partial Public Class GX6100
 
             m_CommTimeOut = g_Setting.TimeOutA
             cmd = "SA" : dat = "R" : sdat = CStr(gas).PadLeft(2, "0"c) : rs = ""
-            ret = MakeCmdStrAndSendCmdStr(cmd, dat, sdat, ChrW(4), rs, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr(cmd, dat, sdat, EndCodeEOT, rs, 10, "02")
             If ret <> 0 Then Return ret
             rs = Mid(rs, 1, Len(rs) - 4)
             sp = Split(rs, ",")

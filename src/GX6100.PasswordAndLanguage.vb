@@ -39,7 +39,7 @@ Partial Public Class GX6100
             ' and a third mismatch returns -5.
             retry = 1
             Do
-                Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, strCheck, Chr(4), strResponse, 10, "02")
+                Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, strCheck, EndCodeEOT, strResponse, 10, "02")
                 If wResult <> 0 Then
                     Return wResult
                 End If
@@ -113,7 +113,7 @@ Partial Public Class GX6100
             ' above 99 send three digits.
             strCheck = CStr(gas).PadLeft(2, "0"c)
             strResponse = ""
-            Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, strCheck, Chr(4), strResponse, 10, "02")
+            Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, strCheck, EndCodeEOT, strResponse, 10, "02")
             If wResult <> 0 Then
                 Return wResult
             End If
@@ -167,7 +167,7 @@ Partial Public Class GX6100
             command2 = "R"
             command3 = ""
             strResponse = ""
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -210,7 +210,7 @@ Partial Public Class GX6100
             strResponse = ""
             ' There is no echo check or retry here, so the cached values are whatever the device
             ' returned.
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -255,7 +255,7 @@ Partial Public Class GX6100
             command2 = "R"
             command3 = ""
             strResponse = ""
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -292,7 +292,7 @@ Partial Public Class GX6100
             ' Same "flag,password" payload as the MO write.
             command3 = isOn & "," & dat
             strResponse = ""
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -330,7 +330,7 @@ Partial Public Class GX6100
             command2 = "R"
             command3 = ""
             strResponse = ""
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -364,7 +364,7 @@ Partial Public Class GX6100
             ' The Integer is converted implicitly to text, e.g. 1 becomes "1".
             command3 = isOn
             strResponse = ""
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -402,7 +402,7 @@ Partial Public Class GX6100
             command2 = "R"
             command3 = ""
             strResponse = ""
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -435,7 +435,7 @@ Partial Public Class GX6100
             ' Padded to two digits, e.g. 3 becomes "03".
             command3 = CStr(Lang).PadLeft(2, "0"c)
             strResponse = ""
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -475,7 +475,7 @@ Partial Public Class GX6100
             command2 = "R"
             command3 = ""
             strResponse = ""
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -507,7 +507,7 @@ Partial Public Class GX6100
             ' Sends "1" for True and "0" for False.
             command3 = IIf(enable, 1, 0)
             strResponse = ""
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -544,7 +544,7 @@ Partial Public Class GX6100
             command2 = "R"
             command3 = ""
             strResponse = ""
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -572,7 +572,7 @@ Partial Public Class GX6100
             strResponse = ""
             Dim retry As Integer = 1
             Do
-                Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+                Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
                 If lngResult <> 0 Then
                     Return lngResult
                 End If
@@ -620,7 +620,7 @@ Partial Public Class GX6100
             command2 = "R"
             command3 = ""
             strResponse = ""
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -657,7 +657,7 @@ Partial Public Class GX6100
             command3 = bump & "," & cal
             strResponse = ""
             retry = 1
-            Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If wResult <> 0 Then
                 Return wResult
             End If
@@ -689,7 +689,7 @@ Partial Public Class GX6100
             command2 = "R"
             command3 = ""
             strResponse = ""
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -721,7 +721,7 @@ Partial Public Class GX6100
             ' and 14.
             command3 = isOn & "," & fs & "," & buzzer
             strResponse = ""
-            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim lngResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If lngResult <> 0 Then
                 Return lngResult
             End If
@@ -752,14 +752,14 @@ Partial Public Class GX6100
             command2 = "R"
             command3 = ""
             strResponse = ""
-            Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If wResult <> 0 Then
                 Return wResult
             End If
 
             ' A payload starting with Chr(6) (ACK) carries no value and leaves 0. Otherwise four
             ' hex digits are read, e.g. "001E" gives 30.
-            If strResponse.Substring(10, 1) <> Chr(6) Then m_CalibrationInterval.Read = CType("&H" & strResponse.Substring(10, 4), Integer)
+            If strResponse.Substring(10, 1) <> CH_ACK Then m_CalibrationInterval.Read = CType("&H" & strResponse.Substring(10, 4), Integer)
 
             Return 0
 
@@ -786,7 +786,7 @@ Partial Public Class GX6100
             strResponse = ""
             retry = 1
             Do
-                Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+                Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
                 If wResult <> 0 Then
                     Return wResult
                 End If
@@ -824,13 +824,13 @@ Partial Public Class GX6100
             command2 = "R"
             command3 = ""
             strResponse = ""
-            Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If wResult <> 0 Then
                 Return wResult
             End If
 
             ' Same Chr(6) rule as the interval: only a non-ACK character replaces the 0 set above.
-            If strResponse.Substring(10, 1) <> Chr(6) Then m_CalibrationReminder.Read = strResponse.Substring(10, 1)
+            If strResponse.Substring(10, 1) <> CH_ACK Then m_CalibrationReminder.Read = strResponse.Substring(10, 1)
 
             Return 0
 
@@ -855,7 +855,7 @@ Partial Public Class GX6100
             strResponse = ""
             retry = 1
             Do
-                Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+                Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
                 If wResult <> 0 Then
                     Return wResult
                 End If
@@ -892,13 +892,13 @@ Partial Public Class GX6100
             command2 = "R"
             command3 = ""
             strResponse = ""
-            Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+            Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
             If wResult <> 0 Then
                 Return wResult
             End If
 
             ' Same Chr(6) rule. Trim turns a space reply into an empty string.
-            If strResponse.Substring(10, 1) <> Chr(6) Then m_CalibrationPeriodCheckMethod.Read = strResponse.Substring(10, 1).Trim
+            If strResponse.Substring(10, 1) <> CH_ACK Then m_CalibrationPeriodCheckMethod.Read = strResponse.Substring(10, 1).Trim
 
             Return 0
 
@@ -923,7 +923,7 @@ Partial Public Class GX6100
             strResponse = ""
             retry = 1
             Do
-                Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, Chr(4), strResponse, 10, "02")
+                Dim wResult As Integer = MakeCmdStrAndSendCmdStr(command1, command2, command3, EndCodeEOT, strResponse, 10, "02")
                 If wResult <> 0 Then
                     Return wResult
                 End If

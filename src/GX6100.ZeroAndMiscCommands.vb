@@ -11,7 +11,7 @@ Partial Public Class GX6100
             Dim strRes As String = ""
             ' The payload starts at offset 10 of the response, and only its first character is
             ' kept as the setting.
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr("JZ", "R", "", ChrW(4), strRes, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr("JZ", "R", "", EndCodeEOT, strRes, 10, "02")
             If ret <> 0 Then Return ret
             m_KeySound.Read = strRes.Substring(10, 1)
             Return 0
@@ -32,7 +32,7 @@ Partial Public Class GX6100
                 ' A write counts as accepted only when the device echoes the sent value at offset
                 ' 10. The comparison uses the full text length of the value, so a two-digit value
                 ' must match both digits.
-                ret = MakeCmdStrAndSendCmdStr("JZ", "W", OnOff, ChrW(4), strRes, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr("JZ", "W", OnOff, EndCodeEOT, strRes, 10, "02")
                 ' A nonzero code from the send is passed up unchanged. The method's own codes are
                 ' -5 when the echo never matches and -9 on any exception.
                 If ret <> 0 Then Return ret
@@ -57,7 +57,7 @@ Partial Public Class GX6100
             m_CommTimeOut = g_Setting.TimeOutA
             Dim strRes As String = ""
             Dim ret As Integer
-            ret = MakeCmdStrAndSendCmdStr("U7", "R", "", ChrW(4), strRes, 10, "02")
+            ret = MakeCmdStrAndSendCmdStr("U7", "R", "", EndCodeEOT, strRes, 10, "02")
             If ret <> 0 Then Return ret
             m_AnyTimeIrDA = strRes.Substring(10, 1)
             Return 0
@@ -72,7 +72,7 @@ Partial Public Class GX6100
             Dim ret As Integer
             Dim retry As Integer = 1
             Do
-                ret = MakeCmdStrAndSendCmdStr("U7", "W", isOn, ChrW(4), strRes, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr("U7", "W", isOn, EndCodeEOT, strRes, 10, "02")
                 If ret <> 0 Then Return ret
                 If CStr(isOn) = strRes.Substring(10, CStr(isOn).Length) Then Exit Do
                 If retry > g_Setting.MaxRetry Then Return -5
@@ -96,7 +96,7 @@ Partial Public Class GX6100
             Dim strRes As String = ""
             ' The index is sent as the data, and the reply repeats it before the text. Offset 12
             ' therefore assumes a one-digit index and a comma at offsets 10 and 11.
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr("V0", "R", Index, ChrW(4), strRes, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr("V0", "R", Index, EndCodeEOT, strRes, 10, "02")
             If ret <> 0 Then Return ret
             ' The text field is 30 characters wide. Padding spaces are trimmed, so a blank field
             ' reads back as an empty string.
@@ -113,7 +113,7 @@ Partial Public Class GX6100
             Dim strRes As String = ""
             ' The text is padded to exactly 30 characters to fill the fixed-width field. This
             ' write has no echo check or retry, and the stored value comes from the reply.
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr("V0", "W", Index & "," & dat.PadRight(30, " "c), ChrW(4), strRes, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr("V0", "W", Index & "," & dat.PadRight(30, " "c), EndCodeEOT, strRes, 10, "02")
             If ret <> 0 Then Return ret
             m_RadioRuleString(Index).Read = strRes.Substring(12, 30).Trim
             Return 0
@@ -134,7 +134,7 @@ Partial Public Class GX6100
             m_V1(mk) = 0
             m_CommTimeOut = g_Setting.TimeOutA
             Dim strRes As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr("V1", "R", mk, ChrW(4), strRes, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr("V1", "R", mk, EndCodeEOT, strRes, 10, "02")
             If ret <> 0 Then Return ret
             m_V1(mk) = CInt(strRes.Substring(12, 1))
             Return 0
@@ -152,7 +152,7 @@ Partial Public Class GX6100
             Dim ret As Integer
             Dim retry As Integer = 1
             Do
-                ret = MakeCmdStrAndSendCmdStr("V1", "W", data, ChrW(4), strRes, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr("V1", "W", data, EndCodeEOT, strRes, 10, "02")
                 If ret <> 0 Then Return ret
                 If data = strRes.Substring(10, data.Length) Then
                     Exit Do
@@ -171,7 +171,7 @@ Partial Public Class GX6100
             m_AutoZero.Read = 0
             m_CommTimeOut = g_Setting.TimeOutA
             Dim Res As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr("SJ", "R", "", ChrW(4), Res, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr("SJ", "R", "", EndCodeEOT, Res, 10, "02")
             If ret <> 0 Then Return ret
             ' The value is stored only if the character passes IsNumericComma. Otherwise the
             ' setting stays 0 while the method still returns 0.
@@ -188,7 +188,7 @@ Partial Public Class GX6100
             Dim ret As Integer
             Dim retry As Integer = 1
             Do
-                ret = MakeCmdStrAndSendCmdStr("SJ", "W", AutoZero, ChrW(4), strRes, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr("SJ", "W", AutoZero, EndCodeEOT, strRes, 10, "02")
                 If ret <> 0 Then Return ret
                 If CStr(AutoZero) = strRes.Substring(10, CStr(AutoZero).Length) Then Exit Do
                 If retry > g_Setting.MaxRetry Then Return -5
@@ -205,7 +205,7 @@ Partial Public Class GX6100
             m_DemandZero = 0
             m_CommTimeOut = g_Setting.TimeOutA
             Dim strRes As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr("SG", "R", "", ChrW(4), strRes, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr("SG", "R", "", EndCodeEOT, strRes, 10, "02")
             If ret <> 0 Then Return ret
             ' The setting travels as one hex digit, and the "&H" prefix lets VB convert it. Only
             ' one digit is read, so the stored value is 0 to 15.
@@ -224,7 +224,7 @@ Partial Public Class GX6100
             Do
                 ' The value is sent in hex, so the echo is compared against the hex text and not
                 ' the decimal value.
-                ret = MakeCmdStrAndSendCmdStr("SG", "W", Hex(DemandZero), ChrW(4), strRes, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr("SG", "W", Hex(DemandZero), EndCodeEOT, strRes, 10, "02")
                 If ret <> 0 Then Return ret
                 If Hex(DemandZero) = strRes.Substring(10, Hex(DemandZero).Length) Then Exit Do
                 If retry > g_Setting.MaxRetry Then Return -5
@@ -250,7 +250,7 @@ Partial Public Class GX6100
             m_CommTimeOut = g_Setting.TimeOutA
             Dim strRes As String = ""
             Dim strResAry As Array
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr("M9", "R", "", ChrW(4), strRes, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr("M9", "R", "", EndCodeEOT, strRes, 10, "02")
             If ret <> 0 Then Return ret
             ' The last four characters of the reply are a trailer and are removed before
             ' splitting. Fields 0 and 1 are header, so the values start at field 2.
@@ -277,7 +277,7 @@ Partial Public Class GX6100
             Dim ret As Integer
             Dim retry As Integer = 1
             Do
-                ret = MakeCmdStrAndSendCmdStr("M9", "W", data, ChrW(4), strRes, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr("M9", "W", data, EndCodeEOT, strRes, 10, "02")
                 If ret <> 0 Then Return ret
                 If data = strRes.Substring(10, data.Length) Then Exit Do
                 If retry > g_Setting.MaxRetry Then Return -5
@@ -306,7 +306,7 @@ Partial Public Class GX6100
             m_FF = Nothing
             m_CommTimeOut = g_Setting.TimeOutA
             Dim strRes As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr("FF", "R", "", ChrW(4), strRes, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr("FF", "R", "", EndCodeEOT, strRes, 10, "02")
             If ret <> 0 Then Return ret
             m_FF.R = strRes.Substring(10, 1)
             Return 0
@@ -321,7 +321,7 @@ Partial Public Class GX6100
             Dim ret As Integer
             Dim retry As Integer = 1
             Do
-                ret = MakeCmdStrAndSendCmdStr("FF", "W", dat, ChrW(4), strRes, 10, "02")
+                ret = MakeCmdStrAndSendCmdStr("FF", "W", dat, EndCodeEOT, strRes, 10, "02")
                 If ret <> 0 Then Return ret
                 If CStr(dat) = strRes.Substring(10, CStr(dat).Length) Then Exit Do
                 If retry > g_Setting.MaxRetry Then Return -5
@@ -343,7 +343,7 @@ Partial Public Class GX6100
             m_HB.Read = 0
             m_CommTimeOut = g_Setting.TimeOutA
             Dim strRes As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr("HB", "R", "", ChrW(4), strRes, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr("HB", "R", "", EndCodeEOT, strRes, 10, "02")
             If ret <> 0 Then Return ret
             m_HB.Read = strRes.Substring(10, 1)
             Return 0
@@ -364,12 +364,12 @@ Partial Public Class GX6100
             m_CommTimeOut = g_Setting.TimeOutA
             Dim strRes As String = ""
             Dim strResAry As Array
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr("DN", "R", "", ChrW(4), strRes, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr("DN", "R", "", EndCodeEOT, strRes, 10, "02")
             If ret <> 0 Then Return ret
 
             ' A reply with ChrW(6) at offset 10 carries no reading and is reported as -5. The
             ' cached reading is not cleared first, so it keeps the previous values in that case.
-            If strRes.Substring(10, 1) <> ChrW(6) Then
+            If strRes.Substring(10, 1) <> CH_ACK Then
                 '構成コマンドの返信フォーマットが異なるため取得処理は独立させる
                 strRes = Mid(strRes, 1, Len(strRes) - 4)
                 strResAry = Split(strRes, ",")
@@ -403,7 +403,7 @@ Partial Public Class GX6100
             m_FlowValueThreshold.OptRead = 0
             m_CommTimeOut = g_Setting.TimeOutA
             Dim Res As String = ""
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr("CP", "R", "", ChrW(4), Res, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr("CP", "R", "", EndCodeEOT, Res, 10, "02")
             If ret <> 0 Then Return ret
             ' The threshold is four characters at offset 10. A blank field leaves Read at 0, and
             ' OptRead is never filled here.
@@ -436,7 +436,7 @@ Partial Public Class GX6100
             Dim dat As String = ""
             ' Sends the command in completion-check mode "C" with empty data. Completion means the
             ' send returned 0, and the raw code is kept in m_Complete.Ret.
-            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, "C", dat, ChrW(4), strRes, 10, "02")
+            Dim ret As Integer = MakeCmdStrAndSendCmdStr(cmd, "C", dat, EndCodeEOT, strRes, 10, "02")
             m_Complete.Ret = ret
             If ret = 0 Then
                 m_Complete.Complete = True
