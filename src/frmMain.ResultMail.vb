@@ -134,7 +134,7 @@ Partial Public Class frmMain
                     ' PASS/FAIL here, but its result times are starred out below.
                     If .err = -4 Then
                         strTemp &= vbTab & "FLOW"
-                    ElseIf .err = -5 Then
+                    ElseIf .err = BaseDevice.Errors.DeviceNotResponding Then
                         strTemp &= vbTab & "TXER"
                     ElseIf .err = -9 Then
                         strTemp &= vbTab & "TXER"
@@ -327,7 +327,7 @@ Partial Public Class frmMain
                 If SensorExist(i) Then
                     If .err = -4 Then
                         strTemp &= vbTab & "FLOW"
-                    ElseIf .err = -5 Then
+                    ElseIf .err = BaseDevice.Errors.DeviceNotResponding Then
                         strTemp &= vbTab & "TXER"
                     ElseIf .err = -9 Then
                         strTemp &= vbTab & "TXER"
