@@ -105,7 +105,7 @@ Partial Public Class frmLog
 
             Catch ex As Exception
                 ' The stack trace goes only to the log; the user sees a generic message.
-                g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, ex.Message & Chr(13) & Chr(10) & ex.StackTrace)
+                g_AppLog.WriteLine(General.AppLog.EnumLogMode.RELEASE, ex.Message & vbCrLf & ex.StackTrace)
                 strString = g_ClsAppMessage.GetMessage("Message000")
                 MessageBox.Show(strString, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
