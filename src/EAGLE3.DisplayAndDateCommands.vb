@@ -430,7 +430,6 @@ Partial Public Class EAGLE3
 
     Public Function GasTableRead(ByVal Gas As Integer, ByVal no As Integer) As Integer
         Try
-            m_LeakDispType = 0
             m_CommTimeOut = g_Setting.TimeOutA
 
             Dim strCmd As String = "L9"

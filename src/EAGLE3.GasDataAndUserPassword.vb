@@ -237,8 +237,6 @@ Partial Public Class EAGLE3
             Dim ret As Integer
             Dim data As String = ""
 
-            ' The leak display type is reset to single before every IG read.
-            m_LeakDispType = 0      'EAGLE3  Leakガス濃度表示方式 0:1個 1:2個(現在/最大)
             m_CommTimeOut = g_Setting.TimeOutA 'MUST -----------<<20160921_再転送機能対応>>
             ret = Me.MakeCmdStrAndSendCmdStr("IG", "R", typ, CHAR_EOT, data, 10, "02")
             If ret <> 0 Then Return ret
