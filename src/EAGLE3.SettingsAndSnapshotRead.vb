@@ -140,7 +140,7 @@ Partial Public Class EAGLE3
 
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.cmdBW) & ","
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.BLERomNumber.Read) & ","
-        execSQL = execSQL & logOleDB.Val2SqlStr(Me.LeakDispType) & ","
+        execSQL = execSQL & logOleDB.Val2SqlStr(Me.BLE) & ","
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.BLEsuspendON) & ","
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.cmdOG.R) & ","
         execSQL = execSQL & logOleDB.Val2SqlStr(Me.BLEadvertise) & ","

@@ -196,7 +196,7 @@ Partial Public Class NineK
         strSql = strSql & logOleDB.Val2SqlStr(aTmp) & ","                                      ' MR
 
         strSql = strSql & logOleDB.Val2SqlStr(BLERomNumber.Read) & ","                     ' VN
-        strSql = strSql & logOleDB.Val2SqlStr(LeakDispType) & ","                     ' U0
+        strSql = strSql & logOleDB.Val2SqlStr(BLE) & ","                              ' U0
         strSql = strSql & logOleDB.Val2SqlStr(BLEsuspendON) & ","                              ' O4
         strSql = strSql & logOleDB.Val2SqlStr(cmdOG.R) & ","                                           ' OG
         strSql = strSql & logOleDB.Val2SqlStr(AnyTimeIrDA) & ","                                     ' O7
