@@ -494,8 +494,6 @@ Partial Public Class NineK
     ''' </summary>
     Public Overloads Function GasNameRead(ByVal typ As Integer) As Integer
         Try
-            m_LeakDispType = 0
-
             m_CommTimeOut = g_Setting.TimeOutA
             Dim sCmd As String = "IG"
             Dim sSubCmd As String = "R"
@@ -555,8 +553,6 @@ Partial Public Class NineK
     ''' </summary>
     Public Function GasTableRead(ByVal Gas As Integer, ByVal no As Integer) As Integer
         Try
-            m_LeakDispType = 0
-
             m_CommTimeOut = g_Setting.TimeOutA
             Dim sCmd As String = "L9"
             Dim sSubCmd As String = "R"
