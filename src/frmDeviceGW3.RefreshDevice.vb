@@ -381,20 +381,21 @@ Partial Public Class frmDeviceGW3
             LIData(row, DataCnt).Point = GW3.LIData(row, DataCnt).Point
             LIData(row, DataCnt).Unit = GW3.LIData(row, DataCnt).Unit
 
-            LIData(row, DataCnt).Warn = LIData(row, DataCnt).Warn
-            LIData(row, DataCnt).Alarm = LIData(row, DataCnt).Alarm
-            LIData(row, DataCnt).AlarmH = LIData(row, DataCnt).AlarmH
-            LIData(row, DataCnt).Stel = LIData(row, DataCnt).Stel
-            LIData(row, DataCnt).Twa = LIData(row, DataCnt).Twa
-            LIData(row, DataCnt).AutoCal = LIData(row, DataCnt).AutoCal
-            LIData(row, DataCnt).AlarmLoLimit = LIData(row, DataCnt).AlarmLoLimit
-            LIData(row, DataCnt).AlarmHiLimit = LIData(row, DataCnt).AlarmHiLimit
-            LIData(row, DataCnt).StelLoLimit = LIData(row, DataCnt).StelLoLimit
-            LIData(row, DataCnt).StelHiLimit = LIData(row, DataCnt).StelHiLimit
-            LIData(row, DataCnt).TWALoLimit = LIData(row, DataCnt).TWALoLimit
-            LIData(row, DataCnt).TWAHiLimit = LIData(row, DataCnt).TWAHiLimit
-            LIData(row, DataCnt).CalLoLimit = LIData(row, DataCnt).CalLoLimit
-            LIData(row, DataCnt).CalHiLimit = LIData(row, DataCnt).CalHiLimit
+            ' Fields 7 to 20 hold the alarm levels and limits, in GasTable2Csv's column order.
+            LIData(row, DataCnt).Warn = CSngComma(sd(7))
+            LIData(row, DataCnt).Alarm = CSngComma(sd(8))
+            LIData(row, DataCnt).AlarmH = CSngComma(sd(9))
+            LIData(row, DataCnt).Stel = CSngComma(sd(10))
+            LIData(row, DataCnt).Twa = CSngComma(sd(11))
+            LIData(row, DataCnt).AutoCal = CSngComma(sd(12))
+            LIData(row, DataCnt).AlarmLoLimit = CSngComma(sd(13))
+            LIData(row, DataCnt).AlarmHiLimit = CSngComma(sd(14))
+            LIData(row, DataCnt).StelLoLimit = CSngComma(sd(15))
+            LIData(row, DataCnt).StelHiLimit = CSngComma(sd(16))
+            LIData(row, DataCnt).TWALoLimit = CSngComma(sd(17))
+            LIData(row, DataCnt).TWAHiLimit = CSngComma(sd(18))
+            LIData(row, DataCnt).CalLoLimit = CSngComma(sd(19))
+            LIData(row, DataCnt).CalHiLimit = CSngComma(sd(20))
             DataCnt += 1
             ' Index 0 of each row is never written here. The counter wraps after 29.
             If DataCnt = 30 Then
