@@ -49,20 +49,21 @@ Partial Public Class frmDeviceGXForce
             LIData(j, i).Digit = dev.LIData(j, i).Digit
             LIData(j, i).Point = dev.LIData(j, i).Point
             LIData(j, i).Unit = dev.LIData(j, i).Unit
-            LIData(j, i).Warn = LIData(j, i).Warn
-            LIData(j, i).Alarm = LIData(j, i).Alarm
-            LIData(j, i).AlarmH = LIData(j, i).AlarmH
-            LIData(j, i).Stel = LIData(j, i).Stel
-            LIData(j, i).Twa = LIData(j, i).Twa
-            LIData(j, i).AutoCal = LIData(j, i).AutoCal
-            LIData(j, i).AlarmLoLimit = LIData(j, i).AlarmLoLimit
-            LIData(j, i).AlarmHiLimit = LIData(j, i).AlarmHiLimit
-            LIData(j, i).StelLoLimit = LIData(j, i).StelLoLimit
-            LIData(j, i).StelHiLimit = LIData(j, i).StelHiLimit
-            LIData(j, i).TWALoLimit = LIData(j, i).TWALoLimit
-            LIData(j, i).TWAHiLimit = LIData(j, i).TWAHiLimit
-            LIData(j, i).CalLoLimit = LIData(j, i).CalLoLimit
-            LIData(j, i).CalHiLimit = LIData(j, i).CalHiLimit
+            ' Fields 7 to 20 hold the alarm levels and limits, in GasTable2Csv's column order.
+            LIData(j, i).Warn = CSngComma(TsvArray(7))
+            LIData(j, i).Alarm = CSngComma(TsvArray(8))
+            LIData(j, i).AlarmH = CSngComma(TsvArray(9))
+            LIData(j, i).Stel = CSngComma(TsvArray(10))
+            LIData(j, i).Twa = CSngComma(TsvArray(11))
+            LIData(j, i).AutoCal = CSngComma(TsvArray(12))
+            LIData(j, i).AlarmLoLimit = CSngComma(TsvArray(13))
+            LIData(j, i).AlarmHiLimit = CSngComma(TsvArray(14))
+            LIData(j, i).StelLoLimit = CSngComma(TsvArray(15))
+            LIData(j, i).StelHiLimit = CSngComma(TsvArray(16))
+            LIData(j, i).TWALoLimit = CSngComma(TsvArray(17))
+            LIData(j, i).TWAHiLimit = CSngComma(TsvArray(18))
+            LIData(j, i).CalLoLimit = CSngComma(TsvArray(19))
+            LIData(j, i).CalHiLimit = CSngComma(TsvArray(20))
             i = i + 1
 
             ' Each sensor gets table rows 1 to 29. The 29th line fills row 29 of sensor j, then
