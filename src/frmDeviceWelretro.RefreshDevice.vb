@@ -423,20 +423,21 @@ Partial Public Class frmDeviceWelretro
             LIData(selectcnt2, selectcnt).Digit = dev.LIData(selectcnt2, selectcnt).Digit
             LIData(selectcnt2, selectcnt).Point = dev.LIData(selectcnt2, selectcnt).Point
             LIData(selectcnt2, selectcnt).Unit = dev.LIData(selectcnt2, selectcnt).Unit
-            LIData(selectcnt2, selectcnt).Warn = LIData(selectcnt2, selectcnt).Warn
-            LIData(selectcnt2, selectcnt).Alarm = LIData(selectcnt2, selectcnt).Alarm
-            LIData(selectcnt2, selectcnt).AlarmH = LIData(selectcnt2, selectcnt).AlarmH
-            LIData(selectcnt2, selectcnt).Stel = LIData(selectcnt2, selectcnt).Stel
-            LIData(selectcnt2, selectcnt).Twa = LIData(selectcnt2, selectcnt).Twa
-            LIData(selectcnt2, selectcnt).AutoCal = LIData(selectcnt2, selectcnt).AutoCal
-            LIData(selectcnt2, selectcnt).AlarmLoLimit = LIData(selectcnt2, selectcnt).AlarmLoLimit
-            LIData(selectcnt2, selectcnt).AlarmHiLimit = LIData(selectcnt2, selectcnt).AlarmHiLimit
-            LIData(selectcnt2, selectcnt).StelLoLimit = LIData(selectcnt2, selectcnt).StelLoLimit
-            LIData(selectcnt2, selectcnt).StelHiLimit = LIData(selectcnt2, selectcnt).StelHiLimit
-            LIData(selectcnt2, selectcnt).TWALoLimit = LIData(selectcnt2, selectcnt).TWALoLimit
-            LIData(selectcnt2, selectcnt).TWAHiLimit = LIData(selectcnt2, selectcnt).TWAHiLimit
-            LIData(selectcnt2, selectcnt).CalLoLimit = LIData(selectcnt2, selectcnt).CalLoLimit
-            LIData(selectcnt2, selectcnt).CalHiLimit = LIData(selectcnt2, selectcnt).CalHiLimit
+            ' Fields 7 to 20 hold the alarm levels and limits, in GasTable2Csv's column order.
+            LIData(selectcnt2, selectcnt).Warn = CSngComma(eachStr(7))
+            LIData(selectcnt2, selectcnt).Alarm = CSngComma(eachStr(8))
+            LIData(selectcnt2, selectcnt).AlarmH = CSngComma(eachStr(9))
+            LIData(selectcnt2, selectcnt).Stel = CSngComma(eachStr(10))
+            LIData(selectcnt2, selectcnt).Twa = CSngComma(eachStr(11))
+            LIData(selectcnt2, selectcnt).AutoCal = CSngComma(eachStr(12))
+            LIData(selectcnt2, selectcnt).AlarmLoLimit = CSngComma(eachStr(13))
+            LIData(selectcnt2, selectcnt).AlarmHiLimit = CSngComma(eachStr(14))
+            LIData(selectcnt2, selectcnt).StelLoLimit = CSngComma(eachStr(15))
+            LIData(selectcnt2, selectcnt).StelHiLimit = CSngComma(eachStr(16))
+            LIData(selectcnt2, selectcnt).TWALoLimit = CSngComma(eachStr(17))
+            LIData(selectcnt2, selectcnt).TWAHiLimit = CSngComma(eachStr(18))
+            LIData(selectcnt2, selectcnt).CalLoLimit = CSngComma(eachStr(19))
+            LIData(selectcnt2, selectcnt).CalHiLimit = CSngComma(eachStr(20))
 
             selectcnt += 1
             If selectcnt = 30 Then
