@@ -24,8 +24,8 @@ Partial Public Class GX6100
 
         If GasBase.Sampling = 1 And GasBase.BarHole = False Then Exit Sub
         ' CheckDuplicate runs first and resets mError, so the mError test sees the result of this
-        ' call's trend-file check. For an interval header, the query adds no date or type filter,
-        ' so any header with the same model, serial, user and station counts as a duplicate.
+        ' call's trend-file check. For an interval header, the query also matches the date and the
+        ' Types this header is written with, so only the same interval log counts as a duplicate.
         If CheckDuplicate(logOleDB, HeaderTypeEnums.enumHeadInterval) < 0 And mError = False Then
             mUnitEventCount = 0
             ' Counts events that carry one of the listed codes with no other gas below -101. These
