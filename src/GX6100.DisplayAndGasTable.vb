@@ -433,8 +433,6 @@ Partial Public Class GX6100
             Dim sp As String()
             Dim n As Integer
 
-            m_LeakDispType = 0
-
             m_CommTimeOut = g_Setting.TimeOutA
             cmd = "IG" : dat = "R" : rs = ""
             ret = MakeCmdStrAndSendCmdStr(cmd, dat, CStr(typ), EndCodeEOT, rs, 10, "02")
@@ -491,8 +489,6 @@ Partial Public Class GX6100
             Dim sp As String()
             Dim gasN As Integer
             Dim rNo As UInt16
-
-            m_LeakDispType = 0
 
             m_CommTimeOut = g_Setting.TimeOutA
             ' The gas number is sent as two decimal digits and the table number as two hex digits.
