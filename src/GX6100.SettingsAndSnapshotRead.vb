@@ -183,7 +183,7 @@ Partial Public Class GX6100 : Inherits BaseDevice
         Next
         strSqlQuery += logOleDB.Val2SqlStr(strtmp) & ","
         strSqlQuery += logOleDB.Val2SqlStr(Me.BLERomNumber.Read) & ","
-        strSqlQuery += logOleDB.Val2SqlStr(Me.LeakDispType) & ","
+        strSqlQuery += logOleDB.Val2SqlStr(Me.BLE) & ","
         strSqlQuery += logOleDB.Val2SqlStr(Me.BLEsuspendON) & ","
         strSqlQuery += logOleDB.Val2SqlStr(Me.cmdOG.R) & ","
         strSqlQuery += logOleDB.Val2SqlStr(Me.AnyTimeIrDA) & ","
