@@ -65,7 +65,7 @@ Partial Public Class frmMain
                 If dev IsNot Nothing Then
                     strStatus = GetStatusStr(dev.Status)
                     lvwItem.SubItems.Item(chdStatus.Index).Text = strStatus
-                    strAddr = CStr(crd.Address).PadLeft(2, " "c)
+                    strAddr = CStr(dev.Cradle.Address).PadLeft(2, " "c)
 
                     ' For address 3, status "Standby" and serial "A123" the text is "[ 3] Standby"
                     ' with "A123" on the next line. PadLeft keeps one- and two-digit addresses
