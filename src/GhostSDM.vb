@@ -299,10 +299,12 @@ Public Class GhostSDM
                                     g_MainForm.WriteLogList(1, msg)
                                     Me.Device.Status = BaseDevice.EnumStatus.Standby
                                 End If
-                                ' Checks once a second with no time limit. The wait ends when
+                                ' Checks once a second for up to one minute. The wait ends when
                                 ' CheckComplete reports XC done or Status leaves ClearLogs. A
                                 ' failed clear has already set Standby above, so it makes one
-                                ' pass only.
+                                ' pass only; a clear not reported done within the minute is set
+                                ' back to Standby the same way.
+                                Dim deadline As Date = Now.AddMinutes(1)
                                 While 1
                                     If Me.Device.CheckComplete("XC") = True Then
                                         msg = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message096"), Trim(Me.Device.SerialNo))
@@ -313,6 +315,7 @@ Public Class GhostSDM
                                         Me.Device.Status = BaseDevice.EnumStatus.Standby
                                         g_MainForm.RefreshDeviceListStatus()
                                     End If
+                                    If Now > deadline Then Me.Device.Status = BaseDevice.EnumStatus.Standby
                                     If Me.Device.Status <> BaseDevice.EnumStatus.ClearLogs Then Exit While
                                     Threading.Thread.Sleep(1000)
                                 End While
@@ -503,15 +506,16 @@ Public Class GhostSDM
                                     g_MainForm.WriteLogList(1, msg)
                                     ' The clear runs here on the polling thread, without going
                                     ' through the ClearLogs branch in Polling. The pass waits
-                                    ' for XC completion a second at a time, with no time
-                                    ' limit, before going on.
+                                    ' for XC completion a second at a time, for up to one
+                                    ' minute, before going on.
                                     TempDeviceOld.Status = BaseDevice.EnumStatus.ClearLogs
                                     retVal = TempDeviceOld.DataLogClearExec()
                                     If retVal Then
                                         msg = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message578"), TempDeviceOld.SerialNo)
                                         g_MainForm.WriteLogList(1, msg)
                                     Else
-                                        While 1
+                                        Dim deadline As Date = Now.AddMinutes(1)
+                                        While Now < deadline
                                             If TempDeviceOld.CheckComplete("XC") = True Then
                                                 msg = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message096"), TempDeviceOld.SerialNo)
                                                 g_MainForm.WriteLogList(1, msg)

@@ -159,10 +159,11 @@ Partial Public Class SDMBASE
                                         g_MainForm.WriteLogList(1, s1)
                                     Else
 
-                                        ' This loop ends only when CheckComplete("XC") returns
-                                        ' True. It checks once a second, and EnablePolling is not
-                                        ' tested here.
-                                        While 1
+                                        ' This loop ends when CheckComplete("XC") returns True,
+                                        ' or after one minute without it. It checks once a second,
+                                        ' and EnablePolling is not tested here.
+                                        Dim deadline As Date = Now.AddMinutes(1)
+                                        While Now < deadline
                                             If gx.CheckComplete("XC") Then
                                                 Dim s1 As String = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message096"), gx.SerialNo, "", "")
                                                 g_MainForm.WriteLogList(1, s1)

@@ -209,7 +209,8 @@ Partial Public Class SDMBASE
                                     Device.Status = BaseDevice.EnumStatus.Standby
                                 End If
 
-                                'Polling the cradle if command complete
+                                'Polling the cradle if command complete, for up to one minute
+                                Dim deadline As Date = Now.AddMinutes(1)
                                 While 1
                                     If Device.CheckComplete("XC") Then
                                         lstrMessage = g_ClsStringHandler.FormatMessage(g_ClsAppMessage.GetMessage("Message096"), Trim(Device.SerialNo))
@@ -232,6 +233,9 @@ Partial Public Class SDMBASE
                                             g_MainForm.WriteLogList(1, lstrMessage)
                                         End If
                                     End If
+                                    ' A clear not reported done within the minute is set back to
+                                    ' Standby, as a failed clear is above.
+                                    If Now > deadline Then Device.Status = BaseDevice.EnumStatus.Standby
                                     ' This is tested after CheckComplete, so a completion that
                                     ' sets Standby above leaves the loop in the same pass,
                                     ' without the one-second sleep.
