@@ -145,8 +145,10 @@ Partial Public Class SDMBASE
 
         '//読み込みに時間が掛かるため
         DeviceConnectionConfirmRead()
-        ' This loops until the display accepts the open request, with no retry limit. DoEvents
-        ' keeps the window responsive meanwhile.
+        ' This loops until the display accepts the open request, at most MaxRetry times; a
+        ' cradle that never accepts is opened without it. DoEvents keeps the window responsive
+        ' meanwhile.
+        Dim RetCnt As Integer = 0
         Do
             System.Windows.Forms.Application.DoEvents()
             Threading.Thread.Sleep(50)
@@ -156,7 +158,8 @@ Partial Public Class SDMBASE
                 g_AppLog.WriteLine(DockingE2.General.AppLog.EnumLogMode.RELEASE, "PCDisp " & m_PCDisp)
                 Exit Do
             End If
-        Loop
+            RetCnt = RetCnt + 1
+        Loop Until RetCnt >= g_Setting.MaxRetry
 
         ReDim m_ADValue.Read.Ch(11)                     'AD値読み込み用変数初期化
 
