@@ -192,6 +192,7 @@ Partial Public Class frmSDMConfig
                         ' picker.
                         .Value = CDateFinland(sender.CurrentCell.Value, False)
                     End If
+                    m_dtpickOrg = .Value
                     .BringToFront()
 
                     .Visible = True
@@ -474,7 +475,13 @@ Partial Public Class frmSDMConfig
         End Try
     End Sub
 
+    ' The date the picker opened with. Leaving it on that date writes nothing and marks nothing
+    ' changed, so an empty cell does not get the date the reset picker shows.
+    Private m_dtpickOrg As Date
+
     Private Sub dtpick_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpick.Leave
+
+        If dtpick.Value = m_dtpickOrg Then Exit Sub
 
         m_IsModify = True
 
