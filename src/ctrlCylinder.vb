@@ -781,6 +781,7 @@ Public Class ctrlCylinder
                 Else
                     cDrumY.Value = CDateFinland(sender.CurrentCell.Value, False)
                 End If
+                m_dtpickOrg = cDrumY.Value
 
                 cDrumY.BringToFront()
                 cDrumY.Visible = True
@@ -1029,11 +1030,17 @@ Public Class ctrlCylinder
         End Try
     End Sub
 
+    ' The date the picker opened with. Leaving it on that date writes nothing and marks nothing
+    ' changed, so an empty cell does not get the date the picker shows.
+    Private m_dtpickOrg As Date
+
     ''' <summary>
     ''' Writes the date back in short date form, recolours it through isExpiration and renumbers the
-    ''' row label.
+    ''' row label. Nothing is written when the picker is left on the date it opened with.
     ''' </summary>
     Private Sub dtpick_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpick.Leave
+        If dtpick.Value = m_dtpickOrg Then Exit Sub
+
         m_IsModify = True
 
         '設定時及檢查Cylinder log Date
