@@ -172,7 +172,12 @@ Public Class AdminJobTests
                             End Function, 20), "no cylinder window")
         Dim grid As DataGridView = frm.CtrlCylinder.dgvCylinder
         Assert.Equal(Of Object)(True, grid.Item(5, 1).FormattedValue)
+        grid.Item(4, 11).Value = DBNull.Value
+        grid.CurrentCell = grid.Item(4, 11)
+        Assert.True(frm.CtrlCylinder.dtpick.Focus(), "the date picker took no focus")
         grid.CurrentCell = grid.Item(2, 1)
+        Assert.True(grid.Focus(), "the grid took no focus")
+        Assert.Equal(DBNull.Value, grid.Item(4, 11).Value)
         grid.Item(2, 1).Value = "PN-4711"
         Press(frm, "OK")
         Assert.True(WaitFor(Function() frm.IsDisposed OrElse Not frm.Visible, 10), "the cylinder window stayed open")
